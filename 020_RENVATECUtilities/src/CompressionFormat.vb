@@ -1,0 +1,19 @@
+''' <summary>
+''' Indicates the type of compression format to be used.
+''' </summary>
+Public Enum CompressionFormat
+	''' <summary>
+	''' Utilizes XCEED's default compression format.
+	''' </summary>
+	[Standard] = 0
+
+	''' <summary>
+	''' The compression technique utilized by GZip.
+	''' </summary>
+	[GZip] = 1
+
+	''' <summary>
+	''' The compression technique utilized by ZLib.
+	''' </summary>
+	[ZLib] = 2
+End Enum

@@ -1,0 +1,6 @@
+''' <summary>
+''' Carries no extra data; callers catch it by type.
+''' </summary>
+Public Class NoCookersException
+    Inherits Exception
+End Class

@@ -1,0 +1,25 @@
+using Brinofen.Common;
+using Brinofen.Data.LiveLink.Interfaces;
+
+namespace Brinofen.Data.LiveLink
+{
+    /// <summary>
+    /// Hands out repositories from the IoC container rather than constructing them itself.
+    /// </summary>
+    public class LiveLinkFactory : ILiveLinkFactory
+    {
+        /// <summary>
+        /// Resolves a new lookup on each call, so instance lifetime follows the container
+        /// registration.
+        /// </summary>
+        public IPOSCommandRepository GetPOSCommandRepository()
+        {
+            return IocContainer.Resolve<IPOSCommandRepository>();
+        }
+
+        public ISessionCommandRepository GetSessionCommandRepository()
+        {
+            return IocContainer.Resolve<ISessionCommandRepository>();
+        }
+    }
+}

@@ -1,0 +1,13 @@
+namespace Brinofen.Common.Domain
+{
+    /// <summary>
+    /// The basic data actions.
+    /// </summary>
+    public enum CrudEvent
+    {
+        Create,
+        Read,
+        Update,
+        Delete,
+    }
+}
