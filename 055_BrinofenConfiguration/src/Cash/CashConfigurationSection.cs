@@ -1,0 +1,8 @@
+using Brinofen.Configuration.Rules;
+
+namespace Brinofen.Configuration.Cash
+{
+    public class CashConfigurationSection : RuleConfigurationSection
+    {
+    }
+}

@@ -1,0 +1,8 @@
+using Brinofen.Configuration.Rules;
+
+namespace Brinofen.Configuration.Loyalty
+{
+    public class LoyaltyConfigurationSection : RuleConfigurationSection
+    {
+    }
+}
