@@ -16,4 +16,14 @@ Public Enum CompressionFormat
 	''' The compression technique utilized by ZLib.
 	''' </summary>
 	[ZLib] = 2
+
+	''' <summary>
+	''' Named by callers; like Standard, each is handled by XCEED's default compression format.
+	''' </summary>
+	[Xceed] = 3
+	[Custom] = 4
+	[Compression] = 5
+	[Zip] = 6
+	[None] = 7
+	[NorthropKingCompression] = 8
 End Enum

@@ -15,6 +15,13 @@ Public Module MxLogger
         [Service]
         ServerManager
         Unspecified
+        Generic
+        GeneralDataWarning
+        Warning
+        Unexpected
+        [System]
+        OperationWarning
+        None
     End Enum
 
     Public Enum LogCategory
@@ -34,12 +41,65 @@ Public Module MxLogger
         LoggingConfiguration
         ExternalMessage
         SendExternalMessage
+        AlertSystemsTrafficData
+        AppErrorOrWarning
+        AppFramework
+        Application
+        Business
+        Cvfd
+        DAL
+        DORLEZA
+        Data
+        DataIntegration
+        DataSync
+        DatabaseIo
+        DorlezaConsumer
+        EDM_FED
+        EasyClock
+        [Error]
+        Exception
+        ExceptionCategory
+        Exceptions
+        Export
+        File
+        FileIO
+        FingerScanner
+        Import
+        LiveLink
+        LocalError
+        Master_Data
+        NewPOSSummary
+        NewPOSTLD
+        Operation
+        POS
+        POSIntegration
+        POSSummary
+        Peripheral
+        Process
+        Radiant
+        SCHED_XML_GEN
+        SPP
+        SalesList
+        SqlException
+        TimeClockApp
+        TimePunchImport
     End Enum
 
     Public Enum LogPriority
         Low = 10
         Medium = 20
         High = 30
+        Normal = Medium
+        Verbose = 0
+    End Enum
+
+    ''' <summary>
+    ''' Extended ids of WinForms client events, passed by MxClientLogger as the integer priority.
+    ''' </summary>
+    Public Enum WinFormsExtended
+        Info
+        Warn
+        ExceptionExit
     End Enum
 
     ''' <summary>

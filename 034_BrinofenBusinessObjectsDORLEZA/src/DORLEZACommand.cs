@@ -45,7 +45,8 @@ namespace Brinofen.BusinessObjects.DORLEZA
         [XmlEnum(Name = "ReportTerminalSales")] ReportTerminalSales,
         [XmlEnum(Name = "RestoreMS2")] RestoreMS2,
         [XmlEnum(Name = "RDSTemplate")] RDSTemplate,
-        [XmlEnum(Name = "RDSTicker")] RDSTicker
+        [XmlEnum(Name = "RDSTicker")] RDSTicker,
+        [XmlEnum(Name = "Abort")] Abort
     };
     [Serializable]
     public enum MxCommandType
@@ -111,6 +112,16 @@ namespace Brinofen.BusinessObjects.DORLEZA
     {
         [XmlEnum(Name = "HaltOnStepFailure")] HaltOnStepFailure,
         [XmlEnum(Name = "ContinueOnStepFailure")] ContinueOnStepFailure
+    }
+
+    /// <summary>
+    /// State of one command step, kept as a number in Command.MxStatus.
+    /// </summary>
+    public enum MxCommandStatus
+    {
+        Processing,
+        Processed,
+        Failed
     }
 
     [Serializable]

@@ -8,7 +8,7 @@ namespace Brinofen.BusinessObjects.DORLEZA
 	/// member can be renumbered without changing the wire format.
 	/// </summary>
 	[Serializable]
-	public enum CommandType
+	public enum ScreenCommandType
 	{
 		[XmlEnum("Show")]
 		Show = 0,
@@ -63,5 +63,7 @@ namespace Brinofen.BusinessObjects.DORLEZA
         Failure = 2,
         [XmlEnum("Unknown")]
         Unknown = 3,
+        [XmlEnum("SuccessWithOperatorMessage")]
+        SuccessWithOperatorMessage = 4,
     }
 }

@@ -67,8 +67,8 @@ namespace Brinofen.Common.POSixml
         OnAccountCustomer = 20
     }
     /// <summary>
-    /// Only some of these subtypes are produced by this export; ChecksumSummary is listed here but
-    /// the end-of-day record reads it from ValidationRecordSubType.
+    /// Only some of these subtypes are produced by this export; the end-of-day validation record
+    /// also takes ChecksumSummary from here.
     /// </summary>
     public enum FinancialRecordSubType : short
     {

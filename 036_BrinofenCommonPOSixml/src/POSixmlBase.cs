@@ -162,9 +162,9 @@ namespace Brinofen.Common.POSixml
                 // transaction 12 with check 345 gives 1200345. Check numbers of 100000 or more
                 // would overlap the next transaction, and large transaction numbers overflow int.
                 var salesHeader = new SalesMain(0, 
-                    EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.MAIN), 
+                    EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Header), 
                     transactionNumber * 100000 + (int)check.CHECK_NO, 
-                    EnumUtils<HeaderRecordSubType>.GetClassName(HeaderRecordSubType.GUEST_CHECK), 
+                    EnumUtils<HeaderRecordSubType>.GetClassName(HeaderRecordSubType.Sales), 
                     EntityID, 
                     (int)check.SERVER_NO, 
                     checkTime.ToString(@"yyyy-MM-dd HH:mm:ss"),
@@ -192,7 +192,7 @@ namespace Brinofen.Common.POSixml
                 {
                     sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                             RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Training)
                         });
                 }
@@ -202,7 +202,7 @@ namespace Brinofen.Common.POSixml
                     {
                         sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.CONTROL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Control),
                             RecordSubType = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.OperatorShift),
                             PLUCode = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.OperatorShift),
                             PLUCodeID = check.SHIFT, PollCount = check.SHIFT, PollAmount = check.SHIFT, ApplyTax = 0,
@@ -214,7 +214,7 @@ namespace Brinofen.Common.POSixml
                     {
                         sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                             RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Refunds),
                             PLUCode = "REFUND"
                         });
@@ -224,7 +224,7 @@ namespace Brinofen.Common.POSixml
                     {
                         sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                             RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Refunds),
                             PLUCode = "OVERRING"
                         });
@@ -234,7 +234,7 @@ namespace Brinofen.Common.POSixml
                     {
                         sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                             RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Covers),
                             PollCount = check.NO_IN_PRTY, PollAmount = decimal.Zero, ApplyTax = 0, ItemTax = decimal.Zero, Flag = 0
                         });
@@ -254,7 +254,7 @@ namespace Brinofen.Common.POSixml
                     {
                         sales.Add(new SalesMain(salesHeader)
                         {
-                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                            RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                             RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Tips),
                             PLUCode = StoreData.GetGratuity(check.GRAT_NO, check.GRATUITY_CODE, check.GRATUITY_NAME).NAME,
                             PLUCodeID = check.GRAT_NO,
@@ -295,7 +295,7 @@ namespace Brinofen.Common.POSixml
                     // deletion valued at the full price with its subtype looked up from the store.
                     if (itemMenu.DELETION == 0)
                     {
-                        item.RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.ITEM);
+                        item.RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Item);
                         item.RecordSubType = EnumUtils<ItemRecordSubType>.GetClassName(ItemRecordSubType.Item);
                         item.PLUCodeID = (long)itemMenu.INV_NUMBER;
                         item.PLUCode = itemMenu.INV_NUMBER.ToString();
@@ -303,7 +303,7 @@ namespace Brinofen.Common.POSixml
                     }
                     else
                     {
-                        item.RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.DELETION);
+                        item.RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.ItemVoid);
                         item.RecordSubType = StoreData.GetDeletionType(
                             itemMenu.DELETION, itemMenu.DELETION_CODE, itemMenu.DELETION_NAME).PluCode;
                         item.PLUCodeID = (long)itemMenu.INV_NUMBER;
@@ -333,7 +333,7 @@ namespace Brinofen.Common.POSixml
                             {
                                 sales.Add(new SalesMain(salesMainHeader)
                                 {
-                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.OPTION),
+                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.ItemModifier),
                                     RecordSubType = EnumUtils<ItemRecordSubType>.GetClassName(ItemRecordSubType.Item),
                                     PLUCodeID = (long)menuOptions.INV_NUMBER,
                                     PLUCode = menuOptions.INV_NUMBER.ToString(),
@@ -354,7 +354,7 @@ namespace Brinofen.Common.POSixml
                             {
                                 sales.Add(new SalesMain(item)
                                 {
-                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                     RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Discount),
                                     SubTypeDescription = StoreData.GetDiscountType(discount.DISC_NUM, string.Empty, string.Empty).CODE,
                                     PLUCode = StoreData.GetDiscountType(discount.DISC_NUM, string.Empty, string.Empty).PluCode,
@@ -379,7 +379,7 @@ namespace Brinofen.Common.POSixml
                         {
                             sales.Add(new SalesMain(item)
                             {
-                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                 RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Discount),
                                 SubTypeDescription =
                                     StoreData.GetDiscountType(itemMenu.DISC_NBR, itemMenu.DISC_CODE,
@@ -397,7 +397,7 @@ namespace Brinofen.Common.POSixml
                         {
                             sales.Add(new SalesMain(item)
                             {
-                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                 RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Discount),
                                 SubTypeDescription =
                                     StoreData.GetDiscountType(itemMenu.DISC_NBR, itemMenu.DISC_CODE,
@@ -418,7 +418,7 @@ namespace Brinofen.Common.POSixml
                         {
                             sales.Add(new SalesMain(item)
                             {
-                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                 RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Discount),
                                 SubTypeDescription =
                                     StoreData.GetDiscountType(itemMenu.DISC_NBR, itemMenu.DISC_CODE,
@@ -449,7 +449,7 @@ namespace Brinofen.Common.POSixml
                 {
                     sales.Add(new SalesMain(salesMainHeader)
                     {
-                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                         RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Tax),
                         SubTypeDescription =
                             StoreData.GetTaxType((short)(tax.TAX_NO + 1), tax.TAX_CODE, tax.TAX_NAME).CODE,
@@ -486,7 +486,7 @@ namespace Brinofen.Common.POSixml
                             {
                                 sales.Add(new SalesMain(salesMainHeader)
                                 {
-                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                     RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Payment),
                                     SubTypeDescription = StoreData.GetPayType(item.PAY_TYPE, item.PAY_TYPE_CODE, item.PAY_TYPE_NAME).CODE,
                                     PLUCode = StoreData.GetPayType(item.PAY_TYPE, item.PAY_TYPE_CODE, item.PAY_TYPE_NAME).PluCode,
@@ -502,7 +502,7 @@ namespace Brinofen.Common.POSixml
                                 {
                                     sales.Add(new SalesMain(salesMainHeader)
                                     {
-                                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                         RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Payment),
                                         SubTypeDescription = StoreData.GetPayType(1, PayType.Cash.ToString(), PayType.Cash.ToString()).CODE,
                                         PLUCode = "Cash Paid Out",
@@ -519,7 +519,7 @@ namespace Brinofen.Common.POSixml
                                 {
                                     sales.Add(new SalesMain(salesMainHeader)
                                     {
-                                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.FINANCIAL),
+                                        RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial),
                                         RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.Tips),
                                         SubTypeDescription = StoreData.GetPayType(item.PAY_TYPE, item.PAY_TYPE_CODE, item.PAY_TYPE_NAME).CODE, 
                                         PLUCode = StoreData.GetPayType(item.PAY_TYPE, item.PAY_TYPE_CODE, item.PAY_TYPE_NAME).NAME,
@@ -556,8 +556,8 @@ namespace Brinofen.Common.POSixml
                             {
                                 sales.Add(new SalesMain(salesMainHeader)
                                 {
-                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.ITEM),
-                                    RecordSubType = EnumUtils<ItemRecordSubType>.GetClassName(ItemRecordSubType.NonSales),
+                                    RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Item),
+                                    RecordSubType = EnumUtils<ItemRecordSubType>.GetClassName(ItemRecordSubType.NonSalesItem),
                                     PLUCode = StoreData.GetPayType(item.PAY_TYPE, item.PAY_TYPE_CODE, item.PAY_TYPE_NAME).NAME,
                                     PLUCodeID = item.PAY_TYPE,
                                     PollCount = orderSign, 
@@ -593,7 +593,7 @@ namespace Brinofen.Common.POSixml
 
             var sales1 = new SalesMain
             {
-                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.MAIN),
+                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Header),
                 TransactionID = transactionId,
                 RecordSubType = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.DayClose),
                 EntityID = EntityID,
@@ -611,7 +611,7 @@ namespace Brinofen.Common.POSixml
             sales.AddSalesRecord(sales1);
             sales.Add(new SalesMain(sales1)
             {
-                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.CONTROL),
+                RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Control),
                 RecordSubType = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.DayClose)
             });
 
@@ -620,7 +620,7 @@ namespace Brinofen.Common.POSixml
             sales.Add(new SalesMain(sales1)
             {
                 RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.VALIDATION),
-                RecordSubType = EnumUtils<ValidationRecordSubType>.GetClassName(ValidationRecordSubType.ChecksumSummary),
+                RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.ChecksumSummary),
                 PLUCodeID = 0,
                 PLUCode = "GrossSalesWithTaxTotal",
                 PollCount = double.TryParse(control.AllDayCheckCount, out checkCount) ? checkCount : 0,

@@ -84,17 +84,17 @@ namespace Brinofen.Common.POSixml
                     {
                         if (salesMain.ParentItemNumber == subSalesMain.ItemNumber)
                         {
-                            // A Transaction parent accepts Transaction, Discount and Tax children.
+                            // An Item parent accepts Item and Financial (discount and tax) children.
                             // Any other child type under it leaves ParentId as it was.
                             if (subSalesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                SalesRecordType.Transaction))
+                                SalesRecordType.Item))
                             {
                                 if (salesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                    SalesRecordType.Transaction)
+                                    SalesRecordType.Item)
                                     || salesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                        SalesRecordType.Discount)
+                                        SalesRecordType.Financial)
                                     || salesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                        SalesRecordType.Tax))
+                                        SalesRecordType.Financial))
                                 {
                                     salesMain.ParentId = subSalesMain.SalesMainID;
                                     break;
@@ -102,11 +102,11 @@ namespace Brinofen.Common.POSixml
                             }
                             else if (
                                 subSalesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                    SalesRecordType.Discount)
+                                    SalesRecordType.Financial)
                                 && (salesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                    SalesRecordType.Discount)
+                                    SalesRecordType.Financial)
                                     || salesMain.RecordType == EnumUtils<SalesRecordType>.GetClassName(
-                                        SalesRecordType.Tax)))
+                                        SalesRecordType.Financial)))
                             {
                                 salesMain.ParentId = subSalesMain.SalesMainID;
                                 break;

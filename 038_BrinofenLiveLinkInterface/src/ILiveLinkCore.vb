@@ -43,7 +43,7 @@ Public Interface ILiveLinkCore
     ''' <summary>Name of current entity</summary>
     ReadOnly Property EntityName As String
     ''' <summary>ID of current entity</summary>
-    Property EntityID As Long
+    ReadOnly Property EntityID As Long
     ''' <summary>Ping site flag </summary>
     Property PingEnabled As Boolean
     ''' <summary>Process date </summary>
@@ -90,4 +90,26 @@ Public Interface ILiveLinkCore
     Function SyncLocalUsers() As Boolean
     ''' <summary>Raise alert when lease expires or fails to refresh</summary>
     Sub ExpireLease()
+    ''' <summary>Send an error log entry for current entity</summary>
+    Function SendErrorLogInfo(messageName As String, messageDescription As String) As Boolean
+    ''' <summary>Send startup information for current entity</summary>
+    Function SendStartupInfo() As Boolean
+    ''' <summary>Create or update the local database</summary>
+    Sub SetupDatabase()
+    ''' <summary>Apply the configured security protocol to the service point manager</summary>
+    Sub InitialiseServicePointManagerSecurityProtocol()
+    ''' <summary>Initialise the SignalR client</summary>
+    Sub InitialiseSignalR(getLease As Action)
+    ''' <summary>Set the proxy the SignalR client uses</summary>
+    Sub SetSignalRProxy(myProxy As Net.IWebProxy)
+    ''' <summary>Start the SignalR client</summary>
+    Sub SignalRStart()
+    ''' <summary>Stop the SignalR client</summary>
+    Sub SignalRStop()
+    ''' <summary>Pass the current lease to the SignalR client</summary>
+    Sub SetSignalRLease(sessionKey As String)
+    ''' <summary>Initialise the local SignalR hub</summary>
+    Sub InitialiseSignalRHub(getLease As Action)
+    ''' <summary>Broadcast the lease to the clients of the local hub</summary>
+    Sub BroadcastLease(livelinkId As String, sessionKey As String)
 End Interface

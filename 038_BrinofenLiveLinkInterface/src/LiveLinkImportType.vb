@@ -48,8 +48,11 @@ Public Enum LiveLinkImportType As Integer
     <EnumClassName("AlertSystemsTrafficData")> AlertSystemsTrafficData
     <EnumClassName("Arts")> Arts
     <EnumClassName("GAAP")> Gaap
-    ''' <summary>
-    ''' Last member. A member appended after it gets 41 and leaves existing values unchanged.
-    ''' </summary>
     <EnumClassName("NewPOSSOS")> NewPOSSOS
+    <EnumClassName("NAXML")> NAXML
+    <EnumClassName("Breeze")> Breeze
+    ''' <summary>
+    ''' Last member. A member appended after it gets 44 and leaves existing values unchanged.
+    ''' </summary>
+    <EnumClassName("Retalix")> Retalix
 End Enum

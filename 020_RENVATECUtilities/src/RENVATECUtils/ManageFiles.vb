@@ -118,12 +118,31 @@ Public Class ManageFiles
         Archive_yyyyMM = 4                  ' Archive\yyyyMM\
         Archive_yyyyMMdd = 5                ' Archive\yyyyMMdd\
         Archive_yyyyMMdd_HH = 6             ' Archive\yyyyMMdd\HH\
+        DateDDMMYYYY = 7                    ' Archive\ddMMyyyy\
+        DateByDayOfWeek = 8                 ' Archive\Monday\
+        FolderSampleName_bkp_YYMM = 9       ' Archive_bkp_yyMM\
+        ' Other names callers use for the styles above.
+        ArchiveFolderWithinFilePath = Archive
+        InSubFolder = Archive
+        Custom = Archive
+        SingleRootFolderWithDate = Archive_yyyyMMdd
+        DateTimePath = Archive_yyyyMMdd_HH
     End Enum
 
     Public Enum ArchiveFileNameStyle
         orig_A_yyyyMMdd = 0                          ' origname_A_yyyyMMdd.ext
         orig_A_yyyyMMdd_HHmmss = 1                   ' origname_A_yyyyMMdd_HHmmss.ext
         orig_A_yyyyMMdd_HHmmss_milliseconds = 2      ' origname_A_yyyyMMdd_HHmmss_milliseconds.ext
+        Prefix = 3                                   ' yyyyMMdd_HHmmss_origname.ext
+        ' Other names callers use for the styles above.
+        DateStamped = orig_A_yyyyMMdd
+        FileName_datestamp = orig_A_yyyyMMdd
+        DateTimeStamped = orig_A_yyyyMMdd_HHmmss
+        DateTimeStampFileName = orig_A_yyyyMMdd_HHmmss
+        DateTimePostHourMinute = orig_A_yyyyMMdd_HHmmss
+        Timestamp = orig_A_yyyyMMdd_HHmmss
+        AppendDateOrNumber = orig_A_yyyyMMdd_HHmmss
+        DateTimeWithMilliseconds = orig_A_yyyyMMdd_HHmmss_milliseconds
     End Enum
 
     ''' <summary>
@@ -154,6 +173,8 @@ Public Class ManageFiles
                     Return FileNameOnly & "_A_" & DateStamp & "_" & TimeStamp & Extension
                 Case ArchiveFileNameStyle.orig_A_yyyyMMdd_HHmmss_milliseconds                   ' origname_A_yyyyMMdd_HHmmss_milliseconds.ext
                     Return FileNameOnly & "_A_" & DateStamp & "_" & TimeStamp & "_" & MilliSecondStamp & Extension
+                Case ArchiveFileNameStyle.Prefix                                                ' yyyyMMdd_HHmmss_origname.ext
+                    Return DateStamp & "_" & TimeStamp & "_" & FileNameOnly & Extension
                 ' An undefined style value, or any exception, returns the input unchanged,
                 ' including its path.
                 Case Else
@@ -207,6 +228,12 @@ Public Class ManageFiles
                 ArchiveDir = Path.Combine(ArchiveDir, Year & Month & Day)
             Case ArchiveFolderStyle.Archive_yyyyMMdd_HH                                         ' Archive\yyyyMMdd\HH\
                 ArchiveDir = Path.Combine(ArchiveDir, Path.Combine(Year & Month & Day, Hour))
+            Case ArchiveFolderStyle.DateDDMMYYYY                                                ' Archive\ddMMyyyy\
+                ArchiveDir = Path.Combine(ArchiveDir, Day & Month & Year)
+            Case ArchiveFolderStyle.DateByDayOfWeek                                             ' Archive\Monday\
+                ArchiveDir = Path.Combine(ArchiveDir, CurrentDateTime.DayOfWeek.ToString())
+            Case ArchiveFolderStyle.FolderSampleName_bkp_YYMM                                   ' Archive_bkp_yyMM\
+                ArchiveDir = ArchiveDir & "_bkp_" & Format(CurrentDateTime, "yyMM")
         End Select
 
         Return Path.Combine(BaseDir, ArchiveDir)
