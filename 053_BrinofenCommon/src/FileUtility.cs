@@ -5,6 +5,7 @@ using System.Threading;
 using Ionic.Zip;
 using RENVATEC.Utilities;
 using Brinofen.Common.Exceptions;
+using MxException = Brinofen.Common.Exceptions.MxException;
 
 namespace Brinofen.Common
 {
@@ -126,7 +127,7 @@ namespace Brinofen.Common
                     string archiveFile = CreateDateTimeDirStructure(archivePath);
                     if (archiveFile.Length > 0)
                     {
-                        File.Move(file.FullName, Path.Combine(archiveFile, Path.GetFileNameWithoutExtension(file.Name) + "_" + DateTime.Now.ToString("yyyyMMddHHmmss") + "." + file.Extension));
+                        File.Move(file.FullName, Path.Combine(archiveFile, Path.GetFileNameWithoutExtension(file.Name) + "_" + DateTime.Now.ToString("yyyyMMddHHmmss") + file.Extension));
                     }
                     else
                     {

@@ -133,7 +133,7 @@ namespace Brinofen.Common.Data
         /// </summary>
         public static void Evict(TEntity entity)
         {
-            IoC.Resolve<ISession>().Evict(entity);
+            IocContainer.Resolve<ISession>().Evict(entity);
         }
 
         /// <summary>

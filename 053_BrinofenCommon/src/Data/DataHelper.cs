@@ -14,6 +14,8 @@ using Microsoft.Practices.EnterpriseLibrary.ExceptionHandling;
 using Newtonsoft.Json.Linq;
 using NHibernate;
 using Brinofen.Configuration;
+using MxConstants = RENVATEC.Utilities.MxConstants;
+using MxDataException = RENVATEC.Utilities.MxDataException;
 
 namespace Brinofen.Common.Data
 {
@@ -55,7 +57,7 @@ namespace Brinofen.Common.Data
         {
             // Callers rely on the resolved session being null when none is registered; both
             // helpers then do nothing.
-            var session = IoC.Resolve<ISession>();
+            var session = IocContainer.Resolve<ISession>();
             if (session != null)
             {
                 session.Clear();
@@ -67,7 +69,7 @@ namespace Brinofen.Common.Data
         /// </summary>
         public static void FlushCurrentNHibernateSession()
         {
-            var session = IoC.Resolve<ISession>();
+            var session = IocContainer.Resolve<ISession>();
             if (session != null)
             {
                 session.Flush();

@@ -130,7 +130,8 @@ namespace Brinofen.Common.Domain
             /// Error sorts above Warning by value.
             /// </summary>
             Warning = 10,
-            Error = 20
+            Error = 20,
+            TimeAndAttendanceException = 30
         }
 
         public ResultType Type { get; set; }

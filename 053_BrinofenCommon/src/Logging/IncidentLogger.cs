@@ -48,7 +48,7 @@ namespace Brinofen.Common.Logging
             }
             catch (Exception ex)
             {
-                IoC.Resolve<ILogger>().LogError(LogCategory.General, ex.ToString());
+                IocContainer.Resolve<ILogger>().LogError(LogCategory.General, ex.ToString());
             }
             
         }
@@ -129,7 +129,7 @@ namespace Brinofen.Common.Logging
             }
             catch (Exception ex)
             {
-                IoC.Resolve<ILogger>().LogError(LogCategory.General, ex.ToString());
+                IocContainer.Resolve<ILogger>().LogError(LogCategory.General, ex.ToString());
             }
         }
 
@@ -170,7 +170,7 @@ namespace Brinofen.Common.Logging
             {
                 if (args.Error != null)
                 {
-                    IoC.Resolve<ILogger>().LogError(LogCategory.General, args.Error.ToString());
+                    IocContainer.Resolve<ILogger>().LogError(LogCategory.General, args.Error.ToString());
                 }
             };
             // Sending is asynchronous; delivery errors reach only the SendCompleted handler, which

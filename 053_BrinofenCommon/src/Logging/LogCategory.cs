@@ -51,6 +51,8 @@ namespace Brinofen.Common.Logging
         /// </summary>
         Trace,
 
-        Mobile
+        Mobile,
+
+        Application
     }
 }

@@ -14,7 +14,7 @@ namespace Brinofen.Common.Cache
         static HttpRuntime _httpRuntime;
         static object _lock = new object();
 
-        static Cache AspNetCache
+        static System.Web.Caching.Cache AspNetCache
         {
             get
             {

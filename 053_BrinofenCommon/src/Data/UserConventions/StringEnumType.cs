@@ -4,6 +4,8 @@ using System.Reflection;
 using NHibernate;
 using NHibernate.SqlTypes;
 using System.Data;
+using System.Data.Common;
+using NHibernate.Engine;
 using NHibernate.UserTypes;
 
 namespace Brinofen.Common.Data.UserConventions 
@@ -42,7 +44,7 @@ namespace Brinofen.Common.Data.UserConventions
 			return x.GetHashCode();
 		}
 
-		public object NullSafeGet(IDataReader rs, string[] names, object owner) 
+		public object NullSafeGet(DbDataReader rs, string[] names, ISessionImplementor session, object owner) 
 		{
 			// Only a single-column mapping is supported.
 			if (names.Length != 1)
@@ -58,7 +60,7 @@ namespace Brinofen.Common.Data.UserConventions
 			return null;
 		}
 
-		public void NullSafeSet(IDbCommand cmd, object value, int index) 
+		public void NullSafeSet(DbCommand cmd, object value, int index, ISessionImplementor session) 
 		{
 			var parameter = (IDbDataParameter)cmd.Parameters[index];
 			var enumValue = value == null ? null : GetEnumDescription((T)value);
