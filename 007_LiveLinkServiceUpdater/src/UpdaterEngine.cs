@@ -245,7 +245,7 @@ namespace LiveLinkServiceUpdater
 
                         if (!Success)
                         {
-                            MxLogger.LogInformationToTrace(0, MxLogger.LogPriority.Verbose, _serviceType, null, "Service ({0}) failed to be stopped in {1} seconds", controller.ServiceName, _serviceWaitRetries);
+                            MxLogger.LogInformationToTrace(0, MxLogger.LogPriority.Verbose, _serviceType, null, "Service ({0}) failed to be started in {1} seconds", controller.ServiceName, _serviceWaitRetries);
                         }
                         else
                         {
