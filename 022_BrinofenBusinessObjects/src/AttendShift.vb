@@ -201,19 +201,19 @@ Partial Public Class AttendShift
 
             'Ensure there is an employeeid
             If Me.EmployeeID = Nothing OrElse Me.EmployeeID = Long.MinValue Then
-                ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, "Invalid EmployeeId"))
+                ValidationErrors.Add(New MxEvent(MxEvent.EventType.ErrorEvent, "Invalid EmployeeId"))
                 valid = False
             End If
 
             'Ensure there is a JobID
             If Me.JobID = Long.MinValue OrElse Me.JobID = Nothing Then
-                ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, "Invalid JobId"))
+                ValidationErrors.Add(New MxEvent(MxEvent.EventType.ErrorEvent, "Invalid JobId"))
                 valid = False
             End If
 
             'Ensure there is an EntityID
             If Me.EntityID = Nothing OrElse Me.EntityID = Long.MinValue Then
-                ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, "Invalid EntityId"))
+                ValidationErrors.Add(New MxEvent(MxEvent.EventType.ErrorEvent, "Invalid EntityId"))
                 valid = False
             End If
 

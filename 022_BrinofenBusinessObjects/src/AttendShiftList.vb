@@ -7,7 +7,7 @@ Imports Brinofen.Common.Domain
 <Serializable()> _
 Partial Public Class AttendShiftList
     Inherits List(Of AttendShift)
-    Implements IValidatable
+    Implements Brinofen.Common.Domain.IValidatable
 
     ''' <summary>
     ''' Links the break list to their applicable attendance shift In the list.
@@ -163,13 +163,20 @@ Partial Public Class AttendShiftList
 #Region "IValidatable Interface"
 
     Private _validationResults As List(Of ValidationResult) = New List(Of ValidationResult)
-    Public ReadOnly Property ValidationResults() As List(Of ValidationResult)
+    Public ReadOnly Property ValidationResults() As List(Of ValidationResult) Implements Brinofen.Common.Domain.IValidatable.ValidationResults
         Get
             ' The same list instance is returned every time, and nothing in this class clears it,
             ' so results build up until a caller resets them.
             Return _validationResults
         End Get
     End Property
+
+    ''' <summary>
+    ''' True while no result in ValidationResults is an error; warnings do not count.
+    ''' </summary>
+    Public Function IsValid() As Boolean Implements Brinofen.Common.Domain.IValidatable.IsValid
+        Return Not _validationResults.Exists(Function(result) result.Type = ValidationResult.ResultType.Error)
+    End Function
 
 #End Region
 

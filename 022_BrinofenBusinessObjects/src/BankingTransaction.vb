@@ -514,7 +514,7 @@ Public Sub New(ByVal reader As IDataReader, Optional closeAfterRead As Boolean =
     ''' XmlIgnore keeps this view out of XML output, because it has no setter and only mirrors
     ''' the fields.
     ''' </summary>
-    <Xml.Serialization.XmlIgnore()> _
+    <System.Xml.Serialization.XmlIgnore()> _
   Public Overrides ReadOnly Property Items() As Dictionary(Of String, Object)
         Get
             ' The dictionary is built on first read and reused until a property setter sets

@@ -19,14 +19,14 @@ Imports Brinofen.Common.Domain
 ''' </summary>
 <Serializable()> _
 Public Class EntityList
-    Inherits List(Of d)
+    Inherits List(Of Entity)
 
 #Region "Construction"
     Public Sub New()
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal collection As IEnumerable(Of d))
+    Public Sub New(ByVal collection As IEnumerable(Of Entity))
         MyBase.New(collection)
     End Sub
 
@@ -45,7 +45,7 @@ Public Class EntityList
 
         While reader.Read
             ' don't close
-            Me.Add(New d(reader, False))
+            Me.Add(New Entity(reader, False))
         End While
 
         If Not reader.IsClosed Then
@@ -61,7 +61,7 @@ Public Class EntityList
     ''' </summary>
     Public Sub New(ByVal table As DataTable)
         For Each dr As DataRow In table.Rows
-            Me.Add(New d(dr))
+            Me.Add(New Entity(dr))
         Next
     End Sub
 #End Region
@@ -75,8 +75,8 @@ Public Class EntityList
 
 
 #Region "CreateReader"
-    Public Function CreateReader() As MxBusinessObjectDataReader(Of d)
-        Return New MxBusinessObjectDataReader(Of d)(Me, d.ReaderPropertyInformation)
+    Public Function CreateReader() As MxBusinessObjectDataReader(Of Entity)
+        Return New MxBusinessObjectDataReader(Of Entity)(Me, Entity.ReaderPropertyInformation)
     End Function
 #End Region
 

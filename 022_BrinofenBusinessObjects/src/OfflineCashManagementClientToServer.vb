@@ -16,7 +16,7 @@ Public Class OfflineCashManagementClientToServer
 #Region " Class Member Declarations "
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _offlineSync As OfflineSync
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _offlineValues As OfflineValues
+    <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _offlineValues As OfflineFloatValue
     <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _floatMovement As FloatMovementRecord
     <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _registerFloatMovement As RegisterFloatMovementRecord
     <DebuggerBrowsable(DebuggerBrowsableState.Never)> Private _bankingDeposit As BankingDeposit
@@ -63,11 +63,11 @@ Public Class OfflineCashManagementClientToServer
         End Set
     End Property
 
-    Public Overridable Property OfflineValues() As OfflineValues
+    Public Overridable Property OfflineValues() As OfflineFloatValue
         Get
             Return Me._offlineValues
         End Get
-        Set(value As OfflineValues)
+        Set(value As OfflineFloatValue)
             ' Same change test as OfflineSync.
             If (Me._offlineValues Is Nothing AndAlso value IsNot Nothing) OrElse (value IsNot Nothing AndAlso Not Me._offlineValues.Equals(value)) OrElse (value Is Nothing AndAlso Me._offlineValues IsNot Nothing) Then
                 Me._offlineValues = value
@@ -181,7 +181,7 @@ Public Class OfflineCashManagementClientToServer
     ''' <summary>
     ''' Fields are set directly, so no PropertyChanged is raised and the Items cache stays empty.
     ''' </summary>
-    Public Sub New(offlineSync As OfflineSync, offlineValues As OfflineValues, floatMovement As FloatMovementRecord, registerFloatMovement As RegisterFloatMovementRecord, bankingDeposit As BankingDeposit, cashDeposit As OfflineCashupRecord, banking As OfflineBankingRecord, floatCount As OfflineFloatCountRecord, auditItem As AuditItem)
+    Public Sub New(offlineSync As OfflineSync, offlineValues As OfflineFloatValue, floatMovement As FloatMovementRecord, registerFloatMovement As RegisterFloatMovementRecord, bankingDeposit As BankingDeposit, cashDeposit As OfflineCashupRecord, banking As OfflineBankingRecord, floatCount As OfflineFloatCountRecord, auditItem As AuditItem)
         Me._offlineSync = offlineSync
         Me._offlineValues = offlineValues
         Me._floatMovement = floatMovement
@@ -199,7 +199,7 @@ Public Class OfflineCashManagementClientToServer
     ''' </summary>
     Public Sub New(dictionary As IDictionary)
         Me._offlineSync = DataHelper.TryGetValueFromDictionary(Of OfflineSync)(dictionary, "OfflineSync", Nothing)
-        Me._offlineValues = DataHelper.TryGetValueFromDictionary(Of OfflineValues)(dictionary, "OfflineValues", Nothing)
+        Me._offlineValues = DataHelper.TryGetValueFromDictionary(Of OfflineFloatValue)(dictionary, "OfflineValues", Nothing)
         Me._floatMovement = DataHelper.TryGetValueFromDictionary(Of FloatMovementRecord)(dictionary, "FloatMovement", Nothing)
         Me._registerFloatMovement = DataHelper.TryGetValueFromDictionary(Of RegisterFloatMovementRecord)(dictionary, "RegisterFloatMovement", Nothing)
         Me._bankingDeposit = DataHelper.TryGetValueFromDictionary(Of BankingDeposit)(dictionary, "BankingDeposit", Nothing)

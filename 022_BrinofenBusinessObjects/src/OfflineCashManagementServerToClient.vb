@@ -61,13 +61,13 @@ Public Class OfflineCashManagementServerToClient
     End Property
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)> _
-    Private _offlineValues As OfflineValues
+    Private _offlineValues As OfflineFloatValue
 
-    Public Overridable Property OfflineValues() As OfflineValues
+    Public Overridable Property OfflineValues() As OfflineFloatValue
         Get
             Return _offlineValues
         End Get
-        Set(ByVal value As OfflineValues)
+        Set(ByVal value As OfflineFloatValue)
             _offlineValues = value
             _items = Nothing
         End Set
@@ -383,7 +383,7 @@ Public Class OfflineCashManagementServerToClient
     ''' still Nothing in a new instance. Argument order must match the field order used by Items and
     ''' PropertyInformation.
     ''' </summary>
-    Public Sub New(ByVal withSettings As Boolean, ByVal entityStatus As EntityAndStatus, ByVal offlineValues As OfflineValues, ByVal offlineSync As OfflineSync, ByVal floatMovement As FloatMovementRecord, ByVal registerFloatMovement As RegisterFloatMovementRecord, ByVal bankingDeposit As BankingDeposit, ByVal cashDeposit As OfflineCashupRecord, ByVal banking As OfflineBankingRecord, ByVal floatCount As OfflineFloatCountRecord, ByVal offlineCashUpSettings As CashUpSettings, ByVal offlineBankingSettings As BankingSettings, ByVal offlineFloatCountSettings As FloatCountSettings, ByVal offlineBankingDepositSettings As BankingDepositSettings, ByVal offlineCustomisations As OfflineCustomisationList, ByVal offlineCustomisationEntities As OfflineCustomisationEntityList, ByVal offlineCurrency As CurrencyInfo, ByVal offlineSystem As MxSystem, ByVal polledDataTranslations As PolledDataTranslationList, ByVal pollPos As PollPos, ByVal controlInfo As ControlInfoList, ByVal controlInfoSystemCode As ControlInfoSystemCodeList, ByVal users As FullUserList, ByVal entityUsers As EntityUserList, ByVal groups As GroupList, ByVal groupUsers As GroupUserList)
+    Public Sub New(ByVal withSettings As Boolean, ByVal entityStatus As EntityAndStatus, ByVal offlineValues As OfflineFloatValue, ByVal offlineSync As OfflineSync, ByVal floatMovement As FloatMovementRecord, ByVal registerFloatMovement As RegisterFloatMovementRecord, ByVal bankingDeposit As BankingDeposit, ByVal cashDeposit As OfflineCashupRecord, ByVal banking As OfflineBankingRecord, ByVal floatCount As OfflineFloatCountRecord, ByVal offlineCashUpSettings As CashUpSettings, ByVal offlineBankingSettings As BankingSettings, ByVal offlineFloatCountSettings As FloatCountSettings, ByVal offlineBankingDepositSettings As BankingDepositSettings, ByVal offlineCustomisations As OfflineCustomisationList, ByVal offlineCustomisationEntities As OfflineCustomisationEntityList, ByVal offlineCurrency As CurrencyInfo, ByVal offlineSystem As MxSystem, ByVal polledDataTranslations As PolledDataTranslationList, ByVal pollPos As PollPos, ByVal controlInfo As ControlInfoList, ByVal controlInfoSystemCode As ControlInfoSystemCodeList, ByVal users As FullUserList, ByVal entityUsers As EntityUserList, ByVal groups As GroupList, ByVal groupUsers As GroupUserList)
         _withSettings = withSettings
         _entityStatus = entityStatus
         _offlineValues = offlineValues
@@ -420,7 +420,7 @@ Public Class OfflineCashManagementServerToClient
     Public Sub New(ByVal dictionary As IDictionary)
         _withSettings = TryGetValueFromDictionary(dictionary, "WithSettings", False)
         _entityStatus = TryGetValueFromDictionary(Of EntityAndStatus)(dictionary, "EntityStatus", Nothing)
-        _offlineValues = TryGetValueFromDictionary(Of OfflineValues)(dictionary, "OfflineValues", Nothing)
+        _offlineValues = TryGetValueFromDictionary(Of OfflineFloatValue)(dictionary, "OfflineValues", Nothing)
         _offlineSync = TryGetValueFromDictionary(Of OfflineSync)(dictionary, "OfflineSync", Nothing)
         _floatMovement = TryGetValueFromDictionary(Of FloatMovementRecord)(dictionary, "FloatMovement", Nothing)
         _registerFloatMovement = TryGetValueFromDictionary(Of RegisterFloatMovementRecord)(dictionary, "RegisterFloatMovement", Nothing)

@@ -17,4 +17,6 @@ Public Enum OfflineSyncType
     ChangeReceived
     UserUpdate
     AuditMessage
+    BankingFloatCount
+    FourEyesPendingFloatCount
 End Enum

@@ -78,13 +78,13 @@ Public Class WorkedShift
             ret = MyBase.IsValid
             If Me.PayStartTime = RENVATEC.Utilities.MxConstants.DATETIME_NULL Then
                 Me.ValidationErrors.Add( _
-                New MxEvent(MxEvent.EventType.Error, _
+                New MxEvent(MxEvent.EventType.ErrorEvent, _
                             "PayStartTime is null"))
                 ret = False
             End If
             If Me.PayEndTime = RENVATEC.Utilities.MxConstants.DATETIME_NULL Then
                 Me.ValidationErrors.Add( _
-                New MxEvent(MxEvent.EventType.Error, _
+                New MxEvent(MxEvent.EventType.ErrorEvent, _
                             "PayEndTime is null"))
                 ret = False
             End If
@@ -92,13 +92,13 @@ Public Class WorkedShift
             ' before PayEndTime.
             If Me.PayStartTime > Me.PayEndTime Then
                 Me.ValidationErrors.Add( _
-                New MxEvent(MxEvent.EventType.Error, _
+                New MxEvent(MxEvent.EventType.ErrorEvent, _
                             "PayStartTime is after PayEndTime"))
                 ret = False
             End If
             If Me.PayStartTime = Me.PayEndTime Then
                 Me.ValidationErrors.Add( _
-                New MxEvent(MxEvent.EventType.Error, _
+                New MxEvent(MxEvent.EventType.ErrorEvent, _
                             "PayStartTime is the same as PayEndTime"))
                 ret = False
             End If
@@ -108,7 +108,7 @@ Public Class WorkedShift
                 ' message sits in ValidationErrors. A TotalDays of 1.0 (24 hours) passes, and 1.5
                 ' (36 hours) is reported.
                 If Me.PayRange.Difference.TotalDays > 1 Then
-                    Me.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, String.Format("Shift is greater than {0} day(s).", 1S)))
+                    Me.ValidationErrors.Add(New MxEvent(MxEvent.EventType.ErrorEvent, String.Format("Shift is greater than {0} day(s).", 1S)))
                 End If
             End If
             Return ret

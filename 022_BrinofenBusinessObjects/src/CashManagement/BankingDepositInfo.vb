@@ -10,7 +10,7 @@ Namespace CashManagement
     ''' </summary>
     <Serializable()>
     Public Class BankingDepositInfo
-        Inherits Common.MxBusinessObject
+        Inherits MxBusinessObject
 
 
 #Region " Fields "

@@ -412,7 +412,7 @@ Public Class BankingFloatCount
    ''' Kept out of XML serialization because it only repeats the property values, which are
    ''' serialized in their own right.
    ''' </summary>
-   <Xml.Serialization.XmlIgnore()> _
+   <System.Xml.Serialization.XmlIgnore()> _
    Public Overrides ReadOnly Property Items() As Dictionary(Of String, Object)
       Get
          'Create a new dictionary if it's not been defined

@@ -36,8 +36,8 @@ Namespace Labour
         Public Sub New(ByVal dictionary As System.Collections.IDictionary)
             ' Missing keys leave the lists as Nothing, which FindActiveBreak treats as no active
             ' break.
-            _shifts = RENVATEC.Utilities.MxDataUtility.TryGetValueFromDictionary(dictionary, "Shifts", CType(Nothing, Labour.AttendShiftList))
-            _breaks = RENVATEC.Utilities.MxDataUtility.TryGetValueFromDictionary(dictionary, "Breaks", CType(Nothing, Labour.AttendShiftBreakList))
+            _shifts = RENVATEC.Utilities.MxDataUtility.TryGetValueFromDictionary(dictionary, "Shifts", CType(Nothing, AttendShiftList))
+            _breaks = RENVATEC.Utilities.MxDataUtility.TryGetValueFromDictionary(dictionary, "Breaks", CType(Nothing, AttendShiftBreakList))
         End Sub
 
         ''' <summary>

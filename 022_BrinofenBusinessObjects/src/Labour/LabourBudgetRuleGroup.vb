@@ -197,7 +197,7 @@ Namespace Labour
         Public Function Copy() As LabourBudgetRuleGroupList
             Dim list As New LabourBudgetRuleGroupList()
 
-            For Each item In Me
+            For Each item As LabourBudgetRuleGroup In Me
                 list.Add(New LabourBudgetRuleGroup(item))
             Next
 

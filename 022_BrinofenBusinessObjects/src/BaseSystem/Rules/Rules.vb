@@ -38,7 +38,7 @@ Namespace BaseSystem.Rules
             Me.AnalyserType = MxDataUtility.TryGetValueFromReader(reader, "AnalyserType", CStr(Nothing))
         End Sub
 
-        Public Function [Validate](Of T As IValidatable)(subject As T) As Boolean Implements ILabourRuleset.Validate
+        Public Function [Validate](Of T As Brinofen.Common.Domain.IValidatable)(subject As T) As Boolean Implements ILabourRuleset.Validate
             For Each _rulegroup As RuleGroupBase In Me.RuleGroups
                 Dim _validatingRuleGroup As IValidator(Of T) = TryCast(_rulegroup, IValidator(Of T))
                 If _validatingRuleGroup IsNot Nothing Then

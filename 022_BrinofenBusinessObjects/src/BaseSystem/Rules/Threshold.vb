@@ -298,7 +298,7 @@ Namespace BaseSystem.Rules
 			' Items whose key is already present are skipped without error; the first item with a
 			' key wins, even within rangeToAdd itself. A Nothing key makes Contains throw
 			' ArgumentNullException.
-			For Each item In rangeToAdd
+			For Each item As Rule In rangeToAdd
 				'einfügen nur falls noch nicht exisitert
 				If Not Contains(item.Key) Then
 					Me.Add(item)
@@ -365,7 +365,7 @@ Namespace BaseSystem.Rules
             ' Items whose key is already present are skipped without error; the first item with a
             ' key wins, even within rangeToAdd itself. A Nothing key makes Contains throw
             ' ArgumentNullException.
-            For Each item In rangeToAdd
+            For Each item As Threshold In rangeToAdd
                 'einfügen nur falls noch nicht exisitert
                 If Not Contains(item.Key) Then
                     Me.Add(item)

@@ -1,0 +1,27 @@
+Imports Brinofen.BusinessObjects
+Imports RENVATEC.Utilities
+Imports Xunit
+
+Public Class RecordFromReaderTests
+
+    <Fact>
+    Public Sub TransactionCashDeposit_TakesItsColumnsFromTheReader_AndFallsBackForMissingOnes()
+        Dim deposits As New TransactionCashDepositList(Query(
+            "SELECT 901 AS TransactionCashDepositID, 12 AS EntityID, '2024-03-04' AS CashDepositDate, 250.5 AS CashDeposit," &
+            " 40.0 AS Cheque, 17 AS CashierID, 3 AS FloatNumber"))
+        Dim deposit As TransactionCashDeposit = Assert.Single(deposits)
+
+        Assert.Equal(901L, deposit.TransactionCashDepositID)
+        Assert.Equal(12L, deposit.EntityID)
+        Assert.Equal(#3/4/2024#, deposit.CashDepositDate)
+        Assert.Equal(250.5, deposit.CashDeposit)
+        Assert.Equal(40.0, deposit.Cheque)
+        Assert.Equal(17, deposit.CashierID)
+        Assert.Equal(3, deposit.FloatNumber)
+        ' Columns the query left out keep their fallbacks.
+        Assert.Equal(Long.MinValue, deposit.OwnerEntityID)
+        Assert.Equal(MxConstants.DATETIME_NULL, deposit.StartDate)
+        Assert.Equal(-1L, deposit.FloatCountRefID)
+    End Sub
+
+End Class
