@@ -1,4 +1,4 @@
-Imports Microsoft.Data.Odbc
+Imports System.Data.Odbc
 
 ''' <summary>
 ''' Wraps ODBC access in Boolean methods that open a connection per call and return errors through
