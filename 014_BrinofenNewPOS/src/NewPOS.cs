@@ -473,7 +473,7 @@ namespace Brinofen.NewPOS
         {
             MxServerRequest request = new MxServerRequest();
 
-            request.RequestType = (int)RequestType.GetCMU;
+            request.RequestType = (int)MxRequestType.MXREQUEST_CMU_REQUEST;
             request.CMU.ReportID = (int)reportID;
             request.CMU.QueryDate = queryDate.ToString("yyyyMMdd");
             request.CMU.RegisterID = registerId;
@@ -504,7 +504,7 @@ namespace Brinofen.NewPOS
         {
             MxServerRequest request = new MxServerRequest();
 
-            request.RequestType = (int)RequestType.GetINI;
+            request.RequestType = (int)MxRequestType.MXREQUEST_INI_CONFIGURATION;
             request.INI.Section = section;
             request.INI.Variable = variable;
 
@@ -533,10 +533,10 @@ namespace Brinofen.NewPOS
             CMUResponseCode result = (CMUResponseCode)response.ResponseCode;
             switch (result)
             {
-                case CMUResponseCode.SRV_ERR_E_QUERYDATE:     // 4190449	-wrong data format
-                case CMUResponseCode.SRV_ERR_E_REPORTID:      // 4190450	-wrong report id
-                case CMUResponseCode.SRV_ERR_E_OPEARETION:    // 4190451	-wrong request operation
-                case CMUResponseCode.SRV_ERR_GET_FILE:        // 4144959	-Get file
+                case CMUResponseCode.ERROR_COMMANDCODENOTRECOGNIZED:// 4190449	-wrong data format
+                case CMUResponseCode.ERROR_REQUESTEDDATANOTFOUND:// 4190450	-wrong report id
+                case CMUResponseCode.ERROR_DOWNLOADERROR:// 4190451	-wrong request operation
+                case CMUResponseCode.ERROR_PASSWORDNOTVALID:// 4144959	-Get file
                     LogEvent.LogError("NewPOS error: NewCMU returned response code {0} ({1}) for request:- Report#:({2}) POS#:({3}) Date:({4})", response.ResponseCode, (((CMUResponseCode)response.ResponseCode).ToString()), response.ReportID, response.RegisterID, response.QueryDate);
                     break;
                 default:

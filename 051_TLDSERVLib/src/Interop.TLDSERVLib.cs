@@ -84,6 +84,14 @@ namespace TLDSERVLib {
         System.DateTime Date, [System.Runtime.InteropServices.In()]
         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
         string String);
+        int Status { [System.Runtime.InteropServices.DispIdAttribute(3)] get; }
+        string Version { [System.Runtime.InteropServices.DispIdAttribute(4)] get; }
+        int UpTime { [System.Runtime.InteropServices.DispIdAttribute(5)] get; }
+        int TimeToLive { [System.Runtime.InteropServices.DispIdAttribute(6)] get; [System.Runtime.InteropServices.DispIdAttribute(6)] set; }
+        int POSOpened { [System.Runtime.InteropServices.DispIdAttribute(7)] get; }
+        int LogLevel { [System.Runtime.InteropServices.DispIdAttribute(9)] get; [System.Runtime.InteropServices.DispIdAttribute(9)] set; }
+        bool AutoRecoverAtClose { [System.Runtime.InteropServices.DispIdAttribute(10)] get; [System.Runtime.InteropServices.DispIdAttribute(10)] set; }
+        int AutoRecoveryDelay { [System.Runtime.InteropServices.DispIdAttribute(11)] get; [System.Runtime.InteropServices.DispIdAttribute(11)] set; }
     }
     /// <summary>
     /// One business day; enumeration goes through the COM enumerator that DispId -4
@@ -100,6 +108,14 @@ namespace TLDSERVLib {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(8)]
         void StartRecovery();
+        System.DateTime BUSDay { [System.Runtime.InteropServices.DispIdAttribute(1)] get; }
+        int TLDDay { [System.Runtime.InteropServices.DispIdAttribute(2)] get; }
+        int REDDay { [System.Runtime.InteropServices.DispIdAttribute(3)] get; }
+        int Status { [System.Runtime.InteropServices.DispIdAttribute(4)] get; }
+        PAR_CAP_TYPE FilterType { [System.Runtime.InteropServices.DispIdAttribute(5)] get; [System.Runtime.InteropServices.DispIdAttribute(5)] set; }
+        PAR_SORT_TYPE DataOrder { [System.Runtime.InteropServices.DispIdAttribute(6)] get; [System.Runtime.InteropServices.DispIdAttribute(6)] set; }
+        int Count { [System.Runtime.InteropServices.DispIdAttribute(7)] get; }
+        PARTldDayDataItem this[int Index] { [System.Runtime.InteropServices.DispIdAttribute(0)] get; }
         /// <summary>
         /// DispId -4 is the standard COM enumerator id, and the custom marshaler turns the returned
         /// IEnumVARIANT into a .NET IEnumerator so foreach works.
@@ -117,6 +133,8 @@ namespace TLDSERVLib {
     [System.Runtime.InteropServices.TypeLibTypeAttribute((short)4160)]
     [System.Runtime.InteropServices.GuidAttribute("AACDEC3F-8791-4456-BA73-899F5ECCD20A")]
     public interface IPARTldDays : System.Collections.IEnumerable {
+        int Count { [System.Runtime.InteropServices.DispIdAttribute(1)] get; }
+        PARTldDay this[int Index] { [System.Runtime.InteropServices.DispIdAttribute(0)] get; }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(-4)]
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomM" +
@@ -152,12 +170,25 @@ namespace TLDSERVLib {
         System.DateTime Date, [System.Runtime.InteropServices.In()]
         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
         string String);
+        public virtual extern int Status { [System.Runtime.InteropServices.DispIdAttribute(3)] get; }
+        public virtual extern string Version { [System.Runtime.InteropServices.DispIdAttribute(4)] get; }
+        public virtual extern int UpTime { [System.Runtime.InteropServices.DispIdAttribute(5)] get; }
+        public virtual extern int TimeToLive { [System.Runtime.InteropServices.DispIdAttribute(6)] get; [System.Runtime.InteropServices.DispIdAttribute(6)] set; }
+        public virtual extern int POSOpened { [System.Runtime.InteropServices.DispIdAttribute(7)] get; }
+        public virtual extern int LogLevel { [System.Runtime.InteropServices.DispIdAttribute(9)] get; [System.Runtime.InteropServices.DispIdAttribute(9)] set; }
+        public virtual extern bool AutoRecoverAtClose { [System.Runtime.InteropServices.DispIdAttribute(10)] get; [System.Runtime.InteropServices.DispIdAttribute(10)] set; }
+        public virtual extern int AutoRecoveryDelay { [System.Runtime.InteropServices.DispIdAttribute(11)] get; [System.Runtime.InteropServices.DispIdAttribute(11)] set; }
+        public virtual extern event _IPARTldEvents_DataEventEventHandler DataEvent;
+        public virtual extern event _IPARTldEvents_ErrorEventEventHandler ErrorEvent;
+        public virtual extern event _IPARTldEvents_RecoveryIndicationEventHandler RecoveryIndication;
     }
     [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.GuidAttribute("FD03E5F0-9DEA-4D30-A0D5-3FE3705D2DCD")]
     [System.Runtime.InteropServices.TypeLibTypeAttribute((short)2)]
     [System.Runtime.InteropServices.ClassInterfaceAttribute((short)0)]
     public class PARTldDaysClass : IPARTldDays, PARTldDays, System.Collections.IEnumerable {
+        public virtual extern int Count { [System.Runtime.InteropServices.DispIdAttribute(1)] get; }
+        public virtual extern PARTldDay this[int Index] { [System.Runtime.InteropServices.DispIdAttribute(0)] get; }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(-4)]
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomM" +
@@ -172,6 +203,14 @@ namespace TLDSERVLib {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(8)]
         public virtual extern void StartRecovery();
+        public virtual extern System.DateTime BUSDay { [System.Runtime.InteropServices.DispIdAttribute(1)] get; }
+        public virtual extern int TLDDay { [System.Runtime.InteropServices.DispIdAttribute(2)] get; }
+        public virtual extern int REDDay { [System.Runtime.InteropServices.DispIdAttribute(3)] get; }
+        public virtual extern int Status { [System.Runtime.InteropServices.DispIdAttribute(4)] get; }
+        public virtual extern PAR_CAP_TYPE FilterType { [System.Runtime.InteropServices.DispIdAttribute(5)] get; [System.Runtime.InteropServices.DispIdAttribute(5)] set; }
+        public virtual extern PAR_SORT_TYPE DataOrder { [System.Runtime.InteropServices.DispIdAttribute(6)] get; [System.Runtime.InteropServices.DispIdAttribute(6)] set; }
+        public virtual extern int Count { [System.Runtime.InteropServices.DispIdAttribute(7)] get; }
+        public virtual extern PARTldDayDataItem this[int Index] { [System.Runtime.InteropServices.DispIdAttribute(0)] get; }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(-4)]
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomM" +
@@ -192,6 +231,14 @@ namespace TLDSERVLib {
         PAR_CAP_SAL = 4,
         PAR_CAP_RED = 8,
         PAR_CAP_ALL = -1,
+        /// <summary>
+        /// The transaction log data stream (the TLD bit) under the name the importer uses.
+        /// </summary>
+        PAR_DATA = 1,
+        /// <summary>
+        /// PAR_CAP_NONE under the name the day importer uses.
+        /// </summary>
+        CAP_NONE = 0,
     }
     /// <summary>
     /// Codes 1 to 6 are errors and 7 to 10 are informational notices sent through the same event.
@@ -211,6 +258,11 @@ namespace TLDSERVLib {
     public enum PAR_SORT_TYPE : int {
         PAR_SORT_SEQ = 0,
         PAR_SORT_TIME = 1,
+        /// <summary>
+        /// Ascending sequence order (PAR_SORT_SEQ) under the names the importers use.
+        /// </summary>
+        PAR_SORT_UP = 0,
+        PSTNORMAL = 0,
     }
     /// <summary>
     /// Status bit set: bits 0 to 3 are sequence flags, 4 to 6 end-of-day, 7 to 9 start-of-day, and
@@ -247,6 +299,44 @@ namespace TLDSERVLib {
         PAR_ST_ALL_MASK = 4095,
     }
     /// <summary>
+    /// The coclass interfaces: `new PARTld()` creates the coclass named in CoClass.
+    /// </summary>
+    [System.Runtime.InteropServices.ComImport()]
+    [System.Runtime.InteropServices.GuidAttribute("0D3E8CA3-EB15-47DC-8295-2E2FEC20B211")]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldClass))]
+    public interface PARTld : IPARTld, _IPARTldEvents_Event {
+    }
+    [System.Runtime.InteropServices.ComImport()]
+    [System.Runtime.InteropServices.GuidAttribute("AACDEC3F-8791-4456-BA73-899F5ECCD20A")]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldDaysClass))]
+    public interface PARTldDays : IPARTldDays {
+    }
+    [System.Runtime.InteropServices.ComImport()]
+    [System.Runtime.InteropServices.GuidAttribute("5FA6E61F-C51A-4968-945E-1FD64A20534D")]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldDayClass))]
+    public interface PARTldDay : IPARTldDay {
+    }
+    /// <summary>
+    /// One recorded packet of a day: its sequence number and its text.
+    /// </summary>
+    [System.Runtime.InteropServices.ComImport()]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute((short)4160)]
+    [System.Runtime.InteropServices.GuidAttribute("3C9A5E4B-6D2F-4B8A-9E71-2F0D8C6B5A14")]
+    public interface PARTldDayDataItem {
+        int SeqNum { [System.Runtime.InteropServices.DispIdAttribute(1)] get; }
+        string Data { [System.Runtime.InteropServices.DispIdAttribute(2)] [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)] get; }
+    }
+    /// <summary>
+    /// The .NET events of the server's event interface, which WithEvents/Handles attach to.
+    /// </summary>
+    [System.Runtime.InteropServices.ComVisibleAttribute(false)]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute((short)16)]
+    public interface _IPARTldEvents_Event {
+        event _IPARTldEvents_DataEventEventHandler DataEvent;
+        event _IPARTldEvents_ErrorEventEventHandler ErrorEvent;
+        event _IPARTldEvents_RecoveryIndicationEventHandler RecoveryIndication;
+    }
+    /// <summary>
     /// InterfaceType 2 makes this a pure dispinterface, so the server calls these methods by DispId
     /// only, and PreserveSig keeps their results from being turned into exceptions.
     /// </summary>
@@ -281,19 +371,16 @@ namespace TLDSERVLib {
     /// events.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute((short)16)]
     public delegate void _IPARTldEvents_DataEventEventHandler(int SequenceNumber, int Unit, [System.Runtime.InteropServices.ComAliasNameAttribute("TLDSERVLib.PAR_CAP_TYPE")]
     PAR_CAP_TYPE DataType, [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
     string Data);
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute((short)16)]
     public delegate void _IPARTldEvents_ErrorEventEventHandler([System.Runtime.InteropServices.ComAliasNameAttribute("TLDSERVLib.PAR_ERR_CODE")]
     PAR_ERR_CODE ErrorCode, [System.Runtime.InteropServices.In()]
     [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Struct)]
     object ErrorData, [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
     string ErrorText);
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute((short)16)]
     public delegate void _IPARTldEvents_RecoveryIndicationEventHandler([System.Runtime.InteropServices.In()]
     System.DateTime BusDate, int TLDDay, int REDDay, int RecordsRecovered, int Status);
     /// <summary>

@@ -9,4 +9,10 @@ public enum ItemChoiceType {
     
     /// <remarks/>
     WorkstationID,
+    
+    /// <remarks/>
+    Over,
+    
+    /// <remarks/>
+    Short,
 }

@@ -73,7 +73,7 @@ namespace Brinofen.MSBuild {
             FileLogger logger = new FileLogger();
             // The log file name is fixed, so two builds running at the same time in one directory
             // overwrite each other's output.
-            logger.Parameters = "logfile=build.log";
+            logger.Parameters = "LogFile=build.log";
             engine.RegisterLogger(logger);
             // Clearing first keeps properties from earlier calls out of this build; each call sets
             // up its own property bag.

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Xml;
 using RENVATEC.Utilities;
 using Brinofen.NewPOS.Configuration;
-using Brinofen.NewPOS.EnumDefines;
 using Brinofen.NewPOS.Utilities;
 
 namespace Brinofen.NewPOS.ReportClasses

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Xml;
 using RENVATEC.Utilities;
-using Brinofen.NewPOS.EnumDefines;
 using Brinofen.NewPOS.Utilities;
 
 namespace Brinofen.NewPOS.ReportClasses

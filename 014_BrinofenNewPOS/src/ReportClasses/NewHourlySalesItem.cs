@@ -1,7 +1,6 @@
 using System;
 using System.Xml;
 using RENVATEC.Utilities;
-using Brinofen.NewPOS.EnumDefines;
 using Brinofen.NewPOS.Utilities;
 
 namespace Brinofen.NewPOS.ReportClasses

@@ -1,6 +1,5 @@
 using System;
 using Brinofen.NewPOS.Configuration;
-using Brinofen.NewPOS.EnumDefines;
 using Brinofen.NewPOS.Utilities;
 
 namespace Brinofen.NewPOS.ReportClasses

@@ -143,9 +143,50 @@ namespace Brinofen.NewPOS.Utilities
 	#region NamedPipeClient
 	class NamedPipeClient
 	{
+		/// <summary>
+		/// How long to wait for NewCMU to accept the pipe connection.
+		/// </summary>
+		private const int ConnectTimeout = 2000;
+
+		/// <summary>
+		/// Sends the request to NewCMU over the named pipe and reads its reply, the same structure
+		/// filled in, back into request. False means only that the pipe exchange failed; the
+		/// request's ResponseCode then holds MXRESPONSE_TRANSMISSION_ERROR.
+		/// </summary>
 		public static bool RequestData(string pipename, ref MxServerRequest request)
 		{
-            return true;
+			try
+			{
+				using (NamedPipeClientStream pipe = new NamedPipeClientStream(".", pipename, PipeDirection.InOut))
+				{
+					pipe.Connect(ConnectTimeout);
+
+					byte[] data = StructureToByteArray(request);
+					pipe.Write(data, 0, data.Length);
+					pipe.Flush();
+
+					byte[] reply = new byte[data.Length];
+					int total = 0;
+					int read;
+					while (total < reply.Length && (read = pipe.Read(reply, total, reply.Length - total)) > 0)
+					{
+						total += read;
+					}
+					if (total < reply.Length)
+					{
+						throw new IOException(String.Format("NewCMU closed the pipe after ({0}) of ({1}) reply bytes.", total, reply.Length));
+					}
+
+					ByteArrayToStructure(reply, ref request);
+				}
+				return true;
+			}
+			catch (Exception ex)
+			{
+				LogEvent.LogException(ex, "Exception occurred requesting data from NewCMU over pipe:[{0}].", pipename);
+				request.ResponseCode = (int)MxResponseCode.MXRESPONSE_TRANSMISSION_ERROR;
+				return false;
+			}
 		}
 
 		private static byte[] StructureToByteArray(MxServerRequest obj)

@@ -20,5 +20,4 @@ namespace Brinofen.MSBuild.SqlServerTarget
 		None = 2
 	}
 
-    internal delegate void ProcessingFileDelegate(object sender, ProcessingFileEventArgs args);
 }

@@ -1,0 +1,118 @@
+using System;
+using System.Data.SqlClient;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using Brinofen.MSBuild.SqlServerTarget;
+using Microsoft.Build.Framework;
+using Microsoft.Build.Utilities;
+using Xunit;
+
+namespace LiveLink.Tests.MSBuild
+{
+    /// <summary>
+    /// Each test gets the SQL Server stand-in (stubs/SqlServer, built with the solution) on a free
+    /// port over a new database file, and a folder of sql scripts.
+    /// </summary>
+    public class SqlVersionTests : IDisposable
+    {
+        readonly string _dir = Path.Combine(Path.GetTempPath(), "sqlversion057_" + Guid.NewGuid().ToString("N"));
+        readonly Process _server;
+        readonly string _connectionString;
+        readonly TestBuildEngine _engine = new TestBuildEngine();
+
+        public SqlVersionTests()
+        {
+            Directory.CreateDirectory(_dir);
+            var listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+            listener.Stop();
+            string exe = null;
+            for (var d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory); d != null && exe == null; d = d.Parent)
+                if (File.Exists(Path.Combine(d.FullName, "stubs/SqlServer/bin/Debug/SqlServer.exe")))
+                    exe = Path.Combine(d.FullName, "stubs/SqlServer/bin/Debug/SqlServer.exe");
+            _server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" {1} \"{2}\" \"{3}\"", exe, port, Path.Combine(_dir, "db.sqlite"), Path.Combine(_dir, "sql.log"))) { UseShellExecute = false });
+            for (int i = 0; i < 100; i++)
+            {
+                try { using (new TcpClient("127.0.0.1", port)) break; }
+                catch (SocketException) { Thread.Sleep(100); }
+            }
+            _connectionString = string.Format("Server=127.0.0.1,{0};Database=LiveLink;User ID=sa;Password=x", port);
+        }
+
+        public void Dispose()
+        {
+            if (!_server.HasExited) _server.Kill();
+            _server.WaitForExit();
+            Directory.Delete(_dir, true);
+        }
+
+        void Script(string name, string sql)
+        {
+            Directory.CreateDirectory(Path.Combine(_dir, "sql", Path.GetDirectoryName(name)));
+            File.WriteAllText(Path.Combine(_dir, "sql", name), sql);
+        }
+
+        bool Run(string version, bool transactional = false)
+        {
+            return new SqlVersion
+            {
+                BuildEngine = _engine,
+                BasePath = Path.Combine(_dir, "sql"),
+                ConnectionString = _connectionString,
+                VersionStamp = version,
+                Parse = false,
+                Transactional = transactional,
+                FolderSpec = new ITaskItem[] { new TaskItem("Setup", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunOnce" } }),
+                                               new TaskItem("Changes", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunAlways" } }) },
+            }.Execute();
+        }
+
+        object Scalar(string sql)
+        {
+            using (var connection = new SqlConnection(_connectionString))
+            {
+                connection.Open();
+                return new SqlCommand(sql, connection).ExecuteScalar();
+            }
+        }
+
+        [Fact]
+        public void AppliesFoldersInOrder_RecordsTheVersion_AndRerunsOnlyChangedScripts()
+        {
+            Script("Setup/01_tables.sql", "CREATE TABLE tbWidget (Id int NOT NULL, Name varchar(50) NULL)\nGO\n");
+            Script("Changes/02_rename.sql", "UPDATE tbWidget SET Name = 'b' WHERE Id = 1");
+            Script("Changes/01_add.sql", "INSERT INTO tbWidget (Id, Name) VALUES (1, 'a')");
+
+            Assert.True(Run("1.0.0.1"));
+            Assert.Equal("b", Scalar("SELECT Name FROM tbWidget"));
+            Assert.Equal("1.0.0.1", SqlVersion.GetCurrentVersion(_connectionString));
+
+            Script("Setup/01_tables.sql", "CREATE TABLE tbWidget (Id int NOT NULL)");
+            Script("Changes/02_rename.sql", "UPDATE tbWidget SET Name = 'c' WHERE Id = 1");
+            Assert.True(Run("1.0.0.2"));
+
+            Assert.Equal("c", Scalar("SELECT Name FROM tbWidget"));
+            Assert.Equal(1, Convert.ToInt32(Scalar("SELECT COUNT(*) FROM tbWidget")));
+            Assert.Equal("1.0.0.2", SqlVersion.GetCurrentVersion(_connectionString));
+            Assert.True(SqlVersion.IsVersionInstalled("1.0.0.1", "LiveLink", _connectionString));
+            Assert.False(SqlVersion.IsVersionInstalled("1.0.0.3", "LiveLink", _connectionString));
+        }
+
+        [Fact]
+        public void ABadScriptFailsTheBuildWithItsMessage_AndRollsBackTheRun()
+        {
+            Script("Setup/01_tables.sql", "CREATE TABLE tbWidget (Id int NOT NULL)");
+            Script("Changes/01_add.sql", "INSERT INTO tbWidget (Id) VALUES (1)");
+            Script("Changes/02_bad.sql", "INSERT INTO tbMissing (Id) VALUES (2)");
+
+            Assert.False(Run("1.0.0.1", transactional: true));
+
+            Assert.Equal("[SqlServerTarget.SqlVersion]: \"File:" + Path.Combine(_dir, "sql", "Changes", "02_bad.sql") + "\" Message: no such table: tbMissing", Assert.Single(_engine.Errors));
+            Assert.Equal(0, Convert.ToInt32(Scalar("SELECT COUNT(*) FROM __SqlVersion_ChangeControl")));
+        }
+    }
+}
