@@ -297,7 +297,7 @@ Public Class BankingDepositService
                 changeDetail = String.Format("Deposited Amount = {0} (BankingDepositID: {1}), AuthoriserUsername = {2}, DepositedManualAmount = {3}", totalDispatchedAmount, RENVATEC.Utilities.General.SplitIds(totalDispatchedAmountIDs), authoriserUsername, totalDispatchedManualAmount)
             End If
 
-            Dim itemToAudit As AuditableItem = New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Financial, AuditItem.AuditEvent.BankingDeposit, description, changeDetail, entityID))
+            Dim itemToAudit As AuditableItem = New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.CashManagement, AuditItem.AuditEvent.BankingDepositDispatched, description, changeDetail, entityID))
             AuditService.Audit(itemToAudit)
 
         Catch ex As Exception

@@ -146,12 +146,12 @@ Partial Public Class DayShiftMarkerService
       ' reuse it.
       Dim rule As MxDayRule = MXDayRulesService.GetRuleByEntityID(dayShiftMarker.EntityID)
       'Checking from 'ui' we force to set 3 -> 4 and 0 -> 5 just to preserve markers integrity - FOR LONDON AUDIT EVENTs
-      If OverrideMarkerType AndAlso (rule.Type = MxDayRule.RuleType.StartAndEnd) Then
-        If (dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.Audit_Maintenance) Then
+      If OverrideMarkerType AndAlso (rule.Type = MxDayRule.RuleType.FromPOS) Then
+        If (dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayOpen) Then
           ' The remap happens before the insert and before the type checks below, so a remapped
           ' marker is routed by its new type.
           dayShiftMarker.MarkerType = 4
-        ElseIf (dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.TradingDay_Start) Then
+        ElseIf (dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayClose) Then
           dayShiftMarker.MarkerType = 5
         End If
       End If
@@ -160,11 +160,11 @@ Partial Public Class DayShiftMarkerService
       ' The rebuild runs only when the insert produced a positive ID. A marker at SQL_MINDATETIME
       ' is never inserted.
       If dayShiftMarker.MXDayShiftMarkerID > 0 Then
-        If dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.Audit_Maintenance OrElse dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.TradingDay_Start Then
+        If dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayOpen OrElse dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayClose Then
           ' The rebuild range starts and ends at the marker time, so only the days around that
           ' instant are rebuilt.
           RebuildDaysAndDayShifts(dayShiftMarker.EntityID, dayShiftMarker.MarkerDateTime, dayShiftMarker.MarkerDateTime, transaction)
-        ElseIf dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.Audit_StartDatetime OrElse dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.Audit_EndDatetime Then
+        ElseIf dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayShift OrElse dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayShiftEnd Then
           'APD-566
           Dim dList As MxDayList = ListDaysByTime(dayShiftMarker.EntityID, dayShiftMarker.MarkerDateTime, transaction)
           ' For audit start and end markers the days themselves are kept. Only the day shifts of
@@ -194,7 +194,7 @@ Partial Public Class DayShiftMarkerService
   Public Shared Function OpenCashierShift(ByVal entityId As Long, ByVal clerkId As Integer, ByVal clerkName As String, ByVal registerId As Integer, shiftOpen As DateTime, Optional transaction As SqlClient.SqlTransaction = Nothing) As Long
     Dim mXShiftID As Long = 0
     Try
-      Brinofen.Data.MXShiftData.qryMMSMXShift_Insert(entityId, MxShift.MxShiftType.Cashier, 0, shiftOpen, MxConstants.SQL_MAXDATETIME, String.Empty, String.Empty, 0, 0, String.Empty, String.Empty, registerId, clerkId, clerkName, mXShiftID, transaction)
+      Brinofen.Data.MXShiftData.qryMMSMXShift_Insert(entityId, MxShift.MxShiftType.CashierShift, 0, shiftOpen, MxConstants.SQL_MAXDATETIME, String.Empty, String.Empty, 0, 0, String.Empty, String.Empty, registerId, clerkId, clerkName, mXShiftID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
@@ -266,9 +266,9 @@ Partial Public Class DayShiftMarkerService
     Dim mxShiftID As Long
 
     Select Case shiftType
-      Case MxShift.MxShiftType.Cashier
+      Case MxShift.MxShiftType.CashierShift
         mxShiftID = InsertCashierClose(entityID, registerID, clerkID, clerkName, shiftClose, 0, title, description, source, transaction)
-      Case MxShift.MxShiftType.Register
+      Case MxShift.MxShiftType.RegisterShift
         mxShiftID = InsertRegisterClose(entityID, registerID, clerkID, clerkName, shiftClose, title, description, source, transaction)
       Case Else
         MxLogger.LogWarning(MxLogger.LogCategory.Master_Data, MxLogger.EventId.OperationWarning, 0, "MX Shift Close", Nothing, "Invalid close type:[{0}:{1}]", shiftType, shiftType.ToString)
@@ -282,7 +282,7 @@ Partial Public Class DayShiftMarkerService
                                              Optional transaction As SqlClient.SqlTransaction = Nothing) As Long
     Dim mXShiftID As Long = 0
     Try
-      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertCashierClose(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.Cashier, shiftnumber, title, description, source, mXShiftID, transaction)
+      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertCashierClose(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.CashierShift, shiftnumber, title, description, source, mXShiftID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
@@ -295,7 +295,7 @@ Partial Public Class DayShiftMarkerService
                                                             Optional transaction As SqlClient.SqlTransaction = Nothing) As Long
     Dim mXShiftID As Long = 0
     Try
-      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertCashierCloseOverMultipleDays(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.Cashier, title, description, source, daySpan, mXShiftID, transaction)
+      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertCashierCloseOverMultipleDays(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.CashierShift, title, description, source, daySpan, mXShiftID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
@@ -309,7 +309,7 @@ Partial Public Class DayShiftMarkerService
                                               Optional transaction As SqlClient.SqlTransaction = Nothing) As Long
     Dim mXShiftID As Long = 0
     Try
-      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertRegisterClose(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.Register, title, description, source, mXShiftID, transaction)
+      Brinofen.Data.MXShiftData.qryMMSMXShift_InsertRegisterClose(entityID, registerID, clerkID, clerkName, shiftClose, MxShift.MxShiftType.RegisterShift, title, description, source, mXShiftID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
@@ -340,7 +340,7 @@ Partial Public Class DayShiftMarkerService
     Dim shMgrs As MxShiftList = Nothing
     Try
       ' Only cashier shifts are listed.
-      Using rdr As IDataReader = MXShiftData.qryMMSMXShift_ListOpenShiftsForDay_Reader(entityID, openDate, closeDate, MxShift.MxShiftType.Cashier, transaction)
+      Using rdr As IDataReader = MXShiftData.qryMMSMXShift_ListOpenShiftsForDay_Reader(entityID, openDate, closeDate, MxShift.MxShiftType.CashierShift, transaction)
         shMgrs = New MxShiftList(rdr)
       End Using
     Catch ex As Exception
@@ -355,7 +355,7 @@ Partial Public Class DayShiftMarkerService
     Dim count As Integer = 0
     Try
       'FO-4492
-      count = MXShiftData.qryMMSMXShift_CountOpenShiftByUserId_Scalar(entityID, openDate, closeDate, MxShift.MxShiftType.Cashier, userID, transaction)
+      count = MXShiftData.qryMMSMXShift_CountOpenShiftByUserId_Scalar(entityID, openDate, closeDate, MxShift.MxShiftType.CashierShift, userID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
@@ -727,8 +727,8 @@ Partial Public Class DayShiftMarkerService
         ' the lower marker's POS calendar day, and the second runs to SQL_MAXDATETIME with the mid
         ' marker's POS calendar day. This avoids CreateRightOpenDay and its 12-hour calendar-day
         ' offset.
-        If rule.Continuous = ContinuousType.ContinuousTradingRuleType AndAlso
-          rule.Type = RuleType.CalendarDay AndAlso rule.CalendarDayRule = CalendarDayRuleType.Continuous_YesterdayDay Then
+        If rule.Continuous = ContinuousType.StartToStart AndAlso
+          rule.Type = RuleType.Auto AndAlso rule.CalendarDayRule = CalendarDayRuleType.UsePosCalendarDayExtended Then
           dayIds.Add(CreateDay(transaction, entityId, .LowerMarker, .MidMarker, .LowerPosCalendarDay, rule))
           dayIds.Add(CreateDay(transaction, entityId, .MidMarker, MxConstants.SQL_MAXDATETIME, .MidPosCalendarDay, rule))
         Else
@@ -768,7 +768,7 @@ Partial Public Class DayShiftMarkerService
                                             Optional ByVal title As String = "open") As Long
     Dim calendarDay As DateTime
     Select Case rule.CalendarDayRule
-      Case CalendarDayRuleType.OpeningTime_CalendarDay
+      Case CalendarDayRuleType.UsePosCalendarDay
         Dim calDay As Date = posCalendarDay
         If endTime < calDay Then
           calendarDay = endTime.Date
@@ -792,7 +792,7 @@ Partial Public Class DayShiftMarkerService
                                              Optional ByVal title As String = "open") As Long
     Dim calendarDay As DateTime
     Select Case rule.CalendarDayRule
-      Case CalendarDayRuleType.OpeningTime_CalendarDay
+      Case CalendarDayRuleType.UsePosCalendarDay
         Dim calDay As Date = posCalendarDay.AddDays(1)
         If startTime > calDay Then
           calendarDay = startTime.Date
@@ -816,17 +816,17 @@ Partial Public Class DayShiftMarkerService
                                     rule As MxDayRule) As Long
     Dim calendarDay As Date = startTime
     Select Case rule.CalendarDayRule
-      Case CalendarDayRuleType.StartTime_CalendarDay
+      Case CalendarDayRuleType.UseFirstDay
         calendarDay = startTime
-      Case CalendarDayRuleType.EndTime_CalendarDay
+      Case CalendarDayRuleType.UseLastDay
         calendarDay = endTime
-      Case CalendarDayRuleType.Majority_CalendarDay
+      Case CalendarDayRuleType.UseMidPointStartBias
         Dim ms As Double = endTime.Subtract(startTime).TotalHours / 2
         calendarDay = startTime.AddHours(Math.Min(ms, 12))
-      Case CalendarDayRuleType.Latter_CalendarDay
+      Case CalendarDayRuleType.UseMidPointEndBias
         Dim ms As Double = endTime.Subtract(startTime).TotalHours / 2
         calendarDay = endTime.AddHours(-Math.Min(ms, 12))
-      Case CalendarDayRuleType.Continuous_YesterdayDay, CalendarDayRuleType.OpeningTime_CalendarDay
+      Case CalendarDayRuleType.UsePosCalendarDayExtended, CalendarDayRuleType.UsePosCalendarDay
         calendarDay = posCalendarDay
     End Select
 
@@ -844,7 +844,7 @@ Partial Public Class DayShiftMarkerService
     Dim dayTitle As String = GetDayTitle(calendarDay.Date, title)
     qryMMSMXDay_Insert(entityId, startTime, endTime, calendarDay.Date, dayTitle, newID, transaction)
     Dim auditStr As String = String.Format("EntityID={0}, StartTime={1}, EndTime={2}, CalendarDay={3}", entityId, startTime, endTime, calendarDay)
-    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.System, AuditItem.AuditEvent.NewTradingDayGenerated, "Trading Days Generated / Updated", auditStr, CInt(entityId), Nothing), Nothing), False, Nothing)
+    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, AuditItem.AuditEvent.TradingDaysGenerated, "Trading Days Generated / Updated", auditStr, CInt(entityId), Nothing), Nothing), False, Nothing)
     Return newID
   End Function
 

@@ -333,7 +333,7 @@ Public Class EntityService
     Dim returnValue As EntityList = Nothing
 
     Try
-      Using ds As DataSet = EntityData.qryRENVATECEntity_ListByEntityTypeID(EntityTypes.Store)
+      Using ds As DataSet = EntityData.qryRENVATECEntity_ListByEntityTypeID(EntityType.Store)
         returnValue = New EntityList(ds.Tables(0))
       End Using
 
@@ -423,7 +423,7 @@ Public Class EntityService
     Try
       ' Branch order matters: a store user holding CanAccessAllStores skips this branch and gets
       ' every store in the next one.
-      If user.EntityTypeID = EntityTypes.Store AndAlso Not canAccessAllStores Then
+      If user.EntityTypeID = EntityType.Store AndAlso Not canAccessAllStores Then
         ' A positive currentEntityID is looked up in place of the user's own entity.
         If currentEntityID > 0 Then
           result = EntityData.qryRENVATECEntity_GetByEntityID(currentEntityID, tableName:=talbeName)
@@ -431,11 +431,11 @@ Public Class EntityService
           result = EntityData.qryRENVATECEntity_GetByEntityID(user.EntityID, tableName:=talbeName)
         End If
         ' Corporate
-      ElseIf canAccessAllStores OrElse user.EntityTypeID = EntityTypes.Corporate Then
-        result = EntityData.qryRENVATECEntity_ListByEntityTypeID(EntityTypes.Store, tableName:=talbeName)
-      ElseIf user.EntityTypeID = EntityTypes.Principal Then
+      ElseIf canAccessAllStores OrElse user.EntityTypeID = EntityType.Corporate Then
+        result = EntityData.qryRENVATECEntity_ListByEntityTypeID(EntityType.Store, tableName:=talbeName)
+      ElseIf user.EntityTypeID = EntityType.Principal Then
         result = EntityData.qryRENVATECEntity_ListStoresByPrincipal(user.EntityID, tableName:=talbeName)
-      ElseIf user.EntityTypeID = EntityTypes.Master Then
+      ElseIf user.EntityTypeID = EntityType.Master Then
         result = EntityData.qryRENVATECEntity_ListByOwnerEntityID(user.EntityID, tableName:=talbeName)
       End If
 

@@ -136,10 +136,10 @@ Public Class EntityZoneService
             ' CInt throws OverflowException for a zoneID above Int32.MaxValue, and the write has
             ' already run by then.
             Dim zone As Zone = ZoneService.GetZoneByID(CInt(zoneID))
-            Dim zoneType As ZoneType = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
+            Dim zoneType As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
             Dim entity As Entity = EntityService.GetEntityByEntityID(entityID)
 
-            Audit(AuditItem.AuditEvent.EntityZoneAdded, _
+            Audit(AuditItem.AuditEvent.SystemAdminEntityZoneAdded, _
                   String.Format("Entity {0} added or updated in zone {1}", entity.Entity, zone.Zone), _
                   String.Format("Entity {0} ({1}) added or updated in zone {2} ({3}) in zone type {4} ({5})", entity.Entity, entity.EntityID, zone.Zone, zone.ZoneId, zoneType.ZoneType, zoneType.ZoneTypeId), _
                   entity)
@@ -159,10 +159,10 @@ Public Class EntityZoneService
             result = qryRENVATECEntityZone_Delete(entityID, zoneID, Nothing, 0, False)
             ClearEntityZoneCache()
             Dim zone As Zone = ZoneService.GetZoneByID(CInt(zoneID))
-            Dim zoneType As ZoneType = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
+            Dim zoneType As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
             Dim entity As Entity = EntityService.GetEntityByEntityID(entityID)
 
-            Audit(AuditItem.AuditEvent.EntityZoneRemoved, _
+            Audit(AuditItem.AuditEvent.SystemAdminEntityZoneDeleted, _
                   String.Format("Entity {0} deleted from zone {1}", entity.Entity, zone.Zone), _
                   String.Format("Entity {0} ({1}) deleted from zone {2} ({3}) in zone type {4} ({5})", entity.Entity, entity.EntityID, zone.Zone, zone.ZoneId, zoneType.ZoneType, zoneType.ZoneTypeId), _
                   entity)
@@ -183,9 +183,9 @@ Public Class EntityZoneService
             ClearEntityZoneCache()
             ' The title uses the zoneType string as passed. The message uses the name and ID
             ' stored for that type.
-            Dim zt As ZoneType = ZoneTypeService.GetZoneTypeByZoneType(zoneType)
+            Dim zt As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneType(zoneType)
             Dim entity As Entity = EntityService.GetEntityByEntityID(entityID)
-            Audit(AuditItem.AuditEvent.EntityZoneRemoved, _
+            Audit(AuditItem.AuditEvent.SystemAdminEntityZoneDeleted, _
                   String.Format("Entity {0} deleted from all zones in zone type {1}", entity.Entity, zoneType), _
                   String.Format("Entity {0} ({1}) deleted all zones in zone type {2} ({3})", entity.Entity, entity.EntityID, zt.ZoneType, zt.ZoneTypeId), _
                   entity)
@@ -240,9 +240,9 @@ Public Class EntityZoneService
             result = qryRENVATECEntityZone_Insert(entityID, zoneID, Nothing, 0, False)
             ClearEntityZoneCache()
             Dim zone As Zone = ZoneService.GetZoneByID(zoneID)
-            Dim zoneType As ZoneType = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
+            Dim zoneType As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneTypeID(zone.ZoneTypeId)
             Dim entity As Entity = EntityService.GetEntityByEntityID(entityID)
-            Audit(AuditItem.AuditEvent.EntityZoneAdded, _
+            Audit(AuditItem.AuditEvent.SystemAdminEntityZoneAdded, _
                   String.Format("Entity {0} added to zone {1}", entity.Entity, zone.Zone), _
                   String.Format("Entity {0} ({1}) added to zone {2} ({3}) in zone type {4} ({5})", entity.Entity, entity.EntityID, zone.Zone, zone.ZoneId, zoneType.ZoneType, zoneType.ZoneTypeId), _
                   entity)
@@ -283,7 +283,7 @@ Public Class EntityZoneService
     ''' range.
     ''' </summary>
     Private Shared Sub Audit(ByVal auditEvent As AuditItem.AuditEvent, ByVal title As String, ByVal message As String, ByVal entity As Entity)
-        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Entity, auditEvent, title, message, CInt(entity.EntityID), Nothing), Nothing), False, Nothing)
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, auditEvent, title, message, CInt(entity.EntityID), Nothing), Nothing), False, Nothing)
     End Sub
 
     Public Shared Function GetAllZonesForEntity(ByVal entityID As Int64) As ZoneList

@@ -178,8 +178,8 @@ Public Class GroupService
             ' An entry is written only when the update reports one or more affected rows. A result
             ' of zero or less writes none.
             If result > 0 Then
-                Dim category As AuditItem.AuditCategory = AuditItem.AuditCategory.Entity
-                Dim eventType As AuditItem.AuditEvent = AuditItem.AuditEvent.GroupHierarchyUpdated
+                Dim category As AuditItem.AuditCategory = AuditItem.AuditCategory.SystemAdmin
+                Dim eventType As AuditItem.AuditEvent = AuditItem.AuditEvent.SystemSecurityGroupHierarchyUpdated
                 Dim title As String = String.Format("Security Group Hierarchy Updated")
                 Dim message As String = String.Format("Security Group Hierarchy Updated for {0} (GroupID:{1}), NewParentGroup={2} (ID:{3}), OldParentGroup={4} (ID:{5})", GroupObject.GroupName, groupID, newParentName, If(parentGroupID = Integer.MinValue, "NULL", parentGroupID.ToString()), oldParentName, If(GroupObject.ParentGroupID = Integer.MinValue, "NULL", GroupObject.ParentGroupID.ToString()))
                 ' Integer.MinValue fills the ID slot that the zone audits fill with the entity ID.

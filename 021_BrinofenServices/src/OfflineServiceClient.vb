@@ -126,30 +126,30 @@ Public Class OfflineServiceClient
         ' Sync types with no case here, UserInfo among them, are sent with only the header and
         ' offline values.
         Select Case sync.SynchronisationType
-            Case OfflineSyncType.OfflineBankingDepositWithTransactions
+            Case OfflineSyncType.Banking
                 offlinedata.Banking = OfflineServiceShared.GetOfflineBanking(sync.HeaderId)
-                Dim BankingDeposit As OfflineBankingDeposit = OfflineServiceShared.GetOfflineBankingDeposit(sync.HeaderId)
+                Dim BankingDeposit As BankingDeposit = OfflineServiceShared.GetOfflineBankingDeposit(sync.HeaderId)
                 offlinedata.BankingDeposit = BankingDeposit
                 ' For this type the float count is found through the banking header's CashCountID,
                 ' not through the sync HeaderId.
                 offlinedata.FloatCount = OfflineServiceShared.GetFloatCount(offlinedata.Banking.BankingHeader.CashCountID)
                 Exit Select
-            Case OfflineSyncType.CashReconcilliationBanking
+            Case OfflineSyncType.CashReconcilliation
                 offlinedata.Banking = OfflineServiceShared.GetOfflineBanking(sync.HeaderId)
-                Dim BankingDeposit As OfflineBankingDeposit = OfflineServiceShared.GetOfflineBankingDeposit(sync.HeaderId)
+                Dim BankingDeposit As BankingDeposit = OfflineServiceShared.GetOfflineBankingDeposit(sync.HeaderId)
                 offlinedata.BankingDeposit = BankingDeposit
             Case OfflineSyncType.CashUp
                 offlinedata.CashDeposit = OfflineServiceShared.GetCashUp(sync.HeaderId)
-                offlinedata.RegisterFloatMovement = OfflineServiceShared.GetOfflineRegisterFloatMovement(entityID, RegisterFloatMovementType.Deposit, CInt(sync.HeaderId))
+                offlinedata.RegisterFloatMovement = OfflineServiceShared.GetOfflineRegisterFloatMovement(entityID, RegisterFloatMovementType.ClosingFloatCount, CInt(sync.HeaderId))
                 Exit Select
 
-            Case OfflineSyncType.Floating
+            Case OfflineSyncType.StartingFloatCount
                 offlinedata.FloatMovement = OfflineServiceShared.GetOfflineFloatRecord(sync.HeaderId)
                 offlinedata.RegisterFloatMovement = OfflineServiceShared.GetOfflineRegisterFloatMovement(entityID, Nothing, CInt(sync.HeaderId))
                 offlinedata.FloatCount = OfflineServiceShared.GetFloatCount(sync.HeaderId)
                 Exit Select
 
-            Case OfflineSyncType.FloatingCounting
+            Case OfflineSyncType.SafeCount
                 ' The float count must be loaded first, since its TransactionCashCountID is the
                 ' key for the float movement.
                 offlinedata.FloatCount = OfflineServiceShared.GetFloatCount(sync.HeaderId, True)
@@ -171,7 +171,7 @@ Public Class OfflineServiceClient
                 offlinedata.FloatMovement = OfflineServiceShared.GetOfflineFloatRecord(offlinedata.FloatCount.CashCount.TransactionCashCountID)
                 Exit Select
 
-            Case OfflineSyncType.AuditItem
+            Case OfflineSyncType.AuditMessage
                 offlinedata.AuditItem = OfflineServiceShared.GetOfflineAuditItem(sync.HeaderId)
         End Select
 
@@ -227,7 +227,7 @@ Public Class OfflineServiceClient
 
                 ' Process OfflineSync records according to type
                 Select Case offlineInfo.OfflineSync.SynchronisationType
-                    Case OfflineSyncType.OfflineBankingDepositWithTransactions
+                    Case OfflineSyncType.Banking
                         ' The float count is stored first because its returned id must be in the
                         ' banking header before the banking row is written.
                         Dim floatCountID = OfflineServiceShared.ProcessFloatCount(.FloatCount, transaction)
@@ -239,7 +239,7 @@ Public Class OfflineServiceClient
                         OfflineServiceShared.ProcessBankingDeposit(.BankingDeposit, transaction)
                         Exit Select
 
-                    Case OfflineSyncType.CashReconcilliationBanking
+                    Case OfflineSyncType.CashReconcilliation
                         'Just add and update banking records without updating float counts
                         OfflineServiceShared.ProcessCashReconcilliationBanking(.Banking.BankingHeader, .BankingDeposit, transaction)
                         Exit Select
@@ -249,12 +249,12 @@ Public Class OfflineServiceClient
                         OfflineServiceShared.ProcessRegisterMovement(entityID, .RegisterFloatMovement, cashUpId, transaction)
                         Exit Select
 
-                    Case OfflineSyncType.FloatingCounting
+                    Case OfflineSyncType.SafeCount
                         OfflineServiceShared.ProcessFloatCount(.FloatCount, transaction)
                         OfflineServiceShared.ProcessFloatMovement(.FloatMovement, .FloatCount.CashCount.TransactionCashCountID, transaction)
                         Exit Select
 
-                    Case OfflineSyncType.Floating
+                    Case OfflineSyncType.StartingFloatCount
                         Dim cashCountId = OfflineServiceShared.ProcessFloatCount(.FloatCount, transaction)
                         OfflineServiceShared.ProcessFloatMovement(.FloatMovement, cashCountId, transaction)
                         ' CInt throws OverflowException for an id above Int32.MaxValue
@@ -278,7 +278,7 @@ Public Class OfflineServiceClient
                         OfflineServiceShared.ProcessFloatMovement(.FloatMovement, .FloatCount.CashCount.TransactionCashCountID, transaction)
                         Exit Select
 
-                    Case OfflineSyncType.UserInfo
+                    Case OfflineSyncType.UserUpdate
                         OfflineSettingsService.ReplaceAllUserInfo(.Users, .Groups, .GroupUsers, .EntityUsers)
                         Exit Select
                 End Select

@@ -537,50 +537,50 @@ Public Class ServiceCache
 #Region "ListData"
 
     ''' <summary>
-    ''' Keyed by DropDownListService.ListType. Add-if-absent: returns the cached dictionary, or
+    ''' Keyed by ReferenceDataService.ReferenceCacheKey. Add-if-absent: returns the cached dictionary, or
     ''' Nothing when value was stored.
     ''' </summary>
-    Public Shared Function AddListData(ByVal value As Dictionary(Of DropDownListService.ListType, DataSet), ByVal dependencies As CacheDependency, _
+    Public Shared Function AddListData(ByVal value As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet), ByVal dependencies As CacheDependency, _
                                                    ByVal absoluteExpiration As DateTime, ByVal slidingExpiration As TimeSpan, _
-                                                   ByVal priority As CacheItemPriority, ByVal onRemoveCallback As CacheItemRemovedCallback, Optional ByVal extra As String = "") As Dictionary(Of DropDownListService.ListType, DataSet)
-        Return Ensure(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration, priority, onRemoveCallback)
+                                                   ByVal priority As CacheItemPriority, ByVal onRemoveCallback As CacheItemRemovedCallback, Optional ByVal extra As String = "") As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet)
+        Return Ensure(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration, priority, onRemoveCallback)
     End Function
 
     ''' <summary>
     ''' The DataSets inside are the cached instances, shared by all readers.
     ''' </summary>
-    Public Shared Function GetListData(Optional ByVal extra As String = "") As Dictionary(Of DropDownListService.ListType, DataSet)
-        Return Retrieve(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra))
+    Public Shared Function GetListData(Optional ByVal extra As String = "") As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet)
+        Return Retrieve(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra))
     End Function
 
-    Public Shared Function RemoveListData(Optional ByVal extra As String = "") As Dictionary(Of DropDownListService.ListType, DataSet)
+    Public Shared Function RemoveListData(Optional ByVal extra As String = "") As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet)
         ' Same key for the clear message and the removal. Returns the removed dictionary or
         ' Nothing.
         Dim key = MakeCacheKey(CacheKeys.ListData, extra)
         SendClearCacheMessageToServerManager(key)
-        Return Delete(Of Dictionary(Of DropDownListService.ListType, DataSet))(key)
+        Return Delete(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(key)
     End Function
 
     ''' <summary>
     ''' Replaces the whole dictionary.
     ''' </summary>
-    Public Shared Sub InsertListData(ByVal value As Dictionary(Of DropDownListService.ListType, DataSet), Optional ByVal extra As String = "")
-        Save(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value)
+    Public Shared Sub InsertListData(ByVal value As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet), Optional ByVal extra As String = "")
+        Save(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value)
     End Sub
 
-    Public Shared Sub InsertListData(ByVal value As Dictionary(Of DropDownListService.ListType, DataSet), ByVal dependencies As CacheDependency, Optional ByVal extra As String = "")
-        Save(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies)
+    Public Shared Sub InsertListData(ByVal value As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet), ByVal dependencies As CacheDependency, Optional ByVal extra As String = "")
+        Save(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies)
     End Sub
 
-    Public Shared Sub InsertListData(ByVal value As Dictionary(Of DropDownListService.ListType, DataSet), ByVal dependencies As CacheDependency, ByVal absoluteExpiration As DateTime, _
+    Public Shared Sub InsertListData(ByVal value As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet), ByVal dependencies As CacheDependency, ByVal absoluteExpiration As DateTime, _
             ByVal slidingExpiration As TimeSpan, Optional ByVal extra As String = "")
-        Save(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration)
+        Save(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration)
     End Sub
 
-    Public Shared Sub InsertListData(ByVal value As Dictionary(Of DropDownListService.ListType, DataSet), ByVal dependencies As CacheDependency, ByVal absoluteExpiration As DateTime, _
+    Public Shared Sub InsertListData(ByVal value As Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet), ByVal dependencies As CacheDependency, ByVal absoluteExpiration As DateTime, _
             ByVal slidingExpiration As TimeSpan, ByVal priority As CacheItemPriority, _
             ByVal onRemoveCallback As CacheItemRemovedCallback, Optional ByVal extra As String = "")
-        Save(Of Dictionary(Of DropDownListService.ListType, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration, priority, onRemoveCallback)
+        Save(Of Dictionary(Of ReferenceDataService.ReferenceCacheKey, DataSet))(MakeCacheKey(CacheKeys.ListData, extra), value, dependencies, absoluteExpiration, slidingExpiration, priority, onRemoveCallback)
     End Sub
 
 #End Region

@@ -448,7 +448,7 @@ Public Class TransactionCashDepositService
         If datarow Is Nothing Then
             Return 0
         Else
-            Return LongValue(datarow("KeyColumn"))
+            Return MxDataUtility.LongValue(datarow("KeyColumn"))
         End If
 
     End Function
@@ -545,8 +545,8 @@ Public Class TransactionCashDepositService
             ' CInt throws OverflowException for an EntityID above 2,147,483,647. Because that
             ' happens after the delete, the error goes to the Service Policy while the row is
             ' already gone.
-            Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit, _
-                                                         AuditItem.AuditEvent.DepositDelete, _
+            Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement, _
+                                                         AuditItem.AuditEvent.CashUpDeleted, _
                                                          "Cash Deposit Deleted", details, _
                                                          CInt(deposit.EntityID)), Nothing))
         Catch ex As System.Exception
@@ -672,7 +672,7 @@ Public Class TransactionCashDepositService
         If row Is Nothing Then
             Return 0
         Else
-            Return LongValue(row("TransactionCashDepositId"))
+            Return MxDataUtility.LongValue(row("TransactionCashDepositId"))
         End If
     End Function
 
@@ -764,7 +764,7 @@ Public Class TransactionCashDepositService
         Dim DayOpen, DayClose As DateTime
         MXDayService.GetForCalendarDay(entityId, shiftClose, DayOpen, DayClose)
 
-        Dim cashDepositId As Long = Insert(entityId, entityTypeId, ownerEntityId, fiscalYear, startDate, endDate, periodNo, shiftClose.ToString("dd-MMM-yyyy"), clerkId, clerkName,
+        Dim cashDepositId As Long = Insert(entityId, entityTypeId, ownerEntityId, fiscalYear, startDate, endDate, periodNo, shiftClose.Date, clerkId, clerkName,
                           EnumUtils(Of CashDepositType).GetDescription(CashDepositType.DayClose), Long.MinValue, transaction)
         ' Unlike the store, shift and cashier creators, a failed insert here returns False
         ' instead of throwing MxException, so callers must check the result.
@@ -839,8 +839,8 @@ Public Class TransactionCashDepositService
         Dim details As String = String.Format("Cash Deposit Created. Cash Deposit Id - {0}, Cash Deposit Date - {1}.",
                                               cashDepositId,
                                               closeDate.Date)
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Cash Deposit Created", details,
                                                      CInt(entityId)), Nothing))
 
@@ -894,8 +894,8 @@ Public Class TransactionCashDepositService
                                               shiftClose.Date,
                                               registerId,
                                               clerkName)
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Register Cash Deposit Created", details,
                                                      CInt(entityId)), Nothing))
 
@@ -938,8 +938,8 @@ Public Class TransactionCashDepositService
         UpdateByCashier(cashDepositId, entityId, shift.ShiftOpen, shift.ShiftClose, clerkIdName, transaction)
 
         Dim details As String = $"Cash Deposit Created.  Cash Deposit Id - {cashDepositId}, Cash Deposit Date - {shift.ShiftClose.Date}, Clerk - {clerkIdName}"
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Cash Deposit Created", details,
                                                      CInt(entityId)), Nothing))
 
@@ -981,8 +981,8 @@ Public Class TransactionCashDepositService
         UpdateByCashier(cashDepositId, entityId, shift.ShiftOpen, shift.ShiftClose, clerkIdName, transaction)
 
         Dim details As String = $"Cashier Shift Deposit Created. Cash Deposit Id -{cashDepositId}, Cash Deposit Date - {shift.ShiftClose.Date}, Clerk - {clerkIdName}"
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Cashier Shift Deposit Created", details,
                                                      CInt(entityId)), Nothing))
 
@@ -1041,8 +1041,8 @@ Public Class TransactionCashDepositService
         UpdateByCashier(cashDepositid, entityID, currentDayOpenDate, closeDate, clerkIDName, transaction)
 
         Dim details As String = $"Cashier Shift Deposit Created. Cash Deposit Id - {cashDepositid}, Cash Deposit Date - {closeDate.Date}, Register Id - {registerID}, Clerk - {clerkIDName}"
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Cashier Shift Deposit Created", details,
                                                      CInt(entityID)), Nothing))
 
@@ -1152,8 +1152,8 @@ Public Class TransactionCashDepositService
                                               shift.ShiftClose.Date,
                                               registerId,
                                               clerkName)
-        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                     AuditItem.AuditEvent.DepositCreate,
+        Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                     AuditItem.AuditEvent.CashUpCreated,
                                                      "Register Close Deposit Created", details,
                                                      CInt(entityId)), Nothing))
 
@@ -1172,8 +1172,8 @@ Public Class TransactionCashDepositService
             Dim details As String = String.Format("Updated From Transaction Summary. Cash Deposit Date - {0}, Register Id - {1}",
                                                   closeDate.Date,
                                                   registerNumber)
-            Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Deposit,
-                                                         AuditItem.AuditEvent.DepositUpdateTransactionSummary,
+            Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.CashManagement,
+                                                         AuditItem.AuditEvent.CashUpUpdated,
                                                          "Updated From Transaction Summary", details,
                                                          CInt(entityID)), Nothing))
 
@@ -1247,6 +1247,14 @@ Public Class TransactionCashDepositService
         End If
 
         Return result
+    End Function
+
+    ''' <summary>
+    ''' The entity's default register float; 0 for an unknown entity.
+    ''' </summary>
+    Private Shared Function DefaultRegisterFloat(ByVal entityID As Int64) As Decimal
+        Dim entity As Entity = EntityService.GetEntityByEntityID(entityID)
+        Return If(entity Is Nothing, 0D, entity.DefaultRegisterFloat)
     End Function
 
     Public Shared Function Lookup(query As TransactionCashDeposit, transaction As SqlClient.SqlTransaction) As TransactionCashDeposit

@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
 
-Imports RENVATEC = RENVATEC.Utilities
+Imports RENVATEC.Utilities
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Data
 Imports Microsoft.Practices.EnterpriseLibrary.ExceptionHandling
@@ -112,7 +112,7 @@ Public Class UserService
 
         Dim dr As DataRow = ServicesUtility.GetFirstRow(dsUser)
         If dr IsNot Nothing Then
-            employeeId = RENVATEC.MxDataUtility.LongValue(dr("EmployeeID"), 0)
+            employeeId = MxDataUtility.LongValue(dr("EmployeeID"), 0)
         Else
             employeeId = 0
         End If
@@ -239,7 +239,7 @@ Public Class UserService
             Try
                 result = CLng(r.Item("keycolumn"))
                 errorMessage = String.Format("Username={0}, EmployeeNumber={1}, Name={2} {3}, UserID={4}", username, employeeNumber, nameFirst, nameLast, result)
-                AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Security, AuditItem.AuditEvent.AddNewRecord, "New User Inserted", errorMessage, entityID, Nothing), Nothing), False, Nothing)
+                AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, AuditItem.AuditEvent.SystemEmployeeInserted, "New User Inserted", errorMessage, entityID, Nothing), Nothing), False, Nothing)
 
                 ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.LabourEmployee)
 
@@ -363,7 +363,7 @@ Public Class UserService
             user = currentUser.UserName
             userFullName = currentUser.FullName
         End If
-        details = RENVATEC.General.BuildKeyValueString("nameFirst, nameLast, nameMiddle, status, title, division, department, jobTitle, team, Type, since, birthday, phone, mobile, fax, email, address1, address2, city, state, postCode, country, mailAddress1, mailAddress2, mailCity, mailState, mailPostCode, mailCountry, entityID, username, password, employeeNumber, emergencyContact, emergencyRelationship, emergencyPhone, emergencyMobile, POSIDName, POSPassword, employeeID, userID", _
+        details = General.BuildKeyValueString("nameFirst, nameLast, nameMiddle, status, title, division, department, jobTitle, team, Type, since, birthday, phone, mobile, fax, email, address1, address2, city, state, postCode, country, mailAddress1, mailAddress2, mailCity, mailState, mailPostCode, mailCountry, entityID, username, password, employeeNumber, emergencyContact, emergencyRelationship, emergencyPhone, emergencyMobile, POSIDName, POSPassword, employeeID, userID", _
               nameFirst, nameLast, nameMiddle, status, title, division, department, jobTitle, team, [Type], since, birthday, phone, mobile, fax, email, address1, address2, city, state, postCode, country, mailAddress1, mailAddress2, mailCity, mailState, mailPostCode, mailCountry, entityID, username, "###", employeeNumber, emergencyContact, emergencyRelationship, emergencyPhone, emergencyMobile, POSIDName, "###", employeeID, userID)
         AuditLogService.Insert(Date.Now, "Security", "Insert New User", "Details: " & details, 1.0R, 0.0R, user, userFullName, "")
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.LabourEmployee)
@@ -500,7 +500,7 @@ Public Class UserService
         Dim stringValue As String
         Dim r As DataRow = ServicesUtility.GetFirstRow(ds)
         If r IsNot Nothing Then
-            stringValue = String.Format("{0} {1}", RENVATEC.MxDataUtility.StringValue(r.Item("FirstName"), String.Empty), RENVATEC.MxDataUtility.StringValue(r.Item("LastName"), String.Empty))
+            stringValue = String.Format("{0} {1}", MxDataUtility.StringValue(r.Item("FirstName"), String.Empty), MxDataUtility.StringValue(r.Item("LastName"), String.Empty))
             clerkName = stringValue.Trim()
         End If
 
@@ -521,7 +521,7 @@ Public Class UserService
         End Try
 
         If DataSetHasRows(ds) Then
-            userID = RENVATEC.MxDataUtility.LongValue(ds.Tables(0).Rows(0).Item("UserID"))
+            userID = MxDataUtility.LongValue(ds.Tables(0).Rows(0).Item("UserID"))
         End If
 
         Return userID
@@ -657,7 +657,7 @@ Public Class UserService
             ' If successful retrieve new user
             If result > 0 Then
                 Dim buNew As BusinessUser = GetByUserID_Reader(userID)
-                Dim status As String = RENVATEC.MxDataUtility.TryGetValueFromRow(Of String)(ds.Tables(0).Rows(0), "Status", "")
+                Dim status As String = MxDataUtility.TryGetValueFromRow(Of String)(ds.Tables(0).Rows(0), "Status", "")
 
                 With buNew
 
@@ -669,13 +669,13 @@ Public Class UserService
                                                            userID _
                                                            )
 
-                    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Security, AuditItem.AuditEvent.UpdateRecord, "User Updated", message, buNew.EntityID, Nothing), Nothing), False, Nothing)
+                    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, AuditItem.AuditEvent.SystemEmployeeUpdated, "User Updated", message, buNew.EntityID, Nothing), Nothing), False, Nothing)
 
                     If bu.UserName <> buNew.UserName Then
 
                         message = String.Format("Username for user {0} (ID: {1}) has been changed.  New User Name: {2}", buNew.DisplayName, buNew.UserID, buNew.UserName)
 
-                        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Security, AuditItem.AuditEvent.SecurityUsernameUpdated, "Username updated", message, buNew.EntityID, Nothing), Nothing), False, Nothing)
+                        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, AuditItem.AuditEvent.SystemUsernameUpdated, "Username updated", message, buNew.EntityID, Nothing), Nothing), False, Nothing)
 
                     End If
 
@@ -813,7 +813,7 @@ Public Class UserService
 
         'Get result
         Dim isUnique = True
-        If result Is Nothing OrElse RENVATEC.MxDataUtility.IntegerValue(result.Item("Result"), 0) > 0 Then
+        If result Is Nothing OrElse MxDataUtility.IntegerValue(result.Item("Result"), 0) > 0 Then
             isUnique = False
         End If
 
@@ -1278,7 +1278,7 @@ Public Class UserService
                 If bu IsNot Nothing Then
                     Dim message As String = String.Format("Username for user {0} (ID: {1}) has been changed. New User Name: {2}", bu.DisplayName, userID, bu.UserName)
 
-                    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Security, AuditItem.AuditEvent.SecurityUsernameUpdated, "Username updated", message, bu.EntityID, Nothing), Nothing), False, Nothing)
+                    AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.SystemAdmin, AuditItem.AuditEvent.SystemUsernameUpdated, "Username updated", message, bu.EntityID, Nothing), Nothing), False, Nothing)
                 End If
             End If
         Catch ex As Exception
@@ -1535,7 +1535,7 @@ Public Class UserService
 
         Dim bul As BusinessUserList = Nothing
         Try
-            Using r As IDataReader = qryRENVATECUser_GetByUserEmail_Reader(RENVATEC.General.SplitIds(email, ","), Nothing)
+            Using r As IDataReader = qryRENVATECUser_GetByUserEmail_Reader(General.SplitIds(email, ","), Nothing)
                 bul = New BusinessUserList(r)
             End Using
         Catch ex As Exception

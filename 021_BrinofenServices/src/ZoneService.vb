@@ -264,13 +264,13 @@ Public Class ZoneService
 
         Try
             Dim myZone As Zone = GetZoneByID(zoneId)
-            Dim myZoneType As ZoneType = ZoneTypeService.GetZoneTypeByZoneTypeID(myZone.ZoneTypeId)
+            Dim myZoneType As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneTypeID(myZone.ZoneTypeId)
 
             ret = qryRENVATECZone_Delete(zoneId, Nothing, 0, False)
 
             ' The audit runs only after the delete call returns. If the audit fails, the delete
             ' has already happened.
-            Audit(BusinessObjects.AuditItem.AuditEvent.Zone_Deleted, String.Format("{0} Zone Deleted", myZone.Zone), String.Format("Zone {0} ({1}) Deleted from Zone Type {2} ({3})", myZone.Zone, zoneId, myZoneType.ZoneType, myZoneType.ZoneTypeId))
+            Audit(BusinessObjects.AuditItem.AuditEvent.SystemAdminZoneDeleted, String.Format("{0} Zone Deleted", myZone.Zone), String.Format("Zone {0} ({1}) Deleted from Zone Type {2} ({3})", myZone.Zone, zoneId, myZoneType.ZoneType, myZoneType.ZoneTypeId))
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -290,8 +290,8 @@ Public Class ZoneService
         Try
             ret = qryRENVATECZone_InsertExistingType(zone, zoneTypeID, zoneID, transaction, 0, False)
 
-            Dim myZoneType As ZoneType = ZoneTypeService.GetZoneTypeByZoneTypeID(zoneTypeID)
-            Audit(BusinessObjects.AuditItem.AuditEvent.Zone_Inserted, String.Format("{0} Zone Added", zone, myZoneType.ZoneType), String.Format("Zone {0} ({1}) Added to Zone Type {2} ({3})", zone, zoneID, myZoneType.ZoneType, myZoneType.ZoneTypeId))
+            Dim myZoneType As ZoneTypeInfo = ZoneTypeService.GetZoneTypeByZoneTypeID(zoneTypeID)
+            Audit(BusinessObjects.AuditItem.AuditEvent.SystemAdminZoneAdded, String.Format("{0} Zone Added", zone, myZoneType.ZoneType), String.Format("Zone {0} ({1}) Added to Zone Type {2} ({3})", zone, zoneID, myZoneType.ZoneType, myZoneType.ZoneTypeId))
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -331,7 +331,7 @@ Public Class ZoneService
     ''' Every zone audit is filed under the Zone_CRUD category.
     ''' </summary>
     Private Shared Sub Audit(ByVal auditEvent As BusinessObjects.AuditItem.AuditEvent, ByVal title As String, ByVal message As String)
-        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(BusinessObjects.AuditItem.AuditCategory.Zone_CRUD, auditEvent, title, message, Nothing), Nothing), False, Nothing)
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(BusinessObjects.AuditItem.AuditCategory.SystemAdmin, auditEvent, title, message, Nothing), Nothing), False, Nothing)
     End Sub
 #End Region
 

@@ -49,14 +49,14 @@ Public Class ZoneTypeService
         Return ret
     End Function
 
-    Public Shared Function GetZoneTypeByZoneTypeID(ByVal zoneTypeId As Integer) As ZoneType
-        Dim ret As ZoneType = Nothing
+    Public Shared Function GetZoneTypeByZoneTypeID(ByVal zoneTypeId As Integer) As ZoneTypeInfo
+        Dim ret As ZoneTypeInfo = Nothing
 
         Try
             Using reader As IDataReader = qryRENVATECZoneType_GetByZoneTypeID_Reader(zoneTypeId, Nothing)
 
                 If reader.Read Then
-                    ret = New ZoneType(reader)
+                    ret = New ZoneTypeInfo(reader)
                 End If
             End Using
         Catch ex As Exception
@@ -68,14 +68,14 @@ Public Class ZoneTypeService
         Return ret
     End Function
 
-    Public Shared Function GetZoneTypeByZoneType(ByVal zoneType As String) As ZoneType
-        Dim ret As ZoneType = Nothing
+    Public Shared Function GetZoneTypeByZoneType(ByVal zoneType As String) As ZoneTypeInfo
+        Dim ret As ZoneTypeInfo = Nothing
 
         Try
             Using reader As IDataReader = qryRENVATECZoneType_GetByZoneType_Reader(zoneType, Nothing)
 
                 If reader.Read Then
-                    ret = New ZoneType(reader)
+                    ret = New ZoneTypeInfo(reader)
                 End If
             End Using
         Catch ex As Exception
@@ -107,7 +107,7 @@ Public Class ZoneTypeService
     ''' Fits Comparison(Of ZoneType) for sorting by name. String.CompareTo is culture-sensitive, and
     ''' a ZoneType with a Nothing name throws.
     ''' </summary>
-    Public Shared Function CompareZoneTypesByName(X As ZoneType, Y As ZoneType) As Integer
+    Public Shared Function CompareZoneTypesByName(X As ZoneTypeInfo, Y As ZoneTypeInfo) As Integer
         Return X.ZoneType.CompareTo(Y.ZoneType)
     End Function
 

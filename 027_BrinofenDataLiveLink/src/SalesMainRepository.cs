@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using Brinofen.Common.Data;
-using Brinofen.Common.Types;
 
 using Brinofen.Data.LiveLink.Interfaces;
 

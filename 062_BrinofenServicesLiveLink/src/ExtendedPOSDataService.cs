@@ -56,7 +56,7 @@ namespace Brinofen.Services.LiveLink
             // The business day is the promised date with its time dropped, while the full promised
             // time goes in as the transaction date; the row starts unsynced with an empty error
             // text.
-            return Brinofen.Data.LiveLink.ExtendedPOSData.InsertExtendedPOSData(ref extendedId, (int)actionType, order.EntityId, order.PosTransactionId, promisedDate, order.PromisedDateTime, DateTime.Now, CreateXMLString(order), 0, string.Empty, transaction);
+            return Brinofen.Data.LiveLink.ExtendedPOSData.InsertExtendedPOSData(out extendedId, (int)actionType, order.EntityId, order.PosTransactionId, promisedDate, order.PromisedDateTime, DateTime.Now, CreateXMLString(order), 0, string.Empty, transaction);
         }
 
         public static long InsertExtendedPOSData(ExtendedPOSData extendedPOSData, SqlTransaction transaction)
@@ -65,7 +65,7 @@ namespace Brinofen.Services.LiveLink
 
             // The caller supplies the business day and the serialized data as they are; nothing is
             // derived here, unlike the order insert.
-            return Brinofen.Data.LiveLink.ExtendedPOSData.InsertExtendedPOSData(ref extendedId, extendedPOSData.ActionTypeId, extendedPOSData.EntityId, extendedPOSData.POSTransactionId, extendedPOSData.BusinessDay, extendedPOSData.TransactionDate, DateTime.Now, extendedPOSData.POSData, 0, string.Empty, transaction);
+            return Brinofen.Data.LiveLink.ExtendedPOSData.InsertExtendedPOSData(out extendedId, extendedPOSData.ActionTypeId, extendedPOSData.EntityId, extendedPOSData.POSTransactionId, extendedPOSData.BusinessDay, extendedPOSData.TransactionDate, DateTime.Now, extendedPOSData.POSData, 0, string.Empty, transaction);
         }
 
         static string CreateXMLString(FutureOrder order)

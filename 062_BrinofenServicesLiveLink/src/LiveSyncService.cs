@@ -15,6 +15,8 @@ namespace Brinofen.Services.LiveLink
 
             Synced = 1,
 
+            Success = Synced,
+
             Error = 2
         }
 

@@ -1,6 +1,7 @@
 using System.Xml.Serialization;
 
 using Brinofen.BusinessObjects.LiveLink;
+using SessionCommandResponse = Brinofen.BusinessObjects.SessionCommandResponse;
 using Brinofen.Data.LiveLink;
 using Brinofen.Data.LiveLink.Interfaces;
 

@@ -26,10 +26,8 @@ namespace Brinofen.Services.LiveLink
                 }
                 else
                 {
-                    // GetDirectoryName drops the last segment unless the path ends with a
-                    // separator, so xmlFilePath is expected to end in one; only the file-name part
-                    // of the mask is used.
-                    DirectoryInfo dirInfo = new DirectoryInfo(Path.GetDirectoryName(xmlFilePath));
+                    // Only the file-name part of the mask is used.
+                    DirectoryInfo dirInfo = new DirectoryInfo(xmlFilePath);
                     fileList = dirInfo.GetFiles(Path.GetFileName(xmlFileMask));
                 }
             }
@@ -79,9 +77,7 @@ namespace Brinofen.Services.LiveLink
             // parses to midnight and is deleted.
             DateTime archiveDeleteDate = DateTime.Now.AddDays(-daysBeforeObsolete);
 
-            // Appending the separator makes GetDirectoryName return archivePath itself rather than
-            // its parent.
-            DirectoryInfo dirInfo = new DirectoryInfo(Path.GetDirectoryName(archivePath + "\\"));
+            DirectoryInfo dirInfo = new DirectoryInfo(archivePath);
             DirectoryInfo[] directoryList = dirInfo.GetDirectories();
             foreach (DirectoryInfo directory in directoryList)
             {

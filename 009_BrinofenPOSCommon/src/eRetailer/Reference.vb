@@ -13,7 +13,7 @@ Namespace eRetailer
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://services.example/WebServices/eRetailer")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://demo.obletia.net/WebServices/eRetailer")>  _
     Public Class QuestUpdate
         
         ''' <summary>
@@ -65,7 +65,7 @@ Namespace eRetailer
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(EnhancedPingResponse)),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://services.example/WebServices/eRetailer")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://demo.obletia.net/WebServices/eRetailer")>  _
     Public Class EntityBase
         
     End Class
@@ -75,7 +75,7 @@ Namespace eRetailer
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://services.example/WebServices/eRetailer")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://demo.obletia.net/WebServices/eRetailer")>  _
     Public Class EnhancedPingResponse
         Inherits EntityBase
         
@@ -118,7 +118,7 @@ Namespace eRetailer
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://services.example/WebServices/eRetailer")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://demo.obletia.net/WebServices/eRetailer")>  _
     Public Class LiveLinkResponse
         
         ''' <summary>
@@ -307,7 +307,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/UpdateUserFingerprint", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/UpdateUserFingerprint", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function UpdateUserFingerprint(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal userId As Long, ByVal fingerprint As String) As LiveLinkResponse
             ' Invoke looks this method up by the name string through reflection and reads its
             ' SoapDocumentMethod attribute, so the string must match the method name exactly. The
@@ -354,7 +354,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/GetiPOSProducts", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetiPOSProducts", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetiPOSProducts(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String) As LiveLinkResponse
             Dim results() As Object = Me.Invoke("GetiPOSProducts", New Object() {uniqueId, sessionKey, entityID, posType})
             Return CType(results(0),LiveLinkResponse)
@@ -383,7 +383,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/GetiPOSStaff", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetiPOSStaff", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetiPOSStaff(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String) As LiveLinkResponse
             Dim results() As Object = Me.Invoke("GetiPOSStaff", New Object() {uniqueId, sessionKey, entityID, posType})
             Return CType(results(0),LiveLinkResponse)
@@ -410,7 +410,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/ImportDataSet", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ImportDataSet", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ImportDataSet(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal type As DataImportType, ByVal fileType As DataImportFileType, <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal compressedXmlData() As Byte) As LiveLinkResponse
             ' type and fileType are written by enum member name. A value that is not defined in
             ' the enum cannot be serialized, and the call fails before anything is sent.
@@ -442,7 +442,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/ImportDataFile", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ImportDataFile", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ImportDataFile(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal type As DataImportType, ByVal fileType As DataImportFileType, ByVal encodingCodePage As Integer, <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal compressedXmlData() As Byte) As LiveLinkResponse
             ' encodingCodePage is sent as a plain integer beside the bytes, and nothing here
             ' checks it against the data. The parameter order differs from ImportDataSet only by
@@ -472,7 +472,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/ValidateStoreNumber", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ValidateStoreNumber", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ValidateStoreNumber(ByVal uniqueID As String, ByVal sessionKey As String, ByVal storeNumber As String) As LiveLinkResponse
             ' This parameter is spelled uniqueID, while most operations use uniqueId. Under the
             ' wrapped literal style the element name follows the parameter name, so the casing is
@@ -502,7 +502,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/AutoActivateStore", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/AutoActivateStore", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function AutoActivateStore(ByVal uniqueID As String, ByVal sessionKey As String, ByVal entityID As Long) As LiveLinkResponse
             ' entityID is Long here but Integer in the other operations. It is sent as xs:long, so
             ' narrowing it would change the request schema.
@@ -533,7 +533,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/SendLiveData", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/SendLiveData", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SendLiveData(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal compressedResponseData() As Byte) As LiveLinkResponse
             ' The payload is sent as base64 text in the SOAP body, which makes the message roughly
             ' a third larger than the byte array.
@@ -562,7 +562,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/ApplyStockAdjustment", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ApplyStockAdjustment", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ApplyStockAdjustment(ByVal data As String, ByVal headerData As String, ByVal securityCode As String, ByVal clientCode As String) As Boolean
             ' This operation returns a plain Boolean rather than a LiveLinkResponse and takes no
             ' session key. securityCode and clientCode are sent as ordinary string elements beside
@@ -597,7 +597,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://services.example/WebServices/eRetailer/ReceiveDeliveryItems", RequestNamespace:="http://services.example/WebServices/eRetailer", ResponseNamespace:="http://services.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ReceiveDeliveryItems", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ReceiveDeliveryItems(ByVal data As String, ByVal headerData As String, ByVal securityCode As String, ByVal clientCode As String) As Boolean
             ' This follows the same four-string signature and Boolean result as
             ' ApplyStockAdjustment, so the argument order must stay data, headerData,

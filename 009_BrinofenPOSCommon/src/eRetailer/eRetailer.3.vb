@@ -26,7 +26,7 @@ Namespace eRetailer
         Public Event SaveTrafficDataCompleted As SaveTrafficDataCompletedEventHandler
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.vendor.example/WebServices/eRetailer/InvalidateTravelPathCache", RequestNamespace:="http://demo.vendor.example/WebServices/eRetailer", ResponseNamespace:="http://demo.vendor.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/InvalidateTravelPathCache", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function InvalidateTravelPathCache(ByVal data As String, ByVal headerData As String, ByVal securityCode As String, ByVal clientCode As String) As <System.Xml.Serialization.XmlElementAttribute("InvalidateTravelPathCacheResult")> Boolean
             ' The name string must match this method's name, because Invoke finds the SOAP action
             ' and parameter layout from it. The array must list the arguments in the order the
@@ -70,7 +70,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.vendor.example/WebServices/eRetailer/Get_NewDataStatus", RequestNamespace:="http://demo.vendor.example/WebServices/eRetailer", ResponseNamespace:="http://demo.vendor.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/Get_NewDataStatus", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function Get_NewDataStatus(ByVal ClientID As String, ByVal SecurityCode As String, ByVal StoreID As String, ByVal DataCode As String) As <System.Xml.Serialization.XmlElementAttribute("Get_NewDataStatusResult")> Integer
             Dim results() As Object = Me.Invoke("Get_NewDataStatus", New Object() {ClientID, SecurityCode, StoreID, DataCode})
             ' Element 0 is the Get_NewDataStatusResult element, unboxed to Integer.

@@ -48,7 +48,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/GetJobsAndRoles", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetJobsAndRoles", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetJobsAndRoles(ByVal UniqueId As String, ByVal SessionKey As String) As LiveLinkResponse
             ' Invoke blocks the calling thread until the response arrives or Timeout elapses (100
             ' seconds unless changed). Called from the UI thread, it freezes the form for that
@@ -91,7 +91,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/GetProductionInfo", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetProductionInfo", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetProductionInfo(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal projectionDate As Date) As LiveLinkResponse
             ' projectionDate is written as an xs:dateTime. Whether a time-zone offset is included
             ' follows the Kind of the Date passed in, so a Local date and an Unspecified one can
@@ -127,7 +127,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/RetrieveFile", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/RetrieveFile", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function RetrieveFile(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal messageId As Integer) As LiveLinkResponse
             ' The whole response, including any file content inside LiveLinkResponse, is
             ' deserialized into memory before Invoke returns.
@@ -159,7 +159,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/GetOfflineCashupSettings", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetOfflineCashupSettings", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetOfflineCashupSettings(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal currentStoreTime As Date) As LiveLinkResponse
             ' currentStoreTime is sent as an xs:dateTime, and its Kind decides whether an offset
             ' is written.
@@ -190,7 +190,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/GetOfflineCashupInfo", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetOfflineCashupInfo", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetOfflineCashupInfo(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal currentStoreTime As Date) As LiveLinkResponse
             ' Takes the same arguments in the same order as GetOfflineCashupSettings, but is a
             ' separate operation with its own action.
@@ -221,7 +221,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/GetOfflineCashupInfoByID", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/GetOfflineCashupInfoByID", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetOfflineCashupInfoByID(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal currentStoreTime As Date, ByVal id As Integer) As LiveLinkResponse
             ' id goes last, after currentStoreTime. Swapping them in the array would send values
             ' under the wrong elements or fail serialization.
@@ -252,7 +252,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/ValidateTimeBandit", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ValidateTimeBandit", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ValidateTimeBandit(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal userId As Long, ByVal type As SimpleTimePunchType, ByVal clockTime As Date, ByVal jobId As Integer, ByVal breakLength As Integer, ByVal labourDay As Date) As LiveLinkResponse
             ' Takes the same arguments as ValidateTimePunch with labourDay appended at the end, so
             ' the two arrays differ only by that last item. type is serialized by enum member
@@ -287,7 +287,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/ValidateTimePunch", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/ValidateTimePunch", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ValidateTimePunch(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal userId As Long, ByVal type As SimpleTimePunchType, ByVal clockTime As Date, ByVal jobId As Integer, ByVal breakLength As Integer) As LiveLinkResponse
             ' Argument order must stay the same as in ValidateTimeBandit, minus labourDay.
             Dim results() As Object = Me.Invoke("ValidateTimePunch", New Object() {uniqueId, sessionKey, entityID, posType, userId, type, clockTime, jobId, breakLength})
@@ -317,7 +317,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/AttemptTimePunchOverride", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/AttemptTimePunchOverride", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function AttemptTimePunchOverride(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal managerId As Long, ByVal managerPassword As String, ByVal userId As Long, ByVal type As SimpleTimePunchType, ByVal clockTime As Date) As LiveLinkResponse
             ' managerPassword is sent as an ordinary string element of the request body, alongside
             ' managerId and the punch being overridden.
@@ -349,7 +349,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/AttemptTimePunchOverrideZkServer", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/AttemptTimePunchOverrideZkServer", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function AttemptTimePunchOverrideZkServer(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, ByVal posType As String, ByVal managerId As Long, ByVal userId As Long, ByVal type As SimpleTimePunchType, ByVal time As Date) As LiveLinkResponse
             ' This call carries managerId but no manager password. The punch time goes out under
             ' the element name time, not clockTime as in the other punch calls.
@@ -382,7 +382,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/SendOfflineCashupInfo", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/SendOfflineCashupInfo", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SendOfflineCashupInfo(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal compressedOfflineCashupInfo() As Byte) As LiveLinkResponse
             ' The byte array is sent exactly as given, encoded as base64 text, so it grows by
             ' about a third on the wire. For example, 3000 bytes become 4000 characters. The proxy
@@ -414,7 +414,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/SaveTrafficData", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/SaveTrafficData", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SaveTrafficData(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityID As Integer, <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal compressedTrafficData() As Byte) As LiveLinkResponse
             ' compressedTrafficData is sent as given, base64-encoded, and grows by about a third
             ' in the request.
@@ -445,7 +445,7 @@ Namespace eRetailer
         End Sub
         
         '''<remarks/>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.example/WebServices/eRetailer/SaveFutureOrdersData", RequestNamespace:="http://demo.example/WebServices/eRetailer", ResponseNamespace:="http://demo.example/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://demo.obletia.net/WebServices/eRetailer/SaveFutureOrdersData", RequestNamespace:="http://demo.obletia.net/WebServices/eRetailer", ResponseNamespace:="http://demo.obletia.net/WebServices/eRetailer", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SaveFutureOrdersData(ByVal uniqueId As String, ByVal sessionKey As String, ByVal entityId As Integer, ByVal futureOrdersXml As String, ByVal posType As String) As LiveLinkResponse
             ' futureOrdersXml travels as a plain string. The serializer escapes its angle brackets
             ' and ampersands, so the service receives it as text content, not as nested elements.

@@ -13,7 +13,7 @@ Namespace eRetailer
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Web.Services.WebServiceBindingAttribute(Name:="eRetailerSoap", [Namespace]:="http://demo.retail.example/WebServices/eRetailer"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="eRetailerSoap", [Namespace]:="http://demo.obletia.net/WebServices/eRetailer"),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(EntityBase))>  _
     Partial Public Class eRetailer
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol

@@ -5,7 +5,6 @@ using System.Linq;
 using Brinofen.Common.Domain;
 using Brinofen.Common.Collections;
 using System.Xml.Serialization;
-using Brinofen.Common.Attributes;
 using System.Xml.Schema;
 using System.Data;
 using RENVATEC.Utilities;

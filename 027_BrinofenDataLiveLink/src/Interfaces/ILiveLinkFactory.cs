@@ -1,0 +1,8 @@
+namespace Brinofen.Data.LiveLink.Interfaces
+{
+    public interface ILiveLinkFactory
+    {
+        IPOSCommandRepository GetPOSCommandRepository();
+        ISessionCommandRepository GetSessionCommandRepository();
+    }
+}
