@@ -137,6 +137,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 string pname = formal[k].Groups[1].Value;
                 local[pname] = args.TryGetValue(pname, out value) || args.TryGetValue("p" + (k + 1), out value) ? value
                              : formal[k].Groups[2].Success ? Scalar(formal[k].Groups[2].Value) : null;
+                // A datetime parameter holds a date, whatever text the caller passed for it.
+                if (local[pname] is string && Regex.IsMatch(formal[k].Value, @"^\s*@\w+\s+(small)?datetime", I)) local[pname] = ConvertValue("datetime", local[pname], null);
             }
             var results = Run(body, local);
             foreach (var m in formal.Where(m => m.Groups[3].Success)) args[m.Groups[1].Value] = local[m.Groups[1].Value];
@@ -424,6 +426,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                         r.Types = Enumerable.Range(0, reader.FieldCount).Select(k => reader.GetDataTypeName(k)).ToList();
                         r.Rows = new List<object[]>();
                         while (reader.Read()) r.Rows.Add(Enumerable.Range(0, reader.FieldCount).Select(k => Read(reader, k)).ToArray());
+                        if (Regex.IsMatch(sql, @"\bUNION\b", I)) UnifyUnionColumns(r);
                         r.Count = r.Rows.Count;
                         r.CurCmd = 0xC1;
                     }
@@ -436,6 +439,25 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 }
             }
             return r;
+        }
+
+        /// <summary>A UNION column takes the type of its highest-ranked branch, as on SQL Server: text beside numbers is read as a number ('' as 0).</summary>
+        static void UnifyUnionColumns(Result r)
+        {
+            double n;
+            for (int k = 0; k < r.Names.Count; k++)
+            {
+                var values = r.Rows.Select(row => row[k]).Where(v => v != null && !(v is DBNull)).ToList();
+                if (!values.Any(v => v is long || v is double) || !values.OfType<string>().All(t => t.Trim().Length == 0 || double.TryParse(t, NumberStyles.Any, Inv, out n))) continue;
+                bool real = values.Any(v => v is double) || values.OfType<string>().Any(t => t.Contains("."));
+                foreach (var row in r.Rows)
+                {
+                    var text = row[k] as string;
+                    if (text == null) continue;
+                    double number = text.Trim().Length == 0 ? 0 : double.Parse(text, NumberStyles.Any, Inv);
+                    row[k] = real ? (object)number : (long)number;
+                }
+            }
         }
 
         static object Read(SqliteDataReader reader, int k)
@@ -455,6 +477,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
         static readonly string[][] Rules =
         {
             new[] { @"(\[?\w+\]?\.)?\[dbo\]\.|(\b\w+\.)?\bdbo\.|\b\w+\.\.(?=[\w\[])", "" },
+            new[] { @"(?<![\w.\]])\[?\w+\]?\.\[?\w+\]?\.(?=\[?\w)", "" }, // database.schema.table: the table
             new[] { @"\bWITH\s*\(\s*(NOLOCK|ROWLOCK|UPDLOCK|READPAST|HOLDLOCK|READUNCOMMITTED|TABLOCKX?|XLOCK|PAGLOCK)(\s*,\s*\w+)*\s*\)|\(\s*NOLOCK\s*\)", "" },
             new[] { @"\bISNULL\s*\(", "IFNULL(" },
             new[] { @"\bGETDATE\s*\(\s*\)", "strftime('%Y-%m-%d %H:%M:%f','now','localtime')" },
@@ -467,6 +490,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             new[] { @"\bINFORMATION_SCHEMA\.(\w+)", "INFORMATION_SCHEMA_$1" },
             new[] { @"^\s*DELETE\s+(?!FROM\b)", "DELETE FROM " },
             new[] { @"^\s*INSERT\s+(?!INTO\b)", "INSERT INTO " },
+            new[] { @"^(\s*INSERT\s+INTO\s+[\w\[\].]+\s*\([^()]*\))\s*\(\s*(SELECT\b.*)\)\s*$", "$1 $2" }, // INSERT INTO t (cols) (SELECT ...)
             new[] { @"^\s*DROP\s+INDEX\s+(\S+)\s+ON\s+\S+", "DROP INDEX $1" },
             new[] { @"^\s*DROP\s+INDEX\s+\[?\w+\]?\.(\S+)", "DROP INDEX $1" },
         };
@@ -498,6 +522,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             }, I);
             var literals = new List<string>();
             s = Regex.Replace(s, @"(?:(?<!\w)N)?'((?:[^']|'')*)'", m => { literals.Add(m.Groups[1].Value); return "\u0001" + (literals.Count - 1) + "\u0002"; });
+            // + beside a string literal joins strings, as || does in SQLite.
+            s = Regex.Replace(s, @"(?<=\u0002)\s*\+\s*|\s*\+\s*(?=\u0001)", " || ");
             if (Regex.IsMatch(s, @"^\s*(CREATE|ALTER)\s+(TABLE|UNIQUE|INDEX|CLUSTERED|NONCLUSTERED)\b", I))
             {
                 foreach (var rule in DdlRules) s = Regex.Replace(s, rule[0], rule[1], I);
@@ -630,7 +656,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
 
         static readonly Dictionary<long, string> Styles = new Dictionary<long, string>
         {
-            { 101, "MM/dd/yyyy" }, { 103, "dd/MM/yyyy" }, { 106, "dd MMM yyyy" }, { 108, "HH:mm:ss" }, { 112, "yyyyMMdd" }, { 120, "yyyy-MM-dd HH:mm:ss" }, { 121, "yyyy-MM-dd HH:mm:ss.fff" },
+            { 101, "MM/dd/yyyy" }, { 102, "yyyy.MM.dd" }, { 103, "dd/MM/yyyy" }, { 106, "dd MMM yyyy" }, { 108, "HH:mm:ss" }, { 112, "yyyyMMdd" }, { 120, "yyyy-MM-dd HH:mm:ss" }, { 121, "yyyy-MM-dd HH:mm:ss.fff" },
         };
 
         /// <summary>CONVERT(type, value [, style]) of the statements, the type given as a string.</summary>

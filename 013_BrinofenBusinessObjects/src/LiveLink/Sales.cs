@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlTypes;
+using System.Globalization;
 using System.Xml.Serialization;
 
 using Brinofen.Common.Data;
@@ -45,12 +46,28 @@ namespace Brinofen.BusinessObjects.LiveLink
         public string SyncToken { get; set; }
         public long ParentId { get; set; }
         public DateTime BusinessDay { get; set; } = MxConstants.DATETIME_NULL;
+        /// <summary>
+        /// PollDate as a time: the imports that hold the time as a DateTime set it through here.
+        /// </summary>
+        [XmlIgnore]
+        public DateTime ActualPollDate
+        {
+            get { return DateTime.Parse(PollDate, CultureInfo.InvariantCulture); }
+            set { PollDate = value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture); }
+        }
+
         [XmlIgnore]
         public long ItemNumber { get; set; }
         [XmlIgnore]
         public long ParentItemNumber { get; set; }
         [XmlIgnore]
         public SqlXml AdditionalInfo { get; set; }
+
+        /// <summary>Synced values of a row (061 RPOS sets NotSynced on the rows it builds).</summary>
+        public enum Syncs
+        {
+            NotSynced = 0
+        }
 
         public Sales()
         {
