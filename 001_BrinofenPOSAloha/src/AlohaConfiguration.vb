@@ -151,7 +151,7 @@ Public Class AlohaConfiguration
     ''' configuration; the rest keep their declared defaults.
     ''' </summary>
     Public Sub New()
-        Me._importType = LiveLinkImportType.POS
+        Me._importType = LiveLinkImportType.Aloha
         Me._enabled = LiveLinkConfiguration.AlohaEnabled
         Me._gatewayEnabled = LiveLinkConfiguration.AlohaGatewayEnabled
         Me._pollInterval = LiveLinkConfiguration.AlohaPollInterval

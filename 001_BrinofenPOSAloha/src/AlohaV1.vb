@@ -61,7 +61,7 @@ Public Class AlohaV1
         End Try
 
         ' Close common shared connections
-        CloseSharedConnection(ConnectionType.RENVATECOleDB)
+        CloseSharedConnection(ConnectionType.OleDBOnly)
 
         ' If user hit cancel, false is returned to allow the transaction to rollback
         If modLiveLink.CancelFlag Then

@@ -142,7 +142,7 @@ Partial Public Class AlohaV2
             finishedFile = Path.Combine(_importFilePath, "DONE30")
 
             If File.Exists(finishedFile) AndAlso Not IsDataFolder() Then
-                tsRecordType = EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Time)
+                tsRecordType = EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Time)
                 tsSubType = DayCloseString
                 dataDate = CurrentDOB
 
@@ -182,7 +182,7 @@ Partial Public Class AlohaV2
                     'add financial outlets too
                     Dim tipsByOutlet = GetTipsSummary()
                     For Each item In tipsByOutlet
-                        InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Financial), EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips_Outlets), EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips_Outlets), tsId, fileDateString, 0, item.Value, 0, String.Empty, item.Key, 0, 0, 0, 0, dataDate, 0, 0, 0, "", Nothing)
+                        InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Financial), EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips_Outlets), EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips_Outlets), tsId, fileDateString, 0, item.Value, 0, String.Empty, item.Key, 0, 0, 0, 0, dataDate, 0, 0, 0, "", Nothing)
                     Next
                 End If
 

@@ -340,7 +340,7 @@ NextSale:
             bSuccess = False
             LogEvent(EventLogEntryType.Error, "Process Exception: {0}", ex.ToString())
         Finally
-            CloseSharedConnection(modLiveLink.ConnectionType.Both)
+            CloseSharedConnection(modLiveLink.ConnectionType.All)
         End Try
         ProcessDayClose()
 Cancelled:

@@ -260,7 +260,7 @@ Partial Public Class AlohaV2
         If MxTransactions.Tables("tbSalesMain").Select(String.Format("TransactionId = {0}", CurrentCheck)).Length = 0 AndAlso
             InsertHeader(EnumUtils(Of HeaderRecordSubType).GetClassName(HeaderRecordSubType.TypeTradingDay)) Then
             'Insert Payment record type.
-            InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.TypeSales),
+            InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.TypeSales),
                       EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.TypeDeposits),
                       EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.TypeDeposits),
                       CLng(CurrentCheck),
@@ -290,6 +290,31 @@ Partial Public Class AlohaV2
 
         Return returnValue
 
+    End Function
+
+    ''' <summary>
+    ''' Sums the check's net sales (GNDSALE type 31) and takes its order mode from the TYPEID of
+    ''' the first of those rows. The mode's name, or else its number, is looked up in the service
+    ''' type mappings; a mode that no mapping names leaves serviceType as the caller set it.
+    ''' Returns False when the check has no net sales row.
+    ''' </summary>
+    Private Function GetSalesAmountAndServiceType(ByRef amount As Double, ByRef serviceType As SalesServiceType, ByRef revenueID As Integer, ByRef revenueName As String) As Boolean
+        Dim netSalesRows As DataRow() = GNDSALE.Tables("GNDSALE").Select(String.Format("CHECK = {0} AND TYPE = {1} AND DOB = '{2}'", CurrentCheck, CInt(AlohaTypes.NetSales), CurrentDOB))
+        If netSalesRows Is Nothing OrElse netSalesRows.Length = 0 Then Return False
+
+        amount = 0.0
+        For Each netSalesRow As DataRow In netSalesRows
+            amount += MxDataUtility.TryGetValueFromRow(netSalesRow, "AMOUNT", 0.0)
+        Next
+        revenueID = MxDataUtility.TryGetValueFromRow(netSalesRows(0), "TYPEID", 0)
+        revenueName = GetOrderModeName(revenueID)
+
+        If _serviceMappings.ContainsKey(revenueName.ToUpper()) Then
+            serviceType = _serviceMappings(revenueName.ToUpper())
+        ElseIf _serviceMappings.ContainsKey(revenueID.ToString()) Then
+            serviceType = _serviceMappings(revenueID.ToString())
+        End If
+        Return True
     End Function
 
     Private Function GetSalesAmount() As Double
@@ -441,7 +466,7 @@ Partial Public Class AlohaV2
             'Set the default amount to push.
             If GetSalesAmountAndServiceType(netSalesAmount, serviceTypeEnumeration, revenueID, revenueName) Then
                 'Insert Service Type record.
-                InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.TypeSales),
+                InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.TypeSales),
                                EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.TypeServiceType),
                                EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.TypeServiceType),
                                CLng(CurrentCheck),
@@ -449,7 +474,7 @@ Partial Public Class AlohaV2
 
                 ' The second row records the order mode, with the revenue ID as its numeric
                 ' code and the revenue name as its text.
-                InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.TypeSales),
+                InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.TypeSales),
                                "OrdreMode",
                                "OrdreMode",
                                CLng(CurrentCheck),

@@ -17,7 +17,7 @@ Partial Public Class AlohaV2
                 Dim amount As Object = gndsaleRow("AMOUNT")
                 Dim count As Object = gndsaleRow("COUNT")
 
-                If Not InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Financial),
+                If Not InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Financial),
                         EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.DeletionsBeforePrint),
                         EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.DeletionsBeforePrint),
                         CurrentCheck, CurrentTransactionTime, count, amount, CurrentEmployee, CurrentEmployeeName, String.Empty, 0, CurrentRegisterID, 0, 0, CurrentDOB, , , CurrentTransactionVersion) Then
@@ -128,7 +128,7 @@ Partial Public Class AlohaV2
 
         ' Only a serialized result produces a delivery record.
         If deliveryGridInfo.AdditionalInfo IsNot Nothing Then
-            If Not InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.SaleDelivery),
+            If Not InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.SaleDelivery),
                 Nothing, Nothing, CurrentCheck, CurrentTransactionTime, 0, 0.0, CurrentEmployee, CurrentEmployeeName, "", 0, CurrentRegisterID, 0, 0, CurrentDOB, , , CurrentTransactionVersion, , deliveryGridInfo.AdditionalInfo.InnerXml) Then
                 LogEvent(EventLogEntryType.Error, "Insert DeliveryInfo from ATO: Failed to insert record for check=[{0}], transaction time=[{1}]", CurrentCheck, CurrentTransactionTime)
             End If
@@ -189,7 +189,7 @@ Partial Public Class AlohaV2
 
                 ' Written whenever any GCHKINFO row exists for the check, even if no ORIINVNO row
                 ' was found and the number is empty.
-                If Not InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Financial),
+                If Not InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Financial),
                         EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.GSTInvoiceNumber),
                         EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.GSTInvoiceNumber),
                         CurrentCheck, CurrentTransactionTime, 0, 0.0, CurrentEmployee, CurrentEmployeeName, originalInvoiceNumber, 0, CurrentRegisterID, 0, 0, CurrentDOB, , , CurrentTransactionVersion) Then
@@ -198,7 +198,7 @@ Partial Public Class AlohaV2
 
                 ' The refund invoice record is written only when a REVINVNO value was found.
                 If String.IsNullOrEmpty(reversalInvoiceNumber) = False Then
-                    If Not InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Financial),
+                    If Not InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Financial),
                             EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.GSTInvoiceNumberRefund),
                             EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.GSTInvoiceNumberRefund),
                             CurrentCheck, CurrentTransactionTime, 0, 0.0, CurrentEmployee, CurrentEmployeeName, reversalInvoiceNumber, 0, CurrentRegisterID, 0, 0, CurrentDOB, , , CurrentTransactionVersion) Then

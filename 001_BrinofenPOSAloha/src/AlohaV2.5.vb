@@ -86,7 +86,7 @@ Partial Public Class AlohaV2
                             ' written after the Select. They use the same Qty sign.
                             Dim tips As Double = CType(EvalNull(TenderRow.Item("TIP"), "0").ToString.Trim, Double)
                             If tips <> 0 Then
-                                InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Tips), _
+                                InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Tips), _
                                           EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips), _
                                           EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Tips), _
                                           CurrentCheck, CurrentTransactionTime, Qty, tips, CurrentEmployee, CurrentEmployeeName, _
@@ -95,7 +95,7 @@ Partial Public Class AlohaV2
 
                             Dim DEP As Double = CType(EvalNull(TenderRow.Item("NR"), "0").ToString.Trim, Double)
                             If DEP <> 0 Then
-                                InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Tips), _
+                                InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Tips), _
                                           EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Deposits), _
                                           EnumUtils(Of FinancialRecordSubType).GetClassName(FinancialRecordSubType.Deposits), _
                                           CurrentCheck, CurrentTransactionTime, Qty, DEP, CurrentEmployee, CurrentEmployeeName, _
@@ -236,7 +236,7 @@ Partial Public Class AlohaV2
                         Amount = CType(EvalNull(ItemRow.Item("DISCPRIC"), "0"), Double)
 
                         ' The void reason fills both sales-type fields of the item row.
-                        InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.Item), EvalNull(VoidRow.Item("REASON")), EvalNull(VoidRow.Item("REASON")), CurrentCheck, CurrentTransactionTime,
+                        InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.Item), EvalNull(VoidRow.Item("REASON")), EvalNull(VoidRow.Item("REASON")), CurrentCheck, CurrentTransactionTime,
                                   Qty, Amount, CurrentEmployee, CurrentEmployeeName, GetPLUCodeForSalesItem(ItemRow), GetPLUCodeID(ItemRow), CurrentRegisterID, CurrentApplyTax, 0, CurrentDOB,
                                   0, 0, CurrentTransactionVersion)
                     Next

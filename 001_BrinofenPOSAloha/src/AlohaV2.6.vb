@@ -431,7 +431,7 @@ Partial Public Class AlohaV2
                                            ByVal RecordSubType As String,
                                           ByVal registerID As Integer) As Boolean
 
-        Return InsertRow(Sales.GetRecordType(SalesRecordType.Header),
+        Return InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.Header),
                          Sales.GetRecordType(HeaderRecordSubType.CheckHeader),
                          Sales.GetRecordType(HeaderRecordSubType.CheckHeader),
                          transactionId,
@@ -461,7 +461,7 @@ Partial Public Class AlohaV2
                                              ByVal clerkName As String,
                                              ByVal registerID As Integer)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.BusinessEvent),
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.BusinessEvent),
                   "OperatorShift",
                   "OperatorShift",
                   transactionId,
@@ -495,7 +495,7 @@ Partial Public Class AlohaV2
                                               ByVal pollCount As Integer,
                                               ByVal PLUCode As String)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.Financial),
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.Financial),
                   RecordSubType,
                   RecordSubType,
                   transactionId,

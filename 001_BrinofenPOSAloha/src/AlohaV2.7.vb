@@ -143,13 +143,13 @@ Partial Public Class AlohaV2
     End Sub
 
     Private Sub InsertCashierOpenRecords(pollCount As Integer, transactionId As Long, drwrEventTime As String)
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorEvents), "OperatorEvent", "OperatorEvent", transactionId, drwrEventTime, 0, 0,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorEvents), "OperatorEvent", "OperatorEvent", transactionId, drwrEventTime, 0, 0,
                   CurrentEmployee, CurrentEmployeeName, "CashierOpen", 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorShift), "OperatorShift", "OperatorShift", transactionId, drwrEventTime,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorShift), "OperatorShift", "OperatorShift", transactionId, drwrEventTime,
                   pollCount, 0, CurrentEmployee, CurrentEmployeeName, "OperatorShift", 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorShift), "CashierOpen", "CashierOpen", transactionId, drwrEventTime, 0, 0, CurrentEmployee, CurrentEmployeeName, "CashierOpen", 0, CurrentRegisterID, 0,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorShift), "CashierOpen", "CashierOpen", transactionId, drwrEventTime, 0, 0, CurrentEmployee, CurrentEmployeeName, "CashierOpen", 0, CurrentRegisterID, 0,
                   0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
     End Sub
 
@@ -158,19 +158,19 @@ Partial Public Class AlohaV2
     ''' shiftAndCheckoutNumber as its count.
     ''' </summary>
     Private Sub InsertCashierCloseRecords(shiftAndCheckoutNumber As Integer, transactionId As Long, drwrEventTime As String, cashierCloseCount As Integer, cashierCloseAmount As Double, cashOverShort As Double)
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorEvents), "OperatorEvent", "OperatorEvent", transactionId, drwrEventTime,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorEvents), "OperatorEvent", "OperatorEvent", transactionId, drwrEventTime,
                   0, 0, CurrentEmployee, CurrentEmployeeName, CashierCloseString, 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorShift), "OperatorShift", "OperatorShift", transactionId, drwrEventTime,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorShift), "OperatorShift", "OperatorShift", transactionId, drwrEventTime,
                   shiftAndCheckoutNumber, 0, CurrentEmployee, CurrentEmployeeName, "OperatorShift", 0, CurrentRegisterID, 0,
                   0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorCount), "CashierCloseVariance", "CashierCloseVariance", transactionId, drwrEventTime, 0, cashOverShort, CurrentEmployee,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorCount), "CashierCloseVariance", "CashierCloseVariance", transactionId, drwrEventTime, 0, cashOverShort, CurrentEmployee,
                   CurrentEmployeeName, String.Empty, 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
 
         InsertNoSale(transactionId, drwrEventTime)
 
-        InsertRow(Sales.GetRecordType(SalesRecordType.OperatorShift), CashierCloseString, CashierCloseString, transactionId, drwrEventTime, cashierCloseCount, cashierCloseAmount,
+        InsertRow(Sales.GetRecordType(BusinessObjects.LiveLink.SalesRecordType.OperatorShift), CashierCloseString, CashierCloseString, transactionId, drwrEventTime, cashierCloseCount, cashierCloseAmount,
                   CurrentEmployee, CurrentEmployeeName, CashierCloseString, 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
     End Sub
 
@@ -225,7 +225,7 @@ Partial Public Class AlohaV2
                     CurrentNoSaleAmount = EvalNull(r("AMOUNT"), CStr(0))
 
                     If CurrentNoSaleCount > 0 Then
-                        InsertRow(EnumUtils(Of SalesRecordType).GetClassName(SalesRecordType.OperatorCount), "NoSale", "NoSale", transactionId, transactionTime, CurrentNoSaleCount, CurrentNoSaleAmount,
+                        InsertRow(EnumUtils(Of BusinessObjects.LiveLink.SalesRecordType).GetClassName(BusinessObjects.LiveLink.SalesRecordType.OperatorCount), "NoSale", "NoSale", transactionId, transactionTime, CurrentNoSaleCount, CurrentNoSaleAmount,
                                   CurrentEmployee, CurrentEmployeeName, String.Empty, 0, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion)
                     End If
                 Next
@@ -237,7 +237,7 @@ Partial Public Class AlohaV2
 
     Private Function InsertRow(ByVal RecordType As String, RecordSubType As String, SubTypeDescription As String, TransactionId As Long, PollDate As String, PollCount As Integer, PollAmount As Double,
                                ClerkId As Integer, ClerkName As String, PLUCode As String, PLUCodeID As Integer, RegisterID As Integer, ApplyTax As Integer, Flag As Integer,
-                               BusinessDay As DateTime, ItemTax As Double, ItemDiscount As Double, TransactionVersion As Integer, Optional PriceLevel As String = "", Optional AdditionalInfo As String = Nothing) As Boolean
+                               BusinessDay As DateTime, Optional ItemTax As Double = 0, Optional ItemDiscount As Double = 0, Optional TransactionVersion As Integer = 0, Optional PriceLevel As String = "", Optional AdditionalInfo As String = Nothing) As Boolean
         ' This overload passes Parent 0, which is stored as NULL, and discards the new row id.
         Dim dummy As Integer
 
@@ -247,7 +247,7 @@ Partial Public Class AlohaV2
     Private Function InsertRow(ByVal RecordType As String, RecordSubType As String, SubTypeDescription As String, TransactionId As Long, PollDate As String,
                                PollCount As Double, PollAmount As Double, ClerkId As Integer, ClerkName As String, PLUCode As String, PLUCodeID As Integer, RegisterID As Integer,
                                ApplyTax As Integer, Parent As Integer, Flag As Integer, BusinessDay As DateTime, ItemTax As Double, ItemDiscount As Double, TransactionVersion As Integer,
-                               PriceLevel As String, ByRef SalesMainId As Integer, AdditionalInfo As String) As Boolean
+                               PriceLevel As String, ByRef SalesMainId As Integer, Optional AdditionalInfo As String = Nothing) As Boolean
         Dim bolRet As Boolean = True
         Dim strMsg As String = String.Empty
 

@@ -133,6 +133,6 @@ Partial Public Class AlohaV2
     End Sub
     Private Sub UpdateStoreInfo()
         ' CurrentDOB must already hold a date in dd-MMM-yyyy form for CDate to convert it.
-        RaiseEvent ProcessDateEventChanged(Me, New ProcessDateEventArgs(LiveLinkImportType.Transactions, CDate(CurrentDOB)))
+        RaiseEvent ProcessDateEventChanged(Me, New ProcessDateEventArgs(LiveLinkImportType.Aloha, CDate(CurrentDOB)))
     End Sub
 End Class

@@ -19,7 +19,7 @@ Public Class RMSDayClose
 #End Region
 
 #Region "Public Properties"
-    Public Property Added() As Boolean
+    Public Property Added() As Boolean Implements IRMSData.Added
         Get
             Return _added
         End Get
@@ -28,7 +28,7 @@ Public Class RMSDayClose
         End Set
     End Property
 
-    Public ReadOnly Property ID() As Long
+    Public ReadOnly Property ID() As Long Implements IRMSData.ID
         Get
             Return _batchNumber
         End Get

@@ -51,7 +51,7 @@ Public Class RMSDropPayout
 #End Region
 
 #Region "Public Properties"
-    Public ReadOnly Property ID() As Long
+    Public ReadOnly Property ID() As Long Implements IRMSData.ID
         Get
             Return _dropPayoutId
         End Get
@@ -111,7 +111,7 @@ Public Class RMSDropPayout
         End Get
     End Property
 
-    Public Property Added() As Boolean
+    Public Property Added() As Boolean Implements IRMSData.Added
         Get
             Return _added
         End Get

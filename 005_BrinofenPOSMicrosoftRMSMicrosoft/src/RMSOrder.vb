@@ -34,7 +34,7 @@ Public Class RMSOrder
 #End Region
 
 #Region "Public Properties"
-    Public Property Added() As Boolean
+    Public Property Added() As Boolean Implements IRMSData.Added
         Get
             Return _added
         End Get
@@ -43,7 +43,7 @@ Public Class RMSOrder
         End Set
     End Property
 
-    Public ReadOnly Property ID() As Long
+    Public ReadOnly Property ID() As Long Implements IRMSData.ID
         Get
             Return _orderHistoryId
         End Get

@@ -20,7 +20,7 @@ Public Class RMSPhysicalInventory
     ''' </summary>
     Private _entries As Dictionary(Of Long, List(Of RMSPhysicalInventoryEntry))
 
-    Public Property Added() As Boolean
+    Public Property Added() As Boolean Implements IRMSData.Added
         Get
             Return _added
         End Get
@@ -29,7 +29,7 @@ Public Class RMSPhysicalInventory
         End Set
     End Property
 
-    Public ReadOnly Property ID() As Long
+    Public ReadOnly Property ID() As Long Implements IRMSData.ID
         Get
             Return _physicalInventoryID
         End Get

@@ -53,6 +53,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             SqliteFunction.RegisterFunction(typeof(ConvertFunction));
             SqliteFunction.RegisterFunction(typeof(DateAddFunction));
             SqliteFunction.RegisterFunction(typeof(PowerFunction));
+            SqliteFunction.RegisterFunction(typeof(IsBitFunction));
             using (var c = new SqliteConnection("Data Source=" + file + ";Version=3;"))
             {
                 c.Open();
@@ -243,7 +244,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             string prev = W(i - 1);
             switch (W(i))
             {
-                case "SELECT": return !new[] { "UNION", "ALL", "EXCEPT", "INTERSECT", "AS" }.Contains(prev);
+                case "SELECT": return !new[] { "UNION", "ALL", "EXCEPT", "INTERSECT", "AS" }.Contains(prev) && !(first == "WITH" && prev == ")"); // WITH cte AS (...) SELECT is one statement
                 case "INSERT": case "UPDATE": case "DELETE": case "TRUNCATE": case "MERGE": return !new[] { "ON", "FOR", "AFTER", "OF", "," }.Contains(prev);
                 case "SET": return first != "UPDATE" && first != "ALTER" && prev != "DELETE" && prev != "UPDATE";
                 case "ALTER": case "DROP": return first != "ALTER";
@@ -423,7 +424,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                     if (reader.FieldCount > 0)
                     {
                         r.Names = Enumerable.Range(0, reader.FieldCount).Select(k => ColumnName(reader.GetName(k))).ToList();
-                        r.Types = Enumerable.Range(0, reader.FieldCount).Select(k => reader.GetDataTypeName(k)).ToList();
+                        r.Types = Enumerable.Range(0, reader.FieldCount).Select(k => reader.GetName(k).StartsWith("udf_IsBit(", StringComparison.OrdinalIgnoreCase) ? "bit" : reader.GetDataTypeName(k)).ToList(); // the function returns bit
                         r.Rows = new List<object[]>();
                         while (reader.Read()) r.Rows.Add(Enumerable.Range(0, reader.FieldCount).Select(k => Read(reader, k)).ToArray());
                         if (Regex.IsMatch(sql, @"\bUNION\b", I)) UnifyUnionColumns(r);
@@ -713,6 +714,17 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 default: d = d.Value.AddDays(n); break;
             }
             return d.Value.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture);
+        }
+    }
+
+    /// <summary>dbo.udf_IsBit(value, n) of the Obrerix POS database (030 reads check status flags with it): 1 when bit n of value is set.</summary>
+    [SqliteFunction(Name = "udf_IsBit", Arguments = 2, FuncType = FunctionType.Scalar)]
+    class IsBitFunction : SqliteFunction
+    {
+        public override object Invoke(object[] args)
+        {
+            if (args[0] == null || args[0] is DBNull || args[1] == null || args[1] is DBNull) return DBNull.Value;
+            return (Convert.ToInt64(args[0]) >> Convert.ToInt32(args[1])) & 1;
         }
     }
 

@@ -432,25 +432,8 @@ Partial Public Module Micros
 
     End Function
 
-    Friend Enum SpeedOfServiceEvents
-        ConfirmedTime = 0
-        BumpTime = 1
-        TransferTime = 2
-        DispatchTime = 3
-        DeliveryTime = 4
-        PromiseTime = 5
-    End Enum
-
-    Friend Enum LoyaltyStatus
-        NOTUSED = -1
-        ONLINE = 0
-        OFFLINE = 1
-        UNKNOWN = 2
-    End Enum
-
-    Friend Enum ControlEvent
-        DrawerSkim = 1
-    End Enum
+    ' SpeedOfServiceEvents, LoyaltyStatus and ControlEvent stood here a second time with fewer
+    ' members; the module builds the fuller copies in Micros.3.vb and Micros.2.vb.
 
     Private Function Micros3700_GetAuditInfoForTransactionItem(chkSeq As Integer, transSeq As Integer, detailId As Integer, ByRef dsAuditInfo As DataSet) As Boolean
 

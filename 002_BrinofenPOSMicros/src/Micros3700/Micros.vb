@@ -428,10 +428,10 @@ Namespace Micros3700
                                                                 noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), CStr(0))), CDate(row.Item("start_Date_tm")), _
                                                                 msgCount, 0, CInt(EvalNull(row.Item("emp_seq"), CStr(0))), _
                                                                 Trim(String.Format("{0} {1}", EvalNull(row.Item("first_name")), EvalNull(row.Item("last_name")))), _
-                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate)
+                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
                             result = result And ImportMicrosRow("C", "NoSale", noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), CStr(0))), CDate(row.Item("start_Date_tm")), 1, 0, CInt(EvalNull(row.Item("emp_seq"), CStr(0))), _
                                                                 Trim(String.Format("{0} {1}", EvalNull(row.Item("first_name")), EvalNull(row.Item("last_name")))), _
-                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate)
+                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                             ' add to recordsAdded and update Synced in tbSalesMain upon successful commit
                             If result Then

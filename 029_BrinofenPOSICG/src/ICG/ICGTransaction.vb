@@ -46,7 +46,7 @@ Namespace ICG
 #Region "Public Properties"
         Public ReadOnly Property Type As ICGProcess.ICGDataType Implements IICGData.Type
             Get
-                Return ICGProcess.ICGDataType.DrawerSkim
+                Return ICGProcess.ICGDataType.Transaction
             End Get
         End Property
 #End Region

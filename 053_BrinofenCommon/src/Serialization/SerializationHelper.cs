@@ -10,8 +10,26 @@ namespace Brinofen.Common.Serialization
     /// XML serialisation of business objects and their lists. The output is plain XML; callers
     /// that send it compress it themselves.
     /// </summary>
-    public static class SerializationHelper
+    public class SerializationHelper
     {
+        /// <summary>
+        /// The object as an XML document; 001 Aloha makes an instance and calls this late bound.
+        /// </summary>
+        public XmlDocument SerializeToXmlDocument(object value)
+        {
+            var document = new XmlDocument();
+            using (var stream = XmlSerialise(value, value.GetType(), new Type[0])) document.Load(stream);
+            return document;
+        }
+
+        /// <summary>
+        /// As SerializeToXmlDocument(object), with the type named by the caller (033 Compris).
+        /// </summary>
+        public XmlDocument SerializeToXmlDocument<T>(T value)
+        {
+            return SerializeToXmlDocument((object)value);
+        }
+
         /// <summary>
         /// Writes the object as XML into a new stream, rewound to its start.
         /// </summary>
@@ -25,8 +43,13 @@ namespace Brinofen.Common.Serialization
         /// </summary>
         public static MemoryStream XmlSerialise<T>(T value, Type[] extraTypes)
         {
+            return XmlSerialise(value, typeof(T), extraTypes);
+        }
+
+        static MemoryStream XmlSerialise(object value, Type type, Type[] extraTypes)
+        {
             var stream = new MemoryStream();
-            new XmlSerializer(typeof(T), extraTypes).Serialize(stream, value);
+            new XmlSerializer(type, extraTypes).Serialize(stream, value);
             stream.Position = 0;
             return stream;
         }

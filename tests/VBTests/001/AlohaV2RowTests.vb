@@ -1,0 +1,98 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports Brinofen.POS.Aloha
+Imports Xunit
+
+''' <summary>
+''' AlohaV2's row building for closed checks behind the grind read. The DBF read goes through OLE DB,
+''' which Mono cannot open (see README), so the grind tables it would fill are built here and set on
+''' the import; the check's rows are then written as Process writes them, into tbSalesMain on the SQL
+''' Server stand-in.
+''' </summary>
+Public Class AlohaV2RowTests
+    Implements IDisposable
+
+    ' 056 LiveLinkCore.GettbSalesMainFieldsForInsert("ALOHA") with AlohaVersion VER2.
+    Private Const FieldList As String = "RecordType, TransactionID, RecordSubType, SubTypeDescription, EntityID, RegisterID, PollDate, PollCount, PollAmount, " &
+        "ClerkID, ClerkName, CustomerID, Synced, PLUCodeID, PLUCode, SequenceNo, Flag, ApplyTax, PriceLevel, POSTransactionID, DateAdded, ParentID, " &
+        "BusinessDay, ItemTax, ItemDiscount, TransactionVersion, AdditionalInfo"
+
+    Private ReadOnly _db As New SqlStandIn()
+    Private ReadOnly _import As New AlohaV2("Provider=VFPOLEDB.1;Data Source=unused", 12, FieldList, "TABLESERVICE", False, False,
+                                           "EatIn=1;CarryOut=2", IO.Path.GetTempPath(), "20240304", False)
+
+    Public Sub New()
+        SetField("GNDSALE", Table("GNDSALE", "CHECK:Int32,TYPE:Int32,TYPEID:Int32,AMOUNT:Double,DOB:DateTime",
+                                  {101, 31, 2, 12.5, #3/4/2024#}, {102, 31, 1, 8.0, #3/4/2024#}))
+        SetField("GNDTNDR", Table("GNDTNDR", "DATE:DateTime,CHECK:Int32,TYPE:Int32,TYPEID:Int32,ID:Int32,AMOUNT:Double,TIP:Double,NR:Double,CASH:String,NAME1:String",
+                                  {#3/4/2024#, 101, 1, 1, 1, 13.75, 0.0, 0.0, "Y", "CASH"}, {#3/4/2024#, 102, 1, 3, 1, 8.8, 0.0, 0.0, "N", "VISA"}))
+        SetField("GNDITEM", Table("GNDITEM", "CHECK:Int32,ITEM:Int32", {101, 5001}, {102, 5002}))
+        SetField("GNDREVN", Table("GNDREVN", "CHECK:Int32,TYPE:Int32,DOB:DateTime,REVID:String", {101, 1, #3/4/2024#, "7"}))
+        SetField("ODR", Table("ODR", "ID:Int32,NAME:String", {1, "DINE IN"}, {2, "TAKE OUT"}))
+        SetField("CurrentDOB", "04-Mar-2024")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _db.Dispose()
+    End Sub
+
+    Private Shared Function Table(name As String, columns As String, ParamArray rows As Object()()) As DataSet
+        Dim data As New DataSet()
+        Dim t As DataTable = data.Tables.Add(name)
+        For Each column As String In columns.Split(","c)
+            t.Columns.Add(column.Split(":"c)(0), Type.GetType("System." & column.Split(":"c)(1)))
+        Next
+        For Each row As Object() In rows
+            t.Rows.Add(row)
+        Next
+        Return data
+    End Function
+
+    Private Sub SetField(name As String, value As Object)
+        GetType(AlohaV2).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_import, value)
+    End Sub
+
+    Private Function Run(name As String, ParamArray args As Object()) As Object
+        Return GetType(AlohaV2).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_import, args)
+    End Function
+
+    ''' <summary>The per-check steps of Process that build the header, service type and tender rows.</summary>
+    Private Sub WriteCheck(check As Integer, time As String, employee As Integer)
+        SetField("CurrentCheck", check.ToString())
+        SetField("CurrentTransactionTime", time)
+        SetField("CurrentEmployee", employee)
+        SetField("CurrentEmployeeName", "EMP " & employee)
+        SetField("CurrentRegisterID", 3)
+        Run("InsertSaleHeader")
+        Run("InsertServiceType")
+        Run("InsertTender")
+    End Sub
+
+    Private Function Rows(check As Integer) As String()
+        Return _db.Query("SELECT RecordType, RecordSubType, PollAmount, PLUCode, PLUCodeID, Flag, ClerkName FROM tbSalesMain WHERE TransactionID = " & check & " ORDER BY SalesMainID").
+            Rows.Cast(Of DataRow)().Select(Function(r) String.Format(CultureInfo.InvariantCulture, "{0}/{1}/{2:0.00}/{3}/{4}/{5}/{6}", r.ItemArray)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ClosedChecks_GetHeaderServiceTypeAndTenderRows_AndACheckWithoutItemsIsNotASale()
+        WriteCheck(101, "04-Mar-2024 12:30", 7)
+        WriteCheck(102, "04-Mar-2024 13:10", 8)
+
+        ' Net sales (GNDSALE type 31) head the check; order mode 2 maps to CarryOut, 1 to EatIn.
+        Dim check101 As String() = Rows(101)
+        Assert.Equal(4, check101.Length)
+        Assert.StartsWith("H/", check101(0))
+        Assert.EndsWith("/12.50//0/0/EMP 7", check101(0))
+        Assert.EndsWith("/12.50/Carry Out/0/0/EMP 7", check101(1))
+        Assert.EndsWith("/OrdreMode/12.50/TAKE OUT/2/2/EMP 7", check101(2))
+        Assert.Equal("F/P/13.75/Cash/0/0/EMP 7", check101(3))
+        Assert.EndsWith("/8.00/Eat In/3/3/EMP 8", Rows(102)(1))
+        Assert.Equal("F/P/8.80/VISA/0/0/EMP 8", Rows(102)(3))
+        Assert.Equal("7", _db.Query("SELECT PriceLevel FROM tbSalesMain WHERE TransactionID = 101 AND RecordType = 'H'").Rows(0)(0))
+
+        ' A closed check with no GNDITEM rows takes the void path, not the sale rows.
+        Dim noItems As DataRow() = CType(GetType(AlohaV2).GetField("GNDITEM", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_import), DataSet).Tables(0).Select("CHECK = 103")
+        Assert.False(CBool(Run("ShouldProcessTransaction", New Object() {noItems})))
+    End Sub
+
+End Class
