@@ -9,7 +9,7 @@ Public Class UniwellConfiguration
     Inherits ImportConfigurationBase
 
     Public Sub New()
-        _importType = LiveLinkImportType.UniwellLoader
+        _importType = LiveLinkImportType.Uniwell
         _enabled = LiveLinkConfiguration.UniwellEnabled
         _gatewayEnabled = LiveLinkConfiguration.UniwellGatewayEnabled
         _pollInterval = LiveLinkConfiguration.UniwellPollInterval

@@ -259,6 +259,13 @@ Public Class SessionCommandResponse
 	End Sub
 
 	''' <summary>
+	''' A response to a session command; EntityID and MachineID stay unset and DateAdded is now.
+	''' </summary>
+	Public Sub New(ByVal sessionCommandResponseID_ As Nullable(Of Integer), ByVal sessionCommandID_ As Integer, ByVal responseID_ As Integer, ByVal response_ As String, ByVal status_ As Byte, ByVal responseDate_ As DateTime)
+		Me.New(sessionCommandResponseID_, sessionCommandID_, 0, Nothing, responseID_, responseDate_, response_, status_, DateTime.Now)
+	End Sub
+
+	''' <summary>
 	''' Reads only the current row, so the caller must already have called Read. Closes the
 	''' reader by default.
 	''' </summary>

@@ -9,7 +9,7 @@ Public Class PanasonicConfiguration
 
         ' Set after MyBase.New, so these values replace any defaults the base constructor
         ' assigned.
-        _importType = LiveLinkImportType.PanasonicPos
+        _importType = LiveLinkImportType.Panasonic
         _enabled = LiveLinkConfiguration.PanasonicEnabled
         _gatewayEnabled = LiveLinkConfiguration.PanasonicGatewayEnabled
         _pollInterval = LiveLinkConfiguration.PanasonicPollInterval

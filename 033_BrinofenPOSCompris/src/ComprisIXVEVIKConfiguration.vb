@@ -12,7 +12,7 @@ Public Class ComprisIXVEVIKConfiguration
     ''' Settings are read once, at construction.
     ''' </summary>
     Public Sub New()
-        _importType = LiveLinkImportType.CompriIXVEVIK
+        _importType = LiveLinkImportType.ComprisIXVEVIK
         _enabled = LiveLinkConfiguration.ComprisIXVEVIKEnabled
         ' ComprisGatewayEnabled is shared by the IXVEVIK, IXVEVIK updates and poll files imports, so
         ' changing it affects all three.

@@ -9,7 +9,7 @@ Public Class ComprisIXVEVIKUpdatesConfiguration
     ''' the IXVEVIK import.
     ''' </summary>
     Public Sub New()
-        _importType = LiveLinkImportType.CompriIXVEVIKUpdates
+        _importType = LiveLinkImportType.ComprisIXVEVIKUpdates
         _enabled = LiveLinkConfiguration.ComprisIXVEVIKUpdatesEnabled
         _gatewayEnabled = LiveLinkConfiguration.ComprisGatewayEnabled
         _pollInterval = LiveLinkConfiguration.ComprisIXVEVIKUpdatesPollInterval

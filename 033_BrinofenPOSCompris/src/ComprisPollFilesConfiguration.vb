@@ -11,7 +11,7 @@ Public Class ComprisPollFilesConfiguration
     ''' Settings are read once, at construction, and share the gateway flag with both IXVEVIK imports.
     ''' </summary>
     Public Sub New()
-        _importType = LiveLinkImportType.CompriPollFiles
+        _importType = LiveLinkImportType.ComprisPollFiles
         _enabled = LiveLinkConfiguration.ComprisPollFilesEnabled
         _gatewayEnabled = LiveLinkConfiguration.ComprisGatewayEnabled
         _pollInterval = LiveLinkConfiguration.ComprisPollFilesPollInterval

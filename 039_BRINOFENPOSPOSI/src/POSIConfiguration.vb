@@ -2,7 +2,7 @@ Imports Brinofen.LiveLink.Interface
 Imports Brinofen.POS.Common
 Public Class POSIConfiguration : Inherits ImportConfigurationBase
     Public Sub New()
-        _importType = LiveLinkImportType.POSIPosiPDS
+        _importType = LiveLinkImportType.POSI
         _enabled = LiveLinkConfiguration.POSIEnabled
         _gatewayEnabled = LiveLinkConfiguration.POSIGatewayEnabled
         _pollInterval = LiveLinkConfiguration.POSIPollInterval

@@ -286,7 +286,7 @@ Public Class Octane
     ' Cash Registers 
     Public Enum ExportRecordType As Integer
         ''' <summary>
-        ''' Only PayOut is parsed. The other types produce no record.
+        ''' Only PayOut and Shift are parsed, and only PayOut writes rows. The other types produce no record.
         ''' </summary>
         Shift = 400
         Payment = 401
@@ -732,7 +732,7 @@ Public Class Octane
             Me.DBConnection.Open()
             ' One connection object is reused. Each open starts a ReadCommitted transaction that
             ' DBClose must end.
-            Me.DBTransaction = Me.DBConnection.BeginTransaction(Data.IsolationLevel.ReadCommitted)
+            Me.DBTransaction = Me.DBConnection.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
 
             _sequenceNo = 0
         Catch Exception As Exception
@@ -932,13 +932,15 @@ Public Class Octane
             Dim export As IOctaneExport = Nothing
 
             ' The third element holds the record type, and non-numeric text throws. Only PayOut
-            ' (403) builds an object; other types are dropped.
+            ' (403) and Shift (400) build an object; other types are dropped.
             Dim recordTypeMarker As Integer = CInt(pieces(exportRecordTypeIndex))
             Dim recordType As ExportRecordType = recordTypeMarker
 
             Select Case recordType
                 Case ExportRecordType.PayOut
                     export = New OctanePayOut(pieces)
+                Case ExportRecordType.Shift
+                    export = New OctaneShift(pieces)
             End Select
 
             If Not export Is Nothing Then

@@ -274,7 +274,7 @@ Public Class DataHelper
     ''' False. Convert.ChangeType parses strings with the current culture, so a decimal separator in
     ''' the file must match it.
     ''' </summary>
-    Friend Shared Function GetValue(Of T)(ByVal reportData As List(Of String), ByVal index As Integer, ByRef result As T, ByRef defaultValue As T) As Boolean
+    Friend Shared Function GetValue(Of T)(ByVal reportData As List(Of String), ByVal index As Integer, ByRef result As T, Optional ByRef defaultValue As T = Nothing) As Boolean
         If index >= reportData.Count Then
             result = defaultValue
             Return False
@@ -375,9 +375,9 @@ Public Class DataHelper
         sb.AppendFormat("    TransactionID={0}", transactionID)
         ' This uses the same date format as @PollDate in AddRowDB. Both must stay in step, or
         ' stored rows will not match.
-        sb.AppendFormat("AND PollDate='{0}'", pollDate.ToString("yyyy-MM-dd HH:mm:ss"))
-        sb.AppendFormat("AND TransactionVersion={0}", transactionVersion)
-        sb.AppendFormat("AND RegisterID={0}", registerID)
+        sb.AppendFormat(" AND PollDate='{0}'", pollDate.ToString("yyyy-MM-dd HH:mm:ss"))
+        sb.AppendFormat(" AND TransactionVersion={0}", transactionVersion)
+        sb.AppendFormat(" AND RegisterID={0}", registerID)
 
         If Not modLiveLink.RENVATECGeneric_ListAll(sb.ToString, "tbSalesMain", ds, errMsg) Then
             modLiveLink.LogEvent(EventLogEntryType.Error, "Uniwell: SQL error occurred checking if transaction is unique (TransactionID={0}, PollDate='{1}', RegisterID={2}). SQL Error: {3}", transactionID, pollDate.ToString("yyyy-MM-dd HH:mm:ss"), registerID, errMsg)

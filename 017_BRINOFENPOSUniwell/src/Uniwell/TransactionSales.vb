@@ -246,7 +246,7 @@ Friend Class TransactionSales
             ' added.
             Decimal.TryParse(reportData(2), amount)
             Decimal.TryParse(reportData(3), quantity)
-            Dim summaryDetail As New ReportDetail(enumMap.RecordType, enumMap.RecordSubType, enumMap.PollItem, amount, quantity)
+            Dim summaryDetail As New ReportDetail(enumMap.RecordType, enumMap.RecordSubType, enumMap.PollItem, quantity, amount)
 
             transactionSalesReport.DynamicData.Add(summaryDetail)
         End If

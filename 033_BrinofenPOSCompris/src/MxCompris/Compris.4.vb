@@ -280,7 +280,7 @@ Partial Public Class Compris
     ''' <summary>
     ''' Empty by default. Subclasses override it to adjust a noun before it is stored.
     ''' </summary>
-    Protected Overridable Sub SpecificProcessSaleItemNoun(ByVal saleItem As Brinofen.POS.Common.SaleItem)
+    Protected Overridable Sub SpecificProcessSaleItemNoun(ByVal saleItem As SaleItem)
 
     End Sub
 

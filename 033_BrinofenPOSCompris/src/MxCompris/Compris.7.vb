@@ -129,7 +129,7 @@ Namespace MxCompris
 							bRC = False
 							Exit Try
 						End If
-					Case ("driver-dispatched", "driver-returned")
+					Case "driver-dispatched", "driver-returned"
 						Dim SOSTransactionId As Long = 0
 						' is this Dispatched event already close
 						If CheckDriverSOSExists(SaleEvent.Time, SaleEvent.DriverId, SaleEvent.TypeCode, SOSTransactionId) Then
@@ -155,7 +155,7 @@ Namespace MxCompris
 							Exit Try
 						End If
 
-					Case ("order-arrived", "order-bumped", "order-received", "order-unassigned")
+					Case "order-arrived", "order-bumped", "order-received", "order-unassigned"
 
 						GetSOSTransactionId()
 						If Not AddRow("S", SaleEvent.TypeCode, SaleEvent.TypeCode, SaleEvent.TransactionId, SaleEvent.TerminalId, 0, SaleEvent.Time, 0, 1, SaleEvent.Time.ToString("yyyy-MM-dd HH:mm:ss.fff"), 0, SaleEvent.Operator.OperatorId, SaleEvent.Operator.OperatorName, SaleEvent.Operator.ShiftId, False, Nothing, 0, False, SaleEvent.OrderUniqueId, -1, SaleEvent.BusinessDate, Nothing) Then
@@ -224,7 +224,7 @@ Namespace MxCompris
 						End If
 					' End of period and end of week are recorded as the same EOD row as end of
 					' day, and they also start day validation.
-					Case ("eod", "eop", "eow")
+					Case "eod", "eop", "eow"
 						If Not AddRow("C", "EOD", "EndOfBusiness", SaleEvent.TransactionId, SaleEvent.TerminalId, 0, SaleEvent.Time, 0, 1, ConvertBusDateToDateString(SaleEvent.BusinessDate), SaleEvent.Operator.ShiftId, SaleEvent.Operator.OperatorId, SaleEvent.Operator.OperatorName, SaleEvent.Operator.ShiftId, False, Nothing, 0, False, "", -1, SaleEvent.BusinessDate, Nothing) Then
 							bRC = False
 							Exit Try
@@ -340,7 +340,7 @@ Namespace MxCompris
 							Exit Try
 						End If
 
-					Case ("failed-activation", "failed-reload")
+					Case "failed-activation", "failed-reload"
 						' Failures from any other category, or with this option off, fall through
 						' with True and add no record.
 						If SaleEvent.Category = "gift-card" AndAlso LiveLinkConfiguration.ComprisReturnGiftCardFailedActivation Then

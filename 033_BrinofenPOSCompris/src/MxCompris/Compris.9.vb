@@ -238,7 +238,7 @@ Partial Public Class Compris
     Private Function AddRefundCoupons() As Boolean
         AddRefundCoupons = True
         Try
-            For Each Coupon As Brinofen.BusinessObjects.LiveLink.SaleCoupon In Sale.Coupons
+            For Each Coupon As SaleCoupon In Sale.Coupons
                 ' Refund coupons negate both amount and quantity and always use the sale operator.
                 If Not AddRow("F", If(LiveLinkConfiguration.ComprisFieldToUseForPluNumber = "RecordSubType" AndAlso Not String.IsNullOrEmpty(Coupon.plu), Coupon.plu, "F"), If(LiveLinkConfiguration.ComprisFieldToUseForPluNumber = "SubTypeDescription" AndAlso Not String.IsNullOrEmpty(Coupon.plu), Coupon.plu, "Free"), Sale.TransactionId, Sale.TerminalId, Sale.GuestCount, Sale.Time, (Coupon.Amount * Coupon.Quantity) * -1, Coupon.Quantity * -1, Coupon.ToString, Coupon.Type, Sale.Operator.OperatorId, Sale.Operator.OperatorName, Sale.Operator.ShiftId, Sale.TaxExempt, , Sale.Total.Service, False, , , Sale.BusinessDate) Then Return False
             Next

@@ -112,7 +112,7 @@ Namespace MxCompris
                 sqlCommand.Parameters.AddWithValue("OperatorID", operatorID)
 
                 Dim errorText As String = String.Empty
-                If (Not SqlCommand_List(sqlCommand, "ShiftTotals", errorText, totals)) Then
+                If (Not Compris.SqlCommand_List(sqlCommand, "ShiftTotals", errorText, totals)) Then
                     LogEvent(Diagnostics.EventLogEntryType.Error, "Compris Site5: Error attempting to get Site5 totals for cashier end ({2}:{0}). SQL Error: {1}", shiftDateTime, errorText, operatorID)
                 End If
 
@@ -160,7 +160,7 @@ Namespace MxCompris
                 sqlCommand.Parameters.AddWithValue("@businessDate", businessDay)
 
                 Dim errorText As String = String.Empty
-                If (Not SqlCommand_List(sqlCommand, "Totals", errorText, totals)) Then
+                If (Not Compris.SqlCommand_List(sqlCommand, "Totals", errorText, totals)) Then
                     LogEvent(Diagnostics.EventLogEntryType.Error, "Compris Site5: Error attempting to get Site5 totals for business day ({0}). SQL Error: {1}", businessDay, errorText)
                 End If
 

@@ -83,7 +83,6 @@ Namespace MxCompris
         Private ProcessMealDealAsSalesItem As Boolean
         Private ApplyMealDealDiscountAsComboItem As Boolean
 
-        Private _serviceMappings As Dictionary(Of String, SalesServiceType)
 
         Public Sub New(ByVal ConnectionString As String, ByVal FilePath As String,
             ByVal DbFactory As Brinofen.Common.Data.IDbFactory, Optional ByVal DaysBeforeArchivesObsolete As Integer = 30)

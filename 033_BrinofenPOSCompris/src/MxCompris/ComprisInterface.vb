@@ -542,7 +542,7 @@ Namespace MxCompris
             End Set
         End Property
 
-        Public ReadOnly Property TaxAmount As Double
+        Public ReadOnly Property TaxAmount As Double Implements IComprisDetail.TaxAmount
             Get
                 ' Events carry no tax, so this is always 0.
                 Return 0.0
@@ -741,7 +741,7 @@ Namespace MxCompris
             End Set
 
         End Property
-        Public ReadOnly Property TaxAmount As Double
+        Public ReadOnly Property TaxAmount As Double Implements IComprisDetail.TaxAmount
 
             Get
                 ' TaxDetail has no initial value in this class, so reading TaxAmount before it is

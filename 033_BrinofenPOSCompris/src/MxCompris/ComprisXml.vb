@@ -445,7 +445,7 @@ Partial Public Class Compris
     ''' Appends one row to the current transaction and version, keeping SequenceNo in step. Header
     ''' rows get sequence 0 and the rows after them count up.
     ''' </summary>
-    Private Function AddRow(ByVal Type As String, ByVal SubType As String, ByVal SubTypeDescription As String, ByVal POSTransactionId As Long, ByVal TerminalId As Integer, ByVal CustomerId As Integer, ByVal Time As DateTime, ByVal Amount As Double, ByVal Quantity As Double, ByVal Description As String, ByVal pluCodeId As Integer, ByVal OperatorId As Integer, ByVal OperatorName As String, ByVal shiftId As Integer, ByVal TaxExempt As Boolean, ByVal ItemTax As Decimal?, ByVal posServiceType As SalesServiceType, Optional ByVal ActivateTrigger As Boolean = False,
+    Private Function AddRow(ByVal Type As String, ByVal SubType As String, ByVal SubTypeDescription As String, ByVal POSTransactionId As Long, ByVal TerminalId As Integer, ByVal CustomerId As Integer, ByVal Time As DateTime, ByVal Amount As Double, ByVal Quantity As Double, ByVal Description As String, ByVal pluCodeId As Integer, ByVal OperatorId As Integer, ByVal OperatorName As String, ByVal shiftId As Integer, ByVal TaxExempt As Boolean, Optional ByVal ItemTax As Decimal? = Nothing, Optional ByVal posServiceType As SalesServiceType = SalesServiceType.Unspecified, Optional ByVal ActivateTrigger As Boolean = False,
                             Optional ByVal OrderUniqueId As String = "", Optional ByVal ParentId As Long = -1, Optional ByVal businessDay As String = Nothing, Optional ByVal AdditionalInfo As XmlDocument = Nothing) As Boolean
 
         ' An empty business day becomes MinValue, which AddRowDB stores as NULL.

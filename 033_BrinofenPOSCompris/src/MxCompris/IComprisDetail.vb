@@ -24,6 +24,9 @@ Public Interface IComprisDetail
 	''' <summary>Gets or sets the amount of the event.</summary>
 	Property Amount() As Double
 
+	''' <summary>Gets the tax part of the amount.</summary>
+	ReadOnly Property TaxAmount() As Double
+
 	''' <summary>Gets or sets the operator context.</summary>
 	Property [Operator]() As SaleOperator
 

@@ -152,7 +152,7 @@ Namespace MxCompris.Reports
 
                             Dim data As DataSet = Nothing
                             Dim errorText As String = String.Empty
-                            If Not SqlCommand_List(sqlCommand, "department_sales", errorText, data) Then
+                            If Not Compris.SqlCommand_List(sqlCommand, "department_sales", errorText, data) Then
                                 LogEvent(Diagnostics.EventLogEntryType.Error, "Compris DCR: Error attempting to get DCR totals for business day ({0}). SQL Error: {1}", businessDayNumber, errorText)
                                 ' Exit Try skips the rows but still runs Finally. The dictionary
                                 ' stays empty, so no rows are written for this day.
@@ -329,7 +329,7 @@ Namespace MxCompris.Reports
                 sqlString.AppendLine("FROM department_sales ")
                 sqlString.AppendLine("WHERE CLASS_ID<>0 ")
 
-                If Not SqlCommand_List(New SqlCommand(sqlString.ToString(), _sqlConnection), "department_sales", errorText, data) Then
+                If Not Compris.SqlCommand_List(New SqlCommand(sqlString.ToString(), _sqlConnection), "department_sales", errorText, data) Then
                     LogEvent(Diagnostics.EventLogEntryType.Error, "Compris DCR: Failed to get the maximum business day in the 'department_sales' table. SQL Error: {0}", errorText)
                 ElseIf data Is Nothing OrElse data.Tables("department_sales").Rows.Count <= 0 Then
                     LogEvent(Diagnostics.EventLogEntryType.Error, "Compris DCR: No business date returned from table 'department_sales'.")
@@ -365,7 +365,7 @@ Namespace MxCompris.Reports
             sqlCommand.Parameters.AddWithValue("@RecordType", recordType)
             sqlCommand.Parameters.AddWithValue("@TransactionID", transactionID)
 
-            If Not SqlCommand_List(sqlCommand, "tbSalesMain", errorText, data) Then
+            If Not Compris.SqlCommand_List(sqlCommand, "tbSalesMain", errorText, data) Then
                 LogEvent(Diagnostics.EventLogEntryType.Error, "Compris DCR: Failed to check if record exists (Type:{0} TransactionID:{1}. SQL Error: {2}", recordType, transactionID, errorText)
                 exists = False
             ElseIf data Is Nothing OrElse data.Tables("tbSalesMain").Rows.Count <= 0 Then

@@ -156,7 +156,7 @@ Public Class Helper
             ixveVikUpdates.Add(CreateUpdater(UpdateType.InventoryItemGroup, entityId))
             ixveVikUpdates.Add(CreateUpdater(UpdateType.InventoryItemSubGroup, entityId))
 
-            For Each updater As IDataUpdate In ixveVikUpdates
+            For Each updater As Object In ixveVikUpdates
                 Try
                     If updater Is Nothing Then Continue For
 
