@@ -56,6 +56,7 @@ Public Module MxLogger
         DorlezaConsumer
         EDM_FED
         EasyClock
+        EpErrorLevel
         [Error]
         Exception
         ExceptionCategory

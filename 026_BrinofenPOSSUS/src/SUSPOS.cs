@@ -35,8 +35,8 @@ namespace Brinofen.POS.SUS
         }
 
         /// <summary>
-        /// Both properties persist across files; itemRecord is never assigned here, so the item
-        /// discount builders receive whatever value it holds.
+        /// Both properties persist across files; itemRecord is the last item line read, which the
+        /// discount lines after it refer to.
         /// </summary>
         BusinessObjects.SalesMain itemRecord { get; set; }
         BusinessObjects.SalesMain headerRecord { get; set; }
@@ -187,7 +187,8 @@ namespace Brinofen.POS.SUS
                         }
                         else
                         {
-                            sales.Add(ItemTransaction.AddItemTransaction(headerRecord, transItems, entityId, null));
+                            itemRecord = ItemTransaction.AddItemTransaction(headerRecord, transItems, entityId, null);
+                            sales.Add(itemRecord);
                         }
                     }
                     else if (transItems[4] != "2")
@@ -271,7 +272,7 @@ namespace Brinofen.POS.SUS
             }
 
             // Insert records
-            if ((sales.Any()) && (!SalesMainService.Insert(BusinessObjects.Custom.SalesMain.RemoveInCompleteTransactions(sales))))
+            if ((sales.Any()) && (!Services.SalesMainService.Insert(BusinessObjects.Custom.SalesMain.RemoveInCompleteTransactions(sales))))
             {
                 MxLogger.LogError(MxLogger.LogCategory.LiveLink, "Transaction records were not saved while processing file: {0}.", susFile.FullName);
             }

@@ -1,5 +1,7 @@
 using Brinofen.Configuration;
 
+namespace Brinofen.POS.Obrerix {
+
 /// <summary>
 /// Static app-setting accessors for the till import; each getter returns the shown default when the
 /// key is absent, and each _KeyExists property reports whether the key is actually present in
@@ -222,4 +224,5 @@ public sealed class ObrerixConfiguration : MxAppSettingsBase
     {
         get { return Provider.AppSettings["ObrerixDayCloseUseSystemBusinessDay"] != null; }
     }
+}
 }

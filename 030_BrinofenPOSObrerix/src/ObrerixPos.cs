@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using RENVATEC.Utilities;
-using Brinofen.Common.Util;
 using Brinofen.LiveLink.Interface;
 using Brinofen.POS.Common;
 using Brinofen.POS.Obrerix.BusinessObjects;

@@ -52,7 +52,8 @@ Public Enum LiveLinkImportType As Integer
     <EnumClassName("NAXML")> NAXML
     <EnumClassName("Breeze")> Breeze
     ''' <summary>
-    ''' Last member. A member appended after it gets 44 and leaves existing values unchanged.
+    ''' Retalix is 43 and ACTAtek 44. A member appended after ACTAtek gets 45 and leaves existing values unchanged.
     ''' </summary>
     <EnumClassName("Retalix")> Retalix
+    <EnumClassName("ACTAtek")> ACTAtek
 End Enum

@@ -1,5 +1,4 @@
 using Brinofen.Configuration;
-using Brinofen.IO.Utilities;
 using System.Linq;
 
 /// <summary>

@@ -1,9 +1,5 @@
 using System;
 using System.Collections.Generic;
-using Brinofen.IO.Utilities;
-using Brinofen.Sel.Domain;
-using Brinofen.Sdc.Domain;
-using Brinofen.Enums;
 using System.Data.SqlClient;
 using Brinofen.Services.LiveLink;
 using Brinofen.BusinessObjects.LiveLink;

@@ -8,6 +8,7 @@ using RENVATEC.Utilities;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.Common.Data;
 using Brinofen.POS.Common;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 using Brinofen.Services.LiveLink;
 
 namespace Brinofen.POS.Radiant

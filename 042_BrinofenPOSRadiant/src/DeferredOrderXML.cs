@@ -658,7 +658,7 @@ namespace Brinofen.POS.Radiant
                         throw new MxException("Failed to begin SQL transaction. Critical error!");
                     }
 
-                    ExtendedPOSDataService.InsertOrder(futureOrder, transaction, ExtendedPOSData.ActionTypeEnum.DefOrder);
+                    ExtendedPOSDataService.InsertOrder(futureOrder, transaction, ExtendedPOSData.ActionTypeEnum.FutureOrder);
                 }
                 catch (Exception ex)
                 {

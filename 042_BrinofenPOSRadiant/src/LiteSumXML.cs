@@ -9,6 +9,7 @@ using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.POS.Radiant.LiteSum;
 using Brinofen.Services.LiveLink;
 using Brinofen.POS.Common;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 using Brinofen.Common.Data;
 
 namespace Brinofen.POS.Radiant

@@ -137,7 +137,13 @@ namespace Brinofen.POS.Radiant
 		[EnumClassName("Cancelled After Total")]
 		CancelledAfterTotal = 2,
 		[EnumClassName("Cancelled After Tender")]
-		CancelledAfterTender = 4
+		CancelledAfterTender = 4,
+		// cancel_status of a TLD detail line (RadiantTransactionRecords)
+		[EnumClassName("Not Cancelled")]
+		Normal = NotCancelled,
+		OrderCancel = 8,
+		RecallCancel = 16,
+		Comp = 32
 	}
 	#endregion
 }

@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using RENVATEC.Utilities;
-using Brinofen.BusinessObjects.ETL;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.Common.Data;
 using Brinofen.Services.LiveLink;

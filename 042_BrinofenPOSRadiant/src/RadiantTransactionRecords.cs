@@ -1796,7 +1796,7 @@ namespace Brinofen.POS.Radiant
             detailRecord.RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Financial);
             detailRecord.RecordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.QuarebexTaxTotal);
             detailRecord.PollCount = 0;
-            detailRecord.PollAmount = transaction.TranHeader.quarebex_tax_total;
+            detailRecord.PollAmount = transaction.TranHeader.cfa_tax_total;
             detailRecord.ItemTax = 0M;
             detailRecord.PLUCodeID = 0;
             detailRecord.PLUCode = "QuarebexTax";

@@ -5,6 +5,7 @@ using RENVATEC.Utilities;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.Common.Data;
 using Brinofen.POS.Common;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 using Brinofen.POS.Radiant.SOS;
 using Brinofen.Services.LiveLink;
 

@@ -9,6 +9,7 @@ using RENVATEC.Utilities;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.Common.Data;
 using Brinofen.POS.Common;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 using Brinofen.POS.Radiant.SOS;
 using MxLogger = RENVATEC.Utilities.MxLogger;
 using MxLogLevel = RENVATEC.Utilities.MxLogger.LogCategory;

@@ -4,7 +4,6 @@ using System.Xml;
 using System.Xml.Serialization;
 using Brinofen.POS.Common;
 using Brinofen.POS.Common.Exceptions;
-using Brinofen.POS.Common.Helpers;
 using Brinofen.LiveLink.Interface;
 using RENVATEC.Utilities;
 using Brinofen.POS.NewPOSSummary.BusinessObjects;
@@ -54,6 +53,20 @@ namespace Brinofen.POS.NewPOSSummary {
 
         public override bool CompressArchive {
             get { return NewPOSSummaryConfiguration.NewPOSSummaryCompressArchive; }
+        }
+
+        /// <summary>
+        /// Writes the summary rows of one report file; a file that cannot be loaded is logged and
+        /// gives nothing.
+        /// </summary>
+        public override int ProcessXmlSpecific(int entityId, string xmlFileName) {
+            INewReport report = LoadReport(xmlFileName);
+            if (report == null) {
+                return 0;
+            }
+
+            report.EntityId = entityId;
+            return report.AddSummaryReport(GetServiceType);
         }
 
         /// <summary>

@@ -11,6 +11,7 @@ using Brinofen.POS.Common;
 using Brinofen.POS.Gaap.Models;
 using Brinofen.Services.LiveLink;
 using MxTypes = Brinofen.BusinessObjects.LiveLink.MxTypes;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 using Brinofen.BusinessObjects;
 using RENVATEC.Utilities;
 
@@ -332,7 +333,7 @@ namespace Brinofen.POS.Gaap
 
             // On failure the error is logged but the code goes on to read Tables[0]. If the call
             // fills no table, that read throws and the catch in Process ends the run.
-            if (!modLiveLink.RENVATECLocalGeneric_ListAll_MSA(connectionString, getCashierRecords, "CashierRecords", ref dataSet, ref error))
+            if (!modLiveLink.RENVATECLocalGeneric_ListAll_MSA(connectionString, getCashierRecords, "CashierRecords", ref dataSet, ref error, true))
             {
                 modLiveLink.LogEvent(EventLogEntryType.Error,"GAAP processing failed: {0}", error);
                 POSHelper.OnError(entityId, "GAAP Database Error",error, String.Empty);
@@ -1187,7 +1188,8 @@ namespace Brinofen.POS.Gaap
 
         private void InsertDayValidation(GaapDayInformation dayInformation)
         {
-            SalesMainService.Insert(CreateDayValidationRecords(dayInformation));
+            // No existence check: the rows share the day-end transaction id written just before.
+            SalesMainService.Insert(CreateDayValidationRecords(dayInformation), false);
         }
 
         private List<Sales> CreateDayValidationRecords(GaapDayInformation dayInformation)

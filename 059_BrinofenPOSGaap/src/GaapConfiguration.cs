@@ -11,7 +11,7 @@ namespace Brinofen.POS.Gaap
         public GaapConfiguration()
             : base()
         {
-            _importType = LiveLinkImportType.GAAP;
+            _importType = LiveLinkImportType.Gaap;
 
             _enabled = Properties.GaapEnabled;
             _gatewayEnabled = Properties.GaapGatewayEnabled;

@@ -1,9 +1,6 @@
 namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 {
     using Brinofen.BusinessObjects.LiveLink;
-    using Brinofen.Common.CustomAttributes;
-    using Brinofen.Common.Extensions;
-    using Brinofen.Common.Rounding;
     using Brinofen.Common.Serialization;
     using System;
     using System.Collections.Generic;
@@ -290,7 +287,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           string previousCheckNo = string.Empty;
           long? local1 = this.ParentItemId;
           long parentId = local1.HasValue ? local1.GetValueOrDefault() : (long) int.MinValue;
-          long businessDay = checkInfo.BusinessDay;
+          DateTime businessDay = checkInfo.BusinessDay;
           var salesItem = new Sales(id, 
               recordType, 
               transactionId, 

@@ -59,7 +59,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects {
 
             salesMainList.Add(
                 new Sales(long.MinValue,
-                          Sales.GetRecordType(SalesRecordType.CONTROL)
+                          Sales.GetRecordType(SalesRecordType.Control)
                           , this._transactionId
                           , this._recordSubType,
                           entityId

@@ -63,7 +63,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects {
             salesMainList.Add(
                 new Sales(
                         long.MinValue
-                        , Sales.GetRecordType(SalesRecordType.FINANCIAL)
+                        , Sales.GetRecordType(SalesRecordType.Financial)
                         , checkInfo.TransactionId
                         , Sales.GetRecordType(FinancialRecordSubType.DIRECT_DISCOUNT)
                         , checkInfo.EntityId

@@ -4,6 +4,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
     using Brinofen.BusinessObjects.LiveLink;
     using System.Collections.Generic;
     using Brinofen.POS.Common;
+    using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 
     public class TldMenuItemVoid
     {

@@ -2,6 +2,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 {
     using Brinofen.BusinessObjects.LiveLink;
     using Brinofen.POS.Common;
+    using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
     using System;
     using System.Collections.Generic;
 

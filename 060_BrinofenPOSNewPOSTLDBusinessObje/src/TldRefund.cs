@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.POS.Common;
-using Brinofen.POS.Common.POSData.Transaction;
 
 namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 {

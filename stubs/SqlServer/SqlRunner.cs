@@ -1,8 +1,10 @@
 // Stands in for SQL Server: runs the T-SQL of one session on the SQLite file (Mono.Data.Sqlite),
 // after only the rewrites the program's own statements need ([dbo]. prefixes, WITH (NOLOCK),
-// GETDATE(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, IDENTITY columns, the options around
-// CREATE TABLE/INDEX, the guards on the catalog). What SQLite cannot run (WHILE loops,
-// triggers, functions, column alterations, unknown procedures) is answered with a count of 0.
+// GETDATE(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, LEFT, UPDATE ... FROM, IDENTITY columns,
+// the options around CREATE TABLE/INDEX, the guards on the catalog; a trigger of plain statements
+// becomes a row trigger). While SET PARSEONLY or NOEXEC is on, statements are only compiled.
+// What SQLite cannot run (WHILE loops, other triggers, functions, column alterations, unknown
+// procedures) is answered with a count of 0.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -29,18 +31,19 @@ namespace SqlServerStandIn
         readonly SqliteConnection db;
         readonly int spid;
         int txDepth;
+        bool parseOnly, noExec; // SET PARSEONLY / SET NOEXEC of the session: statements are only compiled
         Dictionary<string, object> vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         readonly Dictionary<string, string> declared = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 
         // The catalog the program's guards read, as views over SQLite's own.
         const string Catalog = @"
-CREATE TEMP VIEW sysobjects AS SELECT name COLLATE NOCASE AS id, name COLLATE NOCASE AS name, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, NULL AS parent_obj
-  FROM main.sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT IN ('sysdatabases','sysprocedures')
+CREATE TEMP VIEW sysobjects AS SELECT name COLLATE NOCASE AS id, name COLLATE NOCASE AS name, CASE type WHEN 'table' THEN 'U' WHEN 'trigger' THEN 'TR' ELSE 'V' END AS xtype, CASE type WHEN 'table' THEN 'U' WHEN 'trigger' THEN 'TR' ELSE 'V' END AS type, NULL AS parent_obj
+  FROM main.sqlite_master WHERE type IN ('table','view','trigger') AND name NOT LIKE 'sqlite%' AND name NOT IN ('sysdatabases','sysprocedures')
   UNION ALL SELECT name, name, 'P', 'P', NULL FROM main.sysprocedures;
 CREATE TEMP VIEW sys_objects AS SELECT id AS object_id, name, type FROM sysobjects;
 CREATE TEMP VIEW syscolumns AS SELECT m.name COLLATE NOCASE AS id, c.name COLLATE NOCASE AS name FROM main.sqlite_master m JOIN pragma_table_info(m.name) c WHERE m.type = 'table';
 CREATE TEMP VIEW sysindexes AS SELECT tbl_name COLLATE NOCASE AS id, name COLLATE NOCASE AS name FROM main.sqlite_master WHERE type = 'index';
-CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, CASE xtype WHEN 'U' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM sysobjects WHERE xtype <> 'P';
+CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, CASE xtype WHEN 'U' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM sysobjects WHERE xtype IN ('U', 'V');
 CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME, c.name COLLATE NOCASE AS COLUMN_NAME,
   trim(substr(c.type, 1, instr(c.type || '(', '(') - 1)) COLLATE NOCASE AS DATA_TYPE,
   CASE WHEN instr(c.type, '(') > 0 THEN CAST(substr(c.type, instr(c.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH,
@@ -87,6 +90,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             Rollback();
             vars.Clear();
             declared.Clear();
+            parseOnly = noExec = false;
         }
 
         public void Begin() { if (txDepth++ == 0) Exec("BEGIN"); }
@@ -316,6 +320,12 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
         {
             string u = Regex.Replace(s, @"\s+", " ").ToUpperInvariant();
             Match m;
+            if ((m = Regex.Match(u, @"^SET (PARSEONLY|NOEXEC) (ON|OFF)$")).Success)
+            {
+                if (m.Groups[1].Value == "PARSEONLY") parseOnly = m.Groups[2].Value == "ON"; else noExec = m.Groups[2].Value == "ON";
+                return Done();
+            }
+            if ((parseOnly || noExec) && Regex.IsMatch(u, @"^(BEGIN (TRAN|TRANSACTION)\b|COMMIT|ROLLBACK)")) return Done();
             if (Regex.IsMatch(u, @"^BEGIN (TRAN|TRANSACTION)\b")) { Begin(); return Done(); }
             if (u.StartsWith("COMMIT")) { Commit(false); return Done(); }
             if (u.StartsWith("ROLLBACK")) { Rollback(); return Done(); }
@@ -352,6 +362,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 nested = RunProcedure(m.Groups[1].Value, args);
                 return null;
             }
+            if ((m = Regex.Match(s, @"^CREATE\s+TRIGGER\s+([\[\]\w.]+)\s+ON\s+([\[\]\w.]+)\s+(?:FOR|AFTER)\s+(INSERT|UPDATE|DELETE)\s+AS\s(.*)$", I)).Success)
+                return CreateTrigger(s, CleanName(m.Groups[1].Value), CleanName(m.Groups[2].Value), m.Groups[3].Value, m.Groups[4].Value);
             if (Regex.IsMatch(u, @"^CREATE (TRIGGER|FUNCTION)\b")) return NotRun("triggers and functions");
             if (u.StartsWith("ALTER TABLE "))
             {
@@ -374,13 +386,28 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             return r;
         }
 
+        /// <summary>CREATE TRIGGER n ON t FOR event AS body: an SQLite trigger for each row, the rows of inserted and deleted being the row's NEW and OLD.</summary>
+        Result CreateTrigger(string s, string name, string table, string trigger, string body)
+        {
+            int i = 0;
+            var nodes = ParseList(Tokenize(body), ref i, false);
+            while (nodes.Count == 1 && nodes[0].Kind == "BLOCK") nodes = nodes[0].Body;
+            if (nodes.Any(n => n.Kind != "SQL")) return NotRun("trigger with control flow");
+            var columns = Query("SELECT name FROM pragma_table_info('" + table.Replace("'", "''") + "')").Rows.Select(row => "\"" + row[0] + "\"").ToList();
+            var statements = nodes.Select(n => n.Text.Trim()).Where(t => !Regex.IsMatch(t, @"^SET\s+(?!@)", I)).Select(t =>
+                Regex.Replace(Rewrite(t), @"\b(FROM|JOIN)\s+(inserted|deleted)\b(?!\s*\.)(?:\s+(?:AS\s+)?(?!(?:ON|WHERE|JOIN|INNER|LEFT|CROSS|GROUP|ORDER|UNION)\b)(\w+))?", m =>
+                    m.Groups[1].Value + " (SELECT " + string.Join(", ", columns.Select(c => (m.Groups[2].Value.ToUpperInvariant() == "INSERTED" ? "NEW." : "OLD.") + c + " AS " + c)) + ") AS "
+                    + (m.Groups[3].Success ? m.Groups[3].Value : m.Groups[2].Value), I));
+            return Sqlite(s, "CREATE TRIGGER " + name + " AFTER " + trigger.ToUpperInvariant() + " ON " + table + " FOR EACH ROW BEGIN " + string.Join("; ", statements) + "; END", false);
+        }
+
         /// <summary>SELECT @a = x, @b = y ...: runs the SELECT and keeps its last row in the variables.</summary>
         Result Assign(string s)
         {
             var names = new List<string>();
             string select = Regex.Replace(s, @"(^\s*SELECT\s+|,\s*)@(\w+)\s*=(?!=)", m => { names.Add(m.Groups[2].Value); return m.Groups[1].Value; }, I);
             var r = Sqlite(s, Rewrite(select), true);
-            if (r.Error != null) return r;
+            if (r.Error != null || r.Rows == null) return r; // an error, or only compiled
             if (r.Rows.Count > 0)
                 for (int k = 0; k < names.Count && k < r.Names.Count; k++) vars[names[k]] = r.Rows.Last()[k];
             return new Result { Count = r.Rows.Count, CurCmd = 0xC1 };
@@ -412,12 +439,20 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             var r = new Result();
             using (var cmd = db.CreateCommand())
             {
-                cmd.CommandText = sql;
+                bool compileOnly = original != null && (parseOnly || noExec);
+                cmd.CommandText = compileOnly ? "EXPLAIN " + sql : sql;
                 foreach (var name in Regex.Matches(sql, @"(?<![@\w])@(\w+)").Cast<Match>().Select(m => m.Groups[1].Value).Distinct())
                 {
                     object value;
                     vars.TryGetValue(name, out value);
                     cmd.Parameters.AddWithValue("@" + name, ToSqlite(value));
+                }
+                if (compileOnly)
+                {
+                    // SQL Server's parse binds no names: a table or column that an earlier script makes is no error yet.
+                    try { cmd.ExecuteNonQuery(); }
+                    catch (SqliteException e) { if (!Regex.IsMatch(e.Message, "no such (table|column)|already exists")) throw; }
+                    return r;
                 }
                 using (var reader = cmd.ExecuteReader())
                 {
@@ -487,6 +522,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             new[] { @"@@MICROSOFTVERSION\b", "184552376" }, // 11.0.3000, the version the login answers
             new[] { @"\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\w+(?:\s*,\s*\d+)?\s*\))?)\s*,", "CONVERT('$1'," },
             new[] { @"\bDATEADD\s*\(\s*(\w+)\s*,", "DATEADD('$1'," },
+            new[] { @"\bLEFT\s*\(((?:[^(),]|\((?<d>)|\)(?<-d>)|(?(d),|(?!)))*)(?(d)(?!)),\s*([^(),]+?)\s*\)", "substr($1, 1, $2)" }, // LEFT(text, n)
             new[] { @"\bsys\.(\w+)", "sys_$1" },
             new[] { @"\bINFORMATION_SCHEMA\.(\w+)", "INFORMATION_SCHEMA_$1" },
             new[] { @"^\s*DELETE\s+(?!FROM\b)", "DELETE FROM " },
@@ -522,7 +558,12 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                      : "0";
             }, I);
             var literals = new List<string>();
-            s = Regex.Replace(s, @"(?:(?<!\w)N)?'((?:[^']|'')*)'", m => { literals.Add(m.Groups[1].Value); return "\u0001" + (literals.Count - 1) + "\u0002"; });
+            s = Regex.Replace(s, @"(?:(?<!\w)N)?'((?:[^']|'')*)'|--[^\n]*|/\*[\s\S]*?\*/", m =>
+            {
+                if (m.Value[0] == '-' || m.Value[0] == '/') return " "; // a comment
+                literals.Add(m.Groups[1].Value);
+                return "\u0001" + (literals.Count - 1) + "\u0002";
+            });
             // + beside a string literal joins strings, as || does in SQLite.
             s = Regex.Replace(s, @"(?<=\u0002)\s*\+\s*|\s*\+\s*(?=\u0001)", " || ");
             if (Regex.IsMatch(s, @"^\s*(CREATE|ALTER)\s+(TABLE|UNIQUE|INDEX|CLUSTERED|NONCLUSTERED)\b", I))
@@ -532,15 +573,34 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 s = Regex.Replace(s, @"\b(big|small|tiny)?int\s+IDENTITY\s*(\(\s*\d+\s*,\s*\d+\s*\))?", otherKey ? "INTEGER" : "INTEGER PRIMARY KEY AUTOINCREMENT", I);
             }
             foreach (var rule in Rules) s = Regex.Replace(s, rule[0], rule[1], I);
-            s = Top(s);
+            s = UpdateFrom(Top(s));
             // A string compared with CONVERT(datetime, ...) is read as a date, as SQL Server does.
             var dates = new HashSet<string>(Regex.Matches(s, @"CONVERT\('(?:small)?date(?:time2?)?'\s*,[^()]*(?:\([^()]*\)[^()]*)*\)\s*(?:=|<>|!=|<=|>=|<|>)\s*\u0001(\d+)\u0002", I).Cast<Match>().Select(m => m.Groups[1].Value));
+            // So is a date in another order than year first (30/Nov/2026) that a column is ranged against: as text it would not order as a date.
+            var ranged = new HashSet<string>(Regex.Matches(s, @"[\w\]]\s*(?:<=|>=|<|>)\s*\u0001(\d+)\u0002|\u0001(\d+)\u0002\s*(?:<=|>=|<|>)\s*[\w\[]").Cast<Match>().Select(m => m.Groups[1].Value + m.Groups[2].Value));
             return Regex.Replace(s, "\u0001(\\d+)\u0002", m =>
             {
                 string text = literals[int.Parse(m.Groups[1].Value)];
-                DateTime? date = dates.Contains(m.Groups[1].Value) ? ToDate(text.Replace("''", "'")) : null;
+                bool ranges = ranged.Contains(m.Groups[1].Value) && Regex.IsMatch(text, @"^\D.*\d{4}|^\d{1,2}\D.*\d{4}");
+                DateTime? date = dates.Contains(m.Groups[1].Value) || ranges ? ToDate(text.Replace("''", "'")) : null;
                 return "'" + (date != null ? FormatDate(date.Value) : text) + "'";
             });
+        }
+
+        /// <summary>UPDATE t SET t.c = .. FROM t [a] JOIN u ON x .. [WHERE w]: SQLite names the target once, its SET columns bare,
+        /// and binds no target column in a join's ON, so the inner joins become a list whose conditions join the WHERE.</summary>
+        static string UpdateFrom(string s)
+        {
+            var m = Regex.Match(s, @"^(\s*UPDATE\s+\w+\s+SET\s+)(.*?)(\s+(?:FROM|WHERE)\s.*)?$", I);
+            if (!m.Success) return s;
+            s = m.Groups[1].Value + Regex.Replace(m.Groups[2].Value, @"(^|,)\s*\w+\.(\w+)\s*=", "$1 $2 =") + m.Groups[3].Value;
+            m = Regex.Match(s, @"^(\s*UPDATE\s+)(\w+)(\s+SET\s(?:(?!\bWHERE\b).)*?\sFROM\s+)(\w+)(?:\s+(?:AS\s+)?(?!INNER\b|JOIN\b)(\w+))?((?:\s+(?:INNER\s+)?JOIN\s.+?)+?)(?:\s+WHERE\s+(.*))?$", I);
+            if (!m.Success || Regex.IsMatch(m.Groups[6].Value, @"\b(LEFT|RIGHT|FULL|CROSS|OUTER)\b", I) || m.Groups[3].Value.Count(c => c == '(') != m.Groups[3].Value.Count(c => c == ')') // a FROM of a subquery
+                || !m.Groups[2].Value.Equals(m.Groups[4].Value, StringComparison.OrdinalIgnoreCase) && !m.Groups[2].Value.Equals(m.Groups[5].Value, StringComparison.OrdinalIgnoreCase)) return s;
+            var joins = Regex.Matches(m.Groups[6].Value, @"\s+(?:INNER\s+)?JOIN\s+(.+?)\s+ON\s+(.+?)(?=\s+(?:INNER\s+)?JOIN\s|$)", I).Cast<Match>().ToList();
+            var where = joins.Select(j => "(" + j.Groups[2].Value + ")").Concat(m.Groups[7].Success ? new[] { "(" + m.Groups[7].Value + ")" } : new string[0]);
+            return m.Groups[1].Value + m.Groups[4].Value + (m.Groups[5].Success ? " AS " + m.Groups[5].Value : "") + m.Groups[3].Value
+                 + string.Join(", ", joins.Select(j => j.Groups[1].Value)) + " WHERE " + string.Join(" AND ", where);
         }
 
         /// <summary>TOP n becomes LIMIT n at the end of the same (sub)query.</summary>
@@ -657,7 +717,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
 
         static readonly Dictionary<long, string> Styles = new Dictionary<long, string>
         {
-            { 101, "MM/dd/yyyy" }, { 102, "yyyy.MM.dd" }, { 103, "dd/MM/yyyy" }, { 106, "dd MMM yyyy" }, { 108, "HH:mm:ss" }, { 112, "yyyyMMdd" }, { 120, "yyyy-MM-dd HH:mm:ss" }, { 121, "yyyy-MM-dd HH:mm:ss.fff" },
+            { 101, "MM/dd/yyyy" }, { 102, "yyyy.MM.dd" }, { 103, "dd/MM/yyyy" }, { 106, "dd MMM yyyy" }, { 108, "HH:mm:ss" }, { 112, "yyyyMMdd" }, { 113, "dd MMM yyyy HH:mm:ss:fff" }, { 120, "yyyy-MM-dd HH:mm:ss" }, { 121, "yyyy-MM-dd HH:mm:ss.fff" },
         };
 
         /// <summary>CONVERT(type, value [, style]) of the statements, the type given as a string.</summary>

@@ -5,9 +5,7 @@ using System.Xml;
 using Brinofen.POS.Common;
 using Brinofen.POS.Common.Base;
 using Brinofen.POS.IXVIRO.BusinessObjects.Interface;
-using Brinofen.POS.IXVIRO.BusinessObjects.Utilities;
 using Brinofen.LiveLink.Interface;
-using Brinofen.Services.LiveLink.Interface;
 
 using RENVATEC.Utilities;
 

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Xml;
 using RENVATEC.Utilities;
+using UniqueEventType = Brinofen.POS.IXVIRO.IXVIRO.UniqueEventType;
 
 namespace Brinofen.POS.IXVIRO.BusinessObjects
 {

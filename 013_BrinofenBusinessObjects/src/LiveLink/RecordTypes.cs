@@ -17,6 +17,7 @@ namespace Brinofen.BusinessObjects.LiveLink
         Comment,
         [EnumClassName("C")]
         Control,
+        [EnumClassName("C")]
         ControlBreakdown,
         [EnumClassName("C")]
         ControlInfo,
@@ -53,6 +54,7 @@ namespace Brinofen.BusinessObjects.LiveLink
         Main,
         [EnumClassName("I")]
         MenuItem,
+        [EnumClassName("IM")]
         ModTransaction,
         [EnumClassName("IM")]
         Modifier,
@@ -76,8 +78,10 @@ namespace Brinofen.BusinessObjects.LiveLink
         [EnumClassName("P")]
         Product,
         RecordedSale,
+        [EnumClassName("I")]
         Sale,
         SaleDelivery,
+        [EnumClassName("H")]
         Sales,
         [EnumClassName("I")]
         SalesDetail,
@@ -97,11 +101,13 @@ namespace Brinofen.BusinessObjects.LiveLink
         [EnumClassName("T")]
         TimeAttendance,
         Tips,
+        [EnumClassName("H")]
         Totals,
         Transaction,
         [EnumClassName("H")]
         TransactionHeader,
         TypeSales,
+        [EnumClassName("C")]
         UpdateTime,
         UserDefined1,
         [EnumClassName("VALIDATION")]

@@ -4,7 +4,7 @@
 -- OfflineServiceShared and OfflineServiceClient call. Installed by DatabaseIntallerService.
 IF OBJECT_ID(N'dbo.tbOfflineSync', N'U') IS NULL
 CREATE TABLE dbo.tbOfflineSync (OfflineSyncID int IDENTITY(1,1) NOT NULL PRIMARY KEY, EntityID bigint NOT NULL, SynchronisationType nvarchar(50) NOT NULL,
-    HeaderID bigint NOT NULL, SyncToken uniqueidentifier NOT NULL DEFAULT NEWID(), Complete bit NOT NULL DEFAULT 0)
+    HeaderID bigint NOT NULL, SyncToken uniqueidentifier NOT NULL DEFAULT (NEWID()), Complete bit NOT NULL DEFAULT 0)
 GO
 IF OBJECT_ID(N'dbo.tbOfflineSyncToken', N'U') IS NULL
 CREATE TABLE dbo.tbOfflineSyncToken (SyncToken nvarchar(36) NOT NULL PRIMARY KEY, Status int NOT NULL, Received datetime NOT NULL)

@@ -6,11 +6,9 @@ using System.Diagnostics;
 using System.Xml.Serialization;
 
 using Brinofen.BusinessObjects.LiveLink;
-using Brinofen.LiveLink.Constants;
 using Brinofen.Common.Data;
 using DM = Brinofen.Common.Domain;
 using RENVATEC.Utilities;
-using RENVATEC.Utilities.Exceptions;
 
 namespace Brinofen.POS.Obrerix.BusinessObjects
 {
@@ -197,7 +195,7 @@ namespace Brinofen.POS.Obrerix.BusinessObjects
                 // The id is the sales type code, then the cashier id, then the poll time to the
                 // second, all as text; for type code 4, cashier 12 and poll 2020-01-31 14:05:09 it
                 // is 41220200131140509.
-                var toConvert = string.Format("{0}{1}{2}", (int)MxSalesTransType.CashierClosedShift, CashierId, _pollDate.ToString(@"yyyyMMddHHmmss"));
+                var toConvert = string.Format("{0}{1}{2}", (int)PosConst.TransactionIdGenerationCode.CashierClose, CashierId, _pollDate.ToString(@"yyyyMMddHHmmss"));
                 // A long holds at most 19 digits, so a long cashier id or type code makes the text
                 // overflow and the parse fail.
                 if(long.TryParse(toConvert, out _transId))

@@ -8,7 +8,6 @@ using System.Data;
 using System.Diagnostics;
 using System.Reflection;
 using System.Xml.Serialization;
-using Brinofen.Common.Validation;
 using Brinofen.Common.Domain;
 using Brinofen.Common.Data;
 

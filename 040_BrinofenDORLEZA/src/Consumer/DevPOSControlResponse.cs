@@ -1,7 +1,7 @@
 using System;
 using Brinofen.DORLEZA.Consumer.DMC;
 using Brinofen.BusinessObjects.DORLEZA;
-using Microsoft.Practices.Unity;
+using Unity;
 
 namespace Brinofen.DORLEZA.Consumer
 {

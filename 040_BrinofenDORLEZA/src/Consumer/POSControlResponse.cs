@@ -6,7 +6,7 @@ using Brinofen.DORLEZA.Producer;
 
 using RENVATEC.Utilities;
 
-using Microsoft.Practices.Unity;
+using Unity;
 using Brinofen.Services.LiveLink;
 using Brinofen.BusinessObjects.LiveLink;
 
@@ -23,6 +23,7 @@ namespace Brinofen.DORLEZA.Consumer
         private const int _defaultReceivePort = 6000;
 
         #region Member Declarations
+        private Int32 _dmcPort;
         private Int32 _receivePort;
         private DorlezaConsumerServer _consumer;
         #endregion
@@ -45,6 +46,7 @@ namespace Brinofen.DORLEZA.Consumer
 
         public void Initialize(Int32 dmcPort, Int32 receivePort, DorlezaConsumerMessageClass consumerMsgClass)
         {
+            _dmcPort = dmcPort;
             _receivePort = receivePort;
             _msgClass = consumerMsgClass;
 
@@ -168,23 +170,26 @@ namespace Brinofen.DORLEZA.Consumer
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Status of response:[{0}]", posCommandResponse.Command.Parameters.Status);
                 }
                 Boolean isCommandFailure = false;
-                CommandStatus responseStatus = CommandStatus.failed;
-                if (Enum.IsDefined(typeof(CommandStatus), posCommandResponse.Command.Parameters.Status))
+                CommandStatus responseStatus = CommandStatus.Failure;
+                // The engine sends the status as lower-case words; anything else is a failure.
+                switch (posCommandResponse.Command.Parameters.Status)
                 {
-                    responseStatus = (CommandStatus)Enum.Parse(typeof(CommandStatus), posCommandResponse.Command.Parameters.Status);
+                    case "processed": responseStatus = CommandStatus.Success; break;
+                    case "processed_with_engine_message": responseStatus = CommandStatus.SuccessWithConditions; break;
+                    case "processed_with_operator_message": responseStatus = CommandStatus.SuccessWithOperatorMessage; break;
                 }
                 switch (responseStatus)
                 {
-                    case CommandStatus.processed:
+                    case CommandStatus.Success:
                         isCommandFailure = false;
                         break;
-                    case CommandStatus.processed_with_engine_message:
+                    case CommandStatus.SuccessWithConditions:
                         isCommandFailure = false;
                         break;
-                    case CommandStatus.processed_with_operator_message:
+                    case CommandStatus.SuccessWithOperatorMessage:
                         isCommandFailure = true;
                         break;
-                    case CommandStatus.failed:
+                    case CommandStatus.Failure:
                         isCommandFailure = true;
                         break;
                     default:
@@ -199,7 +204,8 @@ namespace Brinofen.DORLEZA.Consumer
                 Command responseCommand = null;
 
                 SessionCommandResponse responseObj = new SessionCommandResponse();
-                responseObj.SessionCommandId = mxData.MxMessageID;
+                responseObj.ResponseDate = DateTime.Now;
+                responseObj.SessionCommandID = mxData.MxMessageID;
                 posCommandResponse.Command.ImportCData = null;
                 posCommandResponse.Command.Parameters.Screens = null;
                 responseObj.Response = POSControl.FormatXML<Command>(posCommandResponse.Command, true);
@@ -220,7 +226,7 @@ namespace Brinofen.DORLEZA.Consumer
                     }
                     MxLogger.LogError(MxLogger.LogCategory.DorlezaConsumer, "Critical error! Failed to find current command in response. Returning failure for command");
                     
-                    responseObj.Status = (Byte)SessionCommandResponseType.Failure;
+                    responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.CompletedError;
                     SessionCommandService.InsertResponse(responseObj);
                     return;
                 }
@@ -236,23 +242,23 @@ namespace Brinofen.DORLEZA.Consumer
                     {
                         responseCommand.MxRetry++;
                         responseCommand.MxStatus = (Int32)MxCommandStatus.Processing;
-                        responseObj.Status = (Byte)SessionCommandResponseType.Retry;
+                        responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.Retry;
                         SessionCommandService.InsertResponse(responseObj);
 
                         RaiseResponseEvent(RetryEvent, responseCommand, mxData.MxSource, mxData.MxType);
                         MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Sending retry attempt {0} of {1} for command type:[{2}]", responseCommand.MxRetry, responseCommand.MxRetryTotal, responseCommand.Type);
                         nextPOSCommand = POSControl.CreateMessage(responseCommand, posCommandResponse.MxData);
-                        POSControlMessage posRetryMsg = new POSControlMessage(5000, nextPOSCommand);
+                        POSControlMessage posRetryMsg = new POSControlMessage(_dmcPort, nextPOSCommand);
                         posRetryMsg.SendMessage();
                         MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Sent retry attempt {0} to POSControl", responseCommand.MxRetry);
                         return;
                     }
                     else
                     {
-                        if(responseCommand.MxResultAction == MxResultActionType.HaltExecution)
+                        if(responseCommand.MxResultAction == MxResultActionType.HaltOnStepFailure)
                         {
                             MxLogger.LogError(MxLogger.LogCategory.DorlezaConsumer, "Maximum retries reached ({0} of {1}) for command type:[{2}] failed. Returning failure for command", responseCommand.MxRetry, responseCommand.MxRetryTotal, responseCommand.Type);
-                            responseObj.Status = (Byte)SessionCommandResponseType.Failure;
+                            responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.CompletedError;
                             SessionCommandService.InsertResponse(responseObj);    
                             responseCommand.MxStatus = (Int32)MxCommandStatus.Failed;
                         
@@ -264,7 +270,7 @@ namespace Brinofen.DORLEZA.Consumer
                         else
                         {
                             MxLogger.LogError(MxLogger.LogCategory.DorlezaConsumer, "Maximum retries reached ({0} of {1}) for command type:[{2}]. Command set to not halt execution on failure, continueing to next command...", responseCommand.MxRetry, responseCommand.MxRetryTotal, responseCommand.Type);
-                            responseObj.Status = (Byte)SessionCommandResponseType.FailureContinue;
+                            responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.ErrorContinue;
                             SessionCommandService.InsertResponse(responseObj);    
                         }
                     }
@@ -291,12 +297,12 @@ namespace Brinofen.DORLEZA.Consumer
                 if(nextCommand == null)
                 {
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "No more steps in command. Send final command success");
-                    responseObj.Status = (Byte)SessionCommandResponseType.Success;
+                    responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.CompletedSuccess;
                     SessionCommandService.InsertResponse(responseObj);    
 
                     RaiseResultEvent(FinalSuccessEvent, posCommandResponse.MxData);
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Final command success sent");
-                    if (responseStatus == CommandStatus.processed_with_engine_message)
+                    if (responseStatus == CommandStatus.SuccessWithConditions)
                     {
                         ShowMessage(posCommandResponse.MxData.MxType, responseStatus, posCommandResponse.Command.Parameters);
                     }
@@ -305,12 +311,12 @@ namespace Brinofen.DORLEZA.Consumer
                 {
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Send success result for current step");
                     nextPOSCommand = POSControl.CreateMessage(nextCommand, posCommandResponse.MxData);
-                    responseObj.Status = (Byte)SessionCommandResponseType.InProgress;
+                    responseObj.Status = (Byte)SessionCommandResponse.ResponseStatus.Success;
                     SessionCommandService.InsertResponse(responseObj);    
 
                     RaiseResponseEvent(NextCommandEvent, nextCommand, mxData.MxSource, mxData.MxType);
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Next command is type:[{0}]. Sending command", nextCommand.Type);
-                    POSControlMessage posMsg = new POSControlMessage(5000, nextPOSCommand);
+                    POSControlMessage posMsg = new POSControlMessage(_dmcPort, nextPOSCommand);
                     posMsg.SendMessage();
                     MxLogger.LogInformation(MxLogger.LogCategory.DorlezaConsumer, "Next command sent to POSControl", nextCommand.Type);
 
@@ -334,31 +340,31 @@ namespace Brinofen.DORLEZA.Consumer
             String messageHeading = String.Empty;
             switch (type)
             {
-                case MxCommandType.OpenDay:
+                case MxCommandType.DayOpen:
                     messageHeading = "Day Open";
                     break;
-                case MxCommandType.PreCloseDay:
-                case MxCommandType.CloseDay:
+                case MxCommandType.VerifyDayClose:
+                case MxCommandType.DayClose:
                     messageHeading = "Day Close";
                     break;
-                case MxCommandType.OpenCashier:
+                case MxCommandType.CashierOpen:
                     messageHeading = "Cashier Open";
                     break;
-                case MxCommandType.CloseCashier:
+                case MxCommandType.CashierClose:
                     messageHeading = "Cashier Close";
                     break;
-                case MxCommandType.AddUpdateEmployee:
-                case MxCommandType.ChangePassword:
+                case MxCommandType.EmployeeUpdate:
+                case MxCommandType.InitialEmployeeUpdate:
                     messageHeading = "Employee Update";
                     break;
             }
 
             String messageDetail = String.Empty;
             Int32 messageCode = 0;
-            commandParameters.ParseErrorDetails(ref messageDetail, ref messageCode);
+            commandParameters.ParseErrorDetails(out messageDetail, out messageCode);
             _messageBoxView = DORLEZAMessageBoxView.GetInstance();
             _messageBoxView.Show(
-                status == CommandStatus.processed_with_operator_message ? DORLEZAMessageBox.MessageBoxType.Warning : DORLEZAMessageBox.MessageBoxType.None,
+                status == CommandStatus.SuccessWithConditions ? DORLEZAMessageBox.MessageBoxType.SuccessWithConditions : DORLEZAMessageBox.MessageBoxType.Error,
                 messageHeading,
                 messageDetail,
                 messageCode);

@@ -8,7 +8,7 @@ using Brinofen.BusinessObjects.DORLEZA;
 using System.Xml.Serialization;
 using System.Xml;
 using Brinofen.BusinessObjects.LiveLink;
-using Microsoft.Practices.Unity;
+using Unity;
 
 namespace Brinofen.DORLEZA.Producer
 {
@@ -79,7 +79,7 @@ namespace Brinofen.DORLEZA.Producer
             if (string.IsNullOrEmpty(posCommandXML))
             {
                 string errorMessage = String.Format(@"Failed to get command XML for type:[{0}]", type.ToString());
-                SessionCommandResponse response = new SessionCommandResponse(null, _messageID, (byte)CommandStatus.Failed, null, (byte)CommandPriority.Normal, DateTime.Now);
+                SessionCommandResponse response = new SessionCommandResponse(null, _messageID, (byte)CommandStatus.Failure, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(errorMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -98,7 +98,7 @@ namespace Brinofen.DORLEZA.Producer
             if (_message.MxData.MxCommands.CommandCollection == null || _message.MxData.MxCommands.CommandCollection.Count <= 0)
             {
                 string errorMessage = String.Format(@"Stored command list for type:[{0}] contains no commands", type.ToString());
-                SessionCommandResponse response = new SessionCommandResponse(null, _messageID, (byte)CommandStatus.Failed, null, (byte)CommandPriority.Normal, DateTime.Now);
+                SessionCommandResponse response = new SessionCommandResponse(null, _messageID, (byte)CommandStatus.Failure, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(errorMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -117,10 +117,10 @@ namespace Brinofen.DORLEZA.Producer
                         case MxParameterType.BusinessDate:
                             this.BusinessDate = DateTime.ParseExact(parameter.Value2, LiveLinkPOSCommand.DateTimeFormat, null);
                             break;
-                        case MxParameterType.UserID:
+                        case MxParameterType.OperatorID:
                             this.OperatorID = Int32.Parse(parameter.Value2);
                             break;
-                        case MxParameterType.UserName:
+                        case MxParameterType.OperatorName:
                             this.OperatorName = parameter.Value2;
                             break;
                         default:

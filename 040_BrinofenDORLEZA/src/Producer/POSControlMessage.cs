@@ -4,11 +4,8 @@ using Brinofen.DORLEZA.Producer.DMC;
 using Brinofen.DORLEZA.Producer;
 using Brinofen.DORLEZA.Consumer;
 using Brinofen.DORLEZA.Consumer.DMC;
-using Brinofen.SDK.Log;
-using Brinofen.DORLEZA.Common;
-using Brinofen.DORLEZA.Common.BusinessObjects;
 using RENVATEC.Utilities;
-using Microsoft.Practices.Unity;
+using Unity;
 using Brinofen.BusinessObjects.DORLEZA;
 using DMCCOMINTERFACELib;
 using Brinofen.BusinessObjects.LiveLink;
@@ -35,7 +32,7 @@ namespace Brinofen.DORLEZA.Producer {
         /// </summary>
         public void Initialize(int dmcPort, Brinofen.BusinessObjects.DORLEZA.MxCommandType type, Brinofen.BusinessObjects.DORLEZA.MxCommandSource source, int messageID, MxParameterCollection parameterList)
         {
-            MxLogger.LogInformation(MxLogger.LogCategory.Dorleza, "Sending message of type:[{0}] to DORLEZA", type.ToString());
+            MxLogger.LogInformation(MxLogger.LogCategory.DORLEZA, "Sending message of type:[{0}] to DORLEZA", type.ToString());
 
             this._dmcPort = dmcPort;
             this._messageID = messageID;
@@ -56,7 +53,7 @@ namespace Brinofen.DORLEZA.Producer {
 
                 //Enter the error into the response table for the message
                 SessionCommandResponse response = new SessionCommandResponse(null, this._messageID,
-                    (byte)MxDorlezaStatus.Error, null, (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    (byte)MxCommandStatus.Failed, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(strMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -81,7 +78,7 @@ namespace Brinofen.DORLEZA.Producer {
 
                 //Enter the error into the response table for the message
                 SessionCommandResponse response = new SessionCommandResponse(null, this._messageID,
-                    (byte)MxDorlezaStatus.Error, null, (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    (byte)MxCommandStatus.Failed, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(strMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -176,7 +173,7 @@ namespace Brinofen.DORLEZA.Producer {
 
                 //Enter the error into the response table for the message
                 SessionCommandResponse response = new SessionCommandResponse(null, this._messageID,
-                    (byte)MxDorlezaStatus.Error, null, (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    (byte)MxCommandStatus.Failed, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(strMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -192,7 +189,7 @@ namespace Brinofen.DORLEZA.Producer {
 
                 //Enter the error into the response table for the message
                 SessionCommandResponse response = new SessionCommandResponse(null, this._messageID,
-                    (byte)MxDorlezaStatus.Error, null, (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    (byte)MxCommandStatus.Failed, null, (byte)CommandStatus.Failure, DateTime.Now);
                 response.SetResponseXML(strMessage);
                 SessionCommandService.InsertResponse(response);
 
@@ -243,7 +240,7 @@ namespace Brinofen.DORLEZA.Producer {
         /// </summary>
         void Producer_ErrorEvent(object source, DorlezaProducerErrorEventArgs errorArgs)
         {
-            MxLogger.LogError(MxLogger.LogCategory.Dorleza, "Error returned from DMC producer ({0}). Error result: {1}", 
+            MxLogger.LogError(MxLogger.LogCategory.DORLEZA, "Error returned from DMC producer ({0}). Error result: {1}", 
                 errorArgs.MsgClassID, errorArgs.ErrorData);
         }
 
@@ -257,7 +254,7 @@ namespace Brinofen.DORLEZA.Producer {
         #region Members
 
         private DorlezaProducer _Producer;
-        private DorlezaProducerMessageClass _MsgClass = DorlezaProducerMessageClass.ObleTia;
+        private DorlezaProducerMessageClass _MsgClass = DorlezaProducerMessageClass.POSControlCommandMessage;
         private string _Description = "ObleTia Producer";
         private int _dmcPort;
         private POSControl _Message;
@@ -410,8 +407,8 @@ namespace Brinofen.DORLEZA.Producer {
                 if(this._messageID > 0)
                 {
                     //Enter the error into the response table for the message
-                    scr = new SessionCommandResponse(null, this._messageID, (byte)MxDorlezaStatus.Error, null,
-                        (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    scr = new SessionCommandResponse(null, this._messageID, (byte)MxCommandStatus.Failed, null,
+                        (byte)CommandStatus.Failure, DateTime.Now);
                     scr.SetResponseXML(strError);
                     SessionCommandService.InsertResponse(scr);
                 }
@@ -426,8 +423,8 @@ namespace Brinofen.DORLEZA.Producer {
                 if (this._messageID > 0)
                 {
                     //Enter the error into the response table for the message
-                    scr = new SessionCommandResponse(null, this._messageID, (byte)MxDorlezaStatus.Error, null,
-                        (byte)DorlezaResponseType.Failed, DateTime.Now);
+                    scr = new SessionCommandResponse(null, this._messageID, (byte)MxCommandStatus.Failed, null,
+                        (byte)CommandStatus.Failure, DateTime.Now);
                     scr.SetResponseXML(strError);
                     SessionCommandService.InsertResponse(scr);
                 }
@@ -437,9 +434,10 @@ namespace Brinofen.DORLEZA.Producer {
 
             //Record the message status against the response
             scr = new SessionCommandResponse();
+            scr.ResponseDate = DateTime.Now;
             // For the constructor that takes an existing message, this ID comes from the message
             // itself.
-            scr.SessionCommandId = this._Message.MxData.MxMessageID;
+            scr.SessionCommandID = this._Message.MxData.MxMessageID;
             scr.Status = (byte)this._Message.Command.MxStatus;
             scr.Response = POSControl.FormatXML<Command>(this._Message.Command, true);
             SessionCommandService.InsertResponse(scr);

@@ -202,7 +202,7 @@ namespace Brinofen.POS.Radiant.LiteSum
             return ((RadiantConfiguration.RadiantProcessFaultTolerantShifts) && (System.Convert.ToInt32(this.ShiftId) > 100));
         }
         public bool IsSettled() {
-            return (this.ShiftStatus == RENVATEC.Utilities.EnumUtils<CashierStatusType>.GetClassName(CashierStatusType.SETTLEMENT));
+            return (this.ShiftStatus == RENVATEC.Utilities.EnumUtils<CashierStatusType>.GetClassName(CashierStatusType.Settled));
         }
 
         [System.Xml.Serialization.XmlElementAttribute(Form = System.Xml.Schema.XmlSchemaForm.Unqualified)]

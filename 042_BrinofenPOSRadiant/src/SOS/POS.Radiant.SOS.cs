@@ -1,7 +1,6 @@
 using System;
 using System.Xml.Serialization;
 
-using RENVATEC.Utilities.Logging;
 using Brinofen.POS.Common;
 
 namespace Brinofen.POS.Radiant.SOS

@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.Windows.Forms;
-using Brinofen.POS.Common.BusinessObjects;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.POS.NewPOSSummary.Services.Interface;
 using Brinofen.Services.LiveLink;
@@ -39,6 +38,11 @@ namespace Brinofen.POS.NewPOSSummary.Services
             {
                 result = Brinofen.Services.LiveLink.SalesMainService.Insert(newSales, false, true, true, true, transaction);
             }
+
+            if (result)
+                Brinofen.Common.Data.DataHelper.CommitTransaction(transaction);
+            else
+                Brinofen.Common.Data.DataHelper.RollbackTransaction(transaction);
 
             Application.DoEvents();
             return result;

@@ -150,7 +150,7 @@ namespace Brinofen.POS.HomeService.POSDataAccess
             // Tables[0] from it, so a failed query surfaces there as an exception.
             if (!string.IsNullOrEmpty(errorMessage))
             {
-                _logger.LogError(MxLogger.LogCategory.LocalError, "Error occurred when connecting to Access database. Error: {0}", MxLogger.LogCategory.LocalError, "Error occurred when connecting to Access database. Error: {0}", errorMessage);
+                _logger.LogError(MxLogger.LogCategory.LocalError, "Error occurred when connecting to Access database. Error: {0}", errorMessage);
             }
             return data;
         }

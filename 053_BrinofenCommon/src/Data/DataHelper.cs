@@ -956,6 +956,12 @@ namespace Brinofen.Common.Data
             }
         }
 
+        /// <summary>The value for the key, or default(T) when it is missing or null.</summary>
+        public static T TryGetValueFromDictionary<T>(IDictionary dictionary, string key)
+        {
+            return TryGetValueFromDictionary(dictionary, key, default(T));
+        }
+
         /// <summary>
         /// Take a nullable data field out of the dictionary and coerce it into the type desired.  Consequently if the key does not 
         /// have a value in the dictionary, the return value will be the default value specified 
@@ -1064,6 +1070,12 @@ namespace Brinofen.Common.Data
                     return (T)value;
                 }
             }
+        }
+
+        /// <summary>The value of the child node, or default(T) when it is missing or empty.</summary>
+        public static T TryGetValueFromNode<T>(XmlNode node, string name)
+        {
+            return TryGetValueFromNode(node, name, default(T));
         }
 
         /// <summary>

@@ -78,34 +78,34 @@ namespace Brinofen.POS.Gaap.Models
             // The record's sequence number is always long.MinValue here; the sequenceNo argument
             // only feeds pluSeq, cast to int, so values beyond the int range wrap.
             return new BLLSales(
-                                    sequenceNo: long.MinValue
-                                  , type: BLLSales.GetRecordType(recordType)
-                                  , transactionId: TransactionId
-                                  , subType: recordSubType
-                                  , shiftEntityId: Shift.EntityId
-                                  , shiftTerminalId: RegisterNumber
-                                  , pollDate: PollDate.ToString("yyyy-MM-dd HH:mm:ss")
-                                  , pollCount: pollCount ?? 0
-                                  , pollAmount: pollAmount ?? 0m
-                                  , userId: CashierCode
-                                  , userName: CashierName
-                                  , customerId: customerId ?? string.Empty
-                                  , entityId: 100          // No mapping entity, this is just balancing
-                                  , plu: pluCodeId
-                                  , pluCode: pluCode ?? string.Empty
-                                  , pluSeq: (int)(sequenceNo ?? 0)
-                                  , flag: flag ?? 0
-                                  , taxInclusive: applyTax ?? 0
-                                  , pluTax: itemTax ?? 0m
-                                  , priceLevel: priceLevel ?? null
-                                  , postedDate: DateTime.Now
-                                  , description: subTypeDescription
-                                  , tranNo: TransactionId
-                                  , transLineNo: 0
-                                  , transUploadId: string.Empty
-                                  , parentId: parentId ?? long.MinValue
-                                  , shiftBusinessDay: Shift.BusinessDay //(Use the shift day so we have paired record sets with the same day)
-                                  , itemDiscount: itemDiscount
+                                    long.MinValue
+                                  , BLLSales.GetRecordType(recordType)
+                                  , TransactionId
+                                  , recordSubType
+                                  , Shift.EntityId
+                                  , RegisterNumber
+                                  , PollDate.ToString("yyyy-MM-dd HH:mm:ss")
+                                  , pollCount ?? 0
+                                  , pollAmount ?? 0m
+                                  , CashierCode
+                                  , CashierName
+                                  , customerId ?? string.Empty
+                                  , 100          // No mapping entity, this is just balancing
+                                  , pluCodeId
+                                  , pluCode ?? string.Empty
+                                  , (int)(sequenceNo ?? 0)
+                                  , flag ?? 0
+                                  , applyTax ?? 0
+                                  , itemTax ?? 0m
+                                  , priceLevel ?? null
+                                  , DateTime.Now
+                                  , subTypeDescription
+                                  , TransactionId
+                                  , 0
+                                  , string.Empty
+                                  , parentId ?? long.MinValue
+                                  , Shift.BusinessDay //(Use the shift day so we have paired record sets with the same day)
+                                  , itemDiscount
                             );
         }
     }

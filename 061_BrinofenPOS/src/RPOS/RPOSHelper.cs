@@ -66,8 +66,8 @@ namespace Brinofen.POS.RPOS
           SalesMainService.InsertSalesMain(transactionRecords, transaction);
 
           // The parent id update runs inside the same transaction, after the insert has happened.
-          if (transactionRecords.UpdateParentId())
-            SalesMainService.UpdateParentId(transactionRecords, transaction);
+          transactionRecords.UpdateParentId();
+          SalesMainService.UpdateParentId(transactionRecords, transaction);
         }
         catch (Exception ex)
         {

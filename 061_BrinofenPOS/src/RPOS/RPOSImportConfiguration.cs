@@ -13,7 +13,7 @@ namespace Brinofen.POS.RPOS
 
         public RPOSImportConfiguration()
         {
-            _importType = LiveLinkImportType.Radiant;
+            _importType = LiveLinkImportType.RPOS;
             _enabled = LiveLinkConfiguration.RPOSEnabled;
             _gatewayEnabled = LiveLinkConfiguration.RPOSGatewayEnabled;
             _pollInterval = LiveLinkConfiguration.RPOSPollInterval;

@@ -124,7 +124,7 @@ namespace Brinofen.POS.RPOS
                 {
                     if (!mappingList.ContainsKey(monetary.MopId))
                     {
-                        LiveLinkMappingService.SaveMapping(MappingType.Payment.ToString(), monetary.MopId,
+                        LiveLinkMappingService.SaveMapping(MappingType.Tender.ToString(), monetary.MopId,
                             monetary.MopDescription, monetary.MopType);
                         mappingList.Add(monetary.MopId, monetary.MopDescription);
                     }

@@ -54,7 +54,7 @@ namespace Brinofen.POS.RPOS
             catch (Exception e)
             {
                 // Any read or XML error stops the whole file; no transaction from it is processed.
-                POSHelper.OnError(EntityId, "Transaction Export File Error", string.Format("Failed to open transaction export xml file [{0}]. Exception: {1}", FileName, e.ToString()));
+                POSHelper.OnError(EntityId, "Transaction Export File Error", string.Format("Failed to open transaction export xml file [{0}]. Exception: {1}", FileName, e.ToString()), string.Empty);
                 return false;
             }
 
@@ -76,7 +76,7 @@ namespace Brinofen.POS.RPOS
                     {
                         // A failing transaction is logged and marks the run as failed, but the
                         // remaining transactions still run.
-                        POSHelper.OnError(EntityId, "Transaction Process Error", string.Format("Transaction {0} Process Error. Exception: {1}", tran.TransactionID, e));
+                        POSHelper.OnError(EntityId, "Transaction Process Error", string.Format("Transaction {0} Process Error. Exception: {1}", tran.TransactionID, e), string.Empty);
                         success = false;
                     }
 

@@ -87,6 +87,45 @@ namespace Brinofen.POS.Radiant
         [EnumClassName("Restaurant Notes")]
         RestaurantNotes = 10757,
         [EnumClassName("TaxFee")]
-        TaxFee = 10828
+        TaxFee = 10828,
+        // Tax and tender lines of a TranToEI detail group (EventId), and the drawer events its tender
+        // lines are booked under. A drawer event is told by its transaction's TransactionType, so a
+        // loan into the drawer and a pick-up out of it carry the Loan and PickUp codes.
+        [EnumClassName("Loan Drawer In")]
+        LoanDrawerInEvent = 10200,
+        [EnumClassName("Pickup Drawer Out")]
+        PickupDrawerOutEvent = 10197,
+        [EnumClassName("Transaction Sales Tax")]
+        TransactionSalesTax = 10901,
+        [EnumClassName("Transaction UTL Tax")]
+        TransactionUTLTax = 10902,
+        [EnumClassName("Transaction Calculated Sales Tax")]
+        TransactionCalculatedSalesTax = 10903,
+        [EnumClassName("Transaction Cash Tender")]
+        TransactionCashTender = 10904,
+        [EnumClassName("Transaction Check Tender")]
+        TransactionCheckTender = 10905,
+        [EnumClassName("Transaction Debit Tender")]
+        TransactionDebitTender = 10906,
+        [EnumClassName("Transaction Credit Tender")]
+        TransactionCreditTender = 10907,
+        [EnumClassName("Transaction Charge Tender")]
+        TransactionChargeTender = 10908,
+        [EnumClassName("Transaction Gift Card Tender")]
+        TransactionGiftCardTender = 10909,
+        [EnumClassName("Loan Drawer Out")]
+        LoanDrawerOutEvent = 10910,
+        [EnumClassName("Pickup Drawer In")]
+        PickupDrawerInEvent = 10911,
+        [EnumClassName("Pickup Drawer Over Drop")]
+        PickupDrawerOverDropEvent = 10912,
+        [EnumClassName("Pickup Drawer Short Drop")]
+        PickupDrawerShortDropEvent = 10913,
+        [EnumClassName("Transfer Drawer Out")]
+        TransferDrawerOutEvent = 10914,
+        [EnumClassName("Transfer Drawer In")]
+        TransferDrawerInEvent = 10915,
+        [EnumClassName("Transfer Drawer Over Drop")]
+        TransferDrawerOverDropEvent = 10916
     }
 }

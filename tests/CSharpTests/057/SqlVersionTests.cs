@@ -64,7 +64,6 @@ namespace LiveLink.Tests.MSBuild
                 BasePath = Path.Combine(_dir, "sql"),
                 ConnectionString = _connectionString,
                 VersionStamp = version,
-                Parse = false,
                 Transactional = transactional,
                 FolderSpec = new ITaskItem[] { new TaskItem("Setup", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunOnce" } }),
                                                new TaskItem("Changes", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunAlways" } }) },

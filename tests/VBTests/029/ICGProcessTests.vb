@@ -13,8 +13,6 @@ Public Class ICGProcessTests
     Private ReadOnly _db As New SqlStandIn()
 
     Public Sub New()
-        Assert.True(ICGProcess.CreateTables())
-        Assert.True(ICGProcess.CreateStoredProcedures())
         _db.Execute(
             "CREATE TABLE series (id int, serie nvarchar(4), idparent int, posicion int)",
             "INSERT INTO series VALUES (1, 'T01', 0, 0), (2, 'C1', 1, 1), (3, 'A1', 2, 0)",
@@ -37,6 +35,9 @@ Public Class ICGProcessTests
             "CREATE TABLE pagos (caja nvarchar(3), tipo int, numero int, n nvarchar(1), fecha datetime, hora datetime, codvendedor int, importe float, comentario nvarchar(40))",
             "INSERT INTO pagos VALUES ('C1', 1, 3, 'B', '2024-03-04', '1899-12-30 18:00:00', 7, 50, 'RETIRADA')",
             "INSERT INTO tbStoreInfo (StoreID) VALUES (12)")
+        ' The POS tables stand before LiveLink's setup puts its triggers on them.
+        Assert.True(ICGProcess.CreateTables())
+        Assert.True(ICGProcess.CreateStoredProcedures())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

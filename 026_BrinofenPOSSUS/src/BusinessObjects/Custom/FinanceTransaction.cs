@@ -25,6 +25,7 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
                 PollCount = 1,
                 PollAmount = SalesMain.ConvertCurrencyFormat(GetPollAmount(transItems, pluCode)),
                 Flag = header.Flag,
+                BusinessDay = header.BusinessDay,
                 PluCode = pluCode,
                 Synced = 0
             };

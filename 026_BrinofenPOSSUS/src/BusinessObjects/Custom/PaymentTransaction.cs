@@ -19,6 +19,7 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
                 PollCount = 1,
                 PollAmount = SalesMain.ConvertCurrencyFormat(payment.amount),
                 Flag = header.Flag,
+                BusinessDay = header.BusinessDay,
                 PluCode = GetPluCode(payment),
                 Synced = 0                
             };

@@ -25,6 +25,7 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
                 PollCount = 1,
                 PollAmount = GetPollAmount(amount),
                 Flag = header.Flag,
+                BusinessDay = header.BusinessDay,
                 PluCode = ConvertPluCode(pluCode),
                 Synced = 0
             };

@@ -96,7 +96,7 @@ namespace Brinofen.DORLEZA.Producer.DMC
 
             if (messageStatus != (int)DMCMessageSendStatus.IDMC_MESSAGE_SEND)
             {
-                MxLogger.LogError(MxLogger.LogCategory.Dorleza, "Error occurred sending message to Dorleza from producer ({0})",
+                MxLogger.LogError(MxLogger.LogCategory.DORLEZA, "Error occurred sending message to Dorleza from producer ({0})",
                     this._msgClassGUID);
 
                 int errorType = 0;
@@ -116,7 +116,7 @@ namespace Brinofen.DORLEZA.Producer.DMC
             }
             else
             {
-                MxLogger.LogInformation(MxLogger.LogCategory.Dorleza, "Successfully sent message to Dorleza from producer ({0})",
+                MxLogger.LogInformation(MxLogger.LogCategory.DORLEZA, "Successfully sent message to Dorleza from producer ({0})",
                     this._msgClassGUID);
             }
 

@@ -2,7 +2,7 @@ using System.Linq;
 using System.Xml.Serialization;
 using Brinofen.Configuration;
 
-namespace Brinofen.POS.Radiant.LightHouse.Core
+namespace Brinofen.POS.Radiant
 {
     /// <summary>
     /// Every setting is a static property over one app-settings key, read through the base class's

@@ -10,6 +10,7 @@ namespace Brinofen.POS.RPOS.TranToEI {
     using Brinofen.POS.Common;
     using Brinofen.POS.Radiant;
     using RadiantTransactionType = Brinofen.POS.Radiant.TransactionType;
+    using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
 
     [Serializable()]
     [System.CodeDom.Compiler.GeneratedCode("xsd", "4.0.30319.1")]

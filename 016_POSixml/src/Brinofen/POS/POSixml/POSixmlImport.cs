@@ -60,7 +60,7 @@ namespace Brinofen.POS.POSixml
                 try
                 {
                     POSixmlPOS emsPOS = new POSixmlPOS(fileInfoList[i].FullName);
-                    POSixmlBase.StatusType status = POSixmlBase.StatusType.Normal;
+                    POSixmlBase.StatusType status = POSixmlBase.StatusType.Success;
                     emsPOS.ProcessExport(ref status);
                 }
                 catch (Exception e)

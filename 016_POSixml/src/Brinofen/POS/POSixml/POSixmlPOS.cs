@@ -9,6 +9,9 @@ using Brinofen.Services.LiveLink;
 using Brinofen.BusinessObjects.LiveLink;
 using System.Data.SqlClient;
 using Brinofen.Common.Data;
+using Sales = Brinofen.BusinessObjects.LiveLink.Sales;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
+using ControlRecordSubType = Brinofen.BusinessObjects.LiveLink.ControlRecordSubType;
 
 namespace Brinofen.POS.POSixml
 {

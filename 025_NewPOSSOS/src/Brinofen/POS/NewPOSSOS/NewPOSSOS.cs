@@ -10,6 +10,9 @@ using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
 using System.Xml.Serialization;
+using SalesRecordType = Brinofen.BusinessObjects.LiveLink.SalesRecordType;
+using SalesServiceType = Brinofen.BusinessObjects.LiveLink.SosRecordSubTypeConst;
+using SalesTenderType = Brinofen.BusinessObjects.LiveLink.HeaderRecordSubTypeConst;
 
 namespace Brinofen.POS.NewPOSSOS
 {
@@ -160,7 +163,7 @@ namespace Brinofen.POS.NewPOSSOS
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilStore, SalesServiceType.OrderStore, entry.productionNodeId);
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilRecall, SalesServiceType.OrderRecall, entry.productionNodeId);
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilTotal, SalesServiceType.OrderTotal, entry.productionNodeId);
-                        AddSOSEvent(sales, startTime, entry.ServiceTime.untilPay, SalesServiceType.Tendered, entry.productionNodeId);
+                        AddSOSEvent(sales, startTime, entry.ServiceTime.untilPay, SalesServiceType.OrderTender, entry.productionNodeId);
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilCloseDrawer, SalesServiceType.DrawerClose, entry.productionNodeId);
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilPrepared, SalesServiceType.OrderPrepared, entry.productionNodeId);
                         AddSOSEvent(sales, startTime, entry.ServiceTime.untilDeliver, SalesServiceType.OrderDeliver, entry.productionNodeId);

@@ -16,7 +16,7 @@ namespace Brinofen.POS.ARTS
         /// </summary>
         public ArtsImportConfiguration()
         {
-            _importType = LiveLinkImportType.ArtsPosImport;
+            _importType = LiveLinkImportType.Arts;
             _enabled = LiveLinkConfiguration.ArtsEnabled;
             _gatewayEnabled = LiveLinkConfiguration.ArtsGatewayEnabled;
             _pollInterval = LiveLinkConfiguration.ArtsPollInterval;

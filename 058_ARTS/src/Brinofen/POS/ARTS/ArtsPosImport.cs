@@ -75,6 +75,7 @@ namespace Brinofen.POS.ARTS
                                 ARTSTransactionRecords dbTranRecs = new ARTSTransactionRecords(transaction);
                                 // assign the entityId value
                                 dbTranRecs.EntityId = entityID;
+                                dbTranRecs.POSServiceTypeMapping = ARTSConfiguration.ARTSServiceTypeMappings;
                                 // get the transaction records
                                 dbTranRecs.GetTransactionRecords();
                                 // insert database records
