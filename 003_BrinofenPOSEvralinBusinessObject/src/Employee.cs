@@ -9,7 +9,6 @@ using System.Xml.Serialization;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Data;
 using Brinofen.Common.Domain;
-using Brinofen.Common.Validation;
 using RENVATEC.Utilities;
 
 namespace Brinofen.POS.Evralin.BusinessObjects {

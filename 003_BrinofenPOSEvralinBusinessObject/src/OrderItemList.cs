@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Brinofen.POS.Evralin.Datacap;
 using System.Xml;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Domain;

@@ -3,10 +3,9 @@ namespace Brinofen.POS.Evralin.BusinessObjects
     using System;
     using System.Collections.Generic;
     using System.Xml;
-    using Common.Collections;
-    using EVRALIN.POS.UnifiedApi;
+    using Brinofen.Common.Collections;
     using RENVATEC.Utilities;
-    using Common.Domain;
+    using Brinofen.Common.Domain;
 
     [Serializable]
     public class OrderPaymentList : ValidatableList<OrderPayment>

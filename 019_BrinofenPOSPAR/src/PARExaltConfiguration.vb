@@ -144,7 +144,7 @@ Public Class PARExaltConfiguration
     ''' and the checks in Start and Stop read configuration on every call.
     ''' </summary>
     Public Sub New()
-        _importType = LiveLinkImportType.PAR
+        _importType = LiveLinkImportType.PARExalt4
 
         _enabled = LiveLinkConfiguration.PAREnabled
         _gatewayEnabled = LiveLinkConfiguration.PARGatewayEnabled

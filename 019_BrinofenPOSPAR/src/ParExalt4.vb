@@ -2943,9 +2943,9 @@ Public Class ParExalt4
 #Region "Service Types"
 
     ''' <summary>
-    ''' Drive-thru register types always map to DriveThruService. Other types use the last
-    ''' ORDER_TOTALED_INDICATOR: EatIn gives WalkInService and TakeOut gives CounterService. No
-    ''' indicator, or any other number, gives CounterService.
+    ''' Drive-thru register types always map to the DriveThru service type. Other types use the last
+    ''' ORDER_TOTALED_INDICATOR: EatIn gives EatIn (walk-in) and TakeOut gives CarryOut (counter). No
+    ''' indicator, or any other number, gives CarryOut.
     ''' </summary>
     Public Function ConvertRegisterTypeToPosServiceType(ByVal registerType As RegisterType, ByVal orderTotalIndicators As List(Of OrderTotalIndicator)) As Integer
         ' The POS service type.
@@ -2954,7 +2954,7 @@ Public Class ParExalt4
 
             Case RegisterType.DriveThruCashier, RegisterType.DriveThruOrderTaker, RegisterType.DriveThruOrderTakerWithForwarding
 
-                Return ServiceType.DriveThruService
+                Return Brinofen.BusinessObjects.LiveLink.SalesServiceType.DriveThru
 
             Case Else
 
@@ -2963,14 +2963,14 @@ Public Class ParExalt4
                     ' once.
                     Select Case orderTotalIndicators.Last
                         Case OrderTotalIndicator.EatIn
-                            Return ServiceType.WalkInService
+                            Return Brinofen.BusinessObjects.LiveLink.SalesServiceType.EatIn
                         Case OrderTotalIndicator.TakeOut
-                            Return ServiceType.CounterService
+                            Return Brinofen.BusinessObjects.LiveLink.SalesServiceType.CarryOut
                     End Select
                 End If
 
         End Select
-        Return ServiceType.CounterService
+        Return Brinofen.BusinessObjects.LiveLink.SalesServiceType.CarryOut
 
     End Function
 

@@ -303,12 +303,12 @@ namespace TLDSERVLib {
     /// </summary>
     [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.GuidAttribute("0D3E8CA3-EB15-47DC-8295-2E2FEC20B211")]
-    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldClass))]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldServer))]
     public interface PARTld : IPARTld, _IPARTldEvents_Event {
     }
     [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.GuidAttribute("AACDEC3F-8791-4456-BA73-899F5ECCD20A")]
-    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldDaysClass))]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(PARTldDaysServer))]
     public interface PARTldDays : IPARTldDays {
     }
     [System.Runtime.InteropServices.ComImport()]

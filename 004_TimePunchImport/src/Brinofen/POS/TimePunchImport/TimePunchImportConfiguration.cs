@@ -7,7 +7,7 @@ namespace Brinofen.POS.TimePunchImport
 	{
 		public TimePunchImportConfiguration()
 		{
-			_importType = LiveLinkImportType.TimePunch;
+			_importType = LiveLinkImportType.TimePunchImport;
 			_enabled = LiveLinkConfiguration.TimePunchImportEnabled;
 			_gatewayEnabled = LiveLinkConfiguration.TimePunchImportGatewayEnabled;
 			_pollInterval = LiveLinkConfiguration.TimePunchImportPollInterval;

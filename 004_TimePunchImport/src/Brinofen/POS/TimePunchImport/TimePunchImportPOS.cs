@@ -7,6 +7,7 @@ using System;
 using System.IO;
 using System.Data.SqlClient;
 using System.Windows.Forms;
+using SalesMainService = Brinofen.POS.TimePunchImport.Services.SalesMainService;
 
 namespace Brinofen.POS.TimePunchImport
 {

@@ -9,7 +9,6 @@ using System.Xml.Serialization;
 using System.Xml;
 using RENVATEC.Utilities.RENVATECUtils;
 using Brinofen.POS.Common.eRetailer;
-using RENVATEC.Utilities.RENVATECData;
 using Brinofen.Services.LiveLink;
 using Xceed.Compression;
 using Brinofen.LiveLink.Interface;

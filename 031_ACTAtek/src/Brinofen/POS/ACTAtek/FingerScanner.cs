@@ -13,6 +13,20 @@ namespace Brinofen.POS.ACTAtek
         private readonly CommonConfig _config;
         private bool _firstTimeRun = true;
 
+        public FingerScanner()
+            : this(new SalesMainRepository(Common.LiveLinkConfiguration.ConnectionString), new Logger(),
+                new ActAtekDataSource(FingerScannerConfiguration.ACTAtekFingerScannerIPAddress, FingerScannerConfiguration.ACTAtekFingerScannerUserName, FingerScannerConfiguration.ACTAtekFingerScannerPassword),
+                new CommonConfig
+                {
+                    GatewayEnabled = FingerScannerConfiguration.ACTAtekFingerScannerGatewayEnabled,
+                    PollInterval = FingerScannerConfiguration.ACTAtekFingerScannerPollInterval,
+                    DaysToRecover = FingerScannerConfiguration.ACTAtekFingerScannerDaysToRecover,
+                    DaysToRecoverOnStartup = FingerScannerConfiguration.ACTAtekFingerScannerDaysToRecoverOnStartup,
+                    DoNotProcessBefore = FingerScannerConfiguration.ACTAtekFingerScannerDoNotProcessBefore
+                })
+        {
+        }
+
         public FingerScanner(ISalesMainRepository salesMainRepository, ILogger logger, IPosDataSource dataSource,
             CommonConfig config)
         {

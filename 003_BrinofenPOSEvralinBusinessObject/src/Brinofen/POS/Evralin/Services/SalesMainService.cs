@@ -1,5 +1,4 @@
 using Brinofen.Common.Data;
-using Brinofen.Common.Settings;
 using Brinofen.POS.Evralin.BusinessObjects;
 using System;
 using System.Collections.Generic;

@@ -149,7 +149,7 @@ namespace Brinofen.POS.TimePunchImport.Data
 				}
 
 				// Create the command
-				const string sqlText = @"Insert into tbSalesMain (
+				string sqlText = @"Insert into tbSalesMain (
     [RecordType],
     [TransactionID],
     [RecordSubType],

@@ -1,0 +1,89 @@
+Imports System.IO
+Imports Brinofen.POS.Common
+Imports Brinofen.POS.PAR
+Imports LiveLink.VBTests.PosImports
+Imports Xunit
+
+Namespace Par
+
+    ''' <summary>
+    ''' 019: the PAR import into tbSalesMain through the SQL stand-in, as the core runs it: an exported PAR
+    ''' file through ParFile.Import (056 ProcessPar), and the TLD server's days through
+    ''' PARExaltConfiguration.Start (the listener; stubs/TLDServ stands in for the TLD server).
+    ''' </summary>
+    Public Class ParImportTests
+        Implements IDisposable
+
+        Private ReadOnly _db As New SalesDatabase()
+
+        ''' <summary>Two orders of 15 March 2024, and between them a message code PAR does not define.</summary>
+        Private Shared ReadOnly Packets As String() = {
+            "|90,1,1,20240315120000",
+            "|111,1,501,2,0,0,0", "|47,1,7,ANN", "|3,1,1,024,3,15,11,58,0", "|1,1,1,0,0,0,0,0,BURGER,7.50", "|1,1,2,0,0,0,0,0,COLA,1.25",
+            "|7,1,0.91", "|8,1,10.00", "|9,1,10.00", "|11,1",
+            "|145,1,0",
+            "|111,1,502,2,0,0,0", "|47,1,8,BOB", "|3,1,1,024,3,15,12,4,0", "|1,1,1,0,0,0,0,0,FRIES,3.00", "|8,1,3.50", "|9,1,5.00", "|11,1"}
+
+        Public Sub New()
+            ' The store row and the unique id procedure, as the program's setup (056 modSetup) creates them.
+            _db.Execute("INSERT INTO tbStoreInfo (StoreID, RegisterID, UniqueIDCount) VALUES (12, 0, 0)")
+            _db.Execute("CREATE PROCEDURE [dbo].[qryRENVATECStoreInfo_GetUniqueID] AS " & vbNewLine &
+                        "BEGIN TRANSACTION " & vbNewLine &
+                        "    Update tbStoreInfo Set UniqueIDCount = UniqueIDCount + 1 " & vbNewLine &
+                        "    Select UniqueIDCount from tbStoreInfo " & vbNewLine &
+                        "COMMIT TRANSACTION ")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _db.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' The rows as RecordType|RecordSubType|POSTransactionID|ClerkID|PluCode (a service row's
+        ''' SubTypeDescription)|PollCount|PollAmount|Synced.
+        ''' </summary>
+        Private Function Rows() As String()
+            Return _db.Rows("SELECT RecordType, RecordSubType, POSTransactionID, ClerkID, CASE RecordType WHEN 'S' THEN SubTypeDescription ELSE PluCode END, PollCount, PollAmount, Synced FROM tbSalesMain WHERE EntityID = 12 ORDER BY SalesMainID") _
+                .Rows.Cast(Of DataRow)().Select(Function(row) String.Join("|", SalesDatabase.Fields(row))).ToArray()
+        End Function
+
+        <Fact>
+        Public Sub ParFile_ImportsEachOrder_AndAnUnknownMessageFailsOnlyItsLine()
+            Dim file As String = Path.Combine(_db.Folder, "export.txt")
+            IO.File.WriteAllLines(file, Packets)
+
+            Assert.True(New ParFile(_db.ConnectionString).Import(file))
+
+            ' 502's items come to 3.00 of its 3.50 total: the difference is its variance row (F|U).
+            Assert.Equal({
+                "H||501|7||0|0|0", "S|F|501|7|FirstItem|1|0|0", "I||501|7|BURGER|1|7.5|0", "I||501|7|COLA|2|2.5|0", "F|T|501|7||0|0.91|0", "C|Q|501|7||0|10|0", "C|8|501|7||1|0|0",
+                "H||502|8||0|0|0", "S|F|502|8|FirstItem|1|0|0", "I||502|8|FRIES|1|3|0", "C|Q|502|8||0|3.5|0", "F|U|502|8||0|0.5|0", "C|8|502|8||1|0|0"}, Rows())
+        End Sub
+
+        <Fact>
+        Public Sub TldServerListener_RecoversTheServersDays_OnStart_ThroughTheExalt4Parser()
+            ' The server's day: one packet an order, and the undefined message as a packet of its own.
+            TLDServ.PARTld.DayFolder = Path.Combine(_db.Folder, "TLD")
+            Directory.CreateDirectory(TLDServ.PARTld.DayFolder)
+            IO.File.WriteAllLines(Path.Combine(TLDServ.PARTld.DayFolder, "20240315.tld"), {String.Concat(Packets.Take(10)), Packets(10), String.Concat(Packets.Skip(11))})
+            LiveLinkConfiguration.PAREnabled = True
+            LiveLinkConfiguration.PARTLDUseServer = True
+            LiveLinkConfiguration.PARTLDListen = True
+            LiveLinkConfiguration.POSType = "PAREXALT4"
+            Dim configuration As New PARExaltConfiguration()
+
+            Try
+                Assert.True(configuration.Start(12, "", ""))
+            Finally
+                configuration.Stop(12)
+            End Try
+
+            Assert.Equal({
+                "RegisterModeCheck||0|0||0|0|444",
+                "H||501|7||1|10|0", "I||501|7|BURGER|1|7.5|0", "I||501|7|COLA|2|2.5|0", "F|TaxAmount|501|7||0|0.91|0", "S|FirstItem|501|7|FirstItem|0|0|0",
+                "H||502|8||1|3.5|0", "I||502|8|FRIES|1|3|0", "S|FirstItem|502|8|FirstItem|0|0|0"}, Rows())
+        End Sub
+
+    End Class
+
+End Namespace
