@@ -249,6 +249,11 @@ Public Class clsSysInfo
                     'We will leave the label default text
                     MxLogger.LogInformationToTrace("Exception getting Drive C: Serial: {0}", ex.ToString)
                 End Try
+                ' As for the CPU above: where WMI gives no serial (Mono has none), a random one.
+                If String.IsNullOrEmpty(m_strDriveSerial) Then
+                    m_strDriveSerial = "Drive:" + Guid.NewGuid.ToString.Replace("-", "").Substring(0, 8).ToUpper
+                    MxLogger.LogInformationToTrace("SysInfo.vb -> Unable to poll Drive C: Serial - Setting random serial: {0}", m_strDriveSerial)
+                End If
             End If
 
             MxLogger.LogInformationToTrace("SysInfo.vb -> End -> Filter:", Filter.ToString)

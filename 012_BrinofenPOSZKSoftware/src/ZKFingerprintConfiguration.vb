@@ -41,7 +41,7 @@ Public Class ZKFingerprintConfiguration
     Private _fingerprint As zkFingerPrint
 
     Public Sub New()
-        _importType = LiveLinkImportType.ZKFingerprintTimeclock
+        _importType = LiveLinkImportType.ZKFingerprint
         _enabled = LiveLinkConfiguration.ZKFingerprintEnabled
         _gatewayEnabled = LiveLinkConfiguration.ZKFingerprintGatewayEnabled
         _pollInterval = LiveLinkConfiguration.ZKFingerprintPollInterval

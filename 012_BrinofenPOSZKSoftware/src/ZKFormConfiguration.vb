@@ -11,7 +11,7 @@ Public Class ZKFormConfiguration
         ' are on.
         _enabled = (LiveLinkConfiguration.ZKFingerprintEnabled And LiveLinkConfiguration.ZKFingerprintUserFormEnabled)
         _autoShow = False
-        _formType = LiveLinkFormType.Modal
+        _formType = LiveLinkFormType.ZKFingerprintUsers
     End Sub
 
     Public Overrides Sub LoadForm(entityID As Long, entity As String, sessionKey As String, identity As String)

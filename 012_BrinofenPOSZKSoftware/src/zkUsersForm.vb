@@ -78,7 +78,7 @@ Partial Public Class zkUsersForm
         MyBase.Dispose(True)
     End Sub
 
-    Private Sub Connected()
+    Private Sub Connected() Handles _zkDevice.OnConnected
         _connectStatus = ConnectionStatus.Connected
     End Sub
     Private Sub Disconnected()

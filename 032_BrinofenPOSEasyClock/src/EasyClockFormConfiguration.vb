@@ -29,7 +29,7 @@ Public Class EasyClockFormConfiguration
     Public Sub New()
         _enabled = LiveLinkConfiguration.TimeClockAvailable
         _autoShow = LiveLinkConfiguration.TimeClockAutoShow
-        _formType = LiveLinkFormType.MainMenu
+        _formType = LiveLinkFormType.EasyClock
     End Sub
 
     ''' <summary>

@@ -170,6 +170,16 @@ Public Class ManagerOverride
         End Get
     End Property
 
+    ''' <summary>
+    ''' Who approved the override, for the punch's description; set with ValidOverride.
+    ''' </summary>
+    Private _managerOverrideDetail As String = String.Empty
+    Public ReadOnly Property ManagerOverrideDetail() As String
+        Get
+            Return _managerOverrideDetail
+        End Get
+    End Property
+
     Public Sub New(uniqueId As String, ByVal sessionKey As String, entityId As Long, userName As String, userId As Long, userPosId As String, ByVal time As DateTime, ByVal type As SimpleTimePunchType, errorMessage As String)
         _uniqueId = uniqueId
         _sessionKey = sessionKey
@@ -186,6 +196,16 @@ Public Class ManagerOverride
 
         ' Add any initialization after the InitializeComponent() call.
 
+    End Sub
+
+    ''' <summary>
+    ''' The form the clock opens: the employee shown by full name. The manager picks a name and
+    ''' types a password, so the fingerprint identification and reader are not used here.
+    ''' </summary>
+    Public Sub New(uniqueId As String, ByVal sessionKey As String, entityId As Long, firstAndLastName As String, userName As String, userId As Long, userPosId As String,
+                   ByVal time As DateTime, ByVal type As SimpleTimePunchType, errorMessage As String, identification As IdentificationWrapper,
+                   reader As DPFP.Capture.Capture, viaLiveLinkHub As Boolean)
+        Me.New(uniqueId, sessionKey, entityId, firstAndLastName, userId, userPosId, time, type, errorMessage)
     End Sub
 
     Private Sub LoadManagers()
@@ -326,9 +346,10 @@ Public Class ManagerOverride
             Return
         End If
 
-        If (timePunchResult.ErrorType = Brinofen.BusinessObjects.Labour.TimePunchOverrideErrorType.Success) Then
+        If (timePunchResult.ErrorType = Brinofen.BusinessObjects.Labour.TimePunchOverrideErrorType.None) Then
             ' This is the only place the override is marked valid.
             _validOverride = True
+            _managerOverrideDetail = String.Format("Manager override by {0}", selectedManager.Name)
             Me.Close()
         Else
             ' The password is cleared so the next attempt starts empty.

@@ -40,6 +40,7 @@ Public Class iPOSStandardOrderDetail
     Tender
     Expense
     Item
+    Discount
   End Enum
 
   ''' <summary>
@@ -300,6 +301,7 @@ Public Class iPOSStandardOrderDetail
         ' Discount is tested before promo, so a department listed in both settings is handled as
         ' a discount.
         If ProductInDepartment(LiveLinkConfiguration.iPOSStandardModeDepartmentDiscount, DepartmentKey) Then
+          _type = iPOSStandardOrderDetail.DetailType.Discount
           iPOS.AddRowDB("F", "Discount", order.OrderKey, order.WorkStation, order.TransactionDate, order.StaffKey, order.StaffName, 0, _tranTotalPrice, _tranQty, _productName, _productKey, order.CustomerKey, _sequence, -1, 0, transactionVersion, Me.TranModifier)
 
 

@@ -66,9 +66,9 @@ Public Class LiveSyncDataSend
                     Dim dataType As LiveData.LiveDataType = DirectCast([Enum].Parse(GetType(LiveData.LiveDataType), liveDataToSend.Type, True), LiveData.LiveDataType)
                     ' Only command responses are sent. Every other known type is marked Error
                     ' below.
-                    If dataType = LiveData.LiveDataType.CommandResponse Then
+                    If dataType = LiveData.LiveDataType.SessionCommandResponse Then
                         'we will send directly to LiveSuite Server
-                        Dim response4BO As Brinofen.BusinessObjects.LiveLink.SessionCommandResponse = SessionCommandService.GetResponseByID(liveDataToSend.HeaderID)
+                        Dim response4BO As Brinofen.BusinessObjects.SessionCommandResponse = SessionCommandService.GetResponseByID(liveDataToSend.HeaderID)
                         If response4BO Is Nothing Then
                             'Invalid ID.  Nothing to send.
                             LiveSyncService.UpdateSynced(item.LiveSyncID.Value, LiveSyncService.SyncStatus.Error)

@@ -76,7 +76,7 @@ Public Class DorlezaConfiguration
         ' starting.
         Try
             If _consumerPOSControl Is Nothing Then
-                _consumerPOSControl = New Brinofen.DORLEZA.Consumer.POSControlResponse(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerPOSControlPort, DorlezaConsumerMessageClass.POSControl)
+                _consumerPOSControl = New Brinofen.DORLEZA.Consumer.POSControlResponse(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerPOSControlPort, DorlezaConsumerMessageClass.POSControlResponseMessage)
             End If
             _consumerPOSControl.Start()
         Catch ex As Exception
@@ -86,7 +86,7 @@ Public Class DorlezaConfiguration
 
         Try
             If _consumerRDSDisplay Is Nothing Then
-                _consumerRDSDisplay = New Brinofen.DORLEZA.Consumer.POSControlResponse(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerRDSDisplayPort, DorlezaConsumerMessageClass.RDSDisplay)
+                _consumerRDSDisplay = New Brinofen.DORLEZA.Consumer.POSControlResponse(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerRDSDisplayPort, DorlezaConsumerMessageClass.RDSDisplayResponseMessage)
             End If
             _consumerRDSDisplay.Start()
         Catch ex As Exception
@@ -98,7 +98,7 @@ Public Class DorlezaConfiguration
         ' depends on the POS Control and RDS Display consumers alone.
         Try
             If _consumerHMETimer Is Nothing Then
-                _consumerHMETimer = New Brinofen.DORLEZA.Consumer.SOSTimer(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerHMETimerPort, DorlezaConsumerMessageClass.HMETimer)
+                _consumerHMETimer = New Brinofen.DORLEZA.Consumer.SOSTimer(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerHMETimerPort, DorlezaConsumerMessageClass.HMESOS)
             End If
             _consumerHMETimer.Start()
         Catch ex As Exception
@@ -107,7 +107,7 @@ Public Class DorlezaConfiguration
 
         Try
             If _consumerQSRTimer Is Nothing Then
-                _consumerQSRTimer = New Brinofen.DORLEZA.Consumer.SOSTimer(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerQSRTimerPort, DorlezaConsumerMessageClass.QSRTimer)
+                _consumerQSRTimer = New Brinofen.DORLEZA.Consumer.SOSTimer(LiveLinkConfiguration.DorlezaDMCServerPort, LiveLinkConfiguration.DorlezaConsumerQSRTimerPort, DorlezaConsumerMessageClass.QSRSOS)
             End If
             _consumerQSRTimer.Start()
         Catch ex As Exception

@@ -16,9 +16,9 @@ Public Class FormConfigurationFactory
     Dim formConfigurationList As New Dictionary(Of LiveLinkFormType, ILiveLinkFormConfiguration)
 
     AddConfiguration(LiveLinkFormType.EasyClock, New EasyClockFormConfiguration, formConfigurationList)
-    AddConfiguration(LiveLinkFormType.Compris, New ComprisActiveXFormConfiguration, formConfigurationList)
-    AddConfiguration(LiveLinkFormType.Dorleza, New DORLEZAControllerFormConfiguration, formConfigurationList)
-    AddConfiguration(LiveLinkFormType.ZKTeco, New ZKFormConfiguration, formConfigurationList)
+    AddConfiguration(LiveLinkFormType.ComprisActiveX, New ComprisActiveXFormConfiguration, formConfigurationList)
+    AddConfiguration(LiveLinkFormType.DORLEZAController, New DORLEZAControllerFormConfiguration, formConfigurationList)
+    AddConfiguration(LiveLinkFormType.ZKFingerprintUsers, New ZKFormConfiguration, formConfigurationList)
 
     Return formConfigurationList
   End Function
@@ -67,7 +67,7 @@ Public Class DORLEZAControllerFormConfiguration
   Public Sub New()
     _enabled = LiveLinkConfiguration.DorlezaEnabled
     _autoShow = False
-    _formType = LiveLinkFormType.Dorleza
+    _formType = LiveLinkFormType.DORLEZAController
   End Sub
 
   Public Overrides Sub LoadForm(entityID As Long, entity As String, sessionKey As String, identity As String)

@@ -41,9 +41,9 @@ Public Class ImportConfigurationFactory
     AddConfiguration(LiveLinkImportType.Compris, New ComprisConfiguration, importConfigurationList)
     ' IXVEVIK, IXVEVIKUpdates and PollFiles are separate keys. Each has its own configuration class and
     ' its own Enabled flag.
-    AddConfiguration(LiveLinkImportType.IXVEVIK, New ComprisIXVEVIKConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.IXVEVIKUpdates, New ComprisIXVEVIKUpdatesConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.PollFiles, New ComprisPollFilesConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ComprisIXVEVIK, New ComprisIXVEVIKConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ComprisIXVEVIKUpdates, New ComprisIXVEVIKUpdatesConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ComprisPollFiles, New ComprisPollFilesConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.ICG, New ICGConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.InTouch, New IntouchConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.iPOS, New iPOSConfiguration, importConfigurationList)
@@ -52,17 +52,17 @@ Public Class ImportConfigurationFactory
     AddConfiguration(LiveLinkImportType.NewPOS, New NewPOSConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Octane, New OctaneConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Panasonic, New PanasonicConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.PAR, New PARExaltConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.PARExalt4, New PARExaltConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.POSI, New POSIConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Radiant, New RadiantConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.ServiceReports, New ServiceReportConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ServiceReport, New ServiceReportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Uniwell, New UniwellConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.OfflineCashupInfo, New OfflineCashupInfoConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.OfflineCashupSend, New OfflineCashupSendConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.OfflineCashupSettings, New OfflineCashupSettingsConfiguration, importConfigurationList)
     ' This is the Dorleza import. The DORLEZA window is registered separately in FormConfigurationFactory.
     AddConfiguration(LiveLinkImportType.Dorleza, New DorlezaConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.ZKTeco, New ZKFingerprintConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ZKFingerprint, New ZKFingerprintConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.POSixml, New POSixmlImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Evralin, New Brinofen.POS.Evralin.EvralinImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.RPOS, New Brinofen.POS.RPOS.RPOSImportConfiguration, importConfigurationList)
@@ -74,10 +74,11 @@ Public Class ImportConfigurationFactory
     AddConfiguration(LiveLinkImportType.SUS, New SUSImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.HomeService, New HomeServiceImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.IXVIRO, New IXVIROImportConfiguration, importConfigurationList)
-    AddConfiguration(LiveLinkImportType.TrafficImporter, New Brinofen.TrafficData.AlertSystems.AlertSystemsTrafficDataConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.AlertSystemsTrafficData, New Brinofen.TrafficData.AlertSystems.AlertSystemsTrafficDataConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.ARTS, New ArtsImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Gaap, New GaapConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.NewPOSSOS, New NewPOSSOSImportConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.ACTAtek, New Brinofen.POS.ACTAtek.FingerScannerImportConfiguration, importConfigurationList)
 
     Return importConfigurationList
   End Function

@@ -144,17 +144,17 @@ Partial Public Class LiveLinkCore
           ProcessIntouch(CType(importConfiguration, IntouchConfiguration))
         Case LiveLinkImportType.iPOS
           ProcessiPOS(CType(importConfiguration, iPOSConfiguration), force)
-        Case LiveLinkImportType.iPOSProducts
+        Case LiveLinkImportType.iPOSProduct
           UpdateiPOSProducts(CType(importConfiguration, iPOSConfiguration))
         Case LiveLinkImportType.iPOSStaff
           UpdateiPOSStaff(CType(importConfiguration, iPOSConfiguration))
         Case LiveLinkImportType.Micros
           ProcessMicros(CType(importConfiguration, MicrosConfiguration), force)
-        Case LiveLinkImportType.RMS
+        Case LiveLinkImportType.MicrosoftRMS
           ProcessRMS(CType(importConfiguration, RMSConfiguration))
         Case LiveLinkImportType.Octane
           ProcessOctane(CType(importConfiguration, OctaneConfiguration))
-        Case LiveLinkImportType.OfflineCashupReceive
+        Case LiveLinkImportType.OfflineCashupInfo
           ' These two cases ignore the configuration object; only the import type chooses the
           ' action.
           RetrieveOfflineCashupInfo(0)
@@ -164,19 +164,19 @@ Partial Public Class LiveLinkCore
           RetrieveOfflineCashupSettings()
         Case LiveLinkImportType.Panasonic
           ProcessPanasonic(CType(importConfiguration, PanasonicConfiguration))
-        Case LiveLinkImportType.PARExalt
+        Case LiveLinkImportType.PARExalt4
           ProcessPar(CType(importConfiguration, PARExaltConfiguration))
         Case LiveLinkImportType.POSI
           ProcessPosi(CType(importConfiguration, POSIConfiguration))
         Case LiveLinkImportType.Radiant
           ProcessRadiant(CType(importConfiguration, RadiantConfiguration))
-        Case LiveLinkImportType.ServiceReports
+        Case LiveLinkImportType.ServiceReport
           ProcessServiceReport(CType(importConfiguration, ServiceReportConfiguration))
         Case LiveLinkImportType.Uniwell
           ProcessUniwell(CType(importConfiguration, UniwellConfiguration))
-        Case LiveLinkImportType.ZKFingerprintsTA
+        Case LiveLinkImportType.ZKFingerprint
           ProcessZKFingerprintsTA(CType(importConfiguration, ZKFingerprintConfiguration))
-        Case LiveLinkImportType.ZKFirmwareUpdate
+        Case LiveLinkImportType.ZKFirmware
           UpdateZKFirmware(CType(importConfiguration, ZKFingerprintConfiguration), "main.gz", True)
         Case LiveLinkImportType.POSixml
           ProcessPOSixml(CType(importConfiguration, POSixmlImportConfiguration))
@@ -186,28 +186,32 @@ Partial Public Class LiveLinkCore
           ProcessRPOS(CType(importConfiguration, RPOSImportConfiguration))
         Case LiveLinkImportType.IntouchMenuPackage
           ProcessIntouchMenuPackage(CType(importConfiguration, IntouchMenuPackageConfiguration))
-        Case LiveLinkImportType.POS_Common
+        Case LiveLinkImportType.Obrerix
           ProcessPosCommon()
-        Case LiveLinkImportType.TimePunchImportData
+        Case LiveLinkImportType.TimePunchImport
           ProcessTimePunchImport(CType(importConfiguration, TimePunchImportConfiguration))
-        Case LiveLinkImportType.SUSImportData
+        Case LiveLinkImportType.SUS
           ProcessSUSImport(CType(importConfiguration, SUSImportConfiguration))
-        Case LiveLinkImportType.TrafficData
+        Case LiveLinkImportType.AlertSystemsTrafficData
           ProcessTrafficData(CType(importConfiguration, AlertSystemsTrafficDataConfiguration))
-        Case LiveLinkImportType.POS_Common_Cleanup
+        Case LiveLinkImportType.ACTAtek
           ProcessPosCommon()
-        Case LiveLinkImportType.POS_CashManagement_Data
+        Case LiveLinkImportType.NewPOSSummary
           ProcessPosCommon()
-        Case LiveLinkImportType.POS_SecretShopper_Data
+        Case LiveLinkImportType.HomeService
           ProcessPosCommon()
-        Case LiveLinkImportType.POS_CashDrawer_Data
+        Case LiveLinkImportType.IXVIRO
           ProcessPosCommon()
-        Case LiveLinkImportType.POS_ItemCode_Data
+        Case LiveLinkImportType.NewPOSSOS
           ProcessPosCommon()
-        Case LiveLinkImportType.ArtsImport
+        Case LiveLinkImportType.Arts
           ProcessArtsImport(CType(importConfiguration, ArtsImportConfiguration))
         Case LiveLinkImportType.Gaap
           ProcessGaap(CType(importConfiguration, GaapConfiguration))
+        Case LiveLinkImportType.NewPOS
+          ProcessNewPOS(CType(importConfiguration, NewPOSConfiguration), force)
+        Case LiveLinkImportType.NewPOSTLD
+          ProcessNewPOSTLD(CType(importConfiguration, Brinofen.POS.NewPOSTLD.NewPOSTLDImportConfiguration))
         Case Else
           ' Thrown only to reach the Catch below, which logs it.
           Throw New NotImplementedException($"Import type:[{importConfiguration.ImportType}] is not implemented")

@@ -242,7 +242,7 @@ Partial Public Class LiveLinkCore
                         If ds.Tables.Contains(resultData.TableName) Then
                             LogEvent(EventLogEntryType.Error, "Error [SendData]: Duplicate ({0}) table created ({1}). Marking as error and continueing", dataType, resultData.TableName)
                             LogStatus("Error", String.Format("Duplicate ({0}) table ({1}). Skipping transaction.", dataType, resultData.TableName))
-                            resultData.UpdateSynced(SendDataHelper.Synced.Duplicate)
+                            resultData.UpdateSynced(SendDataHelper.Synced.DuplicateTransaction)
                             Continue For
                         End If
                         ' Each transaction is its own table. The schema is added first so that
@@ -264,7 +264,7 @@ Partial Public Class LiveLinkCore
                         Dim code As LiveLinkResponse = WebService.Send_POSData2(_liveLinkID, _sessionKey, resultList(0).DataFormat, CompressDataSet(ds, CompressionFormat.Compression, Xceed.Compression.CompressionMethod.Deflated), EntityID, posType)
 
                         Select Case code.ResponseCode
-                            Case LiveLinkResponseCode.NoError 'successfuly transmitted record, reset the error count
+                            Case POS.Common.eRetailer.LiveLinkResponseCode.NoError 'successfuly transmitted record, reset the error count
                                 _messageWaiting = code.ResponseMessageWaiting
                                 If code.ResponseData Is Nothing Then
                                     LogStatus("Error ...", "No results were returned")
@@ -290,13 +290,13 @@ Partial Public Class LiveLinkCore
                                         ' adds to successCount.
                                         item.UpdateSynced()
                                         Select Case True
-                                            Case result("Result") = LiveLinkTransactionResponseCode.Unreceived
+                                            Case result("Result") = LiveLinkTransactionResponseCode.Unsynced
                                                 LogStatus("", String.Format("Warning: Transaction [{0}] remains unsynced.", item.TransactionID))
-                                            Case result("Result") = LiveLinkTransactionResponseCode.Invalid
+                                            Case result("Result") = LiveLinkTransactionResponseCode.DataError
                                                 LogStatus("", String.Format("Warning: Transaction [{0}] is invalid.", item.TransactionID))
-                                            Case result("Result") = LiveLinkTransactionResponseCode.WrongStore
+                                            Case result("Result") = LiveLinkTransactionResponseCode.WrongEntity
                                                 LogStatus("", String.Format("Warning: Transaction [{0}] is for the wrong store.", item.TransactionID))
-                                            Case result("Result") = LiveLinkTransactionResponseCode.Success
+                                            Case result("Result") = LiveLinkTransactionResponseCode.Sync
                                                 successCount += 1
                                         End Select
                                         SuccessfulCommunications()

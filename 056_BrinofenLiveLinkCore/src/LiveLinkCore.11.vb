@@ -262,7 +262,7 @@ Partial Public Class LiveLinkCore
 
                             With response
                                 Select Case .ResponseCode
-                                    Case LiveLinkResponseCode.Success
+                                    Case POS.Common.eRetailer.LiveLinkResponseCode.Success
                                         _messageWaiting = response.ResponseMessageWaiting
                                         If Not (.ResponseData Is Nothing) Then
                                             ' A count mismatch only warns and backs off. Every
@@ -285,13 +285,13 @@ Partial Public Class LiveLinkCore
                                                         ' and SuccessfulCommunications still runs for any
                                                         ' result once the local update succeeds, including
                                                         ' NotSynced and Invalid.
-                                                        If responseRow("Result") = LiveLinkTransactionResponseCode.NotSynced Then
+                                                        If responseRow("Result") = LiveLinkTransactionResponseCode.Unsynced Then
                                                             LogStatus.Invoke("", "Warning: Transaction [" & responseRow("TransactionID").ToString & "] remains unsynced.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Invalid Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.DataError Then
                                                             LogStatus.Invoke("", "Warning: Transaction [" & responseRow("TransactionID").ToString & "] is invalid.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.WrongStore Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.WrongEntity Then
                                                             LogStatus.Invoke("", "Warning: Transaction [" & responseRow("TransactionID").ToString & "] is for the wrong store.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Synced Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Sync Then
                                                             ' Only Synced results count toward the completion
                                                             ' summary.
                                                             SuccessfulTransactionCount += 1
@@ -448,7 +448,7 @@ Partial Public Class LiveLinkCore
                             'Process results of SendPOSData2
                             With response
                                 Select Case .ResponseCode
-                                    Case LiveLinkResponseCode.Success
+                                    Case POS.Common.eRetailer.LiveLinkResponseCode.Success
                                         If Not (.ResponseData Is Nothing) Then
 
                                             ' Compared against all loaded rows, not RecordCount.
@@ -460,15 +460,15 @@ Partial Public Class LiveLinkCore
                                                 hostName = sqlUpdateSyncedFlag(posType, responseRow, LiveLinkCore.DataType.AttendanceData)
                                                 If hostName <> "" Then
                                                     If RENVATECGeneric_Execute(useODBC_DBConnect, hostName, SyncToken) Then
-                                                        If responseRow("Result") = LiveLinkTransactionResponseCode.NotSynced Then
+                                                        If responseRow("Result") = LiveLinkTransactionResponseCode.Unsynced Then
                                                             ' Attendance results are keyed by SalesMainID, not
                                                             ' TransactionID.
                                                             LogStatus.Invoke("", "Warning: Record [" & responseRow("SalesMainID").ToString & "] remains unsynced.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Invalid Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.DataError Then
                                                             LogStatus.Invoke("", "Warning: Record [" & responseRow("SalesMainID").ToString & "] is invalid.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.WrongStore Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.WrongEntity Then
                                                             LogStatus.Invoke("", "Warning: Record [" & responseRow("SalesMainID").ToString & "] is for the wrong store.")
-                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Synced Then
+                                                        ElseIf responseRow("Result") = LiveLinkTransactionResponseCode.Sync Then
                                                             SuccessfulAttendanceCount += 1
                                                         End If
                                                         SuccessfulCommunications()
@@ -619,7 +619,7 @@ Partial Public Class LiveLinkCore
             extendedPosResponse = CType(MyPosData, eRetailer).SaveFutureOrdersData(liveLinkId, sessionKey, FutureOrder.EntityId, FutureOrder.POSData, posType)
         Catch sex As Exception
             extendedPosResponse = New LiveLinkResponse()
-            extendedPosResponse.ResponseCode = LiveLinkResponseCode.Fail
+            extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
             LogStatus.Invoke("Error ...", sex.Message)
         End Try
 
@@ -644,7 +644,7 @@ Partial Public Class LiveLinkCore
             extendedPosResponse = CType(myPosData, eRetailer).UpdateUserFingerprint(liveLinkId, sessionKey, fingerPrint.EntityId, posType, fingerPrint.UserId, fingerPrint.Fingerprint)
         Catch sex As Exception
             extendedPosResponse = New LiveLinkResponse()
-            extendedPosResponse.ResponseCode = LiveLinkResponseCode.Fail
+            extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
             LogStatus.Invoke("Error ...", sex.Message)
         End Try
 
@@ -660,17 +660,17 @@ Partial Public Class LiveLinkCore
         With response
             Try
                 Select Case .ResponseCode
-                    Case LiveLinkResponseCode.Success
-                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSDataSyncStatusEnum.Synced)
+                    Case POS.Common.eRetailer.LiveLinkResponseCode.Success
+                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSData.EnumSyncStatus.Synced)
                         SuccessfulCommunications()
-                    Case LiveLinkResponseCode.InvalidEntity
-                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSDataSyncStatusEnum.Failed)
+                    Case POS.Common.eRetailer.LiveLinkResponseCode.InvalidEntity
+                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSData.EnumSyncStatus.InvalidEntity)
                         LogStatus.Invoke("Error ...", "Unable to save results for record " & order.ExtendedPOSId.ToString & " Error - Invalid Entity")
-                    Case LiveLinkResponseCode.Fail
-                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSDataSyncStatusEnum.UnknownError)
+                    Case POS.Common.eRetailer.LiveLinkResponseCode.Fail
+                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSData.EnumSyncStatus.UnknownError)
                         LogStatus.Invoke("Error ...", "Unable to save results for record " & order.ExtendedPOSId.ToString & " Error - Unknown Error")
                     Case Else
-                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSDataSyncStatusEnum.DataError)
+                        ExtendedPOSDataService.SetExtendedPOSDataSyncStatus(order.ExtendedPOSId, ExtendedPOSData.EnumSyncStatus.DataError)
                         LogStatus.Invoke("Error ...", "Data Error for record " & order.ExtendedPOSId.ToString)
                 End Select
             Catch ex As Exception

@@ -43,7 +43,7 @@ Partial Public Class LiveLinkCore
     End Sub
 
     Public Function SendErrorLogInfo(ByVal messageName As String, ByVal MessageDescription As String) As Boolean Implements ILiveLinkCore.SendErrorLogInfo
-        SendLogInfo(SessionMessage.ERR_LOG, messageName, MessageDescription)
+        SendLogInfo(SessionMessage.msg_Error, messageName, MessageDescription)
     End Function
 
     Private Function SendLogInfo(ByVal MessageType As SessionMessage, ByVal MessageName As String, ByVal MessageDescription As String) As Boolean
@@ -91,12 +91,12 @@ Partial Public Class LiveLinkCore
                     ' before sending.
                     response = myWebService.Send_POSData2(_liveLinkID, _conditionalSessionKey, LogDataFormat, CompressDataSet(LogDataSet, CompressionFormat.Xceed, Xceed.Compression.CompressionMethod.Deflated), CInt(EntityID), posType)
                     Select Case response.ResponseCode
-                        Case LiveLinkResponseCode.Success
+                        Case POS.Common.eRetailer.LiveLinkResponseCode.Success
                             ReturnValue = True
                             _messageWaiting = response.ResponseMessageWaiting
                             UpdateLastSuccessfulCommunication()
                             Exit For
-                        Case LiveLinkResponseCode.TerminalLicenseExpired
+                        Case POS.Common.eRetailer.LiveLinkResponseCode.TerminalLicenseExpired
                             ' The retry reads _conditionalSessionKey again, so it uses whatever
                             ' key the renewed lease set.
                             If attempt = 1 Then
@@ -123,40 +123,40 @@ Partial Public Class LiveLinkCore
         CreateLogTable(LogDS)
         ' The start time is written in local time followed by UTC, both as dd-MMM-yyyy HH:mm:ss.
         sMessage = "Live Link was started at " & Format(LiveLinkStartTime, "dd-MMM-yyyy HH:mm:ss") & " (" & Format(LiveLinkStartTime.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss") & " UTC)"
-        AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Live Link started", sMessage)
-        AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Live Link Version", Windows.Forms.Application.ProductVersion)
-        AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Live Link Directory", Windows.Forms.Application.StartupPath)
+        AddLogInfo(LogDS, SessionMessage.msg_Information, "Live Link started", sMessage)
+        AddLogInfo(LogDS, SessionMessage.msg_Information, "Live Link Version", Windows.Forms.Application.ProductVersion)
+        AddLogInfo(LogDS, SessionMessage.msg_Information, "Live Link Directory", Windows.Forms.Application.StartupPath)
 
         ' System details are collected in their own Try, so a failure there still sends the rows
         ' already added plus an error row.
         Try
-            If Not String.IsNullOrEmpty(_argumentStoreNumber) Then AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Auto-Activation Store Number", _argumentStoreNumber)
+            If Not String.IsNullOrEmpty(_argumentStoreNumber) Then AddLogInfo(LogDS, SessionMessage.msg_Information, "Auto-Activation Store Number", _argumentStoreNumber)
 
             Dim SysInfo As New clsSysInfo
 
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Computer Name", CStr(SysInfo.ComputerName))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Computer Manufacturer", CStr(SysInfo.Manufacturer))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Computer Model", CStr(SysInfo.Model))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "OS Name", CStr(SysInfo.OsName))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "OS Version", CStr(SysInfo.OSVersion))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "System Type", CStr(SysInfo.SystemType))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Total Physical Memory", CStr(SysInfo.TotalPhysicalMemory))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Windows Directory", CStr(SysInfo.WindowsDirectory))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "Computer Name", CStr(SysInfo.ComputerName))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "Computer Manufacturer", CStr(SysInfo.Manufacturer))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "Computer Model", CStr(SysInfo.Model))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "OS Name", CStr(SysInfo.OsName))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "OS Version", CStr(SysInfo.OSVersion))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "System Type", CStr(SysInfo.SystemType))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "Total Physical Memory", CStr(SysInfo.TotalPhysicalMemory))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "Windows Directory", CStr(SysInfo.WindowsDirectory))
             ' The value reported is the Install entry under the NDP registry key for that version,
             ' for example vv2.0.50727 for "2.0.50727", with "Unknown" passed to the read as the
             ' fallback.
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "DotNet 1.1 Installed", IsDotNetInstalled("1.1.4322"))
-            AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "DotNet 2.0 Installed", IsDotNetInstalled("2.0.50727"))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "DotNet 1.1 Installed", IsDotNetInstalled("1.1.4322"))
+            AddLogInfo(LogDS, SessionMessage.msg_Information, "DotNet 2.0 Installed", IsDotNetInstalled("2.0.50727"))
 
             ' Disks with an empty description are left out of the report.
-            If SysInfo.FixedDisk1 <> "" Then AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Fixed Disk 1", CStr(SysInfo.FixedDisk1))
-            If SysInfo.FixedDisk2 <> "" Then AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Fixed Disk 2", CStr(SysInfo.FixedDisk2))
-            If SysInfo.FixedDisk3 <> "" Then AddLogInfo(LogDS, SessionMessage.INFO_SYSTEM_GENERAL, "Fixed Disk 3", CStr(SysInfo.FixedDisk3))
+            If SysInfo.FixedDisk1 <> "" Then AddLogInfo(LogDS, SessionMessage.msg_Information, "Fixed Disk 1", CStr(SysInfo.FixedDisk1))
+            If SysInfo.FixedDisk2 <> "" Then AddLogInfo(LogDS, SessionMessage.msg_Information, "Fixed Disk 2", CStr(SysInfo.FixedDisk2))
+            If SysInfo.FixedDisk3 <> "" Then AddLogInfo(LogDS, SessionMessage.msg_Information, "Fixed Disk 3", CStr(SysInfo.FixedDisk3))
 
             SysInfo = Nothing
         Catch ex As Exception
             LogStatus("", ex.Message)
-            AddLogInfo(LogDS, SessionMessage.ERR_SYSTEM_GENERAL, "System Info", "Unable to retrieve system information")
+            AddLogInfo(LogDS, SessionMessage.msg_Error, "System Info", "Unable to retrieve system information")
         End Try
 
         Try
@@ -251,7 +251,7 @@ Partial Public Class LiveLinkCore
                                     Select Case comprisActive.SendOpen(ResponseList)
                                         Case ComprisStatusSOD.Success
                                             If ResponseList Is Nothing Then
-                                                compriscfg.RaisePOSError("Failed to send START OF DAY", ComprisActiveMessageType.SOD, ComprisActiveErrorType.NoData, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send START OF DAY", ComprisActiveMessageType.SOD, ComprisActiveErrorType.NoResult, Nothing)
                                                 returnValue = False
                                                 Exit Select
                                             End If
@@ -285,9 +285,9 @@ Partial Public Class LiveLinkCore
                                                 LogEvent("Successfullly Sent SOD server command to POS", EventLogEntryType.Information, 0)
                                             End If
                                             If FailureCount = 1 Then
-                                                compriscfg.RaisePOSError("Failed to send START OF DAY to terminal #" & FailureLineNumber, ComprisActiveMessageType.SOD, ComprisActiveErrorType.General, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send START OF DAY to terminal #" & FailureLineNumber, ComprisActiveMessageType.SOD, ComprisActiveErrorType.Generic, Nothing)
                                             ElseIf FailureCount > 1 Then
-                                                compriscfg.RaisePOSError("Failed to send START OF DAY to multiple terminals", ComprisActiveMessageType.SOD, ComprisActiveErrorType.General, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send START OF DAY to multiple terminals", ComprisActiveMessageType.SOD, ComprisActiveErrorType.Generic, Nothing)
                                             End If
                                         ' A day that is already open is reported to the POS error
                                         ' handler but still counts as success.
@@ -295,16 +295,16 @@ Partial Public Class LiveLinkCore
                                             compriscfg.RaisePOSError("Failed to send START OF DAY. Day is already open!", ComprisActiveMessageType.SOD, ComprisActiveErrorType.DayAlreadyOpen, Nothing)
                                             returnValue = True
                                         Case ComprisStatusSOD.Failure
-                                            compriscfg.RaisePOSError("Failed to send START OF DAY. Got failure response.", ComprisActiveMessageType.SOD, ComprisActiveErrorType.FailureMessage, Nothing)
+                                            compriscfg.RaisePOSError("Failed to send START OF DAY. Got failure response.", ComprisActiveMessageType.SOD, ComprisActiveErrorType.NoResponse, Nothing)
                                             returnValue = False
                                         Case Else
-                                            compriscfg.RaisePOSError("Failed to send START OF DAY", ComprisActiveMessageType.SOD, ComprisActiveErrorType.General, Nothing)
+                                            compriscfg.RaisePOSError("Failed to send START OF DAY", ComprisActiveMessageType.SOD, ComprisActiveErrorType.Generic, Nothing)
                                             returnValue = False
                                     End Select
                                 Catch ex As Exception
                                     LogEvent("Exception: [SendPOSCommand] - (" & posType & ") - " & ex.Message, EventLogEntryType.Error, 0)
                                     LogStatus("Message", "SOD Exception - " & ex.Message)
-                                    compriscfg.RaisePOSError("Failed to send START OF DAY.", ComprisActiveMessageType.SOD, ComprisActiveErrorType.ExceptionOccured, Nothing)
+                                    compriscfg.RaisePOSError("Failed to send START OF DAY.", ComprisActiveMessageType.SOD, ComprisActiveErrorType.Exception, Nothing)
                                     returnValue = False
                                 End Try
 
@@ -327,7 +327,7 @@ Partial Public Class LiveLinkCore
                                             If offlineTerminals IsNot Nothing Then
                                                 'has offline teminals, do not send EOD
                                                 LogEvent("Info: There are terminals offline. Cannot send EOD", EventLogEntryType.Warning, 0)
-                                                compriscfg.RaisePOSError("There are terminals offline. Cannot send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.OffLineTerminal, offlineTerminals)
+                                                compriscfg.RaisePOSError("There are terminals offline. Cannot send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.TerminalsOffline, offlineTerminals)
                                                 returnValue = False
                                                 ' This Exit Select leaves the command Select Case,
                                                 ' not a response one, so SendClose is skipped and
@@ -340,7 +340,7 @@ Partial Public Class LiveLinkCore
                                         If hasOpenOrders Then
                                             'has open order, do not send EOD
                                             LogEvent("Info: There are currently open orders. Cannot send EOD", EventLogEntryType.Warning, 0)
-                                            compriscfg.RaisePOSError("There are currently open orders. Cannot send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.ExistingOpenOrder, Nothing)
+                                            compriscfg.RaisePOSError("There are currently open orders. Cannot send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.OrdersOpen, Nothing)
                                             returnValue = False
                                             Exit Select
                                         End If
@@ -353,7 +353,7 @@ Partial Public Class LiveLinkCore
                                     Select Case comprisActive.SendClose(ResponseList)
                                         Case ComprisStatusEOD.Success
                                             If ResponseList Is Nothing Then
-                                                compriscfg.RaisePOSError("Failed to send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.NoData, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send END OF DAY", ComprisActiveMessageType.EOD, ComprisActiveErrorType.NoResult, Nothing)
                                                 returnValue = False
                                                 Exit Select
                                             End If
@@ -376,21 +376,21 @@ Partial Public Class LiveLinkCore
                                                 LogEvent("Successfullly Sent EOD server command to POS", EventLogEntryType.Information, 0)
                                             End If
                                             If FailureCount = 1 Then
-                                                compriscfg.RaisePOSError("Failed to send END OF DAY to terminal #" & FailureLineNumber, ComprisActiveMessageType.EOD, ComprisActiveErrorType.General, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send END OF DAY to terminal #" & FailureLineNumber, ComprisActiveMessageType.EOD, ComprisActiveErrorType.Generic, Nothing)
                                             ElseIf FailureCount > 1 Then
-                                                compriscfg.RaisePOSError("Failed to send END OF DAY to multiple terminals", ComprisActiveMessageType.EOD, ComprisActiveErrorType.General, Nothing)
+                                                compriscfg.RaisePOSError("Failed to send END OF DAY to multiple terminals", ComprisActiveMessageType.EOD, ComprisActiveErrorType.Generic, Nothing)
                                             End If
                                         Case ComprisStatusEOD.Failure
-                                            compriscfg.RaisePOSError("Failed to send END OF DAY. Got failure response.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.FailureMessage, Nothing)
+                                            compriscfg.RaisePOSError("Failed to send END OF DAY. Got failure response.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.NoResponse, Nothing)
                                             returnValue = False
                                         Case Else
-                                            compriscfg.RaisePOSError("Failed to send END OF DAY.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.General, Nothing)
+                                            compriscfg.RaisePOSError("Failed to send END OF DAY.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.Generic, Nothing)
                                             returnValue = False
                                     End Select
                                 Catch ex As Exception
                                     LogEvent("Exception: [SendPOSCommand] - (" & posType & ") - " & ex.Message, EventLogEntryType.Error, 0)
                                     LogStatus("Message", "EOD Exception - " & ex.Message)
-                                    compriscfg.RaisePOSError("Failed to send END OF DAY.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.ExceptionOccured, Nothing)
+                                    compriscfg.RaisePOSError("Failed to send END OF DAY.", ComprisActiveMessageType.EOD, ComprisActiveErrorType.Exception, Nothing)
                                     returnValue = False
                                 End Try
 
@@ -436,8 +436,8 @@ Partial Public Class LiveLinkCore
             ' The fingerprint clock sees every command that reaches this point, whatever the POS
             ' type, and gets the whole command string. Its result can only turn returnValue to
             ' False.
-            If _importConfigurationList.ContainsKey(LiveLinkImportType.ZKSoftware) Then
-                Dim fingerpinterConfiguration = DirectCast(_importConfigurationList(LiveLinkImportType.ZKSoftware), ZKFingerprintConfiguration)
+            If _importConfigurationList.ContainsKey(LiveLinkImportType.ZKFingerprint) Then
+                Dim fingerpinterConfiguration = DirectCast(_importConfigurationList(LiveLinkImportType.ZKFingerprint), ZKFingerprintConfiguration)
 
                 ' The clock connection is created on first use and kept on the configuration for
                 ' later commands.

@@ -23,7 +23,6 @@ Partial Public Class LiveLinkCore
 
 #Region "Definitions"
 
-    Public Event PingStatusEvent As Brinofen.LiveLink.Interface.ILiveLinkCore.PingStatusEventEventHandler Implements Brinofen.LiveLink.Interface.ILiveLinkCore.PingStatusEvent
 
 #End Region
 
@@ -359,7 +358,7 @@ Partial Public Class LiveLinkCore
                 Return False
             End If
 
-            Dim mySender As POSControlMessage = New POSControlMessage(LiveLinkConfiguration.DorlezaDMCServerPort, dorlezaCommand.CommandType, Brinofen.BusinessObjects.DORLEZA.MxCommandSource.ALOHA, messageID, dorlezaCommand.MxParameterCollection)
+            Dim mySender As POSControlMessage = New POSControlMessage(LiveLinkConfiguration.DorlezaDMCServerPort, dorlezaCommand.CommandType, Brinofen.BusinessObjects.DORLEZA.MxCommandSource.Online, messageID, dorlezaCommand.MxParameterCollection)
 
             If mySender Is Nothing Then
                 LogEvent(EventLogEntryType.Error, "DORLEZA Message not initialised")
@@ -458,7 +457,7 @@ Partial Public Class LiveLinkCore
     ''' Every exception in the stages below is caught and reported through both the event log
     ''' and the status log.
     ''' </summary>
-    Private Sub AutoActivateLiveLink()
+    Friend Sub AutoActivateLiveLink()
         If LiveLinkConfiguration.AutoActivationEnabled = False Then
             Exit Sub
         End If

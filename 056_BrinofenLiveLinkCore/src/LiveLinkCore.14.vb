@@ -29,7 +29,7 @@ Imports Labour_Category_Type = Brinofen.LiveLink.Interface.Labour_Category_Type
 Imports StaffList = Brinofen.LiveLink.Interface.StaffList
 
 Partial Public Class LiveLinkCore
-    Inherits ILiveLinkCore
+    Implements ILiveLinkCore
 
 
     ''' <summary>
@@ -47,9 +47,9 @@ Partial Public Class LiveLinkCore
                 ' Server states not listed here also fall through and continue with the update,
                 ' because there is no Case Else.
                 Select Case importConfiguration.Server.GetState()
-                    Case zkServer.ServerState.Initialised, zkServer.ServerState.SettingTime, zkServer.ServerState.UpdatingFilesystem
+                    Case zkServer.ServerState.Started, zkServer.ServerState.ActiveConnection
                         'Continue to below
-                    Case zkServer.ServerState.WaitingForDevice
+                    Case zkServer.ServerState.WaitingForConnection
                         importConfiguration.SetStatusMessage("Waiting for device...")
                         Return
                     Case zkServer.ServerState.Stopping, zkServer.ServerState.Stopped
@@ -80,7 +80,7 @@ Partial Public Class LiveLinkCore
                         updateCompleted = importConfiguration.Server.UpdateCompleted(200)
                         If updateCompleted Then
                             importConfiguration.SetStatusMessage("Refreshing device data...")
-                            importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.GetFingerPrintDeviceType)
+                            importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.RefreshData)
 
                             If rebootDevice Then
                                 'Wait for file system to sync
@@ -105,7 +105,7 @@ Partial Public Class LiveLinkCore
                         LogEvent(EventLogEntryType.Error, "Error getting ZK update completion response. Forcing filesystem sync, but no reboot")
 
                         importConfiguration.SetStatusMessage("Refreshing...")
-                        importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.GetFingerPrintDeviceType)
+                        importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.RefreshData)
                     End If
 
                     importConfiguration.SetStatusMessage("Waiting for device...")
@@ -134,7 +134,7 @@ Partial Public Class LiveLinkCore
             ExecuteCommand(rCommand)
             UpdateCommand(commandId)
             ' Commands with no response mapping become None, and InsertCommand ignores those.
-            InsertCommand(GetResponsCommand((rCommand)), UserClock.Applications.LiveKit)
+            InsertCommand(GetResponsCommand((rCommand)), UserClock.Applications.EasyClock)
         End If
     End Function
 
@@ -143,7 +143,7 @@ Partial Public Class LiveLinkCore
         Dim success As Boolean = False
 
         Select Case command
-            Case UserClock.Commands.SyncLocalUsers
+            Case UserClock.Commands.UpdateUsers
                 'get liveLinkID from settings
 
                 If _liveLinkID = String.Empty Then
@@ -160,8 +160,8 @@ Partial Public Class LiveLinkCore
     Private Function GetResponsCommand(ByVal requestcommand As UserClock.Commands) As UserClock.Commands
 
         Select Case requestcommand
-            Case UserClock.Commands.SyncLocalUsers
-                GetResponsCommand = UserClock.Commands.SyncLocalUsersReponse
+            Case UserClock.Commands.UpdateUsers
+                GetResponsCommand = UserClock.Commands.RefreshComboBox
 
             Case Else
                 GetResponsCommand = UserClock.Commands.None

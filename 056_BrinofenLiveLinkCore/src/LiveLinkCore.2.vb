@@ -77,7 +77,7 @@ Partial Public Class LiveLinkCore
     ''' Types with no configuration are ignored without error. This sets GatewayEnabled, not the
     ''' Enabled flag that ImportEnabled reports.
     ''' </summary>
-    Public Sub ToggleImportEnabled(ByVal importType As LiveLinkImportType, ByVal enabled As Boolean)
+    Public Sub ToggleImportEnabled(ByVal importType As LiveLinkImportType, ByVal enabled As Boolean) Implements ILiveLinkCore.ToggleImportEnabled
         If _importConfigurationList.ContainsKey(importType) Then
             _importConfigurationList(importType).GatewayEnabled = enabled
         End If
@@ -117,7 +117,7 @@ Partial Public Class LiveLinkCore
                 Dim proxyAddress As String = LiveLinkConfiguration.WebService_Proxy
                 Dim proxyAuthentication As String = LiveLinkConfiguration.WebService_Proxy_Auth
                 Dim proxyUser As String = LiveLinkConfiguration.WebService_Proxy_User
-                Dim proxyPassword As String = RENVATECSecurity.DecryptString(LiveLinkConfiguration.WebService_Proxy_Password, LiveLinkConfiguration.ClientCode, LiveLinkConfiguration.SecurityCode)
+                Dim proxyPassword As String = RENVATECSecurity.DecryptStringV2(LiveLinkConfiguration.WebService_Proxy_Password, LiveLinkConfiguration.ClientCode, LiveLinkConfiguration.SecurityCode)
                 Dim proxyDomain As String = LiveLinkConfiguration.WebService_Proxy_Domain
                 Dim webServiceUrl As String = LiveLinkConfiguration.WebService_URL
                 Return HttpDownload.Proxy(proxyAddress, proxyAuthentication, proxyUser, proxyPassword, proxyDomain, webServiceUrl)
@@ -149,7 +149,7 @@ Partial Public Class LiveLinkCore
         End Get
     End Property
 
-    Public ReadOnly Property EntityID As Long Implements ILiveLinkCore.EntityID
+    Public Property EntityID As Long Implements ILiveLinkCore.EntityID
         Get
             ' A value of zero or less counts as unresolved, so the lookup is repeated on each
             ' access until a positive ID is found.
@@ -158,6 +158,10 @@ Partial Public Class LiveLinkCore
             End If
             Return _entityID
         End Get
+        Set(ByVal value As Long)
+            ' Activation stores the entity where GetEntityId reads it.
+            If SaveEntityId(CInt(value)) Then _entityID = value
+        End Set
     End Property
 
     Public ReadOnly Property EntityName As String Implements ILiveLinkCore.EntityName
@@ -330,13 +334,29 @@ Partial Public Class LiveLinkCore
     End Function
 
     Private Sub InitialiseLocalVariables()
+        _timerPoll = New Timers.Timer(_timerPollInterval)
+        ' One tick a minute: CommsBackoffCount and CommsBackoffMinutes count minutes.
+        _timerCommsBackoff = New Timers.Timer(60000)
+        ' GetLease sets the interval from the lease the server grants.
+        _timerSessionLease = New Timers.Timer(_timerPollInterval) With {.AutoReset = False}
+        ' StartStopPingTimer sets the interval from PingInterval.
+        _timerPing = New Timers.Timer(15000)
+        AddHandler _timerPing.Elapsed, Sub() Ping()
+        _processing = New LiveLinkCoreSync()
+        _leaseExpired = True
+        OK_To_Send = True
+        CommsBackoffMinutes = 1
+        LiveLinkShutDownFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LiveLink.shutdown")
+        If LiveLinkConfiguration.SignalRUrl_KeyExists Then
+            _signalRCommandHandler = New SignalRCommandHandler(LiveLinkConfiguration.SignalRUrl, Global.Brinofen.LiveLink.Core.SignalR.Providers.PrintLabelProviderFactory.CreateProvider(), LogStatus)
+        End If
         _posCommon = New CompositePOS()
         ' These handlers are attached once, when the object is constructed.
         AddHandler CType(_posCommon, IPosCommon).StatusChangedEvent, AddressOf PosStatusChangedHandler
         AddHandler CType(_posCommon, IPosCommon).ResetTimerPollElapsedEvent, AddressOf ResetTimerPollElapsedHandler
     End Sub
 
-    Public Sub DelayedInitialiseAutoStart()
+    Public Sub DelayedInitialiseAutoStart() Implements ILiveLinkCore.DelayedInitialiseAutoStart
 
 
         LogEvent(EventLogEntryType.Information, "Live Link Starting... Delayed Initialisation")
@@ -379,7 +399,7 @@ Partial Public Class LiveLinkCore
 
     End Sub
 
-    Public Function Initialise() As Boolean
+    Public Function Initialise() As Boolean Implements ILiveLinkCore.Initialise
 
         If Not ConfigurationHelper.IsBaseConfigured() Then
             ' Migrate the config file and prompt the user to restart.
@@ -421,7 +441,11 @@ Partial Public Class LiveLinkCore
             Me._importConfigurationList = ImportConfigurationFactory.CreateConfiguration()
             For Each import As ILiveLinkImportConfiguration In _importConfigurationList.Values
                 AddHandler import.ProcessDateUpdateEvent, AddressOf Import_ProcessDateUpdateEvent
+                AddHandler import.StatusMessageEvent, Sub(sender, args) RaiseEvent ImportMessageEvent(sender, args)
             Next
+            If _importConfigurationList.ContainsKey(LiveLinkImportType.Compris) Then
+                AddHandler DirectCast(_importConfigurationList(LiveLinkImportType.Compris), ComprisConfiguration).POSErrorEvent, AddressOf ComprisPOSError
+            End If
         End If
 
         SetLiveLinkID()
@@ -479,7 +503,7 @@ Partial Public Class LiveLinkCore
         Me.ProcessDate = args.ProcessDate
     End Sub
 
-    Public Sub Start()
+    Public Sub Start() Implements ILiveLinkCore.Start
 
         LogEvent("Live Link started", EventLogEntryType.Information)
         LiveLinkStartTime = Date.Now
@@ -525,7 +549,7 @@ Partial Public Class LiveLinkCore
 
     End Sub
 
-    Public Sub [Stop]()
+    Public Sub [Stop]() Implements ILiveLinkCore.Stop
 
         LogEvent("Live Link stopped", EventLogEntryType.Information)
         StartStopMainTimer(False)

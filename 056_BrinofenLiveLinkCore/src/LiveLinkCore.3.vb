@@ -269,7 +269,7 @@ Partial Public Class LiveLinkCore
 
         RaiseEvent AccessEvent(Me, New AccessEventArgs(accessEnabled))
     End Sub
-    Private Function ProcessAwake(Optional Force As Boolean = False) As Boolean
+    Friend Function ProcessAwake(Optional Force As Boolean = False) As Boolean
         'To save bandwidth we only send the awake message if we have an existing conditional lease
         Dim bData As Boolean = False
         ' Access is turned off on every call, whether or not anything is sent.
@@ -293,41 +293,41 @@ Partial Public Class LiveLinkCore
                             eventName = "** Awake Info (UTC) **"
                         End If
 
-                        AddLogInfo(dsData, SessionMessage.Success, eventName, Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
-                        AddLogInfo(dsData, SessionMessage.Success, "TotalRecords", GetAwakeData("TotalRecords"))
-                        AddLogInfo(dsData, SessionMessage.Success, "UnSyncedRecords", GetAwakeData("UnSyncedRecords"))
-                        AddLogInfo(dsData, SessionMessage.Success, "ErrorRecords", GetAwakeData("ErrorRecords"))
-                        AddLogInfo(dsData, SessionMessage.Success, "WrongEntityRecords", GetAwakeData("WrongEntity"))
-                        AddLogInfo(dsData, SessionMessage.Success, "DateLastRecord", GetAwakeData("DateLastRecord"))
-                        AddLogInfo(dsData, SessionMessage.Success, "DateLastSyncedRecord", GetAwakeData("DateLastSyncedRecord"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, eventName, Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "TotalRecords", GetAwakeData("TotalRecords"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "UnSyncedRecords", GetAwakeData("UnSyncedRecords"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "ErrorRecords", GetAwakeData("ErrorRecords"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "WrongEntityRecords", GetAwakeData("WrongEntity"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "DateLastRecord", GetAwakeData("DateLastRecord"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "DateLastSyncedRecord", GetAwakeData("DateLastSyncedRecord"))
                         Try
                             Dim sysInfo As New clsSysInfo
                             If sysInfo.FixedDisk1 <> "" Then
-                                AddLogInfo(dsData, SessionMessage.Success, "Fixed Disk 1", sysInfo.FixedDisk1)
+                                AddLogInfo(dsData, SessionMessage.msg_Information, "Fixed Disk 1", sysInfo.FixedDisk1)
                             End If
                             If sysInfo.FixedDisk2 <> "" Then
-                                AddLogInfo(dsData, SessionMessage.Success, "Fixed Disk 2", sysInfo.FixedDisk2)
+                                AddLogInfo(dsData, SessionMessage.msg_Information, "Fixed Disk 2", sysInfo.FixedDisk2)
                             End If
                             If sysInfo.FixedDisk3 <> "" Then
-                                AddLogInfo(dsData, SessionMessage.Success, "Fixed Disk 3", sysInfo.FixedDisk3)
+                                AddLogInfo(dsData, SessionMessage.msg_Information, "Fixed Disk 3", sysInfo.FixedDisk3)
                             End If
                             sysInfo = Nothing
                         Catch ex As Exception
-                            AddLogInfo(dsData, SessionMessage.Failure, "System Info", "Unable to retrieve disk space info")
+                            AddLogInfo(dsData, SessionMessage.msg_Error, "System Info", "Unable to retrieve disk space info")
                         End Try
                     End If
                     'add a conditional message for entity and register info
                     If Force OrElse HasConditionalLease() Then
-                        If (Not Force) And (eventName = String.Empty) Then AddLogInfo(dsData, SessionMessage.Success, "** Awake Heartbeat - Conditional (UTC) **", Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
-                        AddLogInfo(dsData, SessionMessage.Success, "Store Info", "EntityId: " & GetEntityId() & ", RegisterId: " & GetRegisterId())
+                        If (Not Force) And (eventName = String.Empty) Then AddLogInfo(dsData, SessionMessage.msg_Information, "** Awake Heartbeat - Conditional (UTC) **", Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
+                        AddLogInfo(dsData, SessionMessage.msg_Information, "Store Info", "EntityId: " & GetEntityId() & ", RegisterId: " & GetRegisterId())
                     Else
                         If eventName = String.Empty Then
-                            AddLogInfo(dsData, SessionMessage.Success, "** Awake Heartbeat(UTC) **", Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
+                            AddLogInfo(dsData, SessionMessage.msg_Information, "** Awake Heartbeat(UTC) **", Format(DateTime.Now.ToUniversalTime, "dd-MMM-yyyy HH:mm:ss"))
                             'only send lastExport with non-conditional awake
                             If _importConfigurationList.ContainsKey(LiveLinkImportType.Intouch) Then
                                 Dim config As POS.InTouch.InTouchConfiguration = DirectCast(_importConfigurationList(LiveLinkImportType.Intouch), POS.InTouch.InTouchConfiguration)
                                 If config.LatestExportChanged Then
-                                    AddLogInfo(dsData, SessionMessage.Success, "InTouch;Latest Export", Format(config.LatestExport, "dd-MMM-yyyy HH:mm:ss"))
+                                    AddLogInfo(dsData, SessionMessage.msg_Information, "InTouch;Latest Export", Format(config.LatestExport, "dd-MMM-yyyy HH:mm:ss"))
                                     config.LatestExportChanged = False
                                 End If
                             End If
@@ -373,7 +373,7 @@ Partial Public Class LiveLinkCore
         End If
     End Sub
 
-    Public Function SyncLocalUsers() As Boolean
+    Public Function SyncLocalUsers() As Boolean Implements ILiveLinkCore.SyncLocalUsers
         Dim isSuccess As Boolean
         Dim WebService As New LiveLinkWebService
         WebService.Url = LiveLinkConfiguration.WebService_URL

@@ -114,7 +114,7 @@ Partial Public Class LiveLinkCore
 
     Private Sub MyAlohaListener_OnEvent(ByVal listenerEvent As AlohaListenerEvent) Handles _myAlohaListener.OnEvent
         Select Case listenerEvent
-            Case AlohaListenerEvent.StartOfDayStarted
+            Case AlohaListenerEvent.EodStarted
                 ' Sets the pause before killing the grind, so the loops in ProcessAloha and
                 ' AlohaGrind stop at their next check rather than start new work.
                 _myAlohaPauseProcessing = True
@@ -124,11 +124,11 @@ Partial Public Class LiveLinkCore
                 End If
                 SetStatus("Processing paused - end of day started")
 
-            Case AlohaListenerEvent.StartOfDayCompleted
+            Case AlohaListenerEvent.EodCompleted
                 _myAlohaPauseProcessing = False
                 SetStatus("Processing resumed - end of day completed")
 
-            Case AlohaListenerEvent.FileUpdated
+            Case AlohaListenerEvent.None
                 ' A file update also lifts the pause, but sets no status message.
                 _myAlohaPauseProcessing = False
         End Select
@@ -486,8 +486,8 @@ Partial Public Class LiveLinkCore
         Dim dt = DateTime.Now
         importConfiguration.ImportDatabase = New BRINOFEN.POS.POSI.PosiDatabase(LiveLinkConfiguration.ConnectionString)
         importConfiguration.ImportDatabase.Import(LiveLinkConfiguration.POSIConnectionString)
-        importConfiguration.ImportDatabase = Nothing
         importConfiguration.SetStatusMessage("Finished. " & importConfiguration.ImportedCount & " records imported from " & Path.GetFileName(LiveLinkConfiguration.POSIConnectionString) & " in " & DateTime.Now.Subtract(dt).TotalSeconds & " seconds. " & vbCrLf & importConfiguration.SkippedCount & " records skipped.")
+        importConfiguration.ImportDatabase = Nothing
 
     End Sub
 
@@ -559,8 +559,8 @@ Partial Public Class LiveLinkCore
             SetStatus("Poll Files...")
             GetLease(True)
 
-            Brinofen.POS.Compris.MxCompris.Reports.PollFiles.Process(_liveLinkID, _sessionKey, CInt(EntityID), Brinofen.POS.Compris.MxCompris.Reports.PollFileType.Status)
-            Brinofen.POS.Compris.MxCompris.Reports.PollFiles.Process(_liveLinkID, _sessionKey, CInt(EntityID), Brinofen.POS.Compris.MxCompris.Reports.PollFileType.Config)
+            Brinofen.POS.Compris.MxCompris.Reports.PollFiles.Process(_liveLinkID, _sessionKey, CInt(EntityID), Brinofen.POS.Compris.MxCompris.Reports.PollFileType.Transfers)
+            Brinofen.POS.Compris.MxCompris.Reports.PollFiles.Process(_liveLinkID, _sessionKey, CInt(EntityID), Brinofen.POS.Compris.MxCompris.Reports.PollFileType.COGS)
 
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception: [ProcessComprisPollFiles]  {0}{1}{1}{2}", ex.Message, vbCrLf, ex.StackTrace)

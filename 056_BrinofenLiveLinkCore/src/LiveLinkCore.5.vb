@@ -251,7 +251,7 @@ Partial Public Class LiveLinkCore
 
             ' The lease call runs before the session key is passed to the update helper.
             GetLease(True)
-            iPOSUpdateHelper.ProcessUpdate(iPOSUpdateHelper.UpdateType.Products, _liveLinkID, _sessionKey, EntityID)
+            iPOSUpdateHelper.ProcessUpdate(iPOSUpdateHelper.UpdateType.iPOSProductUpdate, _liveLinkID, _sessionKey, CInt(EntityID))
 
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception occurred doing manual update of all iPOS products. Exception: {0}", ex.ToString)
@@ -274,7 +274,7 @@ Partial Public Class LiveLinkCore
             LogEvent(EventLogEntryType.Information, "Attempt to update iPOS staff triggered from UI")
 
             GetLease(True)
-            iPOSUpdateHelper.ProcessUpdate(iPOSUpdateHelper.UpdateType.Staff, _liveLinkID, _sessionKey, EntityID)
+            iPOSUpdateHelper.ProcessUpdate(iPOSUpdateHelper.UpdateType.iPOSStaffUpdate, _liveLinkID, _sessionKey, CInt(EntityID))
 
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception occurred doing manual update of all iPOS staff. Exception: {0}", ex.ToString)
@@ -393,7 +393,7 @@ Partial Public Class LiveLinkCore
             If importConfiguration.Fingerprint Is Nothing Then
                 importConfiguration.Fingerprint = New zkFingerPrint(EntityID, LiveLinkConfiguration.ZKFingerprintIP, LiveLinkConfiguration.ZKFingerprintPort, 1)
             End If
-            If Not importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.TimeAttendance) Then
+            If Not importConfiguration.Fingerprint.ExecuteRequest(zkFingerPrint.RequestType.RetrieveTA) Then
                 LogStatus("Error", "Failed to process ZK Fingerprint Time And Attendance")
             End If
         Catch ex As Exception

@@ -278,7 +278,7 @@ Partial Public Class LiveLinkCore
 
                     LogStatus("", "Acquiring lease")
                     liveLinkResponse = webservice.RequestLease(_liveLinkID, expectedFormerSessionKey, Application.ProductVersion)
-                    If liveLinkResponse.ResponseCode = LiveLinkResponseCode.OK Or liveLinkResponse.ResponseCode = LiveLinkResponseCode.NotRegistered Then
+                    If liveLinkResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.OK Or liveLinkResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.NotRegistered Then
                         Dim clientcode As String = LiveLinkConfiguration.ClientCode
                         Dim securitycode As String = LiveLinkConfiguration.SecurityCode
                         Dim res As Int32 = Polling.ParseKey(liveLinkResponse.ResponseString, True, parsedSessionKey, sessionService)
@@ -289,7 +289,7 @@ Partial Public Class LiveLinkCore
                             ' The server proves it knows the client and security codes by
                             ' returning ChallengeResponse of the exact challenge string sent. Any
                             ' other service type or key ends with the lease expired.
-                            If sessionService = Services.BaseSystem.Polling.SessionServiceType.ServiceA And _
+                            If sessionService = Services.BaseSystem.Polling.SessionServiceType.LiveLink And _
                                 parsedSessionKey = challengeResp Then
                                 Dim flowIndex As Int32 = 0
 
@@ -299,7 +299,7 @@ Partial Public Class LiveLinkCore
                                 ' _leaseExpired is cleared below, which is the state
                                 ' HasConditionalLease detects.
                                 _conditionalSessionKey = Polling.ChallengeResponse(liveLinkResponse.ResponseString, clientcode, securitycode) & Format(flowIndex, "000")
-                                If liveLinkResponse.ResponseCode = LiveLinkResponseCode.OK Then
+                                If liveLinkResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.OK Then
                                     _sessionKey = _conditionalSessionKey
                                     PingEnabled = True
                                     With liveLinkResponse
@@ -351,7 +351,7 @@ Partial Public Class LiveLinkCore
                                 Else
                                     ' A NotRegistered reply still starts the lease timer below.
                                     ' Callers pass False to skip the back-off.
-                                    If siteNotConfiguredBackOff Then BackOffCommunications()
+                                    If siteNotConfiguredBackOff Then BackOffCommunications(True)
                                 End If
 
                                 Me._timerSessionLease.Stop()

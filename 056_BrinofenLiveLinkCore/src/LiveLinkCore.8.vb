@@ -29,7 +29,7 @@ Partial Public Class LiveLinkCore
     ( _
         ByVal sPosType As String, _
         ByVal UseODBC As Boolean, _
-        ByVal HeaderRow As Data.DataRow, _
+        ByVal HeaderRow As DataRow, _
         ByVal sFieldList As String _
     ) As String
         Dim sRC As String
@@ -237,7 +237,7 @@ Partial Public Class LiveLinkCore
             Case "RADIANT", "RPOS"
                 Dim sales = LL.SalesMainService.ListDuplicateTransactions()
                 For Each sl In sales
-                    LL.SalesMainService.SetTransactionsSyncedStatus(sl.EntityID, sl.BusinessDay, sl.PollDate, sl.TransactionID, sl.TransactionVersion, SyncStatus.DuplicateTransaction, Nothing)
+                    LL.SalesMainService.SetTransactionsSyncedStatus(sl.EntityID, sl.BusinessDay, sl.PollDate, sl.TransactionID, sl.TransactionVersion, Global.Brinofen.LiveLink.Data.SendDataHelper.Synced.DuplicateTransaction, Nothing)
                     POSHelper.OnError(sl.EntityID, "Duplicated Transactions Found in LiveLink Database", $"Found Duplicated Transactions with EntityID:{sl.EntityID}, BusinessDay:{sl.BusinessDay}, PollDate:{sl.PollDate}, TransactionID:{sl.TransactionID}, TransactionVersion:{sl.TransactionVersion}.", String.Empty)
                 Next
         End Select

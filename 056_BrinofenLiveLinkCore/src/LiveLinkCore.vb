@@ -73,7 +73,7 @@ Partial Public Class LiveLinkCore : Implements ILiveLinkCore
     Private _liveSyncLastPoll As DateTime
     Private _offlineCashupSetupSettingsRetrieved As Boolean
 
-    Public Event RefreshLease(ByVal inSessionKey As String)
+    Public Event RefreshLease As RefreshLeaseEventHandler
 
 #End Region
 
@@ -176,11 +176,11 @@ Partial Public Class LiveLinkCore : Implements ILiveLinkCore
 
 
 #Region "SignalR"
-    Private ReadOnly _signalRBackgroundWorker As BackgroundWorker
+    Private ReadOnly _signalRBackgroundWorker As New BackgroundWorker
     ''' <summary>
     ''' BlockingCollection lets a consumer block until an action is queued.
     ''' </summary>
-    Private ReadOnly _signalRBackgroundWorkQueue As BlockingCollection(Of Action)
+    Private ReadOnly _signalRBackgroundWorkQueue As New BlockingCollection(Of Action)
 
 #End Region
 

@@ -17,6 +17,15 @@ Imports System.Collections.Generic
 
 Module modSetup
 
+    ''' <summary>
+    ''' What CheckDatabase found, as SetupDatabase reads it: 0 present, 1 unavailable, 2 missing.
+    ''' </summary>
+    Public Enum SetupResults
+        VERSION_PRESENT = 0
+        FAILED_TO_CHECK_DATABASE = 1
+        DATABASE_NOT_PRESENT = 2
+    End Enum
+
 
     ''' <summary>
     ''' The leading ";" ends the statement before it. SQL Anywhere batches append this so they

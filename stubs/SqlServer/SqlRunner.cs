@@ -1,6 +1,6 @@
 // Stands in for SQL Server: runs the T-SQL of one session on the SQLite file (Mono.Data.Sqlite),
 // after only the rewrites the program's own statements need ([dbo]. prefixes, WITH (NOLOCK),
-// GETDATE(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, LEFT, UPDATE ... FROM, IDENTITY columns,
+// GETDATE(), NEWID(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, LEFT, UPDATE ... FROM, IDENTITY columns,
 // the options around CREATE TABLE/INDEX, the guards on the catalog; a trigger of plain statements
 // becomes a row trigger). While SET PARSEONLY or NOEXEC is on, statements are only compiled.
 // What SQLite cannot run (WHILE loops, other triggers, functions, column alterations, unknown
@@ -57,6 +57,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             SqliteFunction.RegisterFunction(typeof(DateAddFunction));
             SqliteFunction.RegisterFunction(typeof(PowerFunction));
             SqliteFunction.RegisterFunction(typeof(IsBitFunction));
+            SqliteFunction.RegisterFunction(typeof(NewIdFunction));
             using (var c = new SqliteConnection("Data Source=" + file + ";Version=3;"))
             {
                 c.Open();
@@ -543,7 +544,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             new[] { @"\bNOT\s+FOR\s+REPLICATION\b", "" },
             new[] { @"\(\s*max\s*\)", "" },
             new[] { @"\[(bigint|int|smallint|tinyint|bit|float|real|money|smallmoney|decimal|numeric|datetime2?|smalldatetime|date|time|n?varchar|n?char|n?text|xml|uniqueidentifier|varbinary|binary|image|sysname)\]", "$1" },
-            new[] { @"\b(n?varchar|n?char|n?text|sysname)\b(\s*\(\s*\d+\s*\))?", "$1$2 COLLATE NOCASE" }, // SQL Server's default collation ignores case
+            new[] { @"\b(n?varchar|n?char|n?text|sysname|uniqueidentifier)\b(\s*\(\s*\d+\s*\))?", "$1$2 COLLATE NOCASE" }, // SQL Server's default collation ignores case, and a uniqueidentifier compares regardless of case
             new[] { @"([^,\s(])(\s+CONSTRAINT\s+\S+\s+PRIMARY\s+KEY\s*\()", "$1,$2" },
         };
 
@@ -572,6 +573,9 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 bool otherKey = Regex.IsMatch(s, @"PRIMARY\s+KEY", I);
                 s = Regex.Replace(s, @"\b(big|small|tiny)?int\s+IDENTITY\s*(\(\s*\d+\s*,\s*\d+\s*\))?", otherKey ? "INTEGER" : "INTEGER PRIMARY KEY AUTOINCREMENT", I);
             }
+            // A column compared with a datetime parameter is read as a date, as SQL Server converts the lower-ranked side ('2024-03-15 08:00:00', '15-Mar-2024 08:00:00').
+            foreach (var date in vars.Where(v => v.Value is DateTime).Select(v => v.Key))
+                s = Regex.Replace(s, @"(?<=\b(?:WHERE|AND|OR|ON|WHEN|HAVING)[\s(]+)([\w.\[\]]+)(\s*(?:=|<>|!=|<=|>=|<|>)\s*@" + date + @"\b)", "CONVERT(DATETIME, $1)$2", I);
             foreach (var rule in Rules) s = Regex.Replace(s, rule[0], rule[1], I);
             s = UpdateFrom(Top(s));
             // A string compared with CONVERT(datetime, ...) is read as a date, as SQL Server does.
@@ -787,6 +791,13 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             if (args[0] == null || args[0] is DBNull || args[1] == null || args[1] is DBNull) return DBNull.Value;
             return (Convert.ToInt64(args[0]) >> Convert.ToInt32(args[1])) & 1;
         }
+    }
+
+    /// <summary>NEWID(): a new uniqueidentifier, in the upper-case text a Guid parameter is stored as.</summary>
+    [SqliteFunction(Name = "NEWID", Arguments = 0, FuncType = FunctionType.Scalar)]
+    class NewIdFunction : SqliteFunction
+    {
+        public override object Invoke(object[] args) { return SqlRunner.ToText(Guid.NewGuid()); }
     }
 
     /// <summary>POWER keeps the type of its first argument, as in T-SQL: POWER(2, 24) is an integer.</summary>

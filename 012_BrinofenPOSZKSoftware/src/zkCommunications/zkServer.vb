@@ -921,7 +921,7 @@ Namespace zkCommunications
                     End If
 
                     ' if success - return valid response to CONOS with authorisation number to store the new row into mx_conos_time. If not successful the appropriate message is retrieved from web service LiveLinkResponse
-                    If overrideError.ErrorType = BusinessObjects.Labour.TimePunchOverrideErrorType.Success Then
+                    If overrideError.ErrorType = BusinessObjects.Labour.TimePunchOverrideErrorType.None Then
 
                         LogEvent(System.Diagnostics.EventLogEntryType.SuccessAudit, "ZK Communications: success checking manager details for" _
                                  & " override")
@@ -948,10 +948,10 @@ Namespace zkCommunications
             'errors are assigned from the POS database. We are checking if override is valid in the webservice LiveLinkWebService
 
             Select Case validationResult.ErrorType
-                Case BusinessObjects.Labour.TimePunchValidationErrorType.NotScheduled
+                Case BusinessObjects.Labour.TimePunchValidationErrorType.NotRostered
                     errMessage = String.Format("{0}", "Not scheduled")
 
-                Case BusinessObjects.Labour.TimePunchValidationErrorType.AttemptedLeaveEarly
+                Case BusinessObjects.Labour.TimePunchValidationErrorType.TooEarly
                     ' for this error we are using a different error message which depends on the punch type
                     If request.PunchType = SimpleTimePunchType.ClockIn Then
                         errMessage = String.Format("{0}", "Clock-in early")
@@ -959,7 +959,7 @@ Namespace zkCommunications
                         errMessage = String.Format("{0}", "Clock-out early")
                     End If
 
-                Case BusinessObjects.Labour.TimePunchValidationErrorType.ArriveLate
+                Case BusinessObjects.Labour.TimePunchValidationErrorType.TooLate
                     ' for this error we are using a different error message which depends on the punch type
                     If request.PunchType = SimpleTimePunchType.ClockIn Then
                         errMessage = String.Format("{0}", "Clock-in late")
@@ -967,10 +967,10 @@ Namespace zkCommunications
                         errMessage = String.Format("{0}", "Clock-out late")
                     End If
 
-                Case BusinessObjects.Labour.TimePunchValidationErrorType.AttemptedBreakDurationTooShort
+                Case BusinessObjects.Labour.TimePunchValidationErrorType.EarlyFromBreakViolation
                     errMessage = String.Format("{0}", "Break-end early")
 
-                Case BusinessObjects.Labour.TimePunchValidationErrorType.InvalidUserId
+                Case BusinessObjects.Labour.TimePunchValidationErrorType.InvalidUser
                     errMessage = "Invalid employee"
             End Select
 

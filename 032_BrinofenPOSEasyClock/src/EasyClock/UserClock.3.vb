@@ -305,7 +305,7 @@ Partial Public Class UserClock
 
                 ' The early clock-in choice is offered only when configuration allows it, the rule
                 ' failed with ClockIn_TooSoon, and no shift type is current on this form.
-                If LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly AndAlso result.ErrorType = TimePunchValidationErrorType.ClockIn_TooSoon Then
+                If LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly AndAlso result.ErrorType = TimePunchValidationErrorType.TooEarly Then
                     If _currentShiftType = ShiftType.NotSet Then
                         punchInEarlyErrorFlag = True
 
@@ -355,12 +355,12 @@ Partial Public Class UserClock
 
             Dim time As DateTime = timeBanditShiftValidation.ClockTime
             Dim labourDay As DateTime = timeBanditShiftValidation.LabourDay
-            Dim punchType As SimpleTimePunchType = timeBanditShiftValidation.PunchType
+            Dim punchType As Brinofen.BusinessObjects.Labour.SimpleTimePunchType = timeBanditShiftValidation.PunchType
 
 
             ' The override gets the lease values current at this moment. UpdateLease may have
             ' replaced them since construction.
-            _managerOverride = New Brinofen.POS.EasyClock.EasyClock.ManagerOverride(_uniqueID, _sessionKey, _entityID, user.FirstandLastName, user.UserName, user.UserID, "", timeBanditShiftValidation.ClockTime, punchType, errorMessage.ToString(), _identification, _reader, True)
+            _managerOverride = New Brinofen.POS.EasyClock.ManagerOverride(_uniqueID, _sessionKey, _entityID, user.FirstandLastName, user.UserName, user.UserID, "", timeBanditShiftValidation.ClockTime, punchType, errorMessage.ToString(), _identification, _reader, True)
 
             'Log the fact that a manager override is required for this user.
             LogEvent(EventLogEntryType.Information, "UserClock - Remote Validation:- Manager override required for user ({0}).", user.DisplayName)

@@ -282,7 +282,7 @@ Partial Public Class UserClock
             sql.AppendLine("FROM tbLabourJob ")
             sql.AppendFormat("WHERE JobId  = {0}", jobIdValue)
 
-            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbLabourJob", dataSet, sqlErrorMessage) Then
+            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbLabourJob", dataSet, sqlErrorMessage, True) Then
                 LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to get Job name. Sql Error: {0}", sqlErrorMessage)
             Else
                 If (dataSet IsNot Nothing) AndAlso (dataSet.Tables.Count > 0) AndAlso (dataSet.Tables(0).Rows.Count > 0) Then
@@ -320,7 +320,7 @@ Partial Public Class UserClock
             sql.AppendLine("FROM tbLabourRole ")
             sql.AppendFormat("WHERE RoleId  = {0}", roleIdValue)
 
-            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbLabourRole", dataSet, sqlErrorMessage) Then
+            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbLabourRole", dataSet, sqlErrorMessage, True) Then
                 LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to get Role name. Sql Error: {0}", sqlErrorMessage)
             Else
                 If (dataSet IsNot Nothing) AndAlso (dataSet.Tables.Count > 0) AndAlso (dataSet.Tables(0).Rows.Count > 0) Then
@@ -354,7 +354,7 @@ Partial Public Class UserClock
             sql.AppendLine("FROM tbLocalUsers")
             sql.AppendLine("ORDER BY FirstName, LastName")
 
-            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage) Then
+            If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage, True) Then
                 LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to get user list. Sql Error: {0}", sqlErrorMessage)
             Else
                 ' When the query returns no users, the previous combo list, list view and
@@ -575,7 +575,7 @@ Partial Public Class UserClock
 
         sql.AppendLine("ORDER BY CONVERT(DATETIME, PollDate) DESC ")
 
-        If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage) Then
+        If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage, True) Then
             LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to check last clock in for EmployeeID:{0}. Sql Error: {1}", employeeId, sqlErrorMessage)
             Return ShiftType.NotSet
         End If
@@ -626,7 +626,7 @@ Partial Public Class UserClock
 
         sql.AppendLine("ORDER BY CONVERT(DATETIME, PollDate) DESC ")
 
-        If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage) Then
+        If Not RENVATECGeneric_ListAll(_useODBC, sql.ToString, "tbSalesMain", dataSet, sqlErrorMessage, True) Then
             LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to check last clock in for EmployeeID:{0}. Sql Error: {1}", employeeId, sqlErrorMessage)
             Return lastPollDate
         End If

@@ -336,12 +336,12 @@ Namespace EasyClock
 
                 liveLinkWebService.Url = LiveLinkConfiguration.WebService_URL
                 liveLinkWebService.Proxy = modLiveLink.ConfigProxy()
-                Dim punchType As SimpleTimePunchType
+                Dim punchType As Brinofen.BusinessObjects.Labour.SimpleTimePunchType
                 Select Case type
                     Case ShiftType.StartShift
-                        punchType = SimpleTimePunchType.StartShift
+                        punchType = Brinofen.BusinessObjects.Labour.SimpleTimePunchType.StartShift
                     Case ShiftType.EndShift
-                        punchType = SimpleTimePunchType.EndShift
+                        punchType = Brinofen.BusinessObjects.Labour.SimpleTimePunchType.EndShift
                         labourDay = GetLastShiftTime(user.EmployeeID, "S")
                     Case ShiftType.StartBreak
                         ' no validation required for start of break
@@ -349,7 +349,7 @@ Namespace EasyClock
                                              "UserClock - Remote Validation: Start of break validation is not required for User: {0}", user.DisplayName)
                         Return True
                     Case ShiftType.EndBreak
-                        punchType = SimpleTimePunchType.EndBreak
+                        punchType = Brinofen.BusinessObjects.Labour.SimpleTimePunchType.EndBreak
                         labourDay = GetLastShiftTime(user.EmployeeID, "S")
                     Case Else
                         modLiveLink.LogEvent(EventLogEntryType.Error,
@@ -428,7 +428,7 @@ Namespace EasyClock
 
                         If LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly Then
 
-                            If (validationResult.ErrorType = TimePunchValidationErrorType.EmployeeEarlyClockIn) AndAlso (_currentShiftType = ShiftType.StartShift) Then
+                            If (validationResult.ErrorType = TimePunchValidationErrorType.TooEarly) AndAlso (_currentShiftType = ShiftType.StartShift) Then
                                 IsEmployeeTriedClockInEarly = True
                                 shiftTime = validationResult.ShiftStartTime.ToLocalTime 'JSON.NET will convert the time package in UTC we need to turn it into local first.
                                 __managerOverrideDetail = String.Format("{0} - {1}", validationResult.ErrorMessage, "Employee clock in early")

@@ -46,6 +46,9 @@ Namespace EasyClock
             UserName = 0
             UserList = 1
             EmployeeNumber = 2
+            MagStripe = 3
+            BarCodeReader = 4
+            FingerprintReader = 5
         End Enum
 
         Public Enum ShiftType
@@ -165,7 +168,7 @@ Namespace EasyClock
 
             Dim sql As New StringBuilder(256)
             sql.AppendLine("SELECT * FROM tbStoreInfo ")
-            sql.AppendFormat(" WHERE StoreID={0}", StoreInfoService.GetEntityId())
+            sql.AppendFormat(" WHERE StoreID={0}", Brinofen.Services.LiveLink.StoreInfoService.GetEntityId())
 
             If (Not modLiveLink.RENVATECGeneric_ListAll(sql.ToString(), "tbStoreInfo", ds, retVal)) Then
                 modLiveLink.LogEvent(EventLogEntryType.Error, "UserClock: Error occurred trying to set SyncUserRequested flag: Sql Error: {0}", retVal)

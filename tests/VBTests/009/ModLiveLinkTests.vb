@@ -72,12 +72,12 @@ Public Class ModLiveLinkTests
     End Sub
 
     <Fact>
-    Public Sub MachineId_IsEmptyWhileAPartIsMissing_AndKeepsTheGuidItStored()
+    Public Sub MachineId_IsComposed_AndKeepsTheGuidItStored()
         Const subKey As String = "SOFTWARE\ObleTia\LiveLink\"
         Dim before As String = RegRead(Registry.LocalMachine, subKey, "MachineId")
         Try
-            ' Under Mono no drive serial of C: comes back, so the id is not composed.
-            Assert.Equal("", GetUniqueMachineId())
+            ' Under Mono no drive serial of C: comes back; the random fallback still lets the id be composed.
+            Assert.NotEqual("", GetUniqueMachineId())
             Dim guid As String = RegRead(Registry.LocalMachine, subKey, "MachineId")
             Assert.True(System.Guid.TryParse(guid, Nothing))
 

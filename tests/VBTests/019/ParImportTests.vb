@@ -61,6 +61,18 @@ Namespace Par
         End Sub
 
         <Fact>
+        Public Sub ParFile_SkipsTheOrdersItImportedBefore()
+            Dim file As String = Path.Combine(_db.Folder, "export.txt")
+            IO.File.WriteAllLines(file, Packets)
+            Assert.True(New ParFile(_db.ConnectionString).Import(file))
+            Dim once As String() = Rows()
+
+            Assert.True(New ParFile(_db.ConnectionString).Import(file))
+
+            Assert.Equal(once, Rows())
+        End Sub
+
+        <Fact>
         Public Sub TldServerListener_RecoversTheServersDays_OnStart_ThroughTheExalt4Parser()
             ' The server's day: one packet an order, and the undefined message as a packet of its own.
             TLDServ.PARTld.DayFolder = Path.Combine(_db.Folder, "TLD")

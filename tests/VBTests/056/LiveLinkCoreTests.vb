@@ -1,0 +1,175 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports Brinofen.LiveLink.Core
+Imports Brinofen.LiveLink.Core.SignalR.Models
+Imports Brinofen.LiveLink.Core.SignalR.Providers
+Imports Brinofen.LiveLink.Interface
+Imports CommandType = Brinofen.Common.LiveLink.WindowsService.LiveLinkServiceCommandType
+Imports Xunit
+
+Namespace Core
+
+    ''' <summary>
+    ''' The hosts LiveLink.exe talks to (the SQL Server and eRetailer stand-ins), the settings its
+    ''' .config gives it (Uniwell switched on, MRD labels) and one core initialised on them as
+    ''' LiveLinkCoreService does.
+    ''' </summary>
+    Public NotInheritable Class CoreFixture
+        Implements IDisposable
+
+        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "livelinkcore_" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly Core As LiveLinkCore
+        Private ReadOnly _sql As StandIn
+        Private ReadOnly _central As StandIn
+        Private ReadOnly _config As RunningConfig
+
+        Public Sub New()
+            Directory.CreateDirectory(Folder)
+            _sql = New StandIn("SqlServer", String.Format("""{0}"" ""{1}""", Path.Combine(Folder, "livelink.db"), Path.Combine(Folder, "sql.log")))
+            _central = New StandIn("eRetailer", String.Format("""{0}"" LOCAL SECRET", CentralLog))
+            _config = New RunningConfig("POSType", "ALOHA", "ConnectionString", Connection("LiveLink"), "MRDConnectionString", Connection("MRD"),
+                "WebService_URL", String.Format("http://127.0.0.1:{0}/", _central.Port), "ClientCode", "LOCAL", "SecurityCode", "SECRET",
+                "LiveLinkSchemaEnabled", "true", "PrintLabelProvider", "MRD", "UniwellEnabled", "true", "UniwellGatewayEnabled", "true",
+                "UniwellPollInterval", "15", "UniwellReportFilePath", Folder & Path.DirectorySeparatorChar)
+            Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
+            Core = New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
+            Core.Initialise()
+        End Sub
+
+        Public ReadOnly Property CentralLog As String
+            Get
+                Return Path.Combine(Folder, "eRetailer.log")
+            End Get
+        End Property
+
+        ''' <summary>The operations the central server received, in order.</summary>
+        Public Function CentralCalls() As String()
+            Return If(File.Exists(CentralLog), File.ReadAllLines(CentralLog).Select(Function(line) line.Split(ControlChars.Tab)(1)).ToArray(), {})
+        End Function
+
+        Private Function Connection(database As String) As String
+            Return String.Format("Server=127.0.0.1,{0};Database={1};User ID=sa;Password=x;Encrypt=false", _sql.Port, database)
+        End Function
+
+        Public Function Scalar(sql As String) As Object
+            Using connection As New SqlConnection(Me.Connection("LiveLink")), command As New SqlCommand(sql, connection)
+                connection.Open()
+                Return command.ExecuteScalar()
+            End Using
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Core.Stop()
+            _config.Dispose()
+            _central.Dispose()
+            _sql.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>One test a job of the core, through LiveLinkCore (and the service) as LiveLink.exe runs it.</summary>
+    Public Class LiveLinkCoreTests
+        Implements IClassFixture(Of CoreFixture)
+
+        Private ReadOnly _fixture As CoreFixture
+
+        Public Sub New(fixture As CoreFixture)
+            _fixture = fixture
+        End Sub
+
+        <Fact>
+        Public Sub InitialiseCreatesTheStoreAndMrdTables()
+            Assert.True(_fixture.Core.Initialised)
+            ' The tables answer (another test of the fixture may already have written rows).
+            Assert.True(CInt(_fixture.Scalar("SELECT COUNT(*) FROM tbSalesMain")) >= 0)
+            Assert.True(CInt(_fixture.Scalar("SELECT COUNT(*) FROM MPNC_TXN")) >= 0)
+        End Sub
+
+        <Fact>
+        Public Sub GetLeaseTakesASessionKeyTheServerProves()
+            _fixture.Core.ExpireLease()
+            _fixture.Core.GetLease()
+            Assert.NotEmpty(_fixture.Core.SessionKey)
+            Assert.Contains("RequestLease", _fixture.CentralCalls())
+        End Sub
+
+        <Fact>
+        Public Sub PollDataRunsTheEnabledImportForTheActivatedStore()
+            _fixture.Core.EntityID = 1001
+            File.WriteAllText(Path.Combine(_fixture.Folder, "Z06_0124045_20200301_000000.REP"), "@@,Z06" & vbCrLf & "31,48,3,12.50,2" & vbCrLf & "31,49,1,4.00,1" & vbCrLf & "@@" & vbCrLf)
+
+            _fixture.Core.PollData(Nothing, Nothing)
+
+            Assert.Equal(1001, CInt(_fixture.Scalar("SELECT StoreID FROM tbStoreInfo")))
+            Assert.Equal(2, CInt(_fixture.Scalar("SELECT COUNT(*) FROM tbSalesMain WHERE PollAmount IN (12.5, 4)")))
+            Assert.True(_fixture.Core.ImportConfigurationList(LiveLinkImportType.Uniwell).FirstPollComplete)
+        End Sub
+
+        <Fact>
+        Public Sub TheAwakeLogStopsAtTheCompressionLicence()
+            _fixture.Core.SendSystemInfo()
+
+            ' The log is built and the lease taken, but Xceed refuses to compress it with the placeholder key.
+            Assert.Equal("RequestLease", _fixture.CentralCalls().Last())
+            Assert.DoesNotContain("SendPosDataCompressed", _fixture.CentralCalls())
+        End Sub
+
+        <Fact>
+        Public Sub APrintLabelCommandWritesTheMrdTransaction()
+            Dim handler As New PrintLabelHandler(PrintLabelProviderFactory.CreateProvider())
+            Dim request As New LiveLinkCommandRequest With {.Command = LiveLinkCommand.PrintLabel, .CommandId = 7,
+                .Data = "{""Id"":5,""ItemCode"":""4011"",""ItemDescription"":""Chips"",""BatchNo"":2,""PrintQuantity"":3,""BusinessDay"":""2026-03-01T00:00:00"",""CookedTime"":""2026-03-01T10:15:00"",""HoldEndTime"":""2026-03-01T11:45:00""}"}
+
+            Dim response As LiveLinkCommandResponse = handler.Run(request)
+
+            Assert.Equal(LiveLinkCommandStatus.Success, response.Status)
+            Assert.Equal("Chips|3|1015|1145|2", _fixture.Scalar("SELECT MRD || '|' || QTY || '|' || MADE_ON || '|' || EXPIRY_ON || '|' || LOT FROM MPNC_TXN WHERE RECID = 5"))
+        End Sub
+
+        <Fact>
+        Public Sub AServiceCommandReachesTheRunningCore()
+            Using service As New TestService()
+                Dim leases As Integer = _fixture.CentralCalls().Count(Function(c) c = "RequestLease")
+                service.Start()
+                For i As Integer = 1 To 100
+                    If _fixture.CentralCalls().Count(Function(c) c = "RequestLease") > leases Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+
+                service.Command(CommandType.RetrieveMessage)
+
+                Assert.Equal("RetrieveMessage", _fixture.CentralCalls().Last())
+            End Using
+        End Sub
+
+        Private Class PrintLabelHandler
+            Inherits SignalRCommandHandler
+
+            Public Sub New(provider As IPrintLabelProvider)
+                MyBase.New("http://127.0.0.1:1/", provider, Sub(type, detail) Return)
+            End Sub
+
+            Public Function Run(command As LiveLinkCommandRequest) As LiveLinkCommandResponse
+                Return Handle(command)
+            End Function
+        End Class
+
+        Private Class TestService
+            Inherits LiveLinkCoreService
+
+            Public Sub Start()
+                OnStart({})
+            End Sub
+
+            Public Sub Command(command As CommandType)
+                OnCustomCommand(command)
+            End Sub
+
+            Protected Overrides Sub Dispose(disposing As Boolean)
+                OnStop()
+                MyBase.Dispose(disposing)
+            End Sub
+        End Class
+
+    End Class
+
+End Namespace
