@@ -7,7 +7,6 @@ using RENVATEC.Utilities;
 using Brinofen.Common.Data;
 using Brinofen.POS.Retalix;
 using Brinofen.POS.Retalix.BusinessObjects;
-using Brinofen.POS.Retalix.BusinessObjects.Ebs;
 using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
 
 namespace Brinofen.POS.Retalix.BusinessObjects

@@ -4,10 +4,7 @@ using System.Xml.Serialization;
 using RENVATEC.Utilities;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Exceptions;
-using Brinofen.Common.Interfaces;
 using Brinofen.Common.Logging;
-using Brinofen.Common.Utilities;
-using Brinofen.Common.Pos;
 using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
 
 namespace Brinofen.POS.Retalix.BusinessObjects

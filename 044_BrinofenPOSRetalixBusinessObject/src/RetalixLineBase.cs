@@ -29,11 +29,11 @@ namespace Brinofen.POS.Retalix.BusinessObjects
     }
 
     /// <summary>
-    /// Returns null unless a derived line overrides it.
+    /// Returns no rows unless a derived line overrides it.
     /// </summary>
     public virtual SalesMainList ToSalesMain(IRetalixHeader header)
     {
-      return null;
+      return new SalesMainList();
     }
 
     #region Constructors

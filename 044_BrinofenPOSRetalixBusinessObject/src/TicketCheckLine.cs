@@ -7,11 +7,8 @@ namespace Brinofen.POS.Retalix.BusinessObjects
 	using System.Reflection;
 	using System.Xml.Serialization;
 	using Brinofen.Common.Data;
-	using Brinofen.Common.BusinessObjects;
 	using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
 	using RENVATEC.Utilities;
-    using Brinofen.POS.Retalix.Helper;
-    using Brinofen.POS.Retalix.BusinessObjects.Common;
     using System.Xml.Schema;
 
 	/// <summary>

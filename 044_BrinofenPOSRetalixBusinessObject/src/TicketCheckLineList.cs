@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using RENVATEC.Utilities;
 using Brinofen.Common.Collections;
-using Brinofen.Common.Interfaces;
 
 namespace Brinofen.POS.Retalix.BusinessObjects
 {

@@ -9,7 +9,6 @@ using System.Xml.Serialization;
 using Brinofen.Common.Data;
 using Brinofen.Configuration;
 using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
-using Brinofen.POS.Retalix.Common;
 using Brinofen.Services.LiveLink;
 
 using RENVATEC.Utilities;

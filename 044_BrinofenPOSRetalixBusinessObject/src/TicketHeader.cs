@@ -7,7 +7,6 @@ using Brinofen.POS.Retalix.BusinessObjects;
 using RENVATEC.Utilities;
 using Brinofen.POS.Retalix;
 using Brinofen.Common.Data;
-using Brinofen.Common.Exceptions;
 using System.Xml.Serialization;
 
 

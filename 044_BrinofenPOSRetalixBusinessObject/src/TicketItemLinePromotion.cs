@@ -10,10 +10,8 @@ namespace Brinofen.POS.Retalix.BusinessObjects
 	using System.Xml.Schema;
 	using System.Diagnostics;
 	
-	using Brinofen.POS.Retalix.Business;
 	using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
 	using Brinofen.POS.Retalix.Data;
-	using Brinofen.POS.Retalix.Retalix.Enumerators;
 
 	[Serializable]
 	public class TicketItemLinePromotion : RetalixLineBase

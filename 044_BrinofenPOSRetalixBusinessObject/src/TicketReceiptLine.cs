@@ -4,9 +4,7 @@ using System.Collections.Generic;
 using System.Collections;
 using System.Xml.Serialization;
 using RENVATEC.Utilities;
-using Brinofen.Common.ComponentModels.Entity;
 using Brinofen.Common.Data;
-using Brinofen.Common.TransactionsParser.Interfaces;
 using Brinofen.POS.Retalix.BusinessObjects.Interfaces;
 namespace Brinofen.POS.Retalix.BusinessObjects
 {

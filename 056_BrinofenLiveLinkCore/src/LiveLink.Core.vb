@@ -212,6 +212,10 @@ Partial Public Class LiveLinkCore
           ProcessNewPOS(CType(importConfiguration, NewPOSConfiguration), force)
         Case LiveLinkImportType.NewPOSTLD
           ProcessNewPOSTLD(CType(importConfiguration, Brinofen.POS.NewPOSTLD.NewPOSTLDImportConfiguration))
+        Case LiveLinkImportType.NAXML
+          ProcessNAXML(CType(importConfiguration, Brinofen.POS.NAXML.NAXMLImportConfiguration))
+        Case LiveLinkImportType.Retalix
+          ProcessRetalix(CType(importConfiguration, Brinofen.POS.Retalix.RetalixImportConfiguration))
         Case Else
           ' Thrown only to reach the Catch below, which logs it.
           Throw New NotImplementedException($"Import type:[{importConfiguration.ImportType}] is not implemented")

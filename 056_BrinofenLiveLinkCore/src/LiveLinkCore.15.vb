@@ -141,6 +141,33 @@ Partial Public Class LiveLinkCore
         Next
     End Sub
 
+    Private Sub ProcessNAXML(ByVal importConfiguration As Brinofen.POS.NAXML.NAXMLImportConfiguration)
+        Try
+            SetStatus("Processing...")
+            importConfiguration.Import = New Brinofen.POS.NAXML.NAXMLPOS()
+            importConfiguration.Import.Process()
+            importConfiguration.MovementImport = New Brinofen.POS.NAXML.NAXMLMovement()
+            importConfiguration.MovementImport.Process()
+        Catch ex As Exception
+            LogStatus("Error", ex.ToString)
+        Finally
+            SetStatus("")
+        End Try
+    End Sub
+
+    Private Sub ProcessRetalix(ByVal importConfiguration As Brinofen.POS.Retalix.RetalixImportConfiguration)
+        Dim localEntityID = GetEntityId()
+        Try
+            SetStatus("Processing...")
+            importConfiguration.Import = New Brinofen.POS.Retalix.RetalixPOS()
+            importConfiguration.Import.ProcessData(localEntityID)
+        Catch ex As Exception
+            LogStatus("Error", ex.ToString)
+        Finally
+            SetStatus("")
+        End Try
+    End Sub
+
     Private Sub ProcessNewPOSTLD(ByVal importConfiguration As Brinofen.POS.NewPOSTLD.NewPOSTLDImportConfiguration)
         Dim localEntityID = GetEntityId()
         Try

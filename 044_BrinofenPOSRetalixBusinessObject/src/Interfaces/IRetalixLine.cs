@@ -1,5 +1,4 @@
 using System;
-using Brinofen.Common.Interfaces;
 
 namespace Brinofen.POS.Retalix.BusinessObjects.Interfaces
 {

@@ -1,7 +1,6 @@
 using System;
 using Brinofen.BusinessObjects.LiveLink;
 using RENVATEC.Utilities;
-using Brinofen.Pos.NAXML;
 using Brinofen.Services.LiveLink;
 
 namespace Brinofen.POS.NAXML
@@ -152,8 +151,6 @@ namespace Brinofen.POS.NAXML
             // The header record is always first, ahead of the detail records.
             SalesList records = new SalesList();
             records.AddSalesRecord(GetFinancialEventHeaderRecord());
-            // The FuelProductMovement branch below leaves the list null, so that case relies on
-            // AddRange accepting null.
             records.AddRange(GetFinancialEventDetailRecords());
 
             return records;
@@ -187,6 +184,7 @@ namespace Brinofen.POS.NAXML
             }
             else if (movement is FuelProductMovement)
             {
+                salesList = GetDetailRecords((FuelProductMovement)movement);
             }
             else if (movement is FuelPriceMovementExportFGPMDetail)
             {

@@ -3,7 +3,6 @@ using System.IO;
 using System.Xml.Serialization;
 
 using Brinofen.BusinessObjects.LiveLink;
-using Brinofen.Pos.NAXML;
 using RENVATEC.Utilities;
 
 namespace Brinofen.POS.NAXML

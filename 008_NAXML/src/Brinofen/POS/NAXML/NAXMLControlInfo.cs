@@ -356,7 +356,7 @@ namespace Brinofen.POS.NAXML
                 // Change given back to the customer is stored as a negative amount. For example, a
                 // 20.00 change tender is recorded as -20.00, with "-Change" appended to the
                 // message type.
-                if (tenderInfo.ChangeFlag.value == AidcTypes.TenderChangeTag.TenderChange)
+                if (tenderInfo.ChangeFlag.value == yesNo.yes)
                 {
                     TenderAmount = TenderAmount * -1;
                     messageType += "-Change";

@@ -43,6 +43,9 @@ namespace Brinofen.POS.Retalix
         { RetalixRecordType.TicketTenderLineTransaction, TicketTenderLine.RecordHandler },
         { RetalixRecordType.PumpReadingTransaction, FuelPumpReading.RecordHandler },
         { RetalixRecordType.TankReadingTransaction, FuelTankReading.RecordHandler },
+        { RetalixRecordType.TicketReceiptLineTransaction, TicketReceiptLine.RecordHandler },
+        { RetalixRecordType.TicketCreditCardLineTransaction, TicketCreditCardLine.RecordHandler },
+        { RetalixRecordType.TicketTypeTransaction, TicketType.RecordHandler },
       };
     }
 
@@ -214,7 +217,7 @@ namespace Brinofen.POS.Retalix
           }
 
           // Insert the data
-          SalesMainService.Insert(sales, _entityID);
+          Services.SalesMainService.Insert(sales, _entityID);
         }
         catch (Exception ex)
         {
