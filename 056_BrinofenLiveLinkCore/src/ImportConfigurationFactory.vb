@@ -79,6 +79,7 @@ Public Class ImportConfigurationFactory
     AddConfiguration(LiveLinkImportType.Gaap, New GaapConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.NewPOSSOS, New NewPOSSOSImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.ACTAtek, New Brinofen.POS.ACTAtek.FingerScannerImportConfiguration, importConfigurationList)
+    AddConfiguration(LiveLinkImportType.Breeze, New Brinofen.POS.Breeze.BreezeImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.NAXML, New Brinofen.POS.NAXML.NAXMLImportConfiguration, importConfigurationList)
     AddConfiguration(LiveLinkImportType.Retalix, New Brinofen.POS.Retalix.RetalixImportConfiguration, importConfigurationList)
 

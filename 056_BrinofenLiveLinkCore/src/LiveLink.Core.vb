@@ -216,6 +216,8 @@ Partial Public Class LiveLinkCore
           ProcessNAXML(CType(importConfiguration, Brinofen.POS.NAXML.NAXMLImportConfiguration))
         Case LiveLinkImportType.Retalix
           ProcessRetalix(CType(importConfiguration, Brinofen.POS.Retalix.RetalixImportConfiguration))
+        Case LiveLinkImportType.Breeze
+          ProcessBreeze(CType(importConfiguration, Brinofen.POS.Breeze.BreezeImportConfiguration))
         Case Else
           ' Thrown only to reach the Catch below, which logs it.
           Throw New NotImplementedException($"Import type:[{importConfiguration.ImportType}] is not implemented")

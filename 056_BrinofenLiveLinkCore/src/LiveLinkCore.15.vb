@@ -141,6 +141,35 @@ Partial Public Class LiveLinkCore
         Next
     End Sub
 
+    ''' <summary>
+    ''' Runs the Breeze DEM loader, then imports each day from BreezeDaysToRecoverOnStartUp days ago
+    ''' (BreezeDaysToReprocess after the first poll) up to today, oldest first.
+    ''' </summary>
+    Private Sub ProcessBreeze(ByVal importConfiguration As Brinofen.POS.Breeze.BreezeImportConfiguration)
+        Dim localEntityID = GetEntityId()
+        Try
+            SetStatus("Processing...")
+            Brinofen.POS.Breeze.Data.BreezeFactory.RegisterRepositories()
+            importConfiguration.Import = New Brinofen.POS.Breeze.BreezePOS()
+            importConfiguration.Import.LoadData()
+            Dim days As Integer = If(importConfiguration.FirstPollComplete, importConfiguration.DaysToReprocess, importConfiguration.DaysToRecoverOnStartUp)
+            For d As Integer = days To 0 Step -1
+                Dim dateToProcess As Date = Date.Today.AddDays(-d)
+                LogStatus("", "Breeze processing " & dateToProcess.ToString("dd-MMM-yyyy"))
+                importConfiguration.Import.Process(localEntityID, dateToProcess)
+                If CancelFlag Then
+                    LogStatus("", "User cancelled processing")
+                    Exit For
+                End If
+            Next
+        Catch ex As Exception
+            LogStatus("Error", ex.ToString)
+        Finally
+            importConfiguration.Import = Nothing
+            SetStatus("")
+        End Try
+    End Sub
+
     Private Sub ProcessNAXML(ByVal importConfiguration As Brinofen.POS.NAXML.NAXMLImportConfiguration)
         Try
             SetStatus("Processing...")

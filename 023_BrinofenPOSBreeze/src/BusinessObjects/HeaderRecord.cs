@@ -125,9 +125,7 @@ namespace Brinofen.POS.Breeze.BusinessObjects
 			// transaction id.
 			TransactionID = pOSTransactionID;
 			POSTransactionID = pOSTransactionID;
-			// The pollAmount argument is not used here. PollAmount is always zero from this
-			// constructor.
-			PollAmount = Decimal.Zero;
+			PollAmount = pollAmount;
 			PollCount = 0;
 			PollDate = pollDate;
 			Synced = 0;

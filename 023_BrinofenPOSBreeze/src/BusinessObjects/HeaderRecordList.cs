@@ -4,7 +4,7 @@ using System.Collections.Generic;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Data;
 using Brinofen.Common.Domain;
-using Brinofen.Common.Interfaces;
+using Brinofen.Common.Domain;
 using RENVATEC.Utilities;
 
 namespace Brinofen.POS.Breeze.BusinessObjects

@@ -5,7 +5,7 @@ using System.Data;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Data;
 using Brinofen.Common.Domain;
-using Brinofen.Common.Interfaces;
+using Brinofen.Common.Domain;
 using RENVATEC.Utilities;
 using System.Diagnostics;
 using System.Xml.Serialization;

@@ -2,7 +2,7 @@ using System.Collections.Generic;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Domain;
 using RENVATEC.Utilities;
-using RENVATEC.Utilities.Library;
+using RENVATEC.Utilities;
 
 namespace Brinofen.POS.Breeze.BusinessObjects
 {

@@ -13,7 +13,7 @@ namespace Brinofen.POS.Breeze.BusinessObjects
 	using RENVATEC.Utilities;
 	using System.Xml.Serialization;
 	using Brinofen.Common.Domain;
-	using Brinofen.Common.Validation;
+	using Brinofen.Common.Domain;
 	using Brinofen.Common.Data;
 
 	/// <summary>

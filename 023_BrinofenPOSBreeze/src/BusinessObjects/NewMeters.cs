@@ -3,11 +3,11 @@ using System.Collections.Generic;
 using RENVATEC.Utilities;
 using Brinofen.Configuration;
 using Brinofen.Common.Data;
-using Brinofen.Common.Utilities;
+using Brinofen.Common.Utils;
 using Brinofen.Common.Domain;
 using System.Data;
 using System.Collections;
-using Brinofen.Common.Configuration;
+using Brinofen.Configuration;
 using System.Diagnostics;
 using System.Xml.Serialization;
 

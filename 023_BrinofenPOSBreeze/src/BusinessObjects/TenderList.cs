@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Data;
 using RENVATEC.Utilities;
-using RENVATEC.Utilities.Library;
+using RENVATEC.Utilities;
 using Brinofen.Common.Collections;
 using Brinofen.Common.Domain;
 

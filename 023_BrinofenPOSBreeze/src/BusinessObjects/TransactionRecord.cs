@@ -1,9 +1,9 @@
 using System;
 using Brinofen.Common.Collections;
-using Brinofen.Common.Utilities;
+using Brinofen.Common.Utils;
 using Brinofen.POS.Breeze.Interfaces;
 using RENVATEC.Utilities;
-using RENVATEC.Utilities.Library;
+using RENVATEC.Utilities;
 
 namespace Brinofen.POS.Breeze.BusinessObjects
 {

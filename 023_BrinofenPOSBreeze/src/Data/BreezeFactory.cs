@@ -6,6 +6,34 @@ namespace Brinofen.POS.Breeze.Data
     public class BreezeFactory : IBreezeFactory
     {
         /// <summary>
+        /// Registers the factory and the repositories of this assembly; the program calls it once
+        /// before the first BreezePOS is created.
+        /// </summary>
+        public static void RegisterRepositories()
+        {
+            IocContainer.Register<IBreezeFactory, BreezeFactory>();
+            IocContainer.Register<IInvoicesRepository, InvoicesRepository>();
+            IocContainer.Register<ICashDropsRepository, CashDropsRepository>();
+            IocContainer.Register<ITendersRepository, TendersRepository>();
+            IocContainer.Register<ISalesMainRepository, SalesMainRepository>();
+            IocContainer.Register<IMxDEMTransactionRepository, MxDEMTransactionRepository>();
+            IocContainer.Register<IMeterReadingsRepository, MeterReadingsRepository>();
+            IocContainer.Register<ITankDipsRepository, TankDipsRepository>();
+            IocContainer.Register<IFuelDeliveryRepository, FuelDeliveryRepository>();
+            IocContainer.Register<IPayInRepository, PayInRepository>();
+            IocContainer.Register<IPayOutRepository, PayOutRepository>();
+            IocContainer.Register<IPaymentsRepository, PaymentsRepository>();
+            IocContainer.Register<IAcctPaymentRepository, AcctPaymentRepository>();
+            IocContainer.Register<IEndDayRepository, EndDayRepository>();
+            IocContainer.Register<IEndShiftRepository, EndShiftRepository>();
+            IocContainer.Register<IStartShiftRepository, StartShiftRepository>();
+            IocContainer.Register<INoSaleRepository, NoSaleRepository>();
+            IocContainer.Register<IOpEnteredTotalsRepository, OpEnteredTotalsRepository>();
+            IocContainer.Register<IVoidsRepository, VoidsRepository>();
+            IocContainer.Register<IPumpTestRepository, PumpTestRepository>();
+        }
+
+        /// <summary>
         /// Each getter resolves from the container on every call; the lifetime of the returned
         /// repository is set by the registration.
         /// </summary>
