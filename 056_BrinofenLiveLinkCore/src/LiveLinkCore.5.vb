@@ -204,10 +204,6 @@ Partial Public Class LiveLinkCore
             While currentDate <= Date.Now.Date
 
                 '	each day needs to be processed, bail if any single day fails so we can try again next pass
-                If importConfiguration.UpdatingDatabase Then
-                    LogStatus("", "iPOS database update in progress, ending the data import")
-                    Exit While
-                End If
                 ' Unlike NewPOS, a failed day does not end this loop. ProcessDate is moved only to
                 ' the days that succeed.
                 If importConfiguration.Import.Process(currentDate) Then

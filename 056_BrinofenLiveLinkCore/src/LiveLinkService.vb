@@ -62,6 +62,11 @@ Public Class LiveLinkCoreService
             If _core.Initialise() Then
                 _core.Start()
                 For Each form As ILiveLinkFormConfiguration In FormConfigurationFactory.CreateConfiguration().Values
+                    Dim clock = TryCast(form, Brinofen.POS.EasyClock.EasyClockFormConfiguration)
+                    If clock IsNot Nothing Then AddHandler clock.SyncLocalUsers, Sub()
+                                                                                   _core.SyncLocalUsers()
+                                                                                   clock.RefreshUserList()
+                                                                               End Sub
                     If form.AutoShow Then form.LoadForm(_core.EntityID, _core.EntityName, _core.SessionKey, _core.LiveLinkID)
                 Next
             End If
