@@ -1,6 +1,6 @@
 // Stands in for SQL Server: runs the T-SQL of one session on the SQLite file (Mono.Data.Sqlite),
 // after only the rewrites the program's own statements need ([dbo]. prefixes, WITH (NOLOCK),
-// GETDATE(), NEWID(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, LEFT, UPDATE ... FROM, IDENTITY columns,
+// GETDATE(), NEWID(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, DATEPART, DATENAME, LEFT, RIGHT, UPDATE ... FROM, IDENTITY columns,
 // the options around CREATE TABLE/INDEX, the guards on the catalog; a trigger of plain statements
 // becomes a row trigger). While SET PARSEONLY or NOEXEC is on, statements are only compiled.
 // What SQLite cannot run (WHILE loops, other triggers, functions, column alterations, unknown
@@ -55,6 +55,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             DbFile = file;
             SqliteFunction.RegisterFunction(typeof(ConvertFunction));
             SqliteFunction.RegisterFunction(typeof(DateAddFunction));
+            SqliteFunction.RegisterFunction(typeof(DatePartFunction));
+            SqliteFunction.RegisterFunction(typeof(DateNameFunction));
             SqliteFunction.RegisterFunction(typeof(PowerFunction));
             SqliteFunction.RegisterFunction(typeof(IsBitFunction));
             SqliteFunction.RegisterFunction(typeof(NewIdFunction));
@@ -522,8 +524,10 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             new[] { @"@@ROWCOUNT\b", "changes()" },
             new[] { @"@@MICROSOFTVERSION\b", "184552376" }, // 11.0.3000, the version the login answers
             new[] { @"\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\w+(?:\s*,\s*\d+)?\s*\))?)\s*,", "CONVERT('$1'," },
-            new[] { @"\bDATEADD\s*\(\s*(\w+)\s*,", "DATEADD('$1'," },
+            new[] { @"\b(DATEADD|DATEPART|DATENAME)\s*\(\s*(\w+)\s*,", "$1('$2'," },
+            new[] { @"\s*\+\s*(?=CONVERT\('n?(?:var)?char|DATENAME\s*\()", " || " }, // + before a text joins strings
             new[] { @"\bLEFT\s*\(((?:[^(),]|\((?<d>)|\)(?<-d>)|(?(d),|(?!)))*)(?(d)(?!)),\s*([^(),]+?)\s*\)", "substr($1, 1, $2)" }, // LEFT(text, n)
+            new[] { @"\bRIGHT\s*\(((?:[^(),]|\((?<d>)|\)(?<-d>)|(?(d),|(?!)))*)(?(d)(?!)),\s*([^(),]+?)\s*\)", "substr($1, -($2), $2)" }, // RIGHT(text, n)
             new[] { @"\bsys\.(\w+)", "sys_$1" },
             new[] { @"\bINFORMATION_SCHEMA\.(\w+)", "INFORMATION_SCHEMA_$1" },
             new[] { @"^\s*DELETE\s+(?!FROM\b)", "DELETE FROM " },
@@ -576,6 +580,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             // A column compared with a datetime parameter is read as a date, as SQL Server converts the lower-ranked side ('2024-03-15 08:00:00', '15-Mar-2024 08:00:00').
             foreach (var date in vars.Where(v => v.Value is DateTime).Select(v => v.Key))
                 s = Regex.Replace(s, @"(?<=\b(?:WHERE|AND|OR|ON|WHEN|HAVING)[\s(]+)([\w.\[\]]+)(\s*(?:=|<>|!=|<=|>=|<|>)\s*@" + date + @"\b)", "CONVERT(DATETIME, $1)$2", I);
+            // So is one compared with a string, when a table of the statement declares it a date (BusinessDay = '2026-12-14').
+            s = Regex.Replace(s, @"(?<=\b(?:WHERE|AND|OR|ON|WHEN|HAVING)[\s(]+)([\w.\[\]]+)(\s*(?:=|<>|!=|<=|>=|<|>)\s*\u0001(\d+)\u0002)", m => ToDate(literals[int.Parse(m.Groups[3].Value)]) != null && DateColumn(m.Groups[1].Value, s) ? "CONVERT(DATETIME, " + m.Groups[1].Value + ")" + m.Groups[2].Value : m.Value, I);
             foreach (var rule in Rules) s = Regex.Replace(s, rule[0], rule[1], I);
             s = UpdateFrom(Top(s));
             // A string compared with CONVERT(datetime, ...) is read as a date, as SQL Server does.
@@ -589,6 +595,13 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 DateTime? date = dates.Contains(m.Groups[1].Value) || ranges ? ToDate(text.Replace("''", "'")) : null;
                 return "'" + (date != null ? FormatDate(date.Value) : text) + "'";
             });
+        }
+
+        /// <summary>Whether a table named in the statement declares the column with a date type.</summary>
+        bool DateColumn(string column, string statement)
+        {
+            return Query("SELECT m.name FROM main.sqlite_master m JOIN pragma_table_info(m.name) c WHERE m.type = 'table' AND c.name = '" + CleanName(column).Replace("'", "''")
+                         + "' COLLATE NOCASE AND c.type LIKE '%date%'").Rows.Any(t => Regex.IsMatch(statement, @"\b" + Regex.Escape((string)t[0]) + @"\b", I));
         }
 
         /// <summary>UPDATE t SET t.c = .. FROM t [a] JOIN u ON x .. [WHERE w]: SQLite names the target once, its SET columns bare,
@@ -779,6 +792,43 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
                 default: d = d.Value.AddDays(n); break;
             }
             return d.Value.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture);
+        }
+    }
+
+    /// <summary>DATEPART(part, date): the part as a number, of a date or of text that reads as one (the nvarchar PollDate).</summary>
+    [SqliteFunction(Name = "DATEPART", Arguments = 2, FuncType = FunctionType.Scalar)]
+    class DatePartFunction : SqliteFunction
+    {
+        public override object Invoke(object[] args) { return Part(Convert.ToString(args[0]), SqlRunner.ToDate(args[1])); }
+
+        public static object Part(string part, DateTime? d)
+        {
+            if (d == null) return DBNull.Value;
+            switch (part.ToLowerInvariant())
+            {
+                case "year": case "yy": case "yyyy": return (long)d.Value.Year;
+                case "month": case "mm": case "m": return (long)d.Value.Month;
+                case "hour": case "hh": return (long)d.Value.Hour;
+                case "minute": case "mi": case "n": return (long)d.Value.Minute;
+                case "second": case "ss": case "s": return (long)d.Value.Second;
+                case "day": case "dd": case "d": return (long)d.Value.Day;
+                case "millisecond": case "ms": return (long)d.Value.Millisecond;
+                default: return DBNull.Value;
+            }
+        }
+    }
+
+    /// <summary>DATENAME(part, date): the month's English name, other parts as the text of their number.</summary>
+    [SqliteFunction(Name = "DATENAME", Arguments = 2, FuncType = FunctionType.Scalar)]
+    class DateNameFunction : SqliteFunction
+    {
+        public override object Invoke(object[] args)
+        {
+            var d = SqlRunner.ToDate(args[1]);
+            string part = Convert.ToString(args[0]).ToLowerInvariant();
+            if (d == null) return DBNull.Value;
+            if ((part == "month" || part == "mm" || part == "m")) return d.Value.ToString("MMMM", CultureInfo.InvariantCulture);
+            return Convert.ToString(DatePartFunction.Part(part, d), CultureInfo.InvariantCulture);
         }
     }
 
