@@ -21,12 +21,13 @@ Public Class IntouchMenuPackageConfiguration
     End Property
 
     ''' <summary>
-    ''' The enabled flag and poll interval are copied from LiveLinkConfiguration once, at
-    ''' construction.
+    ''' The enabled flag (which also switches the poll loop's gateway on) and poll interval are copied from
+    ''' LiveLinkConfiguration once, at construction.
     ''' </summary>
     Public Sub New()
         _importType = LiveLinkImportType.IntouchMenuPackage
         _enabled = LiveLinkConfiguration.IntouchMenuPackageEnabled
+        _gatewayEnabled = LiveLinkConfiguration.IntouchMenuPackageEnabled
         _pollInterval = LiveLinkConfiguration.IntouchMenuPackagePollInterval
 
     End Sub

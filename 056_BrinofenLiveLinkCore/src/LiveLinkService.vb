@@ -62,6 +62,12 @@ Public Class LiveLinkCoreService
             If _core.Initialise() Then
                 _core.Start()
                 For Each form As ILiveLinkFormConfiguration In FormConfigurationFactory.CreateConfiguration().Values
+                    Dim controller = TryCast(form, DORLEZAControllerFormConfiguration)
+                    If controller IsNot Nothing AndAlso _core.ImportConfigurationList.ContainsKey(LiveLinkImportType.DORLEZA) Then
+                        Dim dorleza = DirectCast(_core.ImportConfigurationList(LiveLinkImportType.DORLEZA), DorlezaConfiguration)
+                        controller.ConsumerPOSControl = dorleza.ConsumerPOSControl
+                        controller.ConsumerRDSDisplay = dorleza.ConsumerRDSDisplay
+                    End If
                     Dim clock = TryCast(form, Brinofen.POS.EasyClock.EasyClockFormConfiguration)
                     If clock IsNot Nothing Then AddHandler clock.SyncLocalUsers, Sub()
                                                                                    _core.SyncLocalUsers()

@@ -229,9 +229,9 @@ Namespace MxCompris
                 Return False
             End If
 
-            ' Verify the data path ends on a '\' character.
-            If Not XmlFilePath.EndsWith("\") Then
-                XmlFilePath += "\"
+            ' Verify the data path ends on the directory separator.
+            If Not XmlFilePath.EndsWith(Path.DirectorySeparatorChar) Then
+                XmlFilePath += Path.DirectorySeparatorChar
             End If
 
             ' Verify the path exists.
@@ -272,7 +272,7 @@ Namespace MxCompris
             ' dated before D-30 and keeps the D-30 folder itself.
             Dim checkFromDate As Date = CDate(DateTime.Now.AddDays(-DaysBeforeObsolete).ToShortDateString())
 
-            For Each DirInfo As DirectoryInfo In (New DirectoryInfo(Path.GetDirectoryName(archivePath & "\"))).GetDirectories()
+            For Each DirInfo As DirectoryInfo In (New DirectoryInfo(Path.GetDirectoryName(archivePath & Path.DirectorySeparatorChar))).GetDirectories()
 
                 Try
                     ' Try and convert the string directory name into a date.
@@ -358,7 +358,7 @@ Namespace MxCompris
         Private Function CreateDateTimeDirStructure(ByVal FilePath As String) As String
             Try
                 ' Make a dated subdirectory.
-                FilePath = System.IO.Path.Combine(FilePath, DateTime.Now.ToString("yyyyMMdd\\HH\\"))
+                FilePath = System.IO.Path.Combine(FilePath, DateTime.Now.ToString("yyyyMMdd\\HH\\").Replace("\"c, Path.DirectorySeparatorChar))
                 If Not Directory.Exists(FilePath) Then
                     Directory.CreateDirectory(FilePath)
                 End If
