@@ -53,7 +53,7 @@ namespace Brinofen.POS.ACTAtek
                         long? salesMainId = null;
                         SalesMainService.InsertSalesMainDetail(ref salesMainId, EnumUtils<SalesRecordType>.GetClassName(r.RecordType), r.TransactionId, r.RecordSubType, r.EntityId, r.RegisterId, r.PollDate,
                             (double?)r.PollCount, r.PollAmount, r.ClerkId, r.ClerkName, r.CustomerId, r.Synced, r.PLUCodeID, r.PLUCode, r.SequenceNo, r.Flag, r.ApplyTax, r.ItemTax, r.PriceLevel, DateTime.Now,
-                            r.SubTypeDescription, r.POSTransactionId, r.TransactionVerion, null, r.ParentId, r.BusinessDay == null ? (DateTime?)null : DateTime.Parse(r.BusinessDay, CultureInfo.InvariantCulture),
+                            r.SubTypeDescription, r.POSTransactionId, r.TransactionVerion, null, r.ParentId, r.BusinessDay == null ? (DateTime?)null : DateTime.Parse(r.BusinessDay),
                             r.ItemDiscount, SqlXml.Null, transaction);
                     }
                     transaction.Commit();
