@@ -1,0 +1,77 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Services
+Imports Xunit
+
+''' <summary>
+''' One job per service family through its public call, on the back-office database of the SQL
+''' stand-in. The back-office tables and procedures are the host's, so each test puts in its own:
+''' a table of the columns the service reads and the procedure its data method runs.
+''' </summary>
+Public Class ServiceFamilyTests
+    Implements IClassFixture(Of BackOfficeDatabase)
+
+    Private ReadOnly _db As BackOfficeDatabase
+
+    Public Sub New(ByVal db As BackOfficeDatabase)
+        _db = db
+    End Sub
+
+    <Fact>
+    Public Sub StoreInfo_IsOfflineOnceTheLastAwakeIsOlderThanTheWait()
+        _db.Execute("CREATE TABLE tbTestStoreInfo (StoreID smallint, RegisterID smallint, LastAwake datetime, Status tinyint)")
+        _db.Execute("INSERT INTO tbTestStoreInfo VALUES (7, 1, @p0, 0)", Date.Now.AddMinutes(-30))
+        _db.Execute("CREATE PROCEDURE qryRENVATECStoreInfo_Select AS SELECT StoreID, RegisterID, LastAwake, Status FROM tbTestStoreInfo")
+
+        Assert.Equal(7S, StoreInfoService.GetStoreInfo().StoreID)
+        Assert.True(StoreInfoService.IsOffline(15, False, 0))
+        Assert.False(StoreInfoService.IsOffline(60, False, 0))
+    End Sub
+
+    <Fact>
+    Public Sub User_GetByUserNameReadsThatUsersRow()
+        _db.Execute("CREATE TABLE tbTestUser (UserID bigint, UserName nvarchar(50), EntityID bigint, FirstName nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestUser VALUES (1, 'ann', 4, 'Ann'), (2, 'bob', 4, 'Bob')")
+        _db.Execute("CREATE PROCEDURE qryRENVATECUser_GetByUserName (@UserName nvarchar(50)) AS SELECT UserID, UserName, EntityID, FirstName FROM tbTestUser WHERE UserName = @UserName")
+
+        Dim user As BusinessUser = UserService.GetByUserName("bob")
+        Assert.Equal(2L, user.UserID)
+        Assert.Equal("Bob", user.FirstName)
+        Assert.Null(UserService.GetByUserName("carl"))
+    End Sub
+
+    <Fact>
+    Public Sub Entity_GetByEntityIDReadsThatEntitysRow()
+        _db.Execute("CREATE TABLE tbTestEntity (EntityID bigint, Entity nvarchar(50), EntityTypeID bigint)")
+        _db.Execute("INSERT INTO tbTestEntity VALUES (501, 'North', 3), (502, 'South', 3)")
+        _db.Execute("CREATE PROCEDURE qryRENVATECEntity_GetByEntityID (@EntityID bigint) AS SELECT EntityID, Entity, EntityTypeID FROM tbTestEntity WHERE EntityID = @EntityID")
+
+        Assert.Equal("South", EntityService.GetEntityByEntityID(502).Entity)
+        Assert.Null(EntityService.GetEntityByEntityID(503))
+    End Sub
+
+    <Fact>
+    Public Sub Zone_GetZoneByIDReadsThatZonesRow()
+        _db.Execute("CREATE TABLE tbTestZone (ZoneId int, Zone nvarchar(50), ZoneType nvarchar(50), ZoneTypeId int)")
+        _db.Execute("INSERT INTO tbTestZone VALUES (1, 'East', 'Region', 2), (2, 'West', 'Region', 2)")
+        _db.Execute("CREATE PROCEDURE qryRENVATECZone_GetByID (@ZoneID int) AS SELECT ZoneId, Zone, ZoneType, ZoneTypeId FROM tbTestZone WHERE ZoneId = @ZoneID")
+
+        Dim zone As Zone = ZoneService.GetZoneByID(2)
+        Assert.Equal("West", zone.Zone)
+        Assert.Equal(2, zone.ZoneTypeId)
+    End Sub
+
+    <Fact>
+    Public Sub CashDeposit_InsertWritesTheDepositAndHandsBackItsID()
+        _db.Execute("CREATE TABLE tbTestDeposit (TransactionCashDepositID int IDENTITY(1,1) PRIMARY KEY, EntityID bigint, FiscalYear nvarchar(10), PeriodNo int, OperatorName nvarchar(50), DepositType nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestDeposit (EntityID) VALUES (0)")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashDeposit_Insert (@EntityID bigint, @EntityTypeID bigint, @OwnerEntityID bigint, @FiscalYear nvarchar(10), " &
+                    "@StartDate datetime, @EndDate datetime, @PeriodNo int, @CashDepositDate datetime, @OperatorID bigint, @OperatorName nvarchar(50), @DepositType nvarchar(50)) AS " &
+                    "INSERT INTO tbTestDeposit (EntityID, FiscalYear, PeriodNo, OperatorName, DepositType) VALUES (@EntityID, @FiscalYear, @PeriodNo, @OperatorName, @DepositType) " &
+                    "SELECT SCOPE_IDENTITY() AS keycolumn")
+
+        Dim id As Long = TransactionCashDepositService.Insert(41, 4, 1, "2024", #1/1/2024#, #12/31/2024#, 3, #1/2/2024#, 7, "Clerk", "Shift")
+        Assert.Equal(2L, id)
+        Assert.Equal("41|2024|3|Clerk|Shift", Convert.ToString(_db.Scalar("SELECT EntityID || '|' || FiscalYear || '|' || PeriodNo || '|' || OperatorName || '|' || DepositType FROM tbTestDeposit WHERE TransactionCashDepositID = 2")))
+    End Sub
+
+End Class
