@@ -242,7 +242,7 @@ Public Class ParImport
         ' dates through late-bound conversions and CDate, and dates are formatted with MMM,
         ' all under this culture. A call from another thread uses that thread's culture
         ' instead.
-        Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-AU")
+        Threading.Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
     End Sub
 
 #Region "Transaction Caching"

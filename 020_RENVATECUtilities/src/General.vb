@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 
 ''' <summary>
@@ -46,6 +47,17 @@ Public NotInheritable Class General
             pairs.Add(String.Format("{0}={1}", names(i).Trim(), If(i < values.Length, values(i), Nothing)))
         Next
         Return String.Join(", ", pairs)
+    End Function
+
+    ''' <summary>
+    ''' The culture of the given name, its abbreviated month names as Windows writes them: Mono's end
+    ''' some in a dot (en-AU "Dec."), so "yyyy-MMM-dd" would grow by one character.
+    ''' </summary>
+    Public Shared Function CreateCulture(ByVal name As String) As CultureInfo
+        Dim culture As New CultureInfo(name, False)
+        culture.DateTimeFormat.AbbreviatedMonthNames = culture.DateTimeFormat.AbbreviatedMonthNames.Select(Function(month) month.TrimEnd("."c)).ToArray()
+        culture.DateTimeFormat.AbbreviatedMonthGenitiveNames = culture.DateTimeFormat.AbbreviatedMonthGenitiveNames.Select(Function(month) month.TrimEnd("."c)).ToArray()
+        Return culture
     End Function
 
 End Class

@@ -121,7 +121,7 @@ Public Class DmpcResetChecker
     ''' every tick, so dates formatted or parsed here use en-AU.
     ''' </summary>
     Private Sub CheckTimer_Tick(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-AU", False)
+        System.Threading.Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-AU", False)
         TickCounter += 1
         RENVATEC.Utilities.MxClientLogger.LogInfo("(ResetLevelsChecker) TickCounter={0}", TickCounter)

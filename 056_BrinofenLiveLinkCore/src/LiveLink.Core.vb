@@ -309,7 +309,7 @@ Partial Public Class LiveLinkCore
       ' Timer callbacks run on thread-pool threads, which do not keep a culture set earlier. Later
       ' date formatting, such as the ':' time separator in UpdateLastSuccessfulCommunication,
       ' depends on this culture.
-      Thread.CurrentThread.CurrentCulture = New CultureInfo("en-AU", False)
+      Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
       Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-AU", False)
 
 
@@ -516,7 +516,7 @@ Partial Public Class LiveLinkCore
   ''' <remarks></remarks>
   Private Sub tmrCommsBackoff_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _timerCommsBackoff.Elapsed
     'reset CurrentCulture to avoid incorrect format Datetime in japan env
-    Thread.CurrentThread.CurrentCulture = New CultureInfo("en-AU", False)
+    Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
     Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-AU", False)
 
     ' One tick removes one unit of the pause. OK_To_Send is never set False here; that only

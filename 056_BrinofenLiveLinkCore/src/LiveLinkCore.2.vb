@@ -371,7 +371,7 @@ Partial Public Class LiveLinkCore
     ''' </summary>
     Public Sub TimerDelayedInitialise(sender As Object, e As ElapsedEventArgs) Handles _timerDelayedInitialise.Elapsed
 
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-AU", False)
+        Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-AU", False)
 
         ' The timer is disabled before initialising, so a slow Initialise is not started again

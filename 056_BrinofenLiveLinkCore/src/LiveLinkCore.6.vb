@@ -251,7 +251,7 @@ Partial Public Class LiveLinkCore
         ' System.Timers.Timer raises Elapsed on a thread-pool thread, so the culture is set on
         ' whichever pool thread runs this handler. That thread keeps the culture after the handler
         ' returns.
-        Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-AU", False)
+        Threading.Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
         Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-AU", False)
         ExpireLease()
     End Sub

@@ -56,7 +56,7 @@ Public Class LiveLinkCoreService
 
     Private Sub StartCore(state As Object)
         ' As the core's own delayed start does, initialisation formats dates and numbers as en-AU.
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-AU", False)
+        Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-AU", False)
         Try
             If _core.Initialise() Then

@@ -727,8 +727,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
         {
             if (v is DateTime) return (DateTime)v;
             DateTime d;
-            // Mono's en-AU month abbreviations end in a dot ("14-Dec.-2026"), which the program formats its dates with.
-            string s = Regex.Replace(Convert.ToString(v, Inv).Trim(), @"(?<=\b[A-Za-z]{3,4})\.(?=[-/ ])", "");
+            string s = Convert.ToString(v, Inv).Trim();
             if (DateTime.TryParseExact(s, DateFormats, Inv, DateTimeStyles.AllowWhiteSpaces, out d) || DateTime.TryParse(s, Inv, DateTimeStyles.AllowWhiteSpaces, out d)) return d;
             return null;
         }

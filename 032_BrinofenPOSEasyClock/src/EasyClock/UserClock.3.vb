@@ -38,7 +38,7 @@ Partial Public Class UserClock
     ''' Passing False for useUserOverride keeps the Windows user's regional settings from changing
     ''' how dates are formatted.
     ''' </summary>
-    Private ReadOnly _databaseCulture As New System.Globalization.CultureInfo("en-AU", False)
+    Private ReadOnly _databaseCulture As System.Globalization.CultureInfo = RENVATEC.Utilities.General.CreateCulture("en-AU")
     'SQL command terminator.  Used to add a terminator to sql commands where required.
     'Micros and Pixelpoint sql commands don't work if a command terminator such as a ";" is added and carriage return.
 

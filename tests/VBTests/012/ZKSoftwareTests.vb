@@ -59,6 +59,20 @@ Namespace ZKSoftware
         End Sub
 
         <Fact>
+        Public Sub APunchImportedOnTheCoresCultureKeepsTheSecondsOfItsPollDate()
+            File.WriteAllLines(_device, {"product|U260", "log|11|1|0|" & _today & " 08:15:45|0"})
+            Dim culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+            Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
+            Try
+                Assert.True(New zkFingerPrint(42, "127.0.0.1", 4370, 1).ExecuteRequest(zkFingerPrint.RequestType.RetrieveTA))
+            Finally
+                Thread.CurrentThread.CurrentCulture = culture
+            End Try
+
+            Assert.Equal(Date.Today.Add(New TimeSpan(8, 15, 45)), CDate(_database.Rows("SELECT PollDate FROM tbSalesMain WHERE EntityID=42").Rows(0)(0)))
+        End Sub
+
+        <Fact>
         Public Sub DeleteUserCommandRemovesTheUserAndAnUnknownRequestIsRefused()
             File.WriteAllLines(_device, {"product|U260", "user|11|Ann|1234|0|1|11", "user|12|Bob|5678|0|1|12"})
             Dim clock As New zkFingerPrint(42, "127.0.0.1", 4370, 1)
