@@ -1,5 +1,7 @@
 // Stands in for SQL Server, the local database of the program: a small TDS server on 127.0.0.1
 // that System.Data.SqlClient reaches with a SQL login (no encryption, any user and password).
+// Reached over FreeTDS's ODBC driver, it also stands in for the MICROS 3700's Sybase SQL Anywhere
+// database (POSType MICROS), its owners micros and custom held in the same file.
 // Every statement runs on one SQLite database file (Mono.Data.Sqlite); every statement, its
 // parameter values and the answer given are written to the log file.
 // Start: mono SqlServer.exe <port> <sqlite-db-file> [<log-file>]

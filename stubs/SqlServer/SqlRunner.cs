@@ -2,7 +2,9 @@
 // after only the rewrites the program's own statements need ([dbo]. prefixes, WITH (NOLOCK),
 // GETDATE(), NEWID(), ISNULL, TOP n, SCOPE_IDENTITY(), CONVERT, DATEPART, DATENAME, LEFT, RIGHT, UPDATE ... FROM, IDENTITY columns,
 // the options around CREATE TABLE/INDEX, the guards on the catalog; a trigger of plain statements
-// becomes a row trigger). While SET PARSEONLY or NOEXEC is on, statements are only compiled.
+// becomes a row trigger), and the Sybase statements of the MICROS 3700 import (owners micros. and custom.,
+// IF ... THEN ... END IF, KEY JOIN on the Sybase catalog, DEFAULT AUTOINCREMENT, IFNULL of three
+// arguments, SELECT name = expression). While SET PARSEONLY or NOEXEC is on, statements are only compiled.
 // What SQLite cannot run (WHILE loops, other triggers, functions, column alterations, unknown
 // procedures) is answered with a count of 0.
 using System;
@@ -35,7 +37,7 @@ namespace SqlServerStandIn
         Dictionary<string, object> vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         readonly Dictionary<string, string> declared = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 
-        // The catalog the program's guards read, as views over SQLite's own.
+        // The catalog the program's guards read, as views over SQLite's own (systable to sysusertype: the Sybase catalog of the MICROS 3700 database).
         const string Catalog = @"
 CREATE TEMP VIEW sysobjects AS SELECT name COLLATE NOCASE AS id, name COLLATE NOCASE AS name, CASE type WHEN 'table' THEN 'U' WHEN 'trigger' THEN 'TR' ELSE 'V' END AS xtype, CASE type WHEN 'table' THEN 'U' WHEN 'trigger' THEN 'TR' ELSE 'V' END AS type, NULL AS parent_obj
   FROM main.sqlite_master WHERE type IN ('table','view','trigger') AND name NOT LIKE 'sqlite%' AND name NOT IN ('sysdatabases','sysprocedures')
@@ -48,7 +50,12 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
   trim(substr(c.type, 1, instr(c.type || '(', '(') - 1)) COLLATE NOCASE AS DATA_TYPE,
   CASE WHEN instr(c.type, '(') > 0 THEN CAST(substr(c.type, instr(c.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH,
   CASE c.""notnull"" WHEN 1 THEN 'NO' ELSE 'YES' END AS IS_NULLABLE
-  FROM main.sqlite_master m JOIN pragma_table_info(m.name) c WHERE m.type = 'table';";
+  FROM main.sqlite_master m JOIN pragma_table_info(m.name) c WHERE m.type = 'table';
+CREATE TEMP VIEW systable AS SELECT name COLLATE NOCASE AS table_id, name COLLATE NOCASE AS table_name FROM main.sqlite_master WHERE type = 'table';
+CREATE TEMP VIEW syscolumn AS SELECT m.name COLLATE NOCASE AS table_id, c.name COLLATE NOCASE AS column_name, c.type COLLATE NOCASE AS domain_id, NULL AS user_type FROM main.sqlite_master m JOIN pragma_table_info(m.name) c WHERE m.type = 'table';
+CREATE TEMP VIEW sysindex AS SELECT tbl_name COLLATE NOCASE AS table_id, name COLLATE NOCASE AS index_name FROM main.sqlite_master WHERE type = 'index';
+CREATE TEMP VIEW sysdomain AS SELECT DISTINCT domain_id, domain_id AS domain_name FROM syscolumn;
+CREATE TEMP VIEW sysusertype AS SELECT NULL AS type_id, NULL AS type_name WHERE 0;";
 
         public static void Init(string file)
         {
@@ -60,6 +67,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             SqliteFunction.RegisterFunction(typeof(PowerFunction));
             SqliteFunction.RegisterFunction(typeof(IsBitFunction));
             SqliteFunction.RegisterFunction(typeof(NewIdFunction));
+            SqliteFunction.RegisterFunction(typeof(IfNullFunction));
             using (var c = new SqliteConnection("Data Source=" + file + ";Version=3;"))
             {
                 c.Open();
@@ -210,8 +218,15 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             if (first == "IF" || first == "WHILE")
             {
                 int from = ++i;
-                while (i < t.Count && !(t[i].D == 0 && StartsStatement(i, "IF"))) i++;
+                while (i < t.Count && !(t[i].D == 0 && (StartsStatement(i, "IF") || t[i].W == "THEN"))) i++;
                 var n = new Node { Kind = first, Text = Text(from, i - 1) };
+                if (W(i) == "THEN") // Sybase: IF condition THEN statements END IF
+                {
+                    i++;
+                    n.Then = new Node { Kind = "BLOCK", Body = ParseList(t, ref i, true) };
+                    if (W(i) == "IF") i++;
+                    return n;
+                }
                 if (i < t.Count) n.Then = ParseStatement(t, ref i);
                 if (W(i) == "ELSE") { i++; if (i < t.Count) n.Else = ParseStatement(t, ref i); }
                 return n;
@@ -516,6 +531,8 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
         static readonly string[][] Rules =
         {
             new[] { @"(\[?\w+\]?\.)?\[dbo\]\.|(\b\w+\.)?\bdbo\.|\b\w+\.\.(?=[\w\[])", "" },
+            new[] { @"\b(micros|custom)\.(?=\w)", "" }, // the owners in the MICROS 3700 (Sybase) database: its POS tables and the program's, here in one file
+            new[] { @"\bKEY\s+JOIN\b", "NATURAL JOIN" }, // Sybase's join on the foreign key: the catalog views share only table_id
             new[] { @"(?<![\w.\]])\[?\w+\]?\.\[?\w+\]?\.(?=\[?\w)", "" }, // database.schema.table: the table
             new[] { @"\bWITH\s*\(\s*(NOLOCK|ROWLOCK|UPDLOCK|READPAST|HOLDLOCK|READUNCOMMITTED|TABLOCKX?|XLOCK|PAGLOCK)(\s*,\s*\w+)*\s*\)|\(\s*NOLOCK\s*\)", "" },
             new[] { @"\bISNULL\s*\(", "IFNULL(" },
@@ -540,6 +557,9 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
         static readonly string[][] DdlRules =
         {
             new[] { @"\bCOLLATE\s+\w+", "" },
+            new[] { @"\bDEFAULT\s+AUTOINCREMENT\b", "" }, // Sybase: an integer PRIMARY KEY column is SQLite's rowid, numbered the same way
+            new[] { @",\s*\)\s*$", ")" }, // Sybase allows a comma before the closing parenthesis
+            new[] { @"\bMONEY18\b", "money" }, // the money domain of the MICROS database
             new[] { @"\b(TEXTIMAGE_)?ON\s+\[PRIMARY\]", "" },
             new[] { @"\b(NON)?CLUSTERED\b", "" },
             new[] { @"\bWITH\s*\([^()]*=[^()]*\)", "" },
@@ -583,7 +603,7 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             // So is one compared with a string, when a table of the statement declares it a date (BusinessDay = '2026-12-14').
             s = Regex.Replace(s, @"(?<=\b(?:WHERE|AND|OR|ON|WHEN|HAVING)[\s(]+)([\w.\[\]]+)(\s*(?:=|<>|!=|<=|>=|<|>)\s*\u0001(\d+)\u0002)", m => ToDate(literals[int.Parse(m.Groups[3].Value)]) != null && DateColumn(m.Groups[1].Value, s) ? "CONVERT(DATETIME, " + m.Groups[1].Value + ")" + m.Groups[2].Value : m.Value, I);
             foreach (var rule in Rules) s = Regex.Replace(s, rule[0], rule[1], I);
-            s = UpdateFrom(Top(s));
+            s = SelectAliases(UpdateFrom(Top(s)));
             // A string compared with CONVERT(datetime, ...) is read as a date, as SQL Server does.
             var dates = new HashSet<string>(Regex.Matches(s, @"CONVERT\('(?:small)?date(?:time2?)?'\s*,[^()]*(?:\([^()]*\)[^()]*)*\)\s*(?:=|<>|!=|<=|>=|<|>)\s*\u0001(\d+)\u0002", I).Cast<Match>().Select(m => m.Groups[1].Value));
             // So is a date in another order than year first (30/Nov/2026) that a column is ranged against: as text it would not order as a date.
@@ -619,6 +639,26 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
             return m.Groups[1].Value + m.Groups[4].Value + (m.Groups[5].Success ? " AS " + m.Groups[5].Value : "") + m.Groups[3].Value
                  + string.Join(", ", joins.Select(j => j.Groups[1].Value)) + " WHERE " + string.Join(" AND ", where);
         }
+
+        /// <summary>SELECT name = expression, ...: each such item of a select list becomes expression AS name.</summary>
+        static string SelectAliases(string s)
+        {
+            Match m;
+            for (int at = 0; (m = SelectList.Match(s, at)).Success; ) // a subquery inside a select list is passed over with it
+            {
+                int depth = 0, end = m.Index + m.Length;
+                for (; end < s.Length; end++)
+                    if (s[end] == '(') depth++;
+                    else if (s[end] == ')' && depth-- == 0) break;
+                    else if (depth == 0 && !char.IsLetterOrDigit(s[end - 1]) && FromOrEnd.Match(s, end).Success) break;
+                string list = string.Join(",", SplitTopLevel(s.Substring(m.Index + m.Length, end - m.Index - m.Length)).Select(item => Regex.Replace(item, @"^(\s*)(\w+)\s*=(?!=)\s*(.*?)(\s*)$", "$1$3 AS $2$4", RegexOptions.Singleline)));
+                s = s.Substring(0, m.Index + m.Length) + list + s.Substring(end);
+                at = m.Index + m.Length + list.Length;
+            }
+            return s;
+        }
+
+        static readonly Regex SelectList = new Regex(@"\bSELECT\s+(?:DISTINCT\s+)?", I), FromOrEnd = new Regex(@"\G(FROM\b|;)", I);
 
         /// <summary>TOP n becomes LIMIT n at the end of the same (sub)query.</summary>
         static string Top(string s)
@@ -848,6 +888,13 @@ CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT 'dbo' AS TABLE_SCHEMA, m.n
     class NewIdFunction : SqliteFunction
     {
         public override object Invoke(object[] args) { return SqlRunner.ToText(Guid.NewGuid()); }
+    }
+
+    /// <summary>Sybase's IFNULL(value, whenNull, otherwise) of three arguments (the two-argument IFNULL is SQLite's own).</summary>
+    [SqliteFunction(Name = "IFNULL", Arguments = 3, FuncType = FunctionType.Scalar)]
+    class IfNullFunction : SqliteFunction
+    {
+        public override object Invoke(object[] args) { return args[0] == null || args[0] is DBNull ? args[1] : args[2]; }
     }
 
     /// <summary>POWER keeps the type of its first argument, as in T-SQL: POWER(2, 24) is an integer.</summary>

@@ -1,6 +1,6 @@
 // Stands in for SQL Server: the TDS 7.4 side (MS-TDS) of the stand-in. It answers PRELOGIN
-// without encryption, accepts any SQL login, reads SQL batches, RPCs (sp_executesql and named
-// procedures), transaction manager requests and attentions, and answers with the tokens
+// without encryption, accepts any SQL login, reads SQL batches, RPCs (sp_executesql, sp_prepare and
+// sp_execute, named procedures), transaction manager requests and attentions, and answers with the tokens
 // System.Data.SqlClient reads. The statements themselves go to SqlRunner.
 using System;
 using System.Collections.Generic;
@@ -24,6 +24,8 @@ namespace SqlServerStandIn
         readonly byte[] txDescriptor = BitConverter.GetBytes(1L);
         int packetSize = 4096;
         SqlRunner runner;
+        readonly Dictionary<int, string> prepared = new Dictionary<int, string>();
+        int lastHandle;
 
         public TdsSession(TcpClient client) { this.client = client; net = client.GetStream(); }
 
@@ -192,15 +194,17 @@ namespace SqlServerStandIn
         void RunRpc(string name, List<Param> args, TdsWriter w)
         {
             bool executeSql = name == "procid 10" || name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase);
-            var values = args.Skip(executeSql ? 2 : 0).ToList();
+            if (name == "procid 11" || name == "procid 15") { Prepare(name, args, w); return; }
+            bool execute = name == "procid 12" || name.Equals("sp_execute", StringComparison.OrdinalIgnoreCase); // sp_execute of a statement that sp_prepare keeps
+            var values = args.Skip(executeSql ? 2 : execute ? 1 : 0).ToList();
             var vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
             for (int i = 0; i < values.Count; i++) vars[values[i].Name.Length > 0 ? values[i].Name.TrimStart('@') : "p" + (i + 1)] = values[i].Value;
             string parameters = string.Join(", ", values.Select(a => a.Name + "=" + SqlRunner.Show(a.Value) + (a.Output ? " output" : "")));
             List<Result> results;
-            if (executeSql)
+            if (executeSql || execute)
             {
-                string sql = Convert.ToString(args[0].Value);
-                Log.Write(spid, "rpc sp_executesql: " + sql.Trim());
+                string sql = execute ? prepared[Convert.ToInt32(args[0].Value)] : Convert.ToString(args[0].Value);
+                Log.Write(spid, (execute ? "rpc sp_execute: " : "rpc sp_executesql: ") + sql.Trim());
                 if (parameters.Length > 0) Log.Write(spid, "  params: " + parameters);
                 results = runner.Run(sql, vars);
             }
@@ -222,6 +226,19 @@ namespace SqlServerStandIn
                 a.Type.WriteInfo(w);
                 a.Type.WriteValue(w, value);
             }
+        }
+
+        /// <summary>sp_prepare (ODBC drivers such as FreeTDS prepare a statement to describe its columns) keeps the statement under
+        /// a handle for sp_execute; sp_unprepare drops it.</summary>
+        void Prepare(string name, List<Param> args, TdsWriter w)
+        {
+            Log.Write(spid, (name == "procid 11" ? "rpc sp_prepare: " + args[2].Value : "rpc sp_unprepare " + args[0].Value));
+            if (name == "procid 15") { prepared.Remove(Convert.ToInt32(args[0].Value)); w.Byte(0x79); w.Int(0); return; }
+            prepared[++lastHandle] = Convert.ToString(args[2].Value);
+            w.Byte(0x79); w.Int(0); // RETURNSTATUS, then the handle
+            w.Byte(0xAC); w.UShort(0); w.Bytes(TdsWriter.BVarChar(args[0].Name)); w.Byte(0x01); w.Int(0); w.UShort(0);
+            args[0].Type.WriteInfo(w);
+            args[0].Type.WriteValue(w, lastHandle);
         }
 
         void TransactionRequest(byte[] m, TdsWriter w)
