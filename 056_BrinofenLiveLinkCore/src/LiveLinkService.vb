@@ -16,10 +16,13 @@ Public Class LiveLinkCoreService
     Inherits ServiceBase
 
     Private Const ConsoleSwitch As String = "/console"
+    ' /form:<LiveLinkFormType> opens that enabled window at the start, as AutoShow does.
+    Private Const FormSwitch As String = "/form:"
 
     Private _core As LiveLinkCore
     Private ReadOnly _stopped As New ManualResetEvent(False)
     Private _inConsole As Boolean
+    Private _formKeys As String() = {}
 
     Public Sub New()
         ServiceName = WindowsService.LiveLinkServiceName
@@ -48,7 +51,8 @@ Public Class LiveLinkCoreService
     Protected Overrides Sub OnStart(ByVal args() As String)
         Dim exe As String = Reflection.Assembly.GetExecutingAssembly().Location
         Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
-        _core = New LiveLinkCore({exe}.Concat(args).ToArray(), Environment.CommandLine, Path.GetFileName(exe) & ".config", AddressOf SetStatus, AddressOf LogStatus)
+        _formKeys = args.Where(Function(a) a.StartsWith(FormSwitch, StringComparison.OrdinalIgnoreCase)).Select(Function(a) a.Substring(FormSwitch.Length)).ToArray()
+        _core = New LiveLinkCore({exe}.Concat(args.Where(Function(a) Not a.StartsWith(FormSwitch, StringComparison.OrdinalIgnoreCase))).ToArray(), Environment.CommandLine, Path.GetFileName(exe) & ".config", AddressOf SetStatus, AddressOf LogStatus)
         AddHandler _core.RestartEvent, AddressOf Core_RestartEvent
         AddHandler _core.ShutdownEvent, Sub() If _inConsole Then _stopped.Set() Else [Stop]()
         ThreadPool.QueueUserWorkItem(AddressOf StartCore)
@@ -73,7 +77,7 @@ Public Class LiveLinkCoreService
                                                                                    _core.SyncLocalUsers()
                                                                                    clock.RefreshUserList()
                                                                                End Sub
-                    If form.AutoShow Then form.LoadForm(_core.EntityID, _core.EntityName, _core.SessionKey, _core.LiveLinkID)
+                    If form.AutoShow OrElse _formKeys.Contains(form.FormType.ToString(), StringComparer.OrdinalIgnoreCase) Then form.LoadForm(_core.EntityID, _core.EntityName, _core.SessionKey, _core.LiveLinkID)
                 Next
             End If
         Catch ex As Exception
@@ -81,8 +85,16 @@ Public Class LiveLinkCoreService
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Closes the open windows, each on its own thread (Mono closes them across threads unreliably), so
+    ''' that the form threads, and with them the process, end. Dialogs close first, the latest first:
+    ''' ended under an open dialog, a window's message loop would end only the dialog's.
+    ''' </summary>
     Protected Overrides Sub OnStop()
         _core.Stop()
+        For Each window As Form In Application.OpenForms.Cast(Of Form).Reverse().OrderByDescending(Function(w) w.Modal).ToArray()
+            window.BeginInvoke(New MethodInvoker(Sub() If window.Modal Then window.Close() Else Application.ExitThread()))
+        Next
     End Sub
 
     ''' <summary>

@@ -52,8 +52,8 @@ Namespace EasyClockForms
             Return _database.Rows("SELECT RecordSubType FROM tbSalesMain WHERE RecordType='T' AND ClerkID=11 ORDER BY SalesMainID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()).ToArray()
         End Function
 
-        Private Function OpenClock() As TimeClock
-            Dim clock As New TimeClock("machine-1", "session", "42", "Store 42", "EASYCLOCK", "False", 0, True, False, "", "")
+        Private Function OpenClock(Optional allowNewEmployees As Boolean = False) As TimeClock
+            Dim clock As New TimeClock("machine-1", "session", "42", "Store 42", "EASYCLOCK", "False", 0, True, allowNewEmployees, "", "")
             clock.Show()
             Application.DoEvents()
             Return clock
@@ -133,6 +133,24 @@ Namespace EasyClockForms
             End Using
             Assert.Equal({"Enter the first name, surname and a numeric ID code"}, _messages)
             Assert.Equal({"78|S|Ann Lee"}, _database.Rows("SELECT ClerkID, RecordSubType, ClerkName FROM tbSalesMain WHERE RecordType='T'").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", SalesDatabase.Fields(r))).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub TheTimeClockOpensNewEmployeeOnlyWhereNewEmployeesAreAllowed()
+            Using refused As TimeClock = OpenClock()
+                Assert.Null(Control(Of Button)(refused, "ButtonNewEmployee"))
+            End Using
+            Dim site As String = Nothing
+            AddHandler _closer.Tick, Sub()
+                                         For Each entry As NewEntry In Application.OpenForms.OfType(Of NewEntry).ToList()
+                                             site = Control(Of Label)(entry, "LabelSite").Text
+                                             entry.Close()
+                                         Next
+                                     End Sub
+            Using clock As TimeClock = OpenClock(allowNewEmployees:=True)
+                Control(Of Button)(clock, "ButtonNewEmployee").PerformClick()
+            End Using
+            Assert.Equal("Store 42", site)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

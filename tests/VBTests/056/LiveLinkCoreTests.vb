@@ -1,9 +1,11 @@
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Windows.Forms
 Imports Brinofen.LiveLink.Core
 Imports Brinofen.LiveLink.Core.SignalR.Models
 Imports Brinofen.LiveLink.Core.SignalR.Providers
 Imports Brinofen.LiveLink.Interface
+Imports Brinofen.POS.Common
 Imports CommandType = Brinofen.Common.LiveLink.WindowsService.LiveLinkServiceCommandType
 Imports Xunit
 
@@ -141,6 +143,22 @@ Namespace Core
             End Using
         End Sub
 
+        <Fact>
+        Public Sub TheStartOpensTheEnabledWindowItIsNamedAndItsStopClosesIt()
+            LiveLinkConfiguration.TimeClockAvailable = True
+            Try
+                Using service As New TestService()
+                    service.Start("/form:EasyClock", "/form:DORLEZAController")
+                    Assert.True(Threading.SpinWait.SpinUntil(Function() Application.OpenForms.Count > 0, 30000))
+                    Threading.Thread.Sleep(1000)
+                    Assert.Equal({"TimeClock"}, Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name).ToArray())
+                End Using
+                Assert.True(Threading.SpinWait.SpinUntil(Function() Application.OpenForms.Count = 0, 10000))
+            Finally
+                LiveLinkConfiguration.TimeClockAvailable = False
+            End Try
+        End Sub
+
         Private Class PrintLabelHandler
             Inherits SignalRCommandHandler
 
@@ -156,8 +174,8 @@ Namespace Core
         Private Class TestService
             Inherits LiveLinkCoreService
 
-            Public Sub Start()
-                OnStart({})
+            Public Sub Start(ParamArray args As String())
+                OnStart(args)
             End Sub
 
             Public Sub Command(command As CommandType)
