@@ -70,6 +70,9 @@ Public MustInherit Class FormConfigurationBase
             ' The apartment state must be set before Start, because SetApartmentState throws
             ' once the thread is running. STA is what WinForms and ActiveX controls need.
             _formThread.SetApartmentState(ApartmentState.STA)
+            ' A background thread: a window's loop left waiting (its end taken by a dialog's loop at
+            ' the stop) does not keep the process alive.
+            _formThread.IsBackground = True
             ' The thread takes the enum member name, e.g. "EasyClock", not the EnumClassName
             ' text.
             _formThread.Name = _formType.ToString()

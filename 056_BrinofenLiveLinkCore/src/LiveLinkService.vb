@@ -86,14 +86,13 @@ Public Class LiveLinkCoreService
     End Sub
 
     ''' <summary>
-    ''' Closes the open windows, each on its own thread (Mono closes them across threads unreliably), so
-    ''' that the form threads, and with them the process, end. Dialogs close first, the latest first:
-    ''' ended under an open dialog, a window's message loop would end only the dialog's.
+    ''' Closes the open windows, each on its own thread (Mono closes them across threads unreliably):
+    ''' ExitThread ends the window thread's message loop and closes its windows.
     ''' </summary>
     Protected Overrides Sub OnStop()
         _core.Stop()
-        For Each window As Form In Application.OpenForms.Cast(Of Form).Reverse().OrderByDescending(Function(w) w.Modal).ToArray()
-            window.BeginInvoke(New MethodInvoker(Sub() If window.Modal Then window.Close() Else Application.ExitThread()))
+        For Each window As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            window.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
         Next
     End Sub
 
