@@ -51,6 +51,9 @@ namespace Brinofen.BusinessObjects.LiveLink
         Mobile = 17,
         None = 18,
         Retrieve = 19,
+        Custom1 = 20,
+        Custom2 = 21,
+        Custom3 = 22,
     }
 
     /// <summary>

@@ -80,10 +80,11 @@ INSERT INTO SPEEDOFSERVICE (TRANNUM, SOSDATE, FIRSTORDEREDTIME, PAYMENTSTARTTIME
             }
         }
 
-        /// <summary>Runs the import for the day as ProcessGaap does; returns the process date it reported, if any.</summary>
-        private DateTime? Run(string serviceTypeMapping = "EatIn=Eat In;CarryOut=Take Away")
+        /// <summary>Runs the import for the day as ProcessGaap does (by default with the shipped service type mapping); returns the process date it reported, if any.</summary>
+        private DateTime? Run(string serviceTypeMapping = null)
         {
-            var configuration = new GaapConfiguration { ConnectionString = ConnectionString, ServiceTypeMapping = serviceTypeMapping };
+            var configuration = new GaapConfiguration { ConnectionString = ConnectionString };
+            configuration.ServiceTypeMapping = serviceTypeMapping ?? configuration.ServiceTypeMapping;
             DateTime? reported = null;
             configuration.ProcessDateUpdateEvent += (sender, args) => reported = args.ProcessDate;
             configuration.Import = new Gaap(_entityId, configuration.ConnectionString, configuration.ServiceTypeMapping);
