@@ -446,6 +446,7 @@ Public Module Micros9700
                         ' how far the loop got.
                         count += 1
                         ProcessCheck(rsCheck, EntityId, MicrosGatewayVersion, MicrosUseCheckDetailTax)
+                        If Not RENVATECGeneric_Execute("Update tbSalesMain Set Synced=0 Where Synced=100", ErrorDescription) Then LogEvent("MarkReadyToSend error: " & ErrorDescription, EventLogEntryType.Warning)
                     End If
                 Next
             Else

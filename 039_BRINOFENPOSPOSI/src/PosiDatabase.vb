@@ -88,6 +88,7 @@ Public Class PosiDatabase
                     RaiseEvent RecordImported()
                 End With
             Next
+            Call New SqlCommand("Update tbSalesMain Set Synced=0 Where Synced=100", MyConnection).ExecuteNonQuery()
         Next
 
         MyConnection.Close()

@@ -74,6 +74,7 @@ Public Class Micros9700Tests
                       "F/P/9.90/1/Cash/501/Ann Lee/4", "F/T/0.90/0//501/Ann Lee/4", "F/C/2.00/0//501/Ann Lee/4"}, Rows(1001))
         Assert.Equal(5, Rows(1002).Length)
         Assert.Empty(Rows(1003)) ' the 18th status character marks a check that is not imported
+        Assert.Empty(_db.Query("SELECT * FROM tbSalesMain WHERE Synced <> 0").Rows) ' released to the send path
         ' A check once written is not selected again.
         Assert.True(Micros9700.Micros9700_ImportData(#3/4/2024#, 12, "VER2", checks, timeRecords, False))
         Assert.Equal(11, _db.Query("SELECT * FROM tbSalesMain").Rows.Count)
