@@ -15,9 +15,9 @@ Public Class Octane
 #Region "Constants"
 
     Const fileNameMask As String = "NCR_"
-    Const retailFileSubDirectory As String = "Retail\"
+    Shared ReadOnly retailFileSubDirectory As String = "Retail" & IO.Path.DirectorySeparatorChar
     Const retailFileNameMask As String = "NCR_RR_C_*_*"
-    Const paidOutFileSubDirectory = "EXPORT\"
+    Shared ReadOnly paidOutFileSubDirectory As String = "EXPORT" & IO.Path.DirectorySeparatorChar
     Const paidOutFileNameMask = "SFT*_*.DAT"
     ''' <summary>
     ''' Zero-based position of the record-type field in a paid-out line.
