@@ -2656,11 +2656,11 @@ Public Class ParExalt4
             If RENVATECGeneric_ListAll(query, "tbSalesMain", ds, errorMessage) AndAlso ds IsNot Nothing Then
 
                 For Each row As DataRow In ds.Tables("tbSalesMain").Rows
-                    Dim posTransactionId As Integer = IntegerValue(row("POSTransactionID"))
+                    Dim posTransactionId As Integer = MxDataUtility.IntegerValue(row("POSTransactionID"))
                     ' Read as text and converted to DateTime, so the stored text must parse
                     ' under the current culture.
-                    Dim pollDate As DateTime = StringValue(row("PollDate"))
-                    Dim registerId As Integer = IntegerValue(row("RegisterID"))
+                    Dim pollDate As DateTime = MxDataUtility.StringValue(row("PollDate"))
+                    Dim registerId As Integer = MxDataUtility.IntegerValue(row("RegisterID"))
                     ' Control transactions carry order number 0 and are not cached.
                     If posTransactionId > 0 Then
                         If Not cache.Check(posTransactionId, pollDate, registerId) Then
