@@ -276,7 +276,7 @@ End Function
 ''' Nothing here checks that sPRM and sPRMValue hold iPRMCount entries. Any mismatch is left for the
 ''' library to report as a failure or exception.
 ''' </summary>
-Public Function svrMX_SProc(ByVal sConnect As String, ByVal sSP As String, ByVal iPRMCount As Integer, ByVal sPRM() As String, ByVal sPRMValue() As String, ByVal sTableName As String, ByVal dsDataSet As DataSet, ByRef sError As String) As Boolean
+Public Function svrMX_SProc(ByVal sConnect As String, ByVal sSP As String, ByVal iPRMCount As Integer, ByVal sPRM() As String, ByVal sPRMValue() As String, ByVal sTableName As String, ByRef dsDataSet As DataSet, ByRef sError As String) As Boolean
     Dim obj As New MXDataServer.MXDataServer
     Dim sSQLError As String = String.Empty
     Dim bSuccess As Boolean = False

@@ -227,11 +227,10 @@ Public Class MXOleDBServer
                                              ByVal sPRM() As String, _
                                              ByVal sPRMValue() As String, _
                                              ByVal sTableName As String, _
-                                             ByVal dsDataSet As DataSet, _
+                                             ByRef dsDataSet As DataSet, _
                                              ByRef sError As String) As Boolean
         ' iPRMCount, sPRM and sPRMValue are forwarded unchecked, so the caller must keep the count
-        ' and the two arrays in agreement. dsDataSet is ByVal here, unlike the list methods, so
-        ' the caller only sees changes made to the object it passed in.
+        ' and the two arrays in agreement.
         Dim objDBAccess As MXOleDBDataServer.MXOleDBDataServer = New MXOleDBDataServer.MXOleDBDataServer
         Dim sExecuteError As String = String.Empty
         Dim bReturnCode As Boolean = False

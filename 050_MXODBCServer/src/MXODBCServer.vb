@@ -172,10 +172,9 @@ Public Class MXODBCServer
 
     ''' <summary>
     ''' The parameter count and both arrays are passed through without being checked against each
-    ''' other here, so matching them is left to the data server. dsDataSet is ByVal, as in
-    ''' svrMXODBC_Update.
+    ''' other here, so matching them is left to the data server.
     ''' </summary>
-    Public Function svrMXODBC_SProc(ByVal sConnect As String, ByVal sSP As String, ByVal iPRMCount As Integer, ByVal sPRM() As String, ByVal sPRMValue() As String, ByVal sTableName As String, ByVal dsDataSet As DataSet, ByRef sError As String) As Boolean
+    Public Function svrMXODBC_SProc(ByVal sConnect As String, ByVal sSP As String, ByVal iPRMCount As Integer, ByVal sPRM() As String, ByVal sPRMValue() As String, ByVal sTableName As String, ByRef dsDataSet As DataSet, ByRef sError As String) As Boolean
         Dim dsODBC As New MXODBCDataServer.MXODBCDataServer
         Dim svrdsODBC_SProc As Boolean
         Dim sODBCError As String = String.Empty

@@ -99,6 +99,17 @@ Namespace DataServers
         End Sub
 
         <Fact>
+        Public Sub SProc_HandsBackTheProceduresRows()
+            Dim ds As DataSet = Nothing
+            Dim sError As String = ""
+            Assert.True(_server.svrMX_Execute(_connect, "CREATE PROCEDURE spStoreName @StoreID int AS SELECT StoreName FROM tbStoreInfo WHERE StoreID = @StoreID", sError), sError)
+
+            Assert.True(_server.svrMX_SProc(_connect, "spStoreName", 1, {"@StoreID"}, {"1"}, "Store", ds, sError), sError)
+
+            Assert.Equal("North", ds.Tables("Store").Rows(0)("StoreName"))
+        End Sub
+
+        <Fact>
         Public Sub BadStatement_ReturnsFalseWithTheServerText()
             Dim sError As String = ""
 
