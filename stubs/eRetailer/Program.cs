@@ -1,7 +1,7 @@
 // Stands in for the central eRetailer server (the SOAP web service behind 009's proxy eRetailer.eRetailer).
 // A plain local listener: it answers each operation LiveLink calls with a well-formed reply of the type the
 // proxy declares (success, empty lists and data sets, no message waiting) and appends every request to its
-// log. It holds no data and makes no decisions.
+// log. It holds no data and makes no decisions. Under /signalr/ it serves the central SignalR hub (Hub.cs).
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -9,6 +9,7 @@ using System.IO;
 using System.IO.Compression;
 using System.Net;
 using System.Text;
+using System.Threading;
 using System.Xml;
 using System.Xml.Serialization;
 using Brinofen.Services.BaseSystem.Polling;
@@ -53,12 +54,13 @@ namespace eRetailer
         static string _log;
         static string _clientCode = "";
         static string _securityCode = "";
+        static readonly object LogLock = new object();
 
         static void Main(string[] args)
         {
             if (args.Length < 2)
             {
-                Console.Error.WriteLine("usage: eRetailer.exe <port> <log-file> [<client-code> <security-code>]");
+                Console.Error.WriteLine("usage: eRetailer.exe <port> <log-file> [<client-code> <security-code> [<hub-commands-file>]]");
                 Environment.Exit(2);
             }
             _log = args[1];
@@ -67,6 +69,8 @@ namespace eRetailer
                 _clientCode = args[2];
                 _securityCode = args[3];
             }
+            if (args.Length >= 5)
+                Hub.CommandsFile = args[4];
             var listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:" + int.Parse(args[0]) + "/");
             listener.Start();
@@ -74,6 +78,11 @@ namespace eRetailer
             while (true)
             {
                 var context = listener.GetContext();
+                if (context.Request.Url.AbsolutePath.StartsWith("/signalr/"))
+                {
+                    ThreadPool.QueueUserWorkItem(_ => Hub.Handle(context));    // an event stream stays open
+                    continue;
+                }
                 try
                 {
                     Handle(context);
@@ -101,7 +110,7 @@ namespace eRetailer
             doc.LoadXml(body);
             var request = (XmlElement)doc.GetElementsByTagName("Body", SoapNs)[0].SelectSingleNode("*");
             string op = request.LocalName;
-            File.AppendAllText(_log, DateTime.Now.ToString("o") + "\t" + op + "\t" + request.OuterXml + Environment.NewLine);
+            Log(op, request.OuterXml);
 
             string result;
             if (op == "RequestLease")
@@ -178,7 +187,13 @@ namespace eRetailer
             return System.Security.SecurityElement.Escape(text);
         }
 
-        static void Reply(HttpListenerContext context, int status, string text, string type = "text/xml")
+        internal static void Log(string op, string text)
+        {
+            lock (LogLock)
+                File.AppendAllText(_log, DateTime.Now.ToString("o") + "\t" + op + "\t" + text + Environment.NewLine);
+        }
+
+        internal static void Reply(HttpListenerContext context, int status, string text, string type = "text/xml")
         {
             var bytes = new UTF8Encoding(false).GetBytes(text);
             context.Response.StatusCode = status;

@@ -21,16 +21,18 @@ Namespace Core
         Public ReadOnly Core As LiveLinkCore
         Private ReadOnly _sql As StandIn
         Private ReadOnly _central As StandIn
+        Private ReadOnly _settings As String()
         Private ReadOnly _config As RunningConfig
 
         Public Sub New()
             Directory.CreateDirectory(Folder)
             _sql = New StandIn("SqlServer", String.Format("""{0}"" ""{1}""", Path.Combine(Folder, "livelink.db"), Path.Combine(Folder, "sql.log")))
-            _central = New StandIn("eRetailer", String.Format("""{0}"" LOCAL SECRET", CentralLog))
-            _config = New RunningConfig("POSType", "ALOHA", "ConnectionString", Connection("LiveLink"), "MRDConnectionString", Connection("MRD"),
+            _central = New StandIn("eRetailer", String.Format("""{0}"" LOCAL SECRET ""{1}""", CentralLog, CommandsFile))
+            _settings = {"POSType", "ALOHA", "ConnectionString", Connection("LiveLink"), "MRDConnectionString", Connection("MRD"),
                 "WebService_URL", String.Format("http://127.0.0.1:{0}/", _central.Port), "ClientCode", "LOCAL", "SecurityCode", "SECRET",
                 "LiveLinkSchemaEnabled", "true", "PrintLabelProvider", "MRD", "UniwellEnabled", "true", "UniwellGatewayEnabled", "true",
-                "UniwellPollInterval", "15", "UniwellReportFilePath", Folder & Path.DirectorySeparatorChar)
+                "UniwellPollInterval", "15", "UniwellReportFilePath", Folder & Path.DirectorySeparatorChar}
+            _config = New RunningConfig(_settings)
             Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
             Core = New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
             Core.Initialise()
@@ -41,6 +43,18 @@ Namespace Core
                 Return Path.Combine(Folder, "eRetailer.log")
             End Get
         End Property
+
+        ''' <summary>The central stand-in's hub pushes the lines of this file once a connection has called SetLease.</summary>
+        Public ReadOnly Property CommandsFile As String
+            Get
+                Return Path.Combine(Folder, "commands.txt")
+            End Get
+        End Property
+
+        ''' <summary>The fixture's settings with SignalRUrl at the central stand-in's hub, until disposed.</summary>
+        Public Function HubConfig() As RunningConfig
+            Return New RunningConfig(_settings.Concat({"SignalRUrl", String.Format("http://127.0.0.1:{0}/", _central.Port)}).ToArray())
+        End Function
 
         ''' <summary>The operations the central server received, in order.</summary>
         Public Function CentralCalls() As String()
@@ -140,6 +154,31 @@ Namespace Core
                 Assert.Equal("RetrieveMessage", _fixture.CentralCalls().Last())
             End Using
         End Sub
+
+        <Fact>
+        Public Sub TwoCommandsPushedInOneConnectionAreBothHandledAndAnswered()
+            File.WriteAllLines(_fixture.CommandsFile, {PrintLabelCommand(21), PrintLabelCommand(22)})
+            Using _fixture.HubConfig()
+                Dim core As New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
+                ' Off the test's synchronization context (LiveLink.exe has none), which would wait for the core's SignalR worker to end.
+                Threading.Tasks.Task.Run(Sub() core.Initialise()).Wait()
+
+                core.SignalRStart()
+                For i As Integer = 1 To 100
+                    If _fixture.CentralCalls().Count(Function(c) c = "LiveLinkCommandResponse") = 2 Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                core.Stop()
+            End Using
+
+            Assert.Equal(2, _fixture.CentralCalls().Count(Function(c) c = "LiveLinkCommandResponse"))
+            Assert.Equal(2, CInt(_fixture.Scalar("SELECT COUNT(*) FROM MPNC_TXN WHERE RECID IN (21, 22)")))
+        End Sub
+
+        Private Shared Function PrintLabelCommand(id As Integer) As String
+            Dim label As New PrintLabelRequest With {.Id = id, .ItemCode = "4011", .ItemDescription = "Chips", .BusinessDay = Date.Today}
+            Return Newtonsoft.Json.JsonConvert.SerializeObject(New LiveLinkCommandRequest With {.CommandId = id, .Data = Newtonsoft.Json.JsonConvert.SerializeObject(label)})
+        End Function
 
         Private Class PrintLabelHandler
             Inherits SignalRCommandHandler

@@ -20,6 +20,8 @@ Namespace SignalR.Client
         Private _proxy As IWebProxy
         Private _getLease As Action
         Private _sessionKey As String = String.Empty
+        Private ReadOnly _handOnLock As New Object()
+        Private _handedOn As Threading.Tasks.Task = Threading.Tasks.Task.FromResult(0)
 
         Public Sub New(baseUrl As String)
             _baseUrl = baseUrl
@@ -50,8 +52,8 @@ Namespace SignalR.Client
             _connection = New HubConnection(_baseUrl) With {.TraceLevel = _traceLevel, .TraceWriter = Console.Out}
             If _proxy IsNot Nothing Then _connection.Proxy = _proxy
             _hubProxy = _connection.CreateHubProxy(HubName)
-            _hubProxy.On(Of LiveLinkCommandRequest)("LiveLinkCommandRequest", AddressOf OnCommandRequest)
-            AddHandler _connection.Reconnected, Sub() RequestLease()
+            _hubProxy.On(Of LiveLinkCommandRequest)("LiveLinkCommandRequest", Sub(request) HandOn(Sub() OnCommandRequest(request)))
+            AddHandler _connection.Reconnected, Sub() HandOn(AddressOf RequestLease)
         End Sub
 
         Public Sub Start()
@@ -82,6 +84,16 @@ Namespace SignalR.Client
         Private Sub RequestLease()
             If _getLease IsNot Nothing Then _getLease()
             SetLease(_sessionKey)
+        End Sub
+
+        ''' <summary>
+        ''' Runs work after all work handed on before it, off the client's receive queue: the client
+        ''' runs its handlers on that queue and completes an invoke there, so waiting on it blocks.
+        ''' </summary>
+        Private Sub HandOn(work As Action)
+            SyncLock _handOnLock
+                _handedOn = _handedOn.ContinueWith(Sub(previous) work(), Threading.Tasks.TaskScheduler.Default)
+            End SyncLock
         End Sub
 
         Private Sub OnCommandRequest(request As LiveLinkCommandRequest)
