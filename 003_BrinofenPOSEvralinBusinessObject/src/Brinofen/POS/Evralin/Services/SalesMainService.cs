@@ -123,9 +123,9 @@ namespace Brinofen.POS.Evralin.Services
             {
                 try
                 {
-                    // Once result is false, the && short-circuits and later orders are not
-                    // inserted. They are still converted, and conversion errors are still logged.
-                    result = result && Insert(o.ToSalesMain(entityID));
+                    // Later orders are still inserted after a failure, and result stays false
+                    // once any order fails. Conversion errors are still logged.
+                    result = Insert(o.ToSalesMain(entityID)) && result;
 
                     Application.DoEvents();
                 }
@@ -155,7 +155,7 @@ namespace Brinofen.POS.Evralin.Services
                         SalesMainList salesList = new SalesMainList();
                         salesList.Add(sales);
 
-                        result = result && Insert(salesList);
+                        result = Insert(salesList) && result;
 
                         Application.DoEvents();
                     }
@@ -183,7 +183,7 @@ namespace Brinofen.POS.Evralin.Services
                     // header row in position zero.
                     foreach (SalesMainList list in drawer.ToSalesMain(entityID).Values)
                     {
-                        result = result && Insert(list);
+                        result = Insert(list) && result;
                     }
 
                     Application.DoEvents();
