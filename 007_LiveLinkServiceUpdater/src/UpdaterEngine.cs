@@ -143,10 +143,11 @@ namespace LiveLinkServiceUpdater
                 Thread.Sleep(_pauseBeforeCopy);
 
                 String UpgradePath = Path.Combine(ServicePath, UpdatePath.Upgrade.ToString());
-                // Returning here, or on an exception below, leaves the service stopped.
+                // Returning here, or on an exception below, starts the service again first.
                 if (!Directory.Exists(UpgradePath))
                 {
                     MxLogger.LogInformationToTrace(0, MxLogger.LogPriority.Verbose, _serviceType, null, "Upgrade directory does not exist [{0}].",UpgradePath);
+                    StartService(controller);
                     return;    
                 }
 
@@ -196,6 +197,7 @@ namespace LiveLinkServiceUpdater
             catch (Exception ex)
             {
                 MxLogger.LogInformationToTrace(0, MxLogger.LogPriority.Verbose, _serviceType, null, "Exception occurred upgrading service with new version. Exception: {0}", ex.ToString());
+                StartService(controller);
                 return;
             }
 
