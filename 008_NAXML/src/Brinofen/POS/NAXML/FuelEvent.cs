@@ -6,8 +6,8 @@ using Brinofen.Services.LiveLink;
 namespace Brinofen.POS.NAXML
 {
     /// <summary>
-    /// Builds the header and detail sales records for one fuel movement; the shared fields are
-    /// static, so two instances built at once overwrite each other's values.
+    /// Builds the header and detail sales records for one fuel movement; EntityId is static, the
+    /// other record fields belong to each instance.
     /// </summary>
     internal class FuelEvent
     {
@@ -15,49 +15,48 @@ namespace Brinofen.POS.NAXML
 
         public static int EntityId { get; set; }
 
-        static long TransactionID { get; set; }
+        long TransactionID { get; set; }
 
-        static long POSTransactionID { get; set; }
+        long POSTransactionID { get; set; }
 
-        static int RegisterID { get; set; }
+        int RegisterID { get; set; }
 
-        static DateTime BusinessDate { get; set; }
+        DateTime BusinessDate { get; set; }
 
-        static int ClerkID { get; set; }
+        int ClerkID { get; set; }
 
-        static string ClerkName { get; set; }
+        string ClerkName { get; set; }
 
-        static int Synced { get; set; }
+        int Synced { get; set; }
 
-        static string PollDate { get; set; }
+        string PollDate { get; set; }
 
-        static string SyncToken { get; set; }
+        string SyncToken { get; set; }
 
-        static int TransactionVersion { get; set; }
+        int TransactionVersion { get; set; }
 
-        static string PriceLevel { get; set; }
+        string PriceLevel { get; set; }
 
-        static DateTime DateAdded { get; set; }
+        DateTime DateAdded { get; set; }
 
-        static int SequenceNo { get; set; }
+        int SequenceNo { get; set; }
 
-        static long ParentId { get; set; }
+        long ParentId { get; set; }
 
-        static int Flag { get; set; }
+        int Flag { get; set; }
 
-        static int ApplyTax { get; set; }
+        int ApplyTax { get; set; }
 
-        static decimal ItemTax { get; set; }
+        decimal ItemTax { get; set; }
 
-        static string CustomerID { get; set; }
+        string CustomerID { get; set; }
         #endregion
 
         private object movement { get; set; }
 
         public FuelEvent(TankProductMovement tankProductMovement, int entityID)
         {
-            // Resets the shared fields first so that values left by the previous movement never
-            // leak into this one.
+            // Sets the fixed record defaults first.
             this.InitMandatoryField();
 
             // The report sequence number must be numeric; a non-digit value throws and the whole

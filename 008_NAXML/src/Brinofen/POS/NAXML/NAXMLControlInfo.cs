@@ -18,28 +18,26 @@ namespace Brinofen.POS.NAXML
 
         #region General Fields
         /// <summary>
-        /// Every general field is static, so each construction overwrites the values seen by all
-        /// instances. Records must be built with GetSalesList before another NAXMLControlInfo is
-        /// constructed.
+        /// The general fields belong to each instance.
         /// </summary>
-        private static Int64 TransactionID { get; set; }
-        private static Int64 POSTransactionID { get; set; }
-        private static int RegisterID { get; set; }
-        private static DateTime BusinessDate { get; set; }
-        private static int ClerkID { get; set; }
-        private static string ClerkName { get; set; }
-        private static int Synced { get; set; }
-        private static string PollDate { get; set; }
-        private static string SyncToken { get; set; }
-        private static int TransactionVersion { get; set; }
-        private static string PriceLevel { get; set; }
-        private static DateTime DateAdded { get; set; }
-        private static int SequenceNo { get; set; }
-        private static Int64 ParentId { get; set; }
-        private static int Flag { get; set; }
-        private static int ApplyTax { get; set; }
-        private static decimal ItemTax { get; set; }
-        private static string CustomerID { get; set; }
+        private Int64 TransactionID { get; set; }
+        private Int64 POSTransactionID { get; set; }
+        private int RegisterID { get; set; }
+        private DateTime BusinessDate { get; set; }
+        private int ClerkID { get; set; }
+        private string ClerkName { get; set; }
+        private int Synced { get; set; }
+        private string PollDate { get; set; }
+        private string SyncToken { get; set; }
+        private int TransactionVersion { get; set; }
+        private string PriceLevel { get; set; }
+        private DateTime DateAdded { get; set; }
+        private int SequenceNo { get; set; }
+        private Int64 ParentId { get; set; }
+        private int Flag { get; set; }
+        private int ApplyTax { get; set; }
+        private decimal ItemTax { get; set; }
+        private string CustomerID { get; set; }
         #endregion
 
         #region private fields
@@ -53,7 +51,7 @@ namespace Brinofen.POS.NAXML
         public NAXMLControlInfo(OtherEvent otherEvent, int entityID)
         {
             // This runs first so the fixed defaults are in place before the event-specific fields
-            // are assigned over the shared static state.
+            // are assigned.
             InitMandatoryField();
             // TransactionID and POSTransactionID are both parsed from the same event field.
             // Int64.Parse throws on a null or non-numeric value, so a bad ID stops construction
@@ -343,8 +341,8 @@ namespace Brinofen.POS.NAXML
                 double Quantity = 1;
                 // Value is read directly, so a tender without an amount element throws here.
                 decimal TenderAmount = tenderInfo.TenderAmount.Value;
-                // This local shadows the static CustomerID. Only register tender records carry the
-                // account's "ID-Name" text, and all other records use the static empty string.
+                // This local shadows the CustomerID property. Only register tender records carry the
+                // account's "ID-Name" text, and all other records use the property's empty string.
                 string CustomerID = "";
                 if (tenderInfo.AccountInfo != null)
                 {

@@ -15,30 +15,30 @@ namespace Brinofen.POS.NAXML
     internal class NAXMLFinancialEvent
     {
         /// <summary>
-        /// All row fields are static, so every instance shares them and a new instance overwrites
-        /// the values of the previous one; rows must be built before another event is constructed.
+        /// EntityId is static, so a new instance overwrites it for every instance; the other row
+        /// fields belong to each instance.
         /// </summary>
         public static int EntityId { get; set; }
-        private static long TransactionID { get; set; }
-        private static long POSTransactionID { get; set; }
-        private static int RegisterID { get; set; }
-        private static DateTime BusinessDate { get; set; }
-        private static int ClerkID { get; set; }
-        private static string ClerkName { get; set; }
-        private static int Synced { get; set; }
+        private long TransactionID { get; set; }
+        private long POSTransactionID { get; set; }
+        private int RegisterID { get; set; }
+        private DateTime BusinessDate { get; set; }
+        private int ClerkID { get; set; }
+        private string ClerkName { get; set; }
+        private int Synced { get; set; }
 
-        private static string PollDate { get; set; }
-        private static string SyncToken { get; set; }
-        private static int TransactionVersion { get; set; }
-        private static string PriceLevel { get; set; }
-        private static DateTime DateAdded { get; set; }
-        private static int SequenceNo { get; set; }
-        private static long ParentId { get; set; }
+        private string PollDate { get; set; }
+        private string SyncToken { get; set; }
+        private int TransactionVersion { get; set; }
+        private string PriceLevel { get; set; }
+        private DateTime DateAdded { get; set; }
+        private int SequenceNo { get; set; }
+        private long ParentId { get; set; }
 
-        private static int Flag { get; set; }
-        private static int ApplyTax { get; set; }
-        private static decimal ItemTax { get; set; }
-        private static string CustomerID { get; set; }
+        private int Flag { get; set; }
+        private int ApplyTax { get; set; }
+        private decimal ItemTax { get; set; }
+        private string CustomerID { get; set; }
 
         private FinancialEvent naxmlFinancialEvent { get; set; }
 
@@ -65,7 +65,7 @@ namespace Brinofen.POS.NAXML
         }
 
         /// <summary>
-        /// Resets the shared static fields that no event supplies to fixed defaults; DateAdded
+        /// Resets the fields that no event supplies to fixed defaults; DateAdded
         /// takes the local time of construction.
         /// </summary>
         public void InitMandatoryField()

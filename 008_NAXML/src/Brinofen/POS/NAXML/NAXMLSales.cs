@@ -24,29 +24,29 @@ namespace Brinofen.POS.NAXML
         }
 
         /// <summary>
-        /// All header fields below are static, so constructing any instance overwrites them for
-        /// every instance. Convert one event completely before constructing the next one.
+        /// EntityId is static, so constructing any instance overwrites it for every instance.
+        /// The other header fields below belong to each instance.
         /// </summary>
         public static int EntityId { get; set; }
-        private static long TransactionID { get; set; }
-        private static long POSTransactionID { get; set; }
-        private static int RegisterID { get; set; }
-        private static DateTime BusinessDate { get; set; }
-        private static int ClerkID { get; set; }
-        private static string ClerkName { get; set; }
-        private static int Synced { get; set; }
-        private static string PollDate { get; set; }
-        private static string SyncToken { get; set; }
-        private static int TransactionVersion { get; set; }
-        private static string PriceLevel { get; set; }
-        private static DateTime DateAdded { get; set; }
-        private static int SequenceNo { get; set; }
-        private static long ParentId { get; set; }
-        private static int Flag { get; set; }
-        private static int ApplyTax { get; set; }
-        private static decimal ItemTax { get; set; }
-        private static string CustomerID { get; set; }
-        private static SaleEventType EventType { get; set; }
+        private long TransactionID { get; set; }
+        private long POSTransactionID { get; set; }
+        private int RegisterID { get; set; }
+        private DateTime BusinessDate { get; set; }
+        private int ClerkID { get; set; }
+        private string ClerkName { get; set; }
+        private int Synced { get; set; }
+        private string PollDate { get; set; }
+        private string SyncToken { get; set; }
+        private int TransactionVersion { get; set; }
+        private string PriceLevel { get; set; }
+        private DateTime DateAdded { get; set; }
+        private int SequenceNo { get; set; }
+        private long ParentId { get; set; }
+        private int Flag { get; set; }
+        private int ApplyTax { get; set; }
+        private decimal ItemTax { get; set; }
+        private string CustomerID { get; set; }
+        private SaleEventType EventType { get; set; }
 
         private SaleEvent NAXMLSaleEvent { get; set; }
         private RefundEvent NAXMLRefundEvent { get; set; }
@@ -124,7 +124,7 @@ namespace Brinofen.POS.NAXML
         }
 
         /// <summary>
-        /// Resets the shared record defaults and OrderSign to 1. Each constructor calls this first,
+        /// Resets the record defaults and OrderSign to 1. Each constructor calls this first,
         /// so the refund constructor must set OrderSign after this call or the -1 is lost.
         /// </summary>
         public void InitMandatoryField()
