@@ -96,12 +96,12 @@ public sealed class IXVIROConfiguration : MxAppSettingsBase
 
     /// <summary>
     /// Entries are separated by ';', a service type is separated from its labels by '=', and labels
-    /// are separated by ','. In the default value, "PickUp=PICK UP" is followed by a ',' and not a
-    /// ';', so "EatIn=EAT IN" sits inside the PickUp entry as one of its labels.
+    /// are separated by ','. In the default value, "PickUp=PICK UP" is followed by a ';', so
+    /// "EatIn=EAT IN" is an entry of its own.
     /// </summary>
     public static string IXVIROServiceTypeMappings
     {
-        get { return GetStringValue("IXVIROServiceTypeMappings", "CarryOut=CARRY,TAKE AWAY,TAKE OUT;Delivery=DELIVERY;PickUp=PICK UP,EatIn=EAT IN,TABLE;DriveThru=DRIVE THRU,DRIVE THROUGH;"); }
+        get { return GetStringValue("IXVIROServiceTypeMappings", "CarryOut=CARRY,TAKE AWAY,TAKE OUT;Delivery=DELIVERY;PickUp=PICK UP;EatIn=EAT IN,TABLE;DriveThru=DRIVE THRU,DRIVE THROUGH;"); }
         set { SetStringValue("IXVIROServiceTypeMappings", value); }
     }
 
