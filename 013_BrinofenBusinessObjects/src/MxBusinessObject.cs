@@ -16,11 +16,12 @@ namespace Brinofen.BusinessObjects
 		#region Fields
 
 		/// <summary>
-		/// This map is shared by every derived type because it is a static on the base class.
-		/// Whichever type first calls PropertyDependencies fills it, and later calls with another
-		/// type get that same map.
+		/// Holds the map most recently built by SetupPropertyDependencies. Each type's own map
+		/// is kept in _propertyDependenciesByType.
 		/// </summary>
 		static Dictionary<string, List<string>> _propertyDependencies;
+
+		static readonly Dictionary<Type, Dictionary<string, List<string>>> _propertyDependenciesByType = new Dictionary<Type, Dictionary<string, List<string>>>();
 
 		#endregion
 
@@ -83,10 +84,17 @@ namespace Brinofen.BusinessObjects
 				return false;
 			}
 
-			// Only a's keys are walked. Dictionary's indexer throws KeyNotFoundException if b
-			// lacks one of them, and keys present only in b are never compared.
+			// The key sets must match: same count, and every key of a present in b.
+			if( a.Items.Count != b.Items.Count )
+			{
+				return false;
+			}
 			foreach( string key in a.Items.Keys )
 			{
+				if( !b.Items.ContainsKey( key ) )
+				{
+					return false;
+				}
 				// A key that is null on both sides counts as equal. A key that is null on only one
 				// side makes the objects unequal.
 				if( a.Items[key] != null || b.Items[key] != null )
@@ -130,13 +138,18 @@ namespace Brinofen.BusinessObjects
 		/// <param name="type">Represent the type of the entity collecting the dependencies. Tipycally should be typeof(Entity)</param>
 		protected static Dictionary<string, List<string>> PropertyDependencies( Type type )
 		{
-			// The map is built once, and its contents are fixed by the type passed on that first
-			// call. Without a lock, two threads can both run the setup.
-			if( _propertyDependencies == null )
+			// The map is built once per type and kept for later calls with that type.
+			lock( _propertyDependenciesByType )
 			{
-				SetupPropertyDependencies( type );
+				Dictionary<string, List<string>> deps;
+				if( !_propertyDependenciesByType.TryGetValue( type, out deps ) )
+				{
+					SetupPropertyDependencies( type );
+					deps = _propertyDependencies;
+					_propertyDependenciesByType.Add( type, deps );
+				}
+				return deps;
 			}
-			return _propertyDependencies;
 		}
 
 		private static void SetupPropertyDependencies( Type type )

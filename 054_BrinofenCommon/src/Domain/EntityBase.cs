@@ -57,7 +57,7 @@ namespace Brinofen.Common.Domain
         #endregion
 
         /// <summary>
-        /// Entities are equal when every key in a.Items holds equal values in both entities and the
+        /// Entities are equal when both hold the same keys in Items, each with equal values, and the
         /// full type names match. Two nulls count as equal. The casts to object make the null
         /// checks compare references, so they never re-enter this operator.
         /// </summary>
@@ -77,8 +77,17 @@ namespace Brinofen.Common.Domain
 
             if (a.Items != null && b.Items != null)
             {
+                // The key sets must match: same count, and every key of a present in b.
+                if (a.Items.Count != b.Items.Count)
+                {
+                    return false;
+                }
                 foreach (string key in a.Items.Keys)
                 {
+                    if (!b.Items.ContainsKey(key))
+                    {
+                        return false;
+                    }
                     if (a.Items[key] != null || b.Items[key] != null)
                     {
                         if (a.Items[key] == null)
