@@ -167,6 +167,7 @@ namespace Brinofen.NewPOS
                 LoadReport(NewPOSReport.WWS_InternationalCash);
                 LoadReport(NewPOSReport.WWS_InternationalCashout);
                 LoadReport(NewPOSReport.WWS_AddOnSales);
+                LoadReport(NewPOSReport.WWS_NewHourlySales);
 
                 // For each summary dicrectory
                 foreach (INewReport report in _reports.Values)
