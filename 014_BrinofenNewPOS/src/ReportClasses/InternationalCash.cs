@@ -363,6 +363,7 @@ namespace Brinofen.NewPOS.ReportClasses
 			string name = String.Empty;
 
 			string key = detail.Name;
+			CombineSimilarKeys(ref key);	// strip any trailing subitem digits first so suffix checks match (e.g. ServiceCashTax1)
 
 			if (CheckKeySuffix(ref key, "Quantity"))	// check to see if the nodename ends with "Quantity" and uses the key to determine quantity above
 			{
