@@ -12,10 +12,10 @@ namespace Brinofen.NewPOS
 		/// of the finished body.
 		/// </summary>
 		const string _postHeaderFormat = "POST /{0} HTTP/1.0\r\n" +
-								   "                                                   User-Agent: {1}\r\n" +
-								   "                                                   Host: {2}\r\n" +
-								   "                                                   Content-Type: text/xml\r\n" +
-								   "                                                   Content-length: {3}";
+								   "User-Agent: {1}\r\n" +
+								   "Host: {2}\r\n" +
+								   "Content-Type: text/xml\r\n" +
+								   "Content-length: {3}";
 
 		/// <summary>
 		/// These name the methodName values that the XML-RPC calls use.
