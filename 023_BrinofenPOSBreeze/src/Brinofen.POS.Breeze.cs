@@ -377,12 +377,12 @@ namespace Brinofen.POS.Breeze
         private void ProcessPaymentRecord(IPaymentRecord paymentRecord, SaleTransaction sale)
         {
             // The default covers all nine group 2 positions when PaymentType is empty. A non-empty
-            // PaymentType replaces this array with its own characters, so the array then has
-            // exactly as many positions as PaymentType has characters.
+            // PaymentType replaces this array with its own characters, padded to at least nine
+            // positions in the same way as the default.
             char[] docketClassificationArray = new char[9];
             if (!string.IsNullOrEmpty(paymentRecord.PaymentType))
             {
-                docketClassificationArray = paymentRecord.PaymentType.ToCharArray();
+                docketClassificationArray = paymentRecord.PaymentType.PadRight(9, '\0').ToCharArray();
             }
 
             if (paymentRecord.TenderGrp1Amt1 != decimal.Zero)

@@ -175,6 +175,19 @@ namespace LiveLink.Tests.Breeze
         }
 
         [Fact]
+        public void ATenderWhosePaymentTypeIsShorterThanItsNonCashPayments_IsImported()
+        {
+            var day = DateTime.Today.AddDays(-4);
+            var clock = new DateTime(1899, 12, 30).AddHours(16);
+            BreezeDem.Execute(BreezeConfiguration.BreezeConnectionString, "INSERT INTO Tenders (Site, Date, Time, POSId, Shift, Operator, SequenceNumber, Docket, SaleValue, PaymentType, TenderGrp2Amt1, TenderGrp2Amt2) VALUES (1, @p0, @p1, 1, 1, 7, @p2, @p3, @p4, @p5, @p6, @p7)",
+                day, clock, 801, 104, 9m, "G", 5m, 4m);
+
+            new BreezePOS().Process(14, day);
+
+            Assert.Equal(new[] { "H//0/0", "F/Payment/1/5", "F/Payment/1/4" }, Rows("EntityID = 14"));
+        }
+
+        [Fact]
         public void ATransactionAlreadyInSalesMain_IsNotWrittenAgain_WhenItsExportMarkIsLost()
         {
             var day = DateTime.Today.AddDays(-3);
