@@ -68,6 +68,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && conn != null)
+                    conn.Dispose();
                 if (DataHelper.HandleException(ex))
                     throw;
             }
