@@ -87,6 +87,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // A false result from HandleException makes the method return null instead of
                 // throwing.
                 if (DataHelper.HandleException(ex))
