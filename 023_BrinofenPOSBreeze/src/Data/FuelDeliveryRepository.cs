@@ -104,13 +104,17 @@ namespace Brinofen.POS.Breeze.Data
 			}
 			catch (Exception ex)
 			{
+				if (transaction == null && conn != null)
+				{
+					conn.Close();
+				}
 				if (DataHelper.HandleException(ex))
 				{
 					throw;
 				}
 			}
-			// Reached only when the exception was swallowed; an opened private connection is not
-			// closed on this path.
+			// Reached only when the exception was swallowed; an opened private connection has
+			// already been closed in the catch block.
 			return null;
 		}
 
