@@ -104,7 +104,7 @@ namespace Brinofen.POS.Breeze.Data
             catch (Exception ex)
             {
                 // The exception is logged and swallowed, so the caller only sees false.
-                MxLogger.LogError(LogCategory.DataSync, "Exception: Inserting record to tbSalesMain. Exception: {1}", ex.ToString());
+                MxLogger.LogError(LogCategory.DataSync, "Exception: Inserting record to tbSalesMain. Exception: {0}", ex.ToString());
                 rollBack = true;
             }
             finally
