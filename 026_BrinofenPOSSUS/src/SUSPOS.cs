@@ -208,7 +208,7 @@ namespace Brinofen.POS.SUS
                         {
                             sales.Add(FinanceTransaction.MainFTransaction(headerRecord, transItems, entityId, "Discount", "Discount"));
                         }
-                        if (int.Parse(transItems[59].Trim()) > 0 || int.Parse(transItems[60].Trim()) > 0)
+                        if ((transItems[59].Trim() != "" && int.Parse(transItems[59].Trim()) > 0) || (transItems[60].Trim() != "" && int.Parse(transItems[60].Trim()) > 0))
                         {
                             sales.Add(FinanceTransaction.MainFTransaction(headerRecord, transItems, entityId, "Free", "Free"));
                         }

@@ -96,6 +96,14 @@ namespace LiveLink.Tests.SUSImportJob
         }
 
         [Fact]
+        public void FreeWithOneColumnEmpty_CountsTheEmptyOneAsZero()
+        {
+            var rows = Run(string.Join("\r\n", Line(0, "P", 1, 2, 2, 5001, 8, 3, 42, "240315", 69, "143005", 45, 1, 57, 400, 70, 5, 49, 100, 59, "", 60, 150), Item("COLA", 400)), "");
+
+            Assert.Contains("F|Free|Free|1.50|5001", rows);
+        }
+
+        [Fact]
         public void UnreadableLine_SendsTheFileToErrors_AndWritesNothing()
         {
             var rows = Run(Header(3001, 1, 200) + "\r\nI|x|BAD", "");

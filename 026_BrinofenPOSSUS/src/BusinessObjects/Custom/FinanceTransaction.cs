@@ -49,10 +49,11 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
                 case "Discount":
                     return string.IsNullOrEmpty(transItems[58]) ? decimal.Zero : Convert.ToDecimal(transItems[58]);
                 case "Free":
-                    // If either column is non-empty, both columns are converted and added.
+                    // If either column is non-empty, both columns are added, an empty one counting as zero.
                     if (!string.IsNullOrEmpty(transItems[59]) || !string.IsNullOrEmpty(transItems[60]))
                     {
-                        return Convert.ToDecimal(transItems[59]) + Convert.ToDecimal(transItems[60]);
+                        return (string.IsNullOrEmpty(transItems[59]) ? decimal.Zero : Convert.ToDecimal(transItems[59]))
+                            + (string.IsNullOrEmpty(transItems[60]) ? decimal.Zero : Convert.ToDecimal(transItems[60]));
                     }
                     break;
                 case "ServiceCharge":
