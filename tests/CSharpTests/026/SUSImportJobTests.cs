@@ -96,6 +96,14 @@ namespace LiveLink.Tests.SUSImportJob
         }
 
         [Fact]
+        public void ServiceChargeInCents_BecomesAnItemInUnits()
+        {
+            var rows = Run(string.Join("\r\n", Line(0, "P", 1, 2, 2, 4001, 8, 3, 42, "240315", 69, "143005", 45, 1, 57, 620, 70, 5, 49, 320, 50, 200, 51, 20), Item("COLA", 400)), "");
+
+            Assert.Contains("I||ServiceCharge|2.20|4001", rows);
+        }
+
+        [Fact]
         public void FreeWithOneColumnEmpty_CountsTheEmptyOneAsZero()
         {
             var rows = Run(string.Join("\r\n", Line(0, "P", 1, 2, 2, 5001, 8, 3, 42, "240315", 69, "143005", 45, 1, 57, 400, 70, 5, 49, 100, 59, "", 60, 150), Item("COLA", 400)), "");

@@ -24,7 +24,7 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
                 PluCode = pluCode ?? transItems[3].Trim() + transItems[5].Trim() + transItems[6].Trim(),
                 PluCodeId = 0,
                 PollCount = pluCode != null ? 1 : string.IsNullOrEmpty(transItems[4]) ? 0 : int.Parse(transItems[4]),
-                PollAmount = pluCode != null ? ItemPollAmount(Convert.ToString(Convert.ToInt16(transItems[50]) + Convert.ToInt16(transItems[51])), "") : SalesMain.ConvertCurrencyFormat(ItemPollAmount(transItems[1], transItems[7])),
+                PollAmount = pluCode != null ? SalesMain.ConvertCurrencyFormat(ItemPollAmount(Convert.ToString(Convert.ToInt64(transItems[50]) + Convert.ToInt64(transItems[51])), "")) : SalesMain.ConvertCurrencyFormat(ItemPollAmount(transItems[1], transItems[7])),
                 ItemTax = pluCode != null ? Decimal.Zero : SalesMain.ConvertCurrencyFormat(SalesMain.GetHeaderTaxAmount(transItems[29], transItems[30], transItems[31], transItems[32], transItems[33], transItems[34])),
                 Flag = header.Flag,
                 ApplyTax = pluCode != null ? 0 : header.ApplyTax,
