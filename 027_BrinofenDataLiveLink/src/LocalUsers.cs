@@ -45,10 +45,12 @@ namespace Brinofen.Data.LiveLink
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(ex)) throw;
             }
             // Reached only when HandleException returns false and swallows the error, so callers
-            // must expect a null reader rather than an exception. A connection opened above is not
+            // must expect a null reader rather than an exception. A connection opened above is
             // closed on that path.
             return null;
         }
