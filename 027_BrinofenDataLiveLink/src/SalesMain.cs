@@ -38,6 +38,7 @@ namespace Brinofen.Data.LiveLink {
                 strSql = 
                     @"SET ROWCOUNT @DeleteCount
       Delete from tbSalesMain where Synced <> 0 and ((businessDay is null and convert(datetime, polldate) < @BusinessDay) OR (businessDay is not null and businessDay < @BusinessDay))
+      SET ROWCOUNT 0
 ";
                 IDbCommand dbCommand;
                 dbCommand = DataHelper.CreateCommand(strSql, dbConnection, CommandType.Text, transaction);
@@ -347,6 +348,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 // If the exception is not rethrown, the method returns null instead of a reader,
                 // so callers must check for null.
                 if(DataHelper.HandleException(ex)) {
@@ -408,6 +411,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -466,6 +471,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -522,6 +529,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -579,6 +588,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -777,6 +788,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1099,7 +1112,8 @@ namespace Brinofen.Data.LiveLink {
                 strSql = 
                     @"select top 1 BusinessDay
           from tbSalesMain
-          where RecordType = 'C'
+          where BusinessDay is not null
+            and RecordType = 'C'
             and RecordSubType = 'DayOpen'
           order by BusinessDay
 ";
@@ -1405,6 +1419,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1460,6 +1476,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1516,6 +1534,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1571,6 +1591,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1623,6 +1645,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1676,6 +1700,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1740,6 +1766,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1798,6 +1826,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1851,6 +1881,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -1999,6 +2031,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -2044,6 +2078,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -2317,6 +2353,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -2365,6 +2403,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -2432,6 +2472,8 @@ namespace Brinofen.Data.LiveLink {
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             }
             catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
@@ -2789,6 +2831,8 @@ namespace Brinofen.Data.LiveLink {
                 CommandBehavior cb = transaction == null ? CommandBehavior.CloseConnection : 0;
                 return new MxDataReader(dbCommand.ExecuteReader(cb));
             } catch (Exception ex) {
+                if (transaction == null)
+                    DataHelper.CloseConnection(dbConnection);
                 if(DataHelper.HandleException(ex)) {
                     throw;
                 }
