@@ -46,6 +46,8 @@ namespace Brinofen.Data.LiveLink
       }
       catch (Exception ex)
       {
+        if (transaction == null)
+            DataHelper.CloseConnection(conn);
         // When HandleException returns false the error is swallowed and the method falls through
         // to return null. Callers must check the result for null before reading.
         if (DataHelper.HandleException(ex)) throw;
@@ -543,6 +545,8 @@ namespace Brinofen.Data.LiveLink
       }
       catch (Exception ex)
       {
+        if (transaction == null)
+            DataHelper.CloseConnection(conn);
         if (DataHelper.HandleException(ex)) throw;
       }
       return null;

@@ -36,6 +36,8 @@ namespace Brinofen.Data.LiveLink
       }
       catch (Exception ex)
       {
+        if (transaction == null)
+            DataHelper.CloseConnection(conn);
         // A swallowed error returns null rather than a reader.
         if (DataHelper.HandleException(ex)) throw;
       }
@@ -352,6 +354,8 @@ namespace Brinofen.Data.LiveLink
       }
       catch (Exception ex)
       {
+        if (transaction == null)
+            DataHelper.CloseConnection(conn);
         if (DataHelper.HandleException(ex)) throw;
       }
       return null;

@@ -117,6 +117,8 @@ public class LiveSyncData
 		}
 		catch (Exception exception)
 		{
+			if (transaction == null)
+				DataHelper.CloseConnection(connection);
 			if (DataHelper.HandleException(exception))
 			{
 				throw;

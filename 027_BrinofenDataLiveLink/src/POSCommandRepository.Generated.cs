@@ -66,12 +66,14 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				// HandleException decides whether to rethrow. When it returns false, execution
 				// falls through to the null return below, so callers can receive a null reader.
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			
-			// Reached only when an exception was swallowed. A connection opened above is not
+			// Reached only when an exception was swallowed. A connection opened above is
 			// closed on this path.
 			return null;
 			
@@ -131,6 +133,8 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			
@@ -193,6 +197,8 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			
@@ -254,6 +260,8 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			
@@ -382,6 +390,8 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			
@@ -700,6 +710,8 @@ namespace Brinofen.Data.LiveLink{
 			}
 			catch(Exception ex)
 			{
+				if (transaction == null)
+					DataHelper.CloseConnection(cn);
 				if (DataHelper.HandleException(ex)) throw;
 			}	
 			

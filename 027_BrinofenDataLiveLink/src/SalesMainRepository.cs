@@ -57,6 +57,8 @@ namespace Brinofen.Data.LiveLink
             }
             catch(Exception exception)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 //rethrow exception, if not handled
                 if(DataHelper.HandleException(exception))
                     throw;
@@ -114,6 +116,8 @@ namespace Brinofen.Data.LiveLink
             }
             catch(Exception exception)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 //rethrow exception, if not handled
                 if(DataHelper.HandleException(exception))
                     throw;
@@ -514,6 +518,8 @@ namespace Brinofen.Data.LiveLink
             }
             catch(Exception exception)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 //rethrow exception, if not handled
                 if(DataHelper.HandleException(exception))
                     throw;

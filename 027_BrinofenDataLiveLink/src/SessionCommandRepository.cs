@@ -105,7 +105,15 @@ Values (@SessionCommandID, @EntityID, @MachineID, @ResponseID, @ResponseDate, @R
             connection.Open();
             IDbCommand command = DataHelper.CreateCommand(sql, connection, CommandType.Text, null);
             command.Parameters.Add(DataHelper.CreateParameter("@ID", SqlDbType.Int, DataHelper.ParameterDbValue(id)));
-            return new MxDataReader(command.ExecuteReader(CommandBehavior.CloseConnection));
+            try
+            {
+                return new MxDataReader(command.ExecuteReader(CommandBehavior.CloseConnection));
+            }
+            catch
+            {
+                DataHelper.CloseConnection(connection);
+                throw;
+            }
         }
     }
 }

@@ -63,6 +63,8 @@ namespace Brinofen.POS.IXVIRO.Repositories
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    Brinofen.Common.Data.DataHelper.CloseConnection(connection);
                 // Returns null when HandleException does not rethrow, so callers can get a null
                 // reader.
                 if (Brinofen.Common.Data.DataHelper.HandleException(ex))

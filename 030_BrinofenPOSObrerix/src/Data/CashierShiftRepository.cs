@@ -59,6 +59,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 // Rethrows only when the handler says so; otherwise null is returned and the
                 // connection opened here is left to the caller's reader handling.
                 if (DataHelper.HandleException(ex)) throw;

@@ -105,6 +105,8 @@ ORDER by c.chk_seq
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }
@@ -183,6 +185,8 @@ WHERE
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }

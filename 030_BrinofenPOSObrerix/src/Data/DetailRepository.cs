@@ -95,6 +95,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(connection);
                 // When HandleException reports the error as handled, the method falls through and
                 // returns null instead of throwing.
                 if (DataHelper.HandleException(ex))
@@ -161,6 +163,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(connection);
                 if (DataHelper.HandleException(ex))
                     throw;
             }
@@ -221,6 +225,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(connection);
                 if (DataHelper.HandleException(ex))
                     throw;
             }
@@ -281,6 +287,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(connection);
                 if (DataHelper.HandleException(ex))
                     throw;
             }
@@ -341,6 +349,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(connection);
                 if (DataHelper.HandleException(ex))
                     throw;
             }

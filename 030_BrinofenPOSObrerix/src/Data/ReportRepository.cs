@@ -134,6 +134,8 @@ GROUP BY busidate,st.empl,e.name1
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(ex)) throw;
             }
             return null;
@@ -193,6 +195,8 @@ GROUP BY busidate,st.empl,e.name1
             }
             catch (Exception ex)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(ex)) throw;
             }
             return null;

@@ -81,6 +81,8 @@ namespace Brinofen.POS.Obrerix.Data
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }
@@ -163,6 +165,8 @@ WHERE
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }
