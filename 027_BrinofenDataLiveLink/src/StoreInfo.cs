@@ -46,6 +46,12 @@ namespace Brinofen.Data.LiveLink
             }
             catch(Exception ex)
             {
+				// A connection this method opened is not yet owned by any reader, so close it here.
+				if (transaction == null)
+				{
+					DataHelper.CloseConnection(cn);
+				}
+
 				// Rethrows only when HandleException returns true; otherwise execution falls
 				// through and the method returns null.
 				if (DataHelper.HandleException(ex)){
