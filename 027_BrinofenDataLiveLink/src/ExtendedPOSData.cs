@@ -156,6 +156,7 @@ namespace Brinofen.Data.LiveLink
       DELETE FROM tbExtendedPOSData
       WHERE BusinessDay <  @BusinessDay
       AND Synced <> 0
+      SET ROWCOUNT 0
 ", conn, CommandType.Text, transaction);
         cmd.Parameters.Add(DataHelper.CreateParameter("@BusinessDay", SqlDbType.DateTime, DataHelper.ParameterDbValue(businessDay)));
         cmd.Parameters.Add(DataHelper.CreateParameter("@DeleteCount", SqlDbType.Int, DataHelper.ParameterDbValue(deleteCount)));

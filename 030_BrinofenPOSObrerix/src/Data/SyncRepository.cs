@@ -165,6 +165,7 @@ END
 				string sql = @"SET ROWCOUNT @maximumDeleteRowCount
 DELETE FROM tbMxTransaction
 WHERE BusinessDay < @minimumDateToKeep
+SET ROWCOUNT 0
 ";
 
 
@@ -266,6 +267,8 @@ WHERE
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }
@@ -324,6 +327,8 @@ WHERE
             }
             catch (Exception rethrow)
             {
+                if (transaction == null)
+                    DataHelper.CloseConnection(conn);
                 if (DataHelper.HandleException(rethrow))
                     throw;
             }
