@@ -22,15 +22,19 @@ namespace LiveLink.Tests.ACTAtek
         private readonly string _directory = Path.Combine(Path.GetTempPath(), "actatek031_" + Guid.NewGuid().ToString("N"));
         private readonly Process _clock;
         private static int _entity = 310;
+        // The logs lie on yesterday, inside the days a poll reaches back.
+        private static readonly DateTime Yesterday = DateTime.Today.AddDays(-1);
+        private static readonly string Day = Yesterday.ToString("yyyy-MM-dd");
+        private static readonly string Stamp = Yesterday.ToString("yyyyMMdd");
 
         public FingerScannerTests()
         {
             Directory.CreateDirectory(_directory);
             File.WriteAllLines(Path.Combine(_directory, "logs.csv"), new[] {
-                "9001,1234,2024-03-15 08:00:00,IN",
-                "9002,77,2024-03-15 08:10:00,IN",
-                "9003,1234,2024-03-15 17:00:00,OUT",
-                "9004,visitor,2024-03-15 09:00:00,IN" });
+                "9001,1234," + Day + " 08:00:00,IN",
+                "9002,77," + Day + " 08:10:00,IN",
+                "9003,1234," + Day + " 17:00:00,OUT",
+                "9004,visitor," + Day + " 09:00:00,IN" });
             var listener = new TcpListener(IPAddress.Loopback, 0);
             listener.Start();
             int port = ((IPEndPoint)listener.LocalEndpoint).Port;
@@ -101,8 +105,19 @@ namespace LiveLink.Tests.ACTAtek
             new FingerScanner().ProcessData(entity);
 
             Assert.Equal(new[] {
-                "UserDefined1|S|1234|20240315080000|9001|2024-03-15 08:00", "UserDefined1|S|77|20240315081000|9002|2024-03-15 08:10",
-                "UserDefined1|E|1234|20240315170000|9003|2024-03-15 17:00" }, Rows(entity));
+                "UserDefined1|S|1234|" + Stamp + "080000|9001|" + Day + " 08:00", "UserDefined1|S|77|" + Stamp + "081000|9002|" + Day + " 08:10",
+                "UserDefined1|E|1234|" + Stamp + "170000|9003|" + Day + " 17:00" }, Rows(entity));
+        }
+
+        [Fact]
+        public void ALogOlderThanTheDaysToRecover_IsNotImported()
+        {
+            int entity = ++_entity;
+            File.AppendAllLines(Path.Combine(_directory, "logs.csv"), new[] { "9005,55," + DateTime.Today.AddDays(-30).ToString("yyyy-MM-dd") + " 08:00:00,IN" });
+
+            new FingerScanner().ProcessData(entity);
+
+            Assert.Equal(3, Rows(entity).Length);
         }
 
         [Fact]

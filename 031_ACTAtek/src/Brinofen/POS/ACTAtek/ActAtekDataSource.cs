@@ -158,8 +158,8 @@ namespace Brinofen.POS.ACTAtek
                 departmentIDSpecified = false,
                 employeeID = string.Empty,
                 employeeName = string.Empty,
-                fromSpecified = false,
-                toSpecified = false,
+                fromSpecified = true,
+                toSpecified = true,
                 trigger = eventType,
                 triggerSpecified = true
             };
