@@ -388,7 +388,7 @@ namespace Brinofen.Common.POSixml
 
         public short OrderSign {
             get {
-                return !REFUND && !OVERRING ? (short)1 : (short)1;
+                return !REFUND && !OVERRING ? (short)1 : (short)-1;
             }
         }
 

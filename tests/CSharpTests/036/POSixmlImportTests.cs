@@ -130,6 +130,16 @@ namespace LiveLink.CSharpTests.POSixml
         }
 
         [Fact]
+        public void RefundCheckIsSubtracted()
+        {
+            POSixmlBase.StatusType status;
+            var import = Run(SampleExport.Replace("<TAX_TOTAL>1</TAX_TOTAL>", "<TAX_TOTAL>1</TAX_TOTAL><REFUND>true</REFUND>"), true, out status);
+
+            var check = import.Submitted[0];
+            Assert.Equal(-11m, check.Single(s => s.RecordSubType == "Payment").PollAmount);
+        }
+
+        [Fact]
         public void RefusedSubmitStopsTheExportBeforeTheEndOfDay()
         {
             POSixmlBase.StatusType status;
