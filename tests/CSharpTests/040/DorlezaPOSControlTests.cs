@@ -117,6 +117,27 @@ namespace LiveLink.Tests.DorlezaPOSControl
             Assert.StartsWith("4|", responses[responses.Count - 1]);
         }
 
+        [Fact]
+        public void MessageCutShortOfItsLength_IsAcknowledgedAsAFailure()
+        {
+            IPAddress address = Array.Find(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a => a.AddressFamily == AddressFamily.InterNetwork);
+            using (var client = new TcpClient())
+            {
+                client.Connect(address, _port);
+                client.ReceiveTimeout = 15000;
+                NetworkStream stream = client.GetStream();
+                byte[] data = Encoding.ASCII.GetBytes("<POSControl><Command><Type>SOD</Type>");
+                stream.Write(BitConverter.GetBytes(IPAddress.HostToNetworkOrder(data.Length + 100)), 0, 4);
+                stream.Write(data, 0, data.Length);
+                client.Client.Shutdown(SocketShutdown.Send);
+
+                byte[] ack = new byte[8];
+                for (int read = 0, n = 1; read < 8 && n > 0; read += n)
+                    n = stream.Read(ack, read, 8 - read);
+                Assert.Equal(0, IPAddress.NetworkToHostOrder(BitConverter.ToInt32(ack, 4)));
+            }
+        }
+
         private void Deliver(string text)
         {
             IPAddress address = Array.Find(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a => a.AddressFamily == AddressFamily.InterNetwork);

@@ -191,7 +191,11 @@ namespace Brinofen.DORLEZA.Consumer.DMC
                     // Check if data available
                     if (clientStream.DataAvailable == false)
                     {
-                        System.Threading.Thread.Sleep(1000);
+                        if (_stopEvent.WaitOne(_waitEventTimeOut, false) == true)
+                        {
+                            _stop = true;
+                            break;
+                        }
                         // See if poll returns true with no available data => client has disconnected
                         if (client.Client.Poll(1, SelectMode.SelectRead) == true && clientStream.DataAvailable == false)
                         {
@@ -265,6 +269,7 @@ namespace Brinofen.DORLEZA.Consumer.DMC
                 if (totalReadLength != messageSize)
                 {
                     MxLogger.LogError(MxLogger.LogCategory.DorlezaConsumer, "Dorleza Consumer error occured when reading message. Message block read length:[{0}] differs from expected read length:[{1}]", totalReadLength, messageSize);
+                    return false;
                 }
 
                 _messageData = System.Text.Encoding.ASCII.GetString(messageData.ToArray());
