@@ -228,17 +228,16 @@ namespace Brinofen.DORLEZA.Producer
 
 
                XmlNode xnBD = oDoc.SelectSingleNode("/event/date");
-               // yyyyMMdd always gives eight digits, year first. Date and business-date both come
-               // from the local clock, not from BusinessDate.
+               // yyyyMMdd always gives eight digits, year first. Date comes from the local clock;
+               // business-date comes from BusinessDate when it was set, else from the local clock.
                xnBD.InnerText = DateTime.Now.Date.ToString("yyyyMMdd");
 
                XmlNode xnBusTime = oDoc.SelectSingleNode("/event/time");
-               // DateTime.ToString() with no format follows the current culture's short date and
-               // long time pattern.
-               xnBusTime.InnerText = DateTime.Now.ToString();
+               // Written in the template's ISO date-time pattern with offset, independent of culture.
+               xnBusTime.InnerText = DateTime.Now.ToString("yyyy-MM-dd'T'HH:mm:ss.fffzzz", System.Globalization.CultureInfo.InvariantCulture);
 
                XmlNode xnBusDate = oDoc.SelectSingleNode("/event/business-date");
-               xnBusDate.InnerText = DateTime.Now.Date.ToString("yyyyMMdd");
+               xnBusDate.InnerText = (this.BusinessDate == DateTime.MinValue ? DateTime.Now.Date : this.BusinessDate.Date).ToString("yyyyMMdd");
 
                XmlNode xnOperatorID = oDoc.SelectSingleNode("/event/operator/operator-id");
                // Written as 0 when no UserID parameter was supplied.
