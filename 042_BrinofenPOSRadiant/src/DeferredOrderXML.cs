@@ -702,10 +702,10 @@ namespace Brinofen.POS.Radiant
                 };
 
                 futureOrder.Details = new FutureOrderDetailList();
-                for (int i = 0; i < transaction.DetailExport.Length; i++)
+                for (int i = 0; transaction.DetailExport != null && i < transaction.DetailExport.Length; i++)
                 {
                     var detail = transaction.DetailExport[i];
-                    if (detail.external_id[0].Value != null)
+                    if (detail.external_id != null && detail.external_id.Length > 0 && detail.external_id[0] != null && detail.external_id[0].Value != null)
                     {
                         var orderDetail = new FutureOrderDetail()
                         {
