@@ -1325,9 +1325,9 @@ namespace Brinofen.POS.Radiant
       {
         foreach (RadiantDocumentTaxReportCategory docRecordSales in taxReportCategoryList)
         {
-          // Upper-cased before the lookup because the fixed lists are upper case. A null
-          // Destination or ReportCategory throws here.
-          if (!destinations.Contains(docRecordSales.Destination.ToUpper()) || !categories.Contains(docRecordSales.ReportCategory.ToUpper()))
+          // Destination is matched ignoring case, as in the loop above; the category is upper-cased
+          // because the category list is upper case. A null Destination or ReportCategory throws.
+          if (!destinations.Exists(d => String.Compare(d, docRecordSales.Destination, true) == 0) || !categories.Contains(docRecordSales.ReportCategory.ToUpper()))
           {
             // Amounts loaded from the PFM result set (calculation)
             Sales record = new Sales(headerRecord);

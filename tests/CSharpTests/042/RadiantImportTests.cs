@@ -133,6 +133,16 @@ namespace LiveLink.Tests.Radiant
         }
 
         [Fact]
+        public void TaxReportCategoryOfTheAltTaxJurisdiction_IsCountedOnce()
+        {
+            Poll("LiteSumToThirdParty_Open_20240306_1of1.XML", @"<RadiantDocument CreationTimestamp=""2024-03-06T14:00:00"">
+  <TaxReportCategory><BusinessDate>2024-03-06</BusinessDate><ReportCategory>Food</ReportCategory><Destination>Alt Tax Jurisdiction</Destination>
+    <NetSales>12.34</NetSales><NetTax>0.99</NetTax></TaxReportCategory></RadiantDocument>");
+
+            Assert.Equal(new[] { "F TaxReportCategory 0 Alt Tax Jurisdiction FOOD" }, Rows("RecordSubType = 'TaxReportCategory' AND PollAmount = 12.34"));
+        }
+
+        [Fact]
         public void SOSExport_WritesTheOrderTimesUnderItsTransaction()
         {
             Poll("SOSToThirdParty_20240305.XML", @"<RadiantDocument><SpeedOfService><BusinessDate>2024-03-05</BusinessDate><TranSequenceNumber>6001</TranSequenceNumber>
