@@ -500,7 +500,7 @@ namespace Brinofen.POS.Radiant
 
             string transactionTime = timePunch.PunchTimestamp.ToString("yyyy-MM-dd HH:mm:ss");
             int posEmployeeId = timePunch.PosEmployeeNumber;
-            string empId = timePunch.OraclePersonId.ToString();
+            string empId = timePunch.OraclePersonId ?? "";
             string jobId = timePunch.JobId.ToString();
             int shiftId = timePunch.ShiftId;
             string jobDescription = timePunch.JobDescription;
