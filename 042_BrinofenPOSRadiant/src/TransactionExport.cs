@@ -17,6 +17,10 @@ namespace Brinofen.POS.Radiant
         private TransactionExportTransaction[] transactionField;
         private int versionField;
 
+        public TransactionExport()
+        {
+        }
+
         public TransactionExport(int version)
         {
             versionField = version;
