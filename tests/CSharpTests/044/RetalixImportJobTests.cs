@@ -117,6 +117,15 @@ namespace LiveLink.Tests.RetalixImportJob
         }
 
         [Fact]
+        public void FileEndingWithTheLineSeparator_IsArchived()
+        {
+            File.WriteAllText(Path.Combine(_folder, "export.dat"), Header(501, 1, "4.20", "0.20") + ";" + Tender(501, "4.20") + ";");
+            new RetalixImportConfiguration { Import = new RetalixPOS() }.Import.ProcessData(++_entity);
+
+            Assert.True(Archived("Archive"));
+        }
+
+        [Fact]
         public void UnknownTicketStatus_SendsFileToErrors_AndSkipsTheLinesAfterIt()
         {
             var rows = Run(Header(401, 1, "4.20", "0.20"), Tender(401, "4.20"), Header(402, 99, "1.00", "0.00"), Header(403, 1, "2.00", "0.00"));

@@ -138,7 +138,7 @@ namespace Brinofen.POS.Retalix
         if (fields == null || fields.Count <= 0)
         {
           MxLogger.LogError(MxLogger.LogCategory.File, "No fields in data line #{0}", lineNumber);
-          return false;
+          return true;
         }
 
         RetalixRecordInfo recordInfo = new RetalixRecordInfo( fields );
@@ -257,7 +257,7 @@ namespace Brinofen.POS.Retalix
 
       List<string> data = new List<string>();
       // A trailing separator leaves a final empty line; SplitLine returns null for it,
-      // ProcessDataLine reports it as a failure and the file goes to Errors.
+      // and ProcessDataLine logs and skips it without failing the file.
       data.AddRange(fileContent.Split(RetalixConfiguration.RetalixLineSeperator.ToCharArray()));
       return data;
     }
