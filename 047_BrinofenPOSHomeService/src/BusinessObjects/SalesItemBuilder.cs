@@ -421,8 +421,8 @@ namespace Brinofen.POS.HomeService.BusinessObjects
             record.SubTypeDescription = record.RecordSubType;
             record.PollCount = PollCount;
             // Discounts post as a negative amount of units times price, so 2 units at 5 give -10.
-            // Unit and Price are read with integer defaults.
-            record.PollAmount = -1 * row.TryGetValueFromRow("Unit", 0) * row.TryGetValueFromRow("Price", 0);
+            // Unit is read with an integer default and Price with a decimal default.
+            record.PollAmount = -1 * row.TryGetValueFromRow("Unit", 0) * row.TryGetValueFromRow("Price", (decimal)0);
 
             return record;
         }

@@ -97,6 +97,18 @@ namespace LiveLink.Tests.HomeServiceImport
         }
 
         [Fact]
+        public void DiscountRow_WithCentsInItsPrice_IsWrittenWithTheWholeAmount()
+        {
+            var order = Order(801, 10m);
+            order.Rows[1]["OrderType"] = "C";
+            order.Rows[1]["Price"] = 2.75m;
+
+            Assert.True(_repository.PersistTransaction(Transaction(order)));
+
+            Assert.Contains("F/Discount/-5.5", Stored(801, 0));
+        }
+
+        [Fact]
         public void RowOfAnUnknownType_IsRefused()
         {
             var order = Order(701, 10m);
