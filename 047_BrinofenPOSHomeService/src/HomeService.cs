@@ -141,13 +141,11 @@ namespace Brinofen.POS.HomeService
                             // leaving a gap beside the reversal's version.
                             saledTransaction.SetTransactionVersion(NextTransactionVersion(transactionVersion));
 
-                            _sqlRepo.PersistTransaction(saledTransaction);
-                            salesCount++;
+                            if (_sqlRepo.PersistTransaction(saledTransaction)) salesCount++;
                             break;
 
                         case TransactionStatusEnum.NotPersisted:
-                            _sqlRepo.PersistTransaction(sqlAccess.GetTransactionFor(headerRecord));
-                            salesCount++;
+                            if (_sqlRepo.PersistTransaction(sqlAccess.GetTransactionFor(headerRecord))) salesCount++;
                             break;
                     }
                 }
@@ -177,8 +175,7 @@ namespace Brinofen.POS.HomeService
                 {
                     if (_sqlRepo.DoesCashierCloseNeedPersisting(headerRecord))
                     {
-                        _sqlRepo.PersistTransaction(sqlAccess.GetDrawerLoanTransactionsFor(headerRecord));
-                        salesCount++;
+                        if (_sqlRepo.PersistTransaction(sqlAccess.GetDrawerLoanTransactionsFor(headerRecord))) salesCount++;
                     }
                 }
                 catch (Exception e)
@@ -206,8 +203,7 @@ namespace Brinofen.POS.HomeService
                 {
                     if (_sqlRepo.DoesCashierCloseNeedPersisting(headerRecord))
                     {
-                        _sqlRepo.PersistTransaction(sqlAccess.GetDrawerBleedTransactionsFor(headerRecord));
-                        salesCount++;
+                        if (_sqlRepo.PersistTransaction(sqlAccess.GetDrawerBleedTransactionsFor(headerRecord))) salesCount++;
                     }
                 }
                 catch (Exception e)
@@ -235,8 +231,7 @@ namespace Brinofen.POS.HomeService
                 {
                     if (_sqlRepo.DoesCashierCloseNeedPersisting(headerRecord))
                     {
-                        _sqlRepo.PersistTransaction(sqlAccess.GetCashierCloseTransactionsFor(headerRecord));
-                        salesCount++;
+                        if (_sqlRepo.PersistTransaction(sqlAccess.GetCashierCloseTransactionsFor(headerRecord))) salesCount++;
                     }
                 }
                 catch (Exception e)

@@ -23,8 +23,8 @@ namespace Brinofen.POS.HomeService
 
         /// <summary>
         /// All rows of one transaction are inserted in a single SQL transaction, so a partial set
-        /// is never committed; on any failure it rolls back but still returns true and throws
-        /// nothing, so callers count the sale as imported.
+        /// is never committed; on any failure it rolls back and returns false, throwing
+        /// nothing.
         /// </summary>
         public bool PersistTransaction(ISalesTransaction salesTransaction)
         {
@@ -44,10 +44,12 @@ namespace Brinofen.POS.HomeService
                 catch (SqlException)
                 {
                     transaction.Rollback();
+                    return false;
                 }
                 catch (Exception)
                 {
                     transaction.Rollback();
+                    return false;
                 }
             }
 
@@ -112,12 +114,12 @@ namespace Brinofen.POS.HomeService
             insertCommand.Parameters.AddWithValue("@PollCount", salesTransaction.PollCount);
             insertCommand.Parameters.AddWithValue("@PollAmount", salesTransaction.PollAmount);
             insertCommand.Parameters.AddWithValue("@ClerkID", salesTransaction.ClerkId);
-            insertCommand.Parameters.AddWithValue("@ClerkName", salesTransaction.ClerkName);
-            insertCommand.Parameters.AddWithValue("@CustomerID", salesTransaction.CustomerId);
+            insertCommand.Parameters.AddWithValue("@ClerkName", (object)salesTransaction.ClerkName ?? DBNull.Value);
+            insertCommand.Parameters.AddWithValue("@CustomerID", (object)salesTransaction.CustomerId ?? DBNull.Value);
             insertCommand.Parameters.AddWithValue("@Synced", salesTransaction.Synced);
             insertCommand.Parameters.AddWithValue("@ApplyTax", salesTransaction.ApplyTax);
             insertCommand.Parameters.AddWithValue("@ItemTax", salesTransaction.ItemTax);
-            insertCommand.Parameters.AddWithValue("@SubTypeDescription", salesTransaction.SubTypeDescription);
+            insertCommand.Parameters.AddWithValue("@SubTypeDescription", (object)salesTransaction.SubTypeDescription ?? DBNull.Value);
             insertCommand.Parameters.AddWithValue("@POSTransactionID", salesTransaction.POSTransactionId);
             insertCommand.Parameters.AddWithValue("@TransactionVersion", salesTransaction.TransactionVerion);
 
