@@ -363,14 +363,14 @@ namespace Brinofen.ARTS
                         subType = !string.IsNullOrEmpty(tenderType.SubTenderType) ? tenderType.SubTenderType : tenderType.TenderType;
                         // ReasonCode is trimmed, so "VOUCHER " still matches the upper-case checks
                         // in RetailTransactionHandler.
-                        pluCode = tenderType.ReasonCode.Trim();
+                        pluCode = (tenderType.ReasonCode ?? string.Empty).Trim();
                         // For cash, the reason code becomes the subtype. For a gift card that has
                         // a reason code, the two values swap: the PLU code becomes "GIFTCARD" (in
                         // the case it was logged in) and the reason code becomes the subtype.
                         // RetailTransactionHandler matches on these values.
                         if (subType == Enum.GetName(typeof(ArtsTenderTypeCode), ArtsTenderTypeCode.Cash))
                         {
-                            subType = tenderType.ReasonCode.Trim();
+                            subType = (tenderType.ReasonCode ?? string.Empty).Trim();
                         }
                         else if (subType.ToUpper() == "GIFTCARD" && !string.IsNullOrEmpty(tenderType.ReasonCode))
                         {
@@ -918,6 +918,11 @@ namespace Brinofen.ARTS
                     var items = lineItem.Items ?? new Object[] { };
                     foreach (object typeItem in items)
                     {
+                        data = null;
+                        dataStaffAmenity = null;
+                        dataVoucherExcess = null;
+                        dataGiftCardPayment = null;
+                        dataCreditCardPayment = null;
                         if (typeItem.GetType() == typeof(RetailTransactionSale))
                         {
                             RetailTransactionSale itemSale = (RetailTransactionSale)typeItem;
@@ -973,7 +978,7 @@ namespace Brinofen.ARTS
                                         if (type == typeof(ItemType))
                                         {
                                             var itemInfo = condiment;
-                                            itemInfo.IsCancel = lineItem.CancelFlag;
+                                            itemInfo.IsCancel = itemSale.IsCancel;
 
                                             retailTransactionPOSIdentity = GetRetailTransactionPosIdentity(itemInfo);
                                             if (retailTransactionPOSIdentity != null)
@@ -1049,7 +1054,8 @@ namespace Brinofen.ARTS
                                         retailTransactionPOSIdentity = GetRetailTransactionPosIdentity(comboItems);
                                         if (retailTransactionPOSIdentity != null)
                                         {
-                                            var pluCode = Convert.ToInt64(retailTransactionPOSIdentity.POSItemID);
+                                            long pluCode = 0;
+                                            long.TryParse(retailTransactionPOSIdentity.POSItemID, out pluCode);
                                             comboItems.IsCancel = itemSale.IsCancel;
                                             data = GetSalesTransactionRecord(comboItems, TransactionDetailType.Combo, parentSequenceId, pluCode, refund);
                                             if (data != null)

@@ -32,6 +32,11 @@ namespace LiveLink.Tests.ARTS
   <POSLogDateTime>2024-05-06T13:00:00</POSLogDateTime><ReceiptNumber>556</ReceiptNumber>
   <TenderControlTransaction><OperatorID OperatorName=""Bob"" WorkerID=""9"">9</OperatorID>{0}</TenderControlTransaction></Transaction>";
 
+        const string Lines = @"<Transaction><RetailStoreID>42</RetailStoreID><WorkstationID>3</WorkstationID><SequenceNumber>1003</SequenceNumber>
+  <POSLogDateTime>2024-05-06T14:00:00</POSLogDateTime><ReceiptNumber>557</ReceiptNumber>
+  <RetailTransaction TransactionStatus=""Tendered""><TransactionCount>1</TransactionCount>{0}
+    <Total TotalType=""TransactionGrandAmount"">4.90</Total><Foodservice DestinationType=""EatIn"" /></RetailTransaction></Transaction>";
+
         const string Loan = @"<TenderLoan TypeCode=""{0}""><Totals><Amount>100.00</Amount><Reason Description=""Float"" /></Totals></TenderLoan>";
 
         public ArtsTests() { Directory.CreateDirectory(_dir); }
@@ -103,6 +108,50 @@ namespace LiveLink.Tests.ARTS
             Assert.Equal("C|Refund|Refund|0|1|4.90|5||0", Rows(refund).Last());
 
             Assert.Throws<NotSupportedException>(() => Convert(PosLog(string.Format(Sale, "Suspended", ""))));
+        }
+
+        [Fact]
+        public void Tender_WithoutReasonCode_IsStillWritten()
+        {
+            var records = Convert(PosLog(string.Format(Lines,
+                @"<LineItem><SequenceNumber>1</SequenceNumber><Tender TenderType=""Cash""><Amount>4.90</Amount></Tender></LineItem>")))[0];
+
+            Assert.Equal(4.90m, records.SalesList.Single(r => r.RecordSubType == "Payment").PollAmount);
+        }
+
+        [Fact]
+        public void Tender_FollowedByAnotherElement_WritesItsVoucherExcessOnce()
+        {
+            var records = Convert(PosLog(string.Format(Lines, @"<LineItem><SequenceNumber>1</SequenceNumber>
+      <Tender TenderType=""Voucher""><Amount>4.90</Amount><ReasonCode>VOUCHER</ReasonCode>
+        <Voucher><SerialNumber>V77</SerialNumber><UnspentAmount>0.10</UnspentAmount></Voucher></Tender>
+      <Tax><Amount>0.40</Amount><Reason>GST</Reason></Tax></LineItem>")))[0];
+
+            Assert.Equal(new[] { "H", "F|Payment", "C|Surcharge", "F|Tax" },
+                Rows(records).Select(r => r.Split('|')).Select(f => f[0] == "H" ? "H" : f[0] + "|" + f[1]).ToArray());
+        }
+
+        [Fact]
+        public void ItemVoidedAfterSending_VoidsItsCondimentsToo()
+        {
+            var records = Convert(PosLog(string.Format(Lines, @"<LineItem VoidFlag=""true""><SequenceNumber>1</SequenceNumber><Sale>
+      <POSIdentity><POSItemID>1234</POSItemID></POSIdentity><Description>Burger</Description><ExtendedAmount>5.00</ExtendedAmount><Quantity>1</Quantity>
+      <Item><POSIdentity><POSItemID>77</POSItemID></POSIdentity><Description>Cheese</Description><ExtendedAmount>0.50</ExtendedAmount><Quantity>1</Quantity></Item>
+    </Sale></LineItem>")))[0];
+
+            Assert.Equal("IV|ItemModifier|Cheese|77|1|0.50|101|0|0", Rows(records).Single(r => r.Contains("Cheese")));
+        }
+
+        [Fact]
+        public void ComboMember_WithAnIdThatIsNoNumber_GetsPluCodeIdZero()
+        {
+            var records = Convert(PosLog(string.Format(Lines, @"<LineItem><SequenceNumber>1</SequenceNumber><Sale>
+      <POSIdentity><POSItemID>1234</POSItemID></POSIdentity><Description>Meal</Description><ExtendedAmount>5.00</ExtendedAmount><Quantity>1</Quantity>
+      <Combo><Member><SequenceNumber>2</SequenceNumber><Sale><POSIdentity><POSItemID>F-1</POSItemID></POSIdentity>
+        <Description>Fries</Description><ExtendedAmount>0</ExtendedAmount><Quantity>1</Quantity></Sale></Member></Combo>
+    </Sale></LineItem>")))[0];
+
+            Assert.Equal("I|Combo|Fries|0|1|0.00|2|1|0", Rows(records).Single(r => r.Contains("Fries")));
         }
 
         [Fact]
