@@ -4,6 +4,7 @@ namespace Brinofen.ARTS
     using System.Collections.Generic;
     using System.Xml;
     using System.Xml.Serialization;
+    using System.Threading;
 
     /// <summary>
     ///     Class to import ARTS XML defintion to sales Data Structure to be used to import time and attendace
@@ -119,6 +120,19 @@ namespace Brinofen.ARTS
             return true;
         }
 
+        private static long lastTransactionId;
+
+        private static long NextTransactionId()
+        {
+            while (true)
+            {
+                var last = Interlocked.Read(ref lastTransactionId);
+                var next = Math.Max(DateTime.Now.Ticks, last + 1);
+                if (Interlocked.CompareExchange(ref lastTransactionId, next, last) == last)
+                    return next;
+            }
+        }
+
         private static string GetWorkerName(WorkerTypeWorkerIdentification workerIdentification)
         {
             // Returns the first name entry, or an empty string when there is no name or its value
@@ -146,9 +160,9 @@ namespace Brinofen.ARTS
                 var timePunch = workerRecord.TimePunch[0];
                 var workerIdentification = workerRecord.WorkerIdentification;
 
-                // TransactionID is the current tick count, so two records built within the same
-                // clock tick get the same ID.
-                salesMain.TransactionID = DateTime.Now.Ticks;
+                // TransactionID is the current tick count, raised past the last ID handed out so
+                // two records built within the same clock tick still get distinct IDs.
+                salesMain.TransactionID = NextTransactionId();
                 salesMain.RegisterID = 0;
                 salesMain.RecordType = "T";
                 salesMain.RecordSubType = timePunch.ReasonCode.Name;

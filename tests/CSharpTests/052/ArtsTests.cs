@@ -198,5 +198,20 @@ namespace LiveLink.Tests.ARTS
             Assert.Equal("T|ClockIn|12|Ann|2024-05-06 08:00:00", string.Join("|", row.RecordType, row.RecordSubType, row.ClerkID, row.ClerkName, row.PollDate));
             Assert.Throws<Exception>(() => ARTSTimeAndAttendanceRecords.GetTimeAndAttendanceRecord(punches.Worker[1], 5));
         }
+
+        [Fact]
+        public void TimePunchFile_GivesEachWorkerItsOwnTransactionId()
+        {
+            string worker = @"<Worker><WorkerIdentification><WorkerID>{0}</WorkerID></WorkerIdentification>
+    <TimePunch><PunchDateTime>2024-05-06T08:00:00</PunchDateTime><ReasonCode Name=""ClockIn"" /></TimePunch></Worker>";
+            string file = Path.Combine(_dir, "punches.xml");
+            File.WriteAllText(file, @"<TimePunches xmlns=""http://www.nrf-arts.org/IXRetail/namespace/""><OutletID>42</OutletID>"
+                + string.Concat(Enumerable.Range(1, 50).Select(id => string.Format(worker, id))) + "</TimePunches>");
+
+            var ids = new ARTSTimeAndAttendanceXML(file).ProcessExport().Worker
+                .Select(w => ARTSTimeAndAttendanceRecords.GetTimeAndAttendanceRecord(w, 5).TransactionID).ToList();
+
+            Assert.Equal(50, ids.Distinct().Count());
+        }
     }
 }
