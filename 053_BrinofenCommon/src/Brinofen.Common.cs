@@ -118,6 +118,9 @@ namespace Brinofen.Common
             {
                 try
                 {
+                    // A .zz file carries a two-byte zlib header ahead of the deflate data.
+                    stream.ReadByte();
+                    stream.ReadByte();
                     stream = new DeflateStream(stream, CompressionMode.Decompress, false);
                 }
                 catch (Exception ex)

@@ -86,5 +86,16 @@ namespace LiveLink.Tests.BrinofenCommon
             using (var reader = new AutomaticDecompressionStreamReader(plain.FullName))
                 Assert.Equal("plain", reader.ReadToEnd());
         }
+
+        [Fact]
+        public void AutomaticDecompressionStreamReader_ReadsZlibFiles()
+        {
+            var zz = Path.Combine(_root, "data.txt.zz");
+            // "line one" as zlib writes it: header, deflate data, Adler-32 checksum.
+            File.WriteAllBytes(zz, new byte[] { 0x78, 0x9C, 0xCB, 0xC9, 0xCC, 0x4B, 0x55, 0xC8, 0xCF, 0x4B, 0x05, 0x00, 0x0D, 0xE2, 0x03, 0x0B });
+
+            using (var reader = new AutomaticDecompressionStreamReader(zz))
+                Assert.Equal("line one", reader.ReadToEnd());
+        }
     }
 }
