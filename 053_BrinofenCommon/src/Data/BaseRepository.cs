@@ -105,8 +105,10 @@ namespace Brinofen.Common.Data
         {
             using (NHibernate.ITransaction trans = Session.BeginTransaction())
             {
-                Session.Evict(typeof(T));
-                Session.Evict(typeof(List<T>));
+                foreach (T entity in Session.GetSessionImplementation().PersistenceContext.EntitiesByKey.Values.OfType<T>().ToList())
+                {
+                    Session.Evict(entity);
+                }
                 if (!string.IsNullOrEmpty(cacheRegion))
                 {
                     // Matching is case-insensitive. The trimmed, lowercased text is the query
