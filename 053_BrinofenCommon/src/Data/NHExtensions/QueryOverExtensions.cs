@@ -29,8 +29,9 @@ namespace Brinofen.Common.Data.NHExtensions
             var session = (ISession)criteriaImpl.Session;
 
             // The id projection and the limit of one row let the database stop at the first match.
-            detachedCriteria.SetProjection(Projections.Id());
-            var result = detachedCriteria.GetExecutableCriteria(session).SetMaxResults(1).UniqueResult();
+            var anyCriteria = CriteriaTransformer.Clone(detachedCriteria);
+            anyCriteria.SetProjection(Projections.Id());
+            var result = anyCriteria.GetExecutableCriteria(session).SetMaxResults(1).UniqueResult();
 
             return result != null;
         }
