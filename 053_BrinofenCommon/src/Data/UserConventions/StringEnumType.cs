@@ -27,8 +27,9 @@ namespace Brinofen.Common.Data.UserConventions
 
 		public bool Equals(object x, object y) 
 		{
-			// Two nulls compare as not equal, so NHibernate will treat a property that stays null
-			// as changed.
+			// Two nulls compare as equal; a null and a value compare as not equal.
+			if (x == null && y == null)
+				return true;
 			if (x == null || y == null)
 				return false;
 
