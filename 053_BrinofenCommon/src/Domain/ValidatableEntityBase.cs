@@ -28,14 +28,15 @@ namespace Brinofen.Common.Domain
 
         public virtual bool HasError()
         {
-            // This does not clear first, so earlier results stay and each call appends another
-            // set.
+            // Earlier results are cleared so only this run decides the outcome.
+            ValidationResults.Clear();
             ValidationHelper.ValidateAll(this);
             return ValidationResults.Any(x => x.Type == ValidationResult.ResultType.Error);
         }
 
         public virtual bool HasWarning()
         {
+            ValidationResults.Clear();
             ValidationHelper.ValidateAll(this);
             return ValidationResults.Any(x => x.Type == ValidationResult.ResultType.Warning);
         }

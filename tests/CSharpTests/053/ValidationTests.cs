@@ -30,5 +30,16 @@ namespace LiveLink.Tests.BrinofenCommon
             var warning = Assert.Single(shift.ValidationResults);
             Assert.Equal(ValidationResult.ResultType.Warning, warning.Type);
         }
+
+        [Fact]
+        public void HasError_ForgetsAnErrorOnceItIsCorrected()
+        {
+            var shift = new Shift { Hours = 8 };
+            Assert.True(shift.HasError());
+
+            shift.Name = "Late";
+            Assert.False(shift.HasError());
+            Assert.Empty(shift.ValidationResults);
+        }
     }
 }
