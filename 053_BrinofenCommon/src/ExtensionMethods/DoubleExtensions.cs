@@ -14,8 +14,8 @@ namespace Brinofen.Common.ExtensionMethods
         public static string FormatToTimeString(this double currentValue)
         {
             // The decimal part is read as hundredths of an hour: 1.50 gives "1:30", 1.25 gives
-            // "1:15". Splitting on '.' relies on the current culture using a dot separator.
-            var timeSplitted = currentValue.ToString("0.00").Split('.');
+            // "1:15". Invariant culture keeps '.' as the separator that the split relies on.
+            var timeSplitted = currentValue.ToString("0.00", CultureInfo.InvariantCulture).Split('.');
 
             var modifiedMinutes = (int)(Convert.ToDouble(timeSplitted[1]) / 100 * 60);
 
@@ -24,7 +24,7 @@ namespace Brinofen.Common.ExtensionMethods
 
         public static string FormatToTimeString(this decimal currentValue)
         {
-            var timeSplitted = currentValue.ToString("0.00").Split('.');
+            var timeSplitted = currentValue.ToString("0.00", CultureInfo.InvariantCulture).Split('.');
 
             var modifiedMinutes = (int)(Convert.ToDouble(timeSplitted[1]) / 100 * 60);
 
@@ -33,9 +33,11 @@ namespace Brinofen.Common.ExtensionMethods
 
         public static TimeSpan ToTimeSpan(this double currentValue)
         {
-            var timeSplitted = currentValue.ToString("0.00").Split('.');
+            var timeSplitted = currentValue.ToString("0.00", CultureInfo.InvariantCulture).Split('.');
 
             var modifiedMinutes = (int)(Convert.ToDouble(timeSplitted[1]) / 100 * 60);
+
+            if (currentValue < 0) modifiedMinutes = -modifiedMinutes;
 
             var result = new TimeSpan(Convert.ToInt16(timeSplitted[0]), modifiedMinutes,0);
 
@@ -63,7 +65,7 @@ namespace Brinofen.Common.ExtensionMethods
 
             var hour = Convert.ToDouble(hoursMinutes[0]);
 
-            return hour + minutes;
+            return hours < 0 ? hour - minutes : hour + minutes;
         }
     }
 }
