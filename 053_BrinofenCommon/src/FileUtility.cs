@@ -226,7 +226,7 @@ namespace Brinofen.Common
 
                         if (string.IsNullOrEmpty(compressFileName))
                         {
-                            compressFileName =string.Format("{0}.Zip", compresssArchiveFile.Substring(0, compresssArchiveFile.LastIndexOf('.')));
+                            compressFileName = Path.ChangeExtension(compresssArchiveFile, "Zip");
                         }
 
                         using (var zip = new ZipFile())

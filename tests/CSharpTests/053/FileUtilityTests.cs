@@ -54,6 +54,16 @@ namespace LiveLink.Tests.BrinofenCommon
         }
 
         [Fact]
+        public void ArchiveFile_Compressed_NamesTheZipAfterAFileWithoutExtension()
+        {
+            var file = NewFile("sales", "payload");
+            Assert.True(FileUtility.ArchiveFile(file, Path.Combine(_root, "archive"), true));
+
+            Assert.False(File.Exists(file.FullName));
+            Assert.True(File.Exists(Path.Combine(Today, "sales.Zip")));
+        }
+
+        [Fact]
         public void DeleteArchivedFiles_RemovesOnlyDateFoldersOlderThanTheLimit()
         {
             var archive = Path.Combine(_root, "archive");
