@@ -32,9 +32,9 @@ namespace Brinofen.Common.PGP
         {
             var outputFile = Path.Combine(outputFilePath, Path.GetFileName(inputFile) + (asciiArmour ? ".asc" : ".gpg"));
 
-            // OpenWrite does not truncate, so a longer existing file keeps its trailing bytes
+            // Create truncates, so a longer existing file keeps none of its old trailing bytes
             // after the new content.
-            using (var outputFileStream = File.OpenWrite(outputFile))
+            using (var outputFileStream = File.Create(outputFile))
             {
                 EncryptAndSign(outputFileStream, new FileInfo(inputFile), recipientKey, asciiArmour);
             }
@@ -138,7 +138,7 @@ namespace Brinofen.Common.PGP
                 // "a.csv".
                 var outputFile = Path.Combine(outputFilePath, Path.GetFileNameWithoutExtension(inputFile));
 
-                using (var outputFileStream = File.OpenWrite(outputFile))
+                using (var outputFileStream = File.Create(outputFile))
                 {
                     DecryptAndVerify(inputFileStream, outputFileStream, senderPublicKey);
                 }
@@ -154,7 +154,7 @@ namespace Brinofen.Common.PGP
                 // second object.
                 PgpEncryptedDataList enc = (pgpFactory.NextPgpObject() as PgpEncryptedDataList) ?? (PgpEncryptedDataList)pgpFactory.NextPgpObject();
 
-                PgpPublicKeyEncryptedData pbe = enc.GetEncryptedDataObjects().Cast<PgpPublicKeyEncryptedData>().FirstOrDefault(pk => pk != null);
+                PgpPublicKeyEncryptedData pbe = enc.GetEncryptedDataObjects().Cast<PgpPublicKeyEncryptedData>().FirstOrDefault(pk => pk != null && keyStorage.GetPrivateKey(pk.KeyId) != null);
 
                 // GetPrivateKey returns null when the message key id is not loaded.
                 using (Stream clear = pbe.GetDataStream(keyStorage.GetPrivateKey(pbe.KeyId)))
@@ -215,6 +215,9 @@ namespace Brinofen.Common.PGP
                     }
                     else
                         throw new Exception("No compressed message found in the encrypted data stream");
+
+                    if (pbe.IsIntegrityProtected() && !pbe.Verify())
+                        throw new Exception("Integrity check failed for the encrypted data stream");
                 }
             }
         }
