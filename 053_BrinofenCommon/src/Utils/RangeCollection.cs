@@ -77,24 +77,31 @@ namespace Brinofen.Common.Utils {
       var overlaps = _ranges.Values.Where(x => x.Intersects(range, this._rangeOption)).ToList();
       var added = new List<Range<T>>();
       if (overlaps.Count > 0) {
+        var rest = range;
+        Range<T> tail = null;
         foreach (var overlap in overlaps) {
-          var intersect = range.GetIntersect(overlap, this._rangeOption);
+          var intersect = rest.GetIntersect(overlap, this._rangeOption);
           // intersect != null because overlap implies intersect
           // This should point to ranges on either side of the intersect
 
-          if (overlap.Start.CompareTo(range.Start) < 0) {
+          if (overlap.Start.CompareTo(rest.Start) < 0) {
             added.Add(overlap.Clone(overlap.Start, intersect.Start));
-          } else if (range.Start.CompareTo(overlap.Start) < 0) {
-            added.Add(range.Clone(range.Start, intersect.Start));
+          } else if (rest.Start.CompareTo(overlap.Start) < 0) {
+            added.Add(rest.Clone(rest.Start, intersect.Start));
           }
 
           added.Add(overlap.Merge(intersect));
 
-          if (overlap.End.CompareTo(range.End) > 0) {
-            added.Add(overlap.Clone(range.End, overlap.End));
-          } else if (range.End.CompareTo(overlap.End) > 0) {
-            added.Add(range.Clone(overlap.End, range.End));
+          tail = null;
+          if (overlap.End.CompareTo(rest.End) > 0) {
+            added.Add(overlap.Clone(rest.End, overlap.End));
+          } else if (rest.End.CompareTo(overlap.End) > 0) {
+            tail = rest.Clone(overlap.End, rest.End);
+            rest = tail;
           }
+        }
+        if (tail != null) {
+          added.Add(tail);
         }
       } else {
         added.Add(range);
