@@ -17,6 +17,10 @@ namespace Brinofen.Common.ValidationAttributes
 
         public override bool IsValid(object value)
         {
+            if (value == null || string.Empty.Equals(value))
+            {
+                return true;
+            }
             DateTime valueToCheck = Convert.ToDateTime(value);
             if (valueToCheck < _minDate || valueToCheck > _maxDate)
             {
