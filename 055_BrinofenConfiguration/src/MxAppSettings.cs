@@ -1106,7 +1106,7 @@ namespace Brinofen.Configuration
         /// </summary>
         /// <value>Configuration key name when set in App.config is 'SpCertificatePassword'</value>
         public static string SpCertificatePassword
-        {   get { return GetStringValue("SpCertificatePassword", "password"  ); }
+        {   get { return GetStringValue("SpCertificatePassword", ""  ); }
             set { SetStringValue("SpCertificatePassword", value ); } }
 
         public static bool SpCertificatePassword_KeyExists
