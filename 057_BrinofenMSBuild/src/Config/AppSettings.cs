@@ -45,7 +45,7 @@ namespace Brinofen.MSBuild.Config
                     {
                         // Only the first setting with a matching key is changed; keys not present
                         // are ignored and never added.
-                        if (setting.Attributes["key"].Value == app.ItemSpec)
+                        if (setting.Attributes != null && setting.Attributes["key"] != null && setting.Attributes["key"].Value == app.ItemSpec)
                         {
                             this.Log.LogMessage(MsgKeyFound, app.ItemSpec);
                             setting.Attributes["value"].Value = this.ReplaceToken(app.GetMetadata("NewValue"));

@@ -72,6 +72,16 @@ namespace LiveLink.Tests.MSBuild
         }
 
         [Fact]
+        public void AppSettings_PassesOverCommentsAndClearInTheSection()
+        {
+            string path = Write("app.config", "<configuration><appSettings><!-- local --><clear /><add key=\"Url\" value=\"old\" /></appSettings></configuration>");
+            var task = new AppSettings { BuildEngine = _engine, ConfigPath = path, Changes = new[] { Item("Url", "NewValue", "http://127.0.0.1/") } };
+
+            Assert.True(task.Execute());
+            Assert.Contains("key=\"Url\" value=\"http://127.0.0.1/\"", File.ReadAllText(path));
+        }
+
+        [Fact]
         public void AppSettings_FailsOnAMissingConfigFile()
         {
             Assert.False(new AppSettings { BuildEngine = _engine, ConfigPath = Path.Combine(_dir, "none.config"), Changes = new ITaskItem[0] }.Execute());
