@@ -203,7 +203,7 @@ namespace Brinofen.MSBuild.SqlServerTarget
             result = this.Process(execType, trx, files);
             // Each retry pass reruns only files that failed with a missing object, giving later
             // files a chance to create what they need.
-            while (this.ShouldReprocess(execType))
+            while (result && this.ShouldReprocess(execType))
             {
                 result = this.Process(execType, trx, this.MissingDependencyFileList.ToArray());
                 this.MissingObjectRetryCount++;

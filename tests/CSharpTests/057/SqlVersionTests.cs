@@ -56,7 +56,7 @@ namespace LiveLink.Tests.MSBuild
             File.WriteAllText(Path.Combine(_dir, "sql", name), sql);
         }
 
-        bool Run(string version, bool transactional = false)
+        bool Run(string version, bool transactional = false, string retryMissingObjects = "")
         {
             return new SqlVersion
             {
@@ -66,7 +66,7 @@ namespace LiveLink.Tests.MSBuild
                 VersionStamp = version,
                 Transactional = transactional,
                 FolderSpec = new ITaskItem[] { new TaskItem("Setup", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunOnce" } }),
-                                               new TaskItem("Changes", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunAlways" } }) },
+                                               new TaskItem("Changes", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunAlways" }, { "RetryMissingObjects", retryMissingObjects } }) },
             }.Execute();
         }
 
@@ -112,6 +112,16 @@ namespace LiveLink.Tests.MSBuild
 
             Assert.Equal("[SqlServerTarget.SqlVersion]: \"File:" + Path.Combine(_dir, "sql", "Changes", "02_bad.sql") + "\" Message: no such table: tbMissing", Assert.Single(_engine.Errors));
             Assert.Equal(0, Convert.ToInt32(Scalar("SELECT COUNT(*) FROM __SqlVersion_ChangeControl")));
+        }
+
+        [Fact]
+        public void AFailureThatStopsTheFolder_IsNotHiddenByALaterSuccessfulRetry()
+        {
+            Script("Changes/01_fill.sql", "INSERT INTO tbLater (Id) VALUES (1)");
+            Script("Changes/02_make.sql", "CREATE TABLE tbLater (Id int NOT NULL)\nGO\nINSERT INTO tbLater (Id) VALUES (NULL)");
+            Script("Changes/03_after.sql", "INSERT INTO tbLater (Id) VALUES (3)");
+
+            Assert.False(Run("1.0.0.1", retryMissingObjects: "2"));
         }
     }
 }
