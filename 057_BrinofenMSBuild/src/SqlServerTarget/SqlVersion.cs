@@ -321,9 +321,8 @@ namespace Brinofen.MSBuild.SqlServerTarget {
 			}
 
 			if (RefreshMetaFileBuffer != null) {
-				// OpenOrCreate does not truncate, so a longer earlier archive can leave trailing
-				// bytes.
-				using (var fs = new FileStream(RefreshMetaFile + ".7z", FileMode.OpenOrCreate))
+				// Create truncates any earlier archive before writing.
+				using (var fs = new FileStream(RefreshMetaFile + ".7z", FileMode.Create))
 					SevenZipCompressor.CompressStream(
 						new MemoryStream(
 							System.Text.Encoding.ASCII.GetBytes(RefreshMetaFileBuffer.ToString())), fs, null, null);
@@ -469,8 +468,8 @@ namespace Brinofen.MSBuild.SqlServerTarget {
 
 		internal string GetControlDataSql(string scriptName, string md5, Guid batchId, DateTime runDate) {
 			// Values are escaped by doubling single quotes. The date is written in a month-name
-			// format that depends on the current culture.
-			var sql = string.Format(SchemaInsertTemplate, SqlEscape(scriptName), SqlEscape(md5), batchId.ToString(), runDate.ToString("yyyy MMM dd HH:mm:ss"), SqlEscape(VersionStamp));
+			// format using the invariant culture.
+			var sql = string.Format(SchemaInsertTemplate, SqlEscape(scriptName), SqlEscape(md5), batchId.ToString(), runDate.ToString("yyyy MMM dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), SqlEscape(VersionStamp));
 			return sql;
 		}
 

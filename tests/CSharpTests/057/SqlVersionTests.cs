@@ -123,5 +123,44 @@ namespace LiveLink.Tests.MSBuild
 
             Assert.False(Run("1.0.0.1", retryMissingObjects: "2"));
         }
+
+        [Fact]
+        public void ControlRowsRecordARunDateTheServerReads_UnderANonEnglishCulture()
+        {
+            Script("Changes/01_add.sql", "CREATE TABLE tbWidget (Id int NOT NULL)");
+            var culture = Thread.CurrentThread.CurrentCulture;
+            try
+            {
+                Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("ru-RU");
+                Assert.True(Run("1.0.0.1"));
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+
+            Assert.IsType<DateTime>(Scalar("SELECT CONVERT(datetime, RunDate) FROM __SqlVersion_ChangeControl"));
+        }
+
+        [Fact]
+        public void RefreshMetaExport_ReplacesALargerEarlierArchive()
+        {
+            Script("Changes/01_add.sql", "CREATE TABLE tbWidget (Id int NOT NULL)");
+            string export = Path.Combine(_dir, "meta");
+            File.WriteAllBytes(export + ".7z", new byte[64 * 1024]);
+
+            Assert.True(new SqlVersion
+            {
+                BuildEngine = _engine,
+                BasePath = Path.Combine(_dir, "sql"),
+                ConnectionString = _connectionString,
+                VersionStamp = "1.0.0.1",
+                RefreshMeta = true,
+                RefreshMetaFile = export,
+                FolderSpec = new ITaskItem[] { new TaskItem("Changes", new System.Collections.Generic.Dictionary<string, string> { { "ProcessOption", "RunAlways" } }) },
+            }.Execute());
+
+            Assert.InRange(new FileInfo(export + ".7z").Length, 14, 4096);
+        }
     }
 }
