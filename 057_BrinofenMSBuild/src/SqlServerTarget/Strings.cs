@@ -112,7 +112,7 @@ namespace Brinofen.MSBuild.SqlServerTarget {
 			//If it finds a value '\;' - which it might as data it replaces it with a control character.
 			if (data.IndexOf(@"\" +  delimiter ) >= 0 ) {
 				// An escaped delimiter such as "\;" is swapped for char 146 so Split leaves it
-				// inside its value; the swapped character is never restored.
+				// inside its value; the delimiter is put back in each matched value.
 				data = data.Replace(@"\" + delimiter, (char)146 + "");
 			}
 			string[] pairs = data.Split(delimiter);
@@ -126,7 +126,7 @@ namespace Brinofen.MSBuild.SqlServerTarget {
 					Regex rx =new Regex(@"^\s*" + n + @"\s*=\s*(.+)\s*", RegexOptions.IgnoreCase);
 					Match m = rx.Match(pairs[i]);
 					if(m.Success) {
-						object val = m.Groups[1].Value;
+						object val = m.Groups[1].Value.Replace((char)146, delimiter);
 						// If a name appears twice, Add throws on the second match.
 						retVal.Add(n,val.ToString());
 						found = true;
