@@ -1099,7 +1099,7 @@ namespace Brinofen.POS.Gaap
             GaapSpeedOfService speedOfService = null;
 
             // The business day goes in as dd-MMM-yyyy here, while other queries use dd.MM.yyyy.
-            var getSpeedOfServiceForSalesHeader = string.Format(Queries.GetSpeedOfService, salesHeader.OriginalTransactionNumber, businessDay.ToString("dd-MMM-yyyy"));
+            var getSpeedOfServiceForSalesHeader = string.Format(Queries.GetSpeedOfService, salesHeader.OriginalTransactionNumber, businessDay.ToString("dd-MMM-yyyy", System.Globalization.CultureInfo.InvariantCulture));
             // When the GetSpeedRecords was queried from the FireBird database, the DATE field from SPEEDOFSERVICE table was picking up the date before + 1. So from the stored procedure, the date value is sent as dd-MMM-yyyy format which was formatted to DateTime. TimeOfDay was formatted and added to achieve the original date and time value that was stored in Firebird db.
             var dataRows =  GetDataRows(getSpeedOfServiceForSalesHeader, "SpeedRecords");
 
@@ -1218,14 +1218,14 @@ namespace Brinofen.POS.Gaap
 
             var trnCountRow = GetDataRows(getDayValidations, "TransactionCountRows");
 
-            // Reads the first row without checking for an empty result. An empty result, including
-            // the empty array returned on a query error, throws here and ends the run in Process's
-            // catch.
-            var totalTrnCount = trnCountRow[0];
+            // Reads the first row when there is one. An empty result, including the empty array
+            // returned on a query error, leaves the count at 0 so the records are still written.
+            var totalTrnCount = trnCountRow.Length > 0 ? trnCountRow[0] : null;
             
             var transactionCount = 0;
             // A count or amount that does not parse is written as 0 rather than stopping the run.
-            int.TryParse(totalTrnCount["TransactionCount"].ToString(), out transactionCount);
+            if (totalTrnCount != null)
+                int.TryParse(totalTrnCount["TransactionCount"].ToString(), out transactionCount);
 
             // gross sales
             var amount = decimal.Zero;

@@ -147,5 +147,22 @@ INSERT INTO SPEEDOFSERVICE (TRANNUM, SOSDATE, FIRSTORDEREDTIME, PAYMENTSTARTTIME
             Assert.Null(Run("Dinner=Eat In"));
             Assert.Empty(Rows());
         }
+
+        [Fact]
+        public void SpeedOfServiceIsFound_UnderANonEnglishCulture()
+        {
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            try
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("ru-RU");
+                Run();
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+
+            Assert.Contains("S|OrderStart|2024-03-05 11:58:00|0.00|0", Rows());
+        }
     }
 }
