@@ -1,7 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.IO;
+using System.Threading;
 using Brinofen.Configuration;
 using Brinofen.POS.Common;
 using Brinofen.POS.NewPOSTLD;
@@ -70,7 +72,7 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
                 command.Parameters.AddWithValue("@entity", entityId);
                 using (var reader = command.ExecuteReader())
                     while (reader.Read())
-                        rows.Add(string.Format("{0}|{1}|{2}|{3}|{4:0.00}|{5}|{6}|{7}", reader[0], reader[1], reader[2], reader[3], reader[4], reader[5], reader[6], reader[7]));
+                        rows.Add(string.Format(CultureInfo.InvariantCulture, "{0}|{1}|{2}|{3}|{4:0.00}|{5}|{6}|{7}", reader[0], reader[1], reader[2], reader[3], reader[4], reader[5], reader[6], reader[7]));
             }
             return rows;
         }
@@ -103,6 +105,22 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
             int count = Run("a.xml", Log, false, entityId).Count;
 
             Assert.Equal(count, Run("b.xml", Log, false, entityId).Count);
+        }
+
+        [Fact]
+        public void XPathReader_OnACommaDecimalMachine_ReadsTheDotDecimalsOfTheLog()
+        {
+            var rows = Run("a.xml", Log);
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                Assert.Equal(rows, Run("b.xml", Log, true));
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
         }
 
         [Fact]

@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Xml.XPath;
 
 namespace Brinofen.POS.NewPOSTLD
@@ -21,9 +22,9 @@ namespace Brinofen.POS.NewPOSTLD
 
         public static decimal GetDecimalValue(this XPathNavigator nav, string path)
         {
-            // Uses the current culture, so "1,5" versus "1.5" depends on the machine; missing
+            // Uses the invariant culture, so "1.5" parses the same on every machine; missing
             // nodes throw.
-            return Convert.ToDecimal(nav.GetValue(path));
+            return Convert.ToDecimal(nav.GetValue(path), CultureInfo.InvariantCulture);
         }
 
         public static string GetAttr(this XPathNavigator nav, string name)
@@ -40,7 +41,7 @@ namespace Brinofen.POS.NewPOSTLD
         /// </summary>
         public static decimal GetDecimalAttr(this XPathNavigator nav, string name)
         {
-            return Convert.ToDecimal(nav.GetAttr(name));
+            return Convert.ToDecimal(nav.GetAttr(name), CultureInfo.InvariantCulture);
         }
 
         /// <summary>
