@@ -124,6 +124,21 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
         }
 
         [Fact]
+        public void ShrinkAndRead_WithNoEventsToShrink_KeepsEveryEvent()
+        {
+            NewPOSTLDConfiguration.NewPOSTLDShrinkAndRead = true;
+            NewPOSTLDConfiguration.NewPOSTLDEventXPathsToShrink = "";
+            try
+            {
+                Assert.Equal(Run("a.xml", Log), Run("b.xml", Log, true));
+            }
+            finally
+            {
+                NewPOSTLDConfiguration.NewPOSTLDShrinkAndRead = false;
+            }
+        }
+
+        [Fact]
         public void MalformedLog_GoesToError_AndWritesNothing()
         {
             Assert.Empty(Run("bad.xml", "<TLD businessDate=\"20240305\"><Node id=\"POS0002\">"));

@@ -60,7 +60,9 @@ namespace Brinofen.POS.NewPOSTLD
             {
                 // Each configured entry is appended directly after "/TLD/Node/Event", so it must
                 // be a predicate or path continuation, for example "[@Type='TRX_Waste']". An empty
-                // entry becomes the bare path and selects every Event.
+                // entry is skipped, since the bare path would select every Event.
+                if (string.IsNullOrWhiteSpace(eventXPath))
+                    continue;
                 var eventXPathWithAbsoluteRef = "/TLD/Node/Event" + eventXPath.TrimEnd().TrimStart();
                 this.RemoveNodes(transactionsDoc, eventXPathWithAbsoluteRef);
             }
@@ -783,8 +785,10 @@ namespace Brinofen.POS.NewPOSTLD
                 var reduction = new OrderReduction
                 {
                     Qty = it.Current.GetValue("Qty"),
+                    AfterTotal = it.Current.GetValue("AfterTotal"),
                     BeforeTotal = it.Current.GetValue("BeforeTotal"),
                     Amount = it.Current.GetDecimalValue("Amount"),
+                    AmountAfterTotal = it.Current.GetDecimalValue("AmountAfterTotal"),
                     AmountBeforeTotal = it.Current.GetDecimalValue("AmountBeforeTotal")
                 };
                 discounts.Add(reduction);
