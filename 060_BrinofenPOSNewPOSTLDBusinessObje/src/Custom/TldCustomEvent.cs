@@ -365,9 +365,14 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects.Custom
 
                 status &= decimal.TryParse(eventDataArr[4], out amount);
                 recordSubType = string.Concat("ESVCReload_", eventDataArr[0]);
-                // The third field must hold at least four comma-separated parts; fewer makes
-                // cardData[3] throw instead of returning false.
+                // The third field must hold at least four comma-separated parts; fewer returns
+                // false.
                 var cardData = eventDataArr[2].Split(',');
+                if (cardData.Length < 4)
+                {
+                    MxLogger.LogError(MxLogger.LogCategory.Cvfd, "ESVCReload Data Invalid : [{0}].", eventData);
+                    return false;
+                }
                 additionalData = cardData[0];
                 additionalData2 = cardData[3].TrimEnd();
                 additionalData3 = cardData[1];
