@@ -155,7 +155,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
         {
           get
           {
-            return Convert.ToDecimal(this.totalTaxField);
+            return Convert.ToDecimal(this.totalTaxField, System.Globalization.CultureInfo.InvariantCulture);
           }
         }
 
@@ -243,7 +243,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 
           var offerInfo = string.Empty;
 
-          if (Offers.Any())
+          if (Offers != null && Offers.Any())
           {
               offerInfo = string.Format("Offer:{0}{1}{2}{3}{4}{5}{6}", 
                 Offers[0].offerId, 
