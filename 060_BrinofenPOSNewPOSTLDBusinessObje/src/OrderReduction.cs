@@ -68,8 +68,8 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                         ));
       }
 
-      var quantityAfterInt = Convert.ToDouble(this.Qty);
-      if (quantityAfterInt != 0 && this.Amount != 0)
+      var quantityAfterInt = Convert.ToDouble(this.AfterTotal);
+      if (quantityAfterInt != 0 && this.AmountAfterTotal != 0)
       {
         listSales.Add(new Sales(
                        long.MinValue,
@@ -80,7 +80,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                        checkInfo.RegisterId,
                        checkInfo.PollDate,
                        quantityAfterInt * checkInfo.Multiplier,
-                       this.Amount * (decimal)checkInfo.Multiplier,
+                       this.AmountAfterTotal * (decimal)checkInfo.Multiplier,
                        checkInfo.ClerkId,
                        checkInfo.ClerkName,
                        string.Empty,

@@ -139,6 +139,17 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
         }
 
         [Fact]
+        public void OrderReduction_BooksTheAfterTotalPartWithItsOwnQuantityAndAmount()
+        {
+            string log = Log.Replace("<Tenders>", "<Reduction><Qty>3</Qty><AfterTotal>1</AfterTotal><BeforeTotal>2</BeforeTotal><Amount>6.00</Amount><AmountAfterTotal>2.00</AmountAfterTotal><AmountBeforeTotal>4.00</AmountBeforeTotal></Reduction><Tenders>");
+            var rows = Run("a.xml", log);
+
+            Assert.Contains("F|OrderRecallBefore||2|4.00|101|Ann|0", rows);
+            Assert.Contains("F|OrderRecallAfter||1|2.00|101|Ann|0", rows);
+            Assert.Equal(rows, Run("b.xml", log, true));
+        }
+
+        [Fact]
         public void MalformedLog_GoesToError_AndWritesNothing()
         {
             Assert.Empty(Run("bad.xml", "<TLD businessDate=\"20240305\"><Node id=\"POS0002\">"));
