@@ -53,7 +53,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 
       listSales.Add(new Sales(
                         long.MinValue,
-                        Sales.GetRecordType<SalesRecordType>(SalesRecordType.DiscountRecord),
+                        Sales.GetRecordType<SalesRecordType>(SalesRecordType.FinancialRecord),
                         checkInfo.TransactionId,
                         Sales.GetRecordType<FinancialRecordSubType>(FinancialRecordSubType.SalesTax),
                         checkInfo.EntityId,
