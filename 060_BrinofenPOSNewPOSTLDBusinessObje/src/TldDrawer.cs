@@ -94,9 +94,12 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
       var paymentTypeMappingsConfig = LiveLinkConfiguration.NewPOSOtherPaymentMapping;
       
       // octopus_topup is seperate from the other types of tender
-      if (paymentTypeMappingsConfig == NewPosOtherPaymentType.OctopusTopup && _tenderID == "0")
+      if (paymentTypeMappingsConfig == NewPosOtherPaymentType.OctopusTopup)
       {
-        _recordSubType = NewPosOtherPaymentType.OctopusTopup;
+        if (_tenderID == "0")
+        {
+          _recordSubType = NewPosOtherPaymentType.OctopusTopup;
+        }
         return;
       }
       

@@ -155,5 +155,24 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
             Assert.Empty(Run("bad.xml", "<TLD businessDate=\"20240305\"><Node id=\"POS0002\">"));
             Assert.Single(Directory.GetFiles(Path.Combine(_folder, "Error"), "bad*.xml", SearchOption.AllDirectories));
         }
+
+        [Fact]
+        public void OctopusTopupMapping_OtherPaymentOfAnotherTender_DoesNotStopTheLog()
+        {
+            string log = Log.Replace(@"  <Event Type=""TRX_OperLogout""", @"  <Event Type=""TRX_RegTransfer"" Time=""20240305130000""><TRX_RegTransfer OperType=""OTHER_PAYMENTS"" TransferType=""NONE"" TenderID=""1"" TenderName=""Coupon"" FaceValue=""3.00"" Amount=""3.00""/></Event>
+  <Event Type=""TRX_OperLogout""");
+            LiveLinkConfiguration.NewPOSOtherPaymentMapping = "OctopusTopup";
+            try
+            {
+                var rows = Run("a.xml", log);
+
+                Assert.Equal("NON_FINANCIAL|SIGN_OFF||0|0.00|2002240305150000|Ann|0", rows[rows.Count - 1]);
+                Assert.Single(Directory.GetFiles(Path.Combine(_folder, "Archive"), "a*.xml", SearchOption.AllDirectories));
+            }
+            finally
+            {
+                LiveLinkConfiguration.NewPOSOtherPaymentMapping = "";
+            }
+        }
     }
 }
