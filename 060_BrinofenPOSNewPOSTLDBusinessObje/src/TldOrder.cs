@@ -632,12 +632,12 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                         //Prefer to use the promotion info from the newer tag
                         if (NewPOSTLDConfiguration.NewPOSTLDGetDiscountAsPromoFromPromoApplied && Item.PromotionApplied != null && Item.PromotionApplied.Length > 0)
                         {
-                            menuItemPromos.AddRange(AddItemPromo(Item.PromotionApplied, Item.FixedBDPrice - Item.totalPrice, sequenceNo, Item.BDTax - Convert.ToDecimal(Item.totalTax), orderPromotions));
+                            menuItemPromos.AddRange(AddItemPromo(Item.PromotionApplied, Item.FixedBDPrice - Item.totalPrice, sequenceNo, Item.BDTax - Convert.ToDecimal(Item.totalTax, CultureInfo.InvariantCulture), orderPromotions));
                         }
                         else
                         {
                             discounts.AddRange(GetItemDiscounts(1, Item.FixedBDPrice - Item.totalPrice,
-                                Item.BDTax - Convert.ToDecimal(Item.totalTax),
+                                Item.BDTax - Convert.ToDecimal(Item.totalTax, CultureInfo.InvariantCulture),
                                 sequenceNo, Item.PromotionApplied, orderPromotions, ref ItemDiscountTenders));
                         }
                     }
@@ -702,13 +702,13 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                                     {
                                         menuItemPromos.AddRange(AddItemPromo(childItem.PromotionApplied,
                                                 childItem.BPPrice - childItem.FixedBDPrice, sequenceNo,
-                                                childItem.BPTax - Convert.ToDecimal(childItem.totalTax), orderPromotions));
+                                                childItem.BPTax - Convert.ToDecimal(childItem.totalTax, CultureInfo.InvariantCulture), orderPromotions));
                                     }
                                     else if (Convert.ToDouble(childItem.qtyPromo) > 0 || !NewPOSTLDConfiguration.NewPOSTLDCheckPromoQtyToAddPromo)
                                     {
                                         menuItemPromos.AddRange(AddItemPromo(childItem.Promo,
                                                 childItem.BPPrice - childItem.FixedBDPrice, Convert.ToDouble(childItem.qtyPromo), sequenceNo,
-                                                childItem.BPTax - Convert.ToDecimal(childItem.totalTax), childItem.qty));
+                                                childItem.BPTax - Convert.ToDecimal(childItem.totalTax, CultureInfo.InvariantCulture), childItem.qty));
                                     }
                                 }
 
@@ -719,12 +719,12 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                                     if (NewPOSTLDConfiguration.NewPOSTLDGetDiscountAsPromoFromPromoApplied && childItem.PromotionApplied != null && childItem.PromotionApplied.Length > 0)
                                     {
                                         menuItemPromos.AddRange(AddItemPromo(childItem.PromotionApplied, childItem.FixedBDPrice - childItem.totalPrice,
-                                            sequenceNo, childItem.BDTax - Convert.ToDecimal(childItem.totalTax), orderPromotions));
+                                            sequenceNo, childItem.BDTax - Convert.ToDecimal(childItem.totalTax, CultureInfo.InvariantCulture), orderPromotions));
                                     }
                                     else
                                     {
                                         discounts.AddRange(GetItemDiscounts(1, childItem.FixedBDPrice - childItem.totalPrice,
-                                            childItem.BDTax - Convert.ToDecimal(childItem.totalTax), sequenceNo,
+                                            childItem.BDTax - Convert.ToDecimal(childItem.totalTax, CultureInfo.InvariantCulture), sequenceNo,
                                             childItem.PromotionApplied, orderPromotions, ref ItemDiscountTenders));
                                     }
                                 }
@@ -1007,7 +1007,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                         // "$" copies the item's amount. Otherwise the amount is the item count ×
                         // the value; for example, count 2 and value 1.5 give 3.
                         salesItems.Add(new Sales(long.MinValue, Sales.GetRecordType<SalesRecordType>(SalesRecordType.Characteristics), salesMain[0].TransactionID,
-                        keyValuePair[2], salesMain[0].EntityID, salesMain[0].RegisterID, salesMain[0].PollDate, salesMain[0].PollCount, keyValuePair[1] == "$"? salesMain[0].PollAmount : (decimal) (salesMain[0].PollCount * double.Parse(keyValuePair[1])) , salesMain[0].ClerkID, salesMain[0].ClerkName, salesMain[0].CustomerID,
+                        keyValuePair[2], salesMain[0].EntityID, salesMain[0].RegisterID, salesMain[0].PollDate, salesMain[0].PollCount, keyValuePair[1] == "$"? salesMain[0].PollAmount : (decimal) (salesMain[0].PollCount * double.Parse(keyValuePair[1].TrimStart('%'))) , salesMain[0].ClerkID, salesMain[0].ClerkName, salesMain[0].CustomerID,
                         0, 0, menuItem.description, 0, (int)_salesServiceType, 0, 0, string.Empty, DateTime.Now, string.Empty,
                         salesMain[0].POSTransactionID, salesMain[0].TransactionVersion, string.Empty, long.MinValue, salesMain[0].BusinessDay));
                         break;
@@ -1097,7 +1097,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
             {
                 //Addtion v6.10.570: Dynamic tax calculation from tax group and rate and if item tax returned null
                 //To ensure some digits are not lost when rounding off tax even with the same tax rate, we are using proportional calculation here
-                decimal tax = menuItem.totalPrice == 0 ? 0 : Convert.ToDecimal(menuItem.totalTax) * (Convert.ToDecimal(value) * Convert.ToDecimal(menuItem.qty)) / menuItem.totalPrice;
+                decimal tax = menuItem.totalPrice == 0 ? 0 : Convert.ToDecimal(menuItem.totalTax, CultureInfo.InvariantCulture) * (Convert.ToDecimal(value) * Convert.ToDecimal(menuItem.qty)) / menuItem.totalPrice;
                 nonProductList.Add(new TldNonProduct()
                 {
                     Quantity = Convert.ToDouble(menuItem.qty),
@@ -1114,7 +1114,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
                 {
                     Quantity = Convert.ToDouble(menuItem .qty),
                     Amount = menuItem.totalPrice,
-                    Tax = Convert.ToDecimal(menuItem.totalTax),
+                    Tax = Convert.ToDecimal(menuItem.totalTax, CultureInfo.InvariantCulture),
                     TaxRate = menuItem.TaxRate,
                     ParentId = menuItem.SequenceNo
                 });

@@ -150,6 +150,20 @@ namespace LiveLink.Tests.NewPOSTLDImportJob
         }
 
         [Fact]
+        public void ControlMappingInThePercentForm_AddsTheControlRow()
+        {
+            NewPOSTLDConfiguration.NewPOSTLDAddControlForSalesItem = @"^100$:%2:99999";
+            try
+            {
+                Assert.Contains("Characteristics|99999|Burger|1|2.00|101|Ann|3", Run("a.xml", Log));
+            }
+            finally
+            {
+                NewPOSTLDConfiguration.NewPOSTLDAddControlForSalesItem = "";
+            }
+        }
+
+        [Fact]
         public void MalformedLog_GoesToError_AndWritesNothing()
         {
             Assert.Empty(Run("bad.xml", "<TLD businessDate=\"20240305\"><Node id=\"POS0002\">"));
