@@ -394,7 +394,7 @@ namespace Brinofen.POS.Radiant
                             }
                             else
                             {
-                                check = string.Format("{0}\\{1}0{2}{3}", filesList[0].DirectoryName, filename.Substring(0, filename.LastIndexOf('_') + 1), j, filename.Substring(filename.LastIndexOf('o')));
+                                check = string.Format("{0}\\{1}{2:D4}{3}", filesList[0].DirectoryName, filename.Substring(0, filename.LastIndexOf('_') + 1), j, filename.Substring(filename.LastIndexOf('o')));
                                 if (File.Exists(check))
                                 {
                                     filesListGroup.Add(new FileInfo(check));
@@ -574,7 +574,7 @@ namespace Brinofen.POS.Radiant
                             }
                             else
                             {
-                                check = string.Format("{0}\\{1}0{2}{3}", filesList[0].DirectoryName, filename.Substring(0, filename.LastIndexOf('_') + 1), j, filename.Substring(filename.LastIndexOf('o')));
+                                check = string.Format("{0}\\{1}{2:D4}{3}", filesList[0].DirectoryName, filename.Substring(0, filename.LastIndexOf('_') + 1), j, filename.Substring(filename.LastIndexOf('o')));
                                 if (File.Exists(check))
                                 {
                                     if (!IsFileLocked(check))

@@ -316,7 +316,7 @@ namespace Brinofen.POS.RPOS
                         }
                         else //split file format RadiantSLTransfer_1607_0749_20141218_0001of0003.xml
                         {
-                            splittedFile = string.Format("{0}\\{1}0{2}{3}", fileList[0].DirectoryName,
+                            splittedFile = string.Format("{0}\\{1}{2:D4}{3}", fileList[0].DirectoryName,
                             fileName.Substring(0, fileName.LastIndexOf('_') + 1), i,
                             fileName.Substring(fileName.LastIndexOf('o')));
                             if (File.Exists(splittedFile))

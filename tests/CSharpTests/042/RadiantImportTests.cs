@@ -133,6 +133,18 @@ namespace LiveLink.Tests.Radiant
         }
 
         [Fact]
+        public void LiteSumSplitIntoFourDigitParts_IsMerged_AndOpensTheCashierShift()
+        {
+            Poll("LiteSumToThirdParty_Open_20240305_0001of0002.XML", @"<RadiantDocument CreationTimestamp=""2024-03-05T14:00:00"">
+  <OperStatsByEmployeeShift><BusinessDate>2024-03-05</BusinessDate><OperatorId>44</OperatorId><OperatorLastName>Kim</OperatorLastName><OperatorFirstName>Bo</OperatorFirstName>
+    <ShiftId>4</ShiftId><ShiftOpenTime>2024-03-05T08:00:00</ShiftOpenTime><ShiftStatus>Open</ShiftStatus></OperStatsByEmployeeShift></RadiantDocument>",
+                "LiteSumToThirdParty_Open_20240305_0002of0002.XML", @"<RadiantDocument CreationTimestamp=""2024-03-05T14:00:01"" />");
+
+            Assert.Empty(Directory.GetFiles(_folder, "LiteSumToThirdParty_*"));
+            Assert.Equal(new[] { "H Cashier 44 CashierOpen Open", "C OperatorShift 44 OperatorShift Open", "C CashierOpen 44 OPShift_CashierOpened Open" }, Rows("ClerkID = 44"));
+        }
+
+        [Fact]
         public void TaxReportCategoryOfTheAltTaxJurisdiction_IsCountedOnce()
         {
             Poll("LiteSumToThirdParty_Open_20240306_1of1.XML", @"<RadiantDocument CreationTimestamp=""2024-03-06T14:00:00"">

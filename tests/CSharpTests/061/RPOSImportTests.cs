@@ -120,6 +120,19 @@ namespace LiveLink.Tests.RPOS
         }
 
         [Fact]
+        public void SumToThirdParty_SplitIntoNumberedParts_IsMergedAndProcessed()
+        {
+            File.WriteAllText(Path.Combine(_folder, "SumToThirdParty_1_7_20240305_0002of0002.xml"), @"<RadiantDocument CreationTimestamp=""2024-03-05T14:00:00"">
+  <ActiveOperator><OperatorId>55</OperatorId><OperatorLastName>Kim</OperatorLastName><OperatorFirstName>Bo</OperatorFirstName></ActiveOperator></RadiantDocument>");
+            Poll("SumToThirdParty_1_7_20240305_0001of0002.xml", @"<RadiantDocument CreationTimestamp=""2024-03-05T14:00:00"">
+  <OperStatsByEmployeeShift><BusinessDate>2024-03-05</BusinessDate><OperatorId>55</OperatorId><OperatorLastName>Kim</OperatorLastName><OperatorFirstName>Bo</OperatorFirstName><ShiftId>2</ShiftId>
+    <ShiftOpenTime>2024-03-05T08:00:00</ShiftOpenTime><ShiftStatus>Open</ShiftStatus></OperStatsByEmployeeShift></RadiantDocument>");
+
+            Assert.Empty(Directory.GetFiles(_folder, "SumToThirdParty_*"));
+            Assert.Equal(new[] { "H Header Bo Kim CashierOpened 0.00", "NonAdd ShiftStarted Bo Kim ShiftStarted 2.00", "NonAdd CashierOpened Bo Kim OPShift_CashierOpened 0.00" }, Rows("ClerkID = 55 AND TransactionID < 0"));
+        }
+
+        [Fact]
         public void SOSAndEODExports_WriteTheOrderTimes_AndOpenAndCloseTheDay()
         {
             File.WriteAllText(Path.Combine(_folder, "EODToEI_1.xml"), @"<RadiantDocument><BUStatus><BusinessDate>2024-03-05</BusinessDate><StatusCode>SOD</StatusCode><Timestamp>2024-03-05T06:00:00</Timestamp></BUStatus>
