@@ -331,6 +331,12 @@ namespace Brinofen.POS.RPOS
             get { return (Provider.AppSettings["RPOSAddOperatorToLocalUser"] != null); }
         }
 
+        public static string RPOSLocalUserPassword
+        {
+            // The password given to operators added as local users.
+            get { return GetStringValue("RPOSLocalUserPassword", "Password"); }
+        }
+
         public static bool RPOSCashierCloseFromSumToThirdParty
         {
             get { return GetBooleanValue("RPOSCashierCloseFromSumToThirdParty", true); }

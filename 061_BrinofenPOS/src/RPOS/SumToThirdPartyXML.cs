@@ -85,7 +85,7 @@ namespace Brinofen.POS.RPOS
                             // that operator is only logged and skipped.
                             LocalUserService.InsertLocalUsers(long.Parse(activeOperator.OperatorId),
                                 string.Format("{0}.{1}", activeOperator.OperatorFirstName,
-                                activeOperator.OperatorLastName), "Password",
+                                activeOperator.OperatorLastName), RPOSConfiguration.RPOSLocalUserPassword,
                                 EntityId, activeOperator.OperatorFirstName,
                                 activeOperator.OperatorLastName,
                                 activeOperator.OperatorId,
