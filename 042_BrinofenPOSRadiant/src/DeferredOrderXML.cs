@@ -1,6 +1,7 @@
 using System;
 using System.Data.SqlClient;
 using System.Diagnostics;
+using System.Globalization;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
@@ -698,7 +699,7 @@ namespace Brinofen.POS.Radiant
                     CustomerName = header.customer_name,
                     PromisedDateTime = DateTime.Parse(header.pickup_datetime),
                     Status = header.status,
-                    TotalTransactionAmount = decimal.Parse(header.tran_total.Trim('$'))
+                    TotalTransactionAmount = decimal.Parse(header.tran_total.Trim('$'), CultureInfo.InvariantCulture)
                 };
 
                 futureOrder.Details = new FutureOrderDetailList();
@@ -710,9 +711,9 @@ namespace Brinofen.POS.Radiant
                         var orderDetail = new FutureOrderDetail()
                         {
                             Description = detail.description,
-                            Quantity = double.Parse(detail.extended_quantity),
+                            Quantity = double.Parse(detail.extended_quantity, CultureInfo.InvariantCulture),
                             SalesItemCode = detail.external_id[0].Value.ToString(),
-                            TotalPrice = decimal.Parse(detail.extended_price.Trim('$'))
+                            TotalPrice = decimal.Parse(detail.extended_price.Trim('$'), CultureInfo.InvariantCulture)
                         };
                         futureOrder.Details.Add(orderDetail);
                     }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using RENVATEC.Utilities;
 using Brinofen.BusinessObjects.LiveLink;
 using Brinofen.Common.Domain;
@@ -245,7 +246,7 @@ namespace Brinofen.POS.Radiant
     public static void UpdatePremiumsRecords(RadiantDocumentSalesByItemTran salesByItem, Sales headerRecord, ref Sales premiumsRecord)
     {
       double salesByItemQty = Convert.ToDouble(salesByItem.ItemGrossSoldQty) - Convert.ToDouble(salesByItem.RefundItemQty);
-      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt) - Convert.ToDecimal(salesByItem.RefundItemAmt);
+      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt, CultureInfo.InvariantCulture) - Convert.ToDecimal(salesByItem.RefundItemAmt, CultureInfo.InvariantCulture);
       // A null record means this is the first premium row of the shift, so it is copied from the
       // header and zeroed.
       if (premiumsRecord == null)
@@ -270,7 +271,7 @@ namespace Brinofen.POS.Radiant
     public static void UpdateGiftCardReloadsRecords(RadiantDocumentSalesByItemTran salesByItem, Sales headerRecord, ref Sales giftCardReloadsRecord)
     {
       double salesByItemQty = Convert.ToDouble(salesByItem.ItemGrossSoldQty) - Convert.ToDouble(salesByItem.RefundItemQty);
-      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt) - Convert.ToDecimal(salesByItem.RefundItemAmt);
+      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt, CultureInfo.InvariantCulture) - Convert.ToDecimal(salesByItem.RefundItemAmt, CultureInfo.InvariantCulture);
       if (giftCardReloadsRecord == null)
       {
         giftCardReloadsRecord = new Sales(headerRecord);
@@ -293,7 +294,7 @@ namespace Brinofen.POS.Radiant
     public static void UpdateGiftCardActivitiesRecords(RadiantDocumentSalesByItemTran salesByItem, Sales headerRecord, ref Sales giftCardActivitiesActivities)
     {
       double salesByItemQty = Convert.ToDouble(salesByItem.ItemGrossSoldQty) - Convert.ToDouble(salesByItem.RefundItemQty);
-      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt) - Convert.ToDecimal(salesByItem.RefundItemAmt);
+      decimal salesByItemAmt = Convert.ToDecimal(salesByItem.ItemGrossSoldAmt, CultureInfo.InvariantCulture) - Convert.ToDecimal(salesByItem.RefundItemAmt, CultureInfo.InvariantCulture);
       if (giftCardActivitiesActivities == null)
       {
         giftCardActivitiesActivities = new Sales(headerRecord);
@@ -326,9 +327,9 @@ namespace Brinofen.POS.Radiant
         cashRecord.PollAmount = decimal.Zero;
       }
       cashRecord.PollCount += Convert.ToDouble(moniesByMop.CollectedQty);
-      cashRecord.PollAmount += Convert.ToDecimal(moniesByMop.CollectedAmt);
+      cashRecord.PollAmount += Convert.ToDecimal(moniesByMop.CollectedAmt, CultureInfo.InvariantCulture);
       // The tips are returned through cashTips and are not added to cashRecord.
-      cashTips += Convert.ToDecimal(moniesByMop.TipsCollectedAmt);
+      cashTips += Convert.ToDecimal(moniesByMop.TipsCollectedAmt, CultureInfo.InvariantCulture);
     }
 
     /// <summary>
@@ -367,12 +368,12 @@ namespace Brinofen.POS.Radiant
       else
         record.PLUCode = "OPShift_" + moniesByMop.MopType + "_" + moniesByMop.MopDescription;
       record.PollCount = Convert.ToDouble(moniesByMop.CollectedQty);
-      record.PollAmount = Convert.ToDecimal(moniesByMop.CollectedAmt);
+      record.PollAmount = Convert.ToDecimal(moniesByMop.CollectedAmt, CultureInfo.InvariantCulture);
       recordsList.AddNoneZero(record);
 
       // The tip record is built only when the tip amount is nonzero, so zero tips never produce a
       // record.
-      if (Convert.ToDecimal(moniesByMop.TipsCollectedAmt) != 0m)
+      if (Convert.ToDecimal(moniesByMop.TipsCollectedAmt, CultureInfo.InvariantCulture) != 0m)
       {
         // Copied from the tender record, so it keeps the tender ID and inherits its PLU code, to
         // which "Tips" is appended, e.g. OPShift_CashTips.
@@ -381,7 +382,7 @@ namespace Brinofen.POS.Radiant
         anTipRecord.PLUCode = anTipRecord.PLUCode + "Tips";
         // A tip record always reports a count of one, whatever the number of tip transactions.
         anTipRecord.PollCount = 1;
-        anTipRecord.PollAmount = Convert.ToDecimal(moniesByMop.TipsCollectedAmt);
+        anTipRecord.PollAmount = Convert.ToDecimal(moniesByMop.TipsCollectedAmt, CultureInfo.InvariantCulture);
         recordsList.Add(anTipRecord);
       }
 

@@ -339,6 +339,9 @@ Partial Public Class LiveLinkCore
 
     Private Sub MyRadiantListener_FileCreated(ByVal sender As Object, ByVal args As FileSystemEventArgs)
         ' Each new export file triggers a full poll marked as new data, not a wait for the timer.
+        ' The watcher's thread has the machine's culture; the poll runs in the core's, as PollData sets it.
+        System.Threading.Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
+        System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-AU", False)
         DoPollData(PollReasonType.NewDataAvailable)
     End Sub
 

@@ -269,7 +269,7 @@ namespace Brinofen.POS.RPOS
                         PLUCodeID = 0,
                         PLUCode = "GrossSalesWithoutTaxTotal",
                         PollCount = double.Parse(cks.GrossTransQty),
-                        PollAmount = decimal.Parse(cks.ItemGrossSoldAmt)
+                        PollAmount = decimal.Parse(cks.ItemGrossSoldAmt, System.Globalization.CultureInfo.InvariantCulture)
                     });
                 }
             }

@@ -1,7 +1,9 @@
 using System;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using Brinofen.Configuration;
 using Brinofen.LiveLink.Interface;
 using Brinofen.POS.RPOS;
@@ -117,6 +119,25 @@ namespace LiveLink.Tests.RPOS
 
             Assert.Equal(new[] { "H Header Ann Lee CashierOpened 0.00", "NonAdd ShiftStarted Ann Lee ShiftStarted 2.00", "NonAdd CashierOpened Ann Lee OPShift_CashierOpened 0.00" }, Rows("ClerkID = 52 AND TransactionID < 0"));
             Assert.Equal("I CashTender Ann Lee 9>><<Drawer Cash -5.00", Rows("TransactionID = 8401").Last());
+        }
+
+        [Fact]
+        public void TranToEI_OnACommaDecimalMachine_ReadsTheDotDecimalsOfTheExport()
+        {
+            string export = Batch(Sale(8701, "10190", Detail(1, Item("2001", 5.00m)) + Detail(2, "<Tax><EventId>10901</EventId><TaxID>1000419</TaxID><TaxAmount>0.40</TaxAmount></Tax>") + Detail(3, Tender(5.40m))));
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                Poll("TranToEI_7.xml", export);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+
+            Assert.Equal(new[] { "H RegularSales New Cashier 51  5.00", "C CashierShiftNumber New Cashier 51  2.00", "I SimpleItem New Cashier 51 2001 5.00",
+                "I StoreLevelSaleTax New Cashier 51 Sales Tax 0.40", "I CashTender New Cashier 51 1>><<Cash -5.40" }, Rows("TransactionID = 8701"));
         }
 
         [Fact]

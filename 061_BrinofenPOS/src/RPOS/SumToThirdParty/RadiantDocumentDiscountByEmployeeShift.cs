@@ -42,7 +42,7 @@ namespace Brinofen.POS.RPOS.SumToThirdParty {
                         PLUCodeID = System.Convert.ToInt32(DiscountId),
                         PLUCode = "OPShift_" + DiscountDescription,
                         PollCount = System.Convert.ToDouble(GrossDiscountQty) - System.Convert.ToDouble(RefundDiscountQty),
-                        PollAmount = System.Convert.ToDecimal(GrossDiscountAmt) - System.Convert.ToDecimal(RefundDiscountAmt)
+                        PollAmount = System.Convert.ToDecimal(GrossDiscountAmt, System.Globalization.CultureInfo.InvariantCulture) - System.Convert.ToDecimal(RefundDiscountAmt, System.Globalization.CultureInfo.InvariantCulture)
                     }; 
         }
         

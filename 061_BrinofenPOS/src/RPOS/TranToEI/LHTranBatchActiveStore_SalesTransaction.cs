@@ -383,7 +383,7 @@ namespace Brinofen.POS.RPOS.TranToEI {
                     for (int i = 0; i < total.Length; i++) {
                         LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
                         if (string.Compare(evenItem.TotalType, "Debit", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount), 2);
+                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -402,7 +402,7 @@ namespace Brinofen.POS.RPOS.TranToEI {
                     for (int i = 0; i < total.Length; i++) {
                         LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
                         if (string.Compare(evenItem.TotalType, "Tax", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount), 2);
+                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -418,7 +418,7 @@ namespace Brinofen.POS.RPOS.TranToEI {
                     for (int i = 0; i < total.Length; i++) {
                         LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
                         if (string.Compare(evenItem.TotalType, "Credit", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount), 2);
+                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -434,7 +434,7 @@ namespace Brinofen.POS.RPOS.TranToEI {
                     for (int i = 0; i < total.Length; i++) {
                         LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
                         if (string.Compare(evenItem.TotalType, "Discount", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount), 2);
+                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }

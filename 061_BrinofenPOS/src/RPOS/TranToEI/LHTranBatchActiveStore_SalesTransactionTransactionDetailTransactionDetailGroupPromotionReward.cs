@@ -31,7 +31,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 				{
 					foreach (LHTranBatchActiveStore_SalesTransactionTransactionDetailTransactionDetailGroupPromotionRewardPromotionRewardGroupDiscount discount in this.PromotionRewardGroup)
 					{
-						discountAmount += decimal.Parse(discount.DiscountAmount);
+						discountAmount += decimal.Parse(discount.DiscountAmount, System.Globalization.CultureInfo.InvariantCulture);
 					}
 				}
 				return discountAmount;

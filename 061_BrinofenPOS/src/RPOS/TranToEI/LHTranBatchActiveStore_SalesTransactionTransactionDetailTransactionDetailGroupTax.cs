@@ -51,7 +51,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 
 		public Sales GetDetail(Sales header, int orderSign)
 		{
-			if (decimal.Parse(this.TaxAmount) == decimal.Zero)
+			if (decimal.Parse(this.TaxAmount, System.Globalization.CultureInfo.InvariantCulture) == decimal.Zero)
 			{
 				return null;
 			}
@@ -91,7 +91,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 				PLUCode = this.TaxName,
 				PLUCodeID = long.Parse(this.TaxID),
 				PollCount = orderSign,
-				PollAmount = Math.Round(decimal.Parse(this.TaxAmount), 2) * orderSign,
+				PollAmount = Math.Round(decimal.Parse(this.TaxAmount, System.Globalization.CultureInfo.InvariantCulture), 2) * orderSign,
 				ApplyTax = 0,
 				ItemTax = decimal.Zero,
 				Flag = 0
