@@ -88,7 +88,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 
 		public Sales GetDetail(Sales header, int orderSign)
 		{
-			if (decimal.Parse(this.Amount) == decimal.Zero)
+			if (decimal.Parse(this.Amount, System.Globalization.CultureInfo.InvariantCulture) == decimal.Zero)
 			{
 				return null;
 			}
@@ -143,7 +143,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 				PLUCode = this.TenderCode + FieldSplit + this.TenderName,
 				PLUCodeID = long.Parse(this.TenderID),
 				PollCount = orderSign,
-				PollAmount = -Math.Round(decimal.Parse(this.Amount), 2) * orderSign,
+				PollAmount = -Math.Round(decimal.Parse(this.Amount, System.Globalization.CultureInfo.InvariantCulture), 2) * orderSign,
 				ApplyTax = 0,
 				ItemTax = decimal.Zero,
 				Flag = 0
@@ -153,7 +153,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 
 		public Sales GetDrawerEventDetail(Sales header, string transactionType)
 		{
-			if (decimal.Parse(this.Amount) == decimal.Zero)
+			if (decimal.Parse(this.Amount, System.Globalization.CultureInfo.InvariantCulture) == decimal.Zero)
 			{
 				return null;
 			}
@@ -161,7 +161,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 			string recordType;
 			string recordSubType;
 			string subTypeDesc;
-			decimal amount = Math.Round(decimal.Parse(this.Amount), 2);
+			decimal amount = Math.Round(decimal.Parse(this.Amount, System.Globalization.CultureInfo.InvariantCulture), 2);
 			switch (int.Parse(transactionType))
 			{
 				case (int) TransactionDetailType.LoanDrawerOutEvent:
@@ -201,7 +201,7 @@ namespace Brinofen.POS.RPOS.TranToEI
 					break;
 				case (int) TransactionDetailType.TransferDrawerInEvent:
 					recordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.SalesDetail);
-					recordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.CashShort);
+					recordSubType = EnumUtils<FinancialRecordSubType>.GetClassName(FinancialRecordSubType.PaidIn);
 					subTypeDesc = recordSubType;
 					break;
 				case (int) TransactionDetailType.TransferDrawerOverDropEvent:
