@@ -89,6 +89,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && conn != null)
+                    conn.Close();
                 if (DataHelper.HandleException(ex))
                     throw;
             }

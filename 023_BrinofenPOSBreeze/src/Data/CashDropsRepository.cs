@@ -95,6 +95,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && conn != null)
+                    conn.Close();
                 // Exceptions are rethrown only when the handler asks for it; otherwise null is
                 // returned.
                 if (DataHelper.HandleException(ex))
@@ -180,6 +182,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && conn != null)
+                    conn.Close();
                 if (DataHelper.HandleException(ex))
                     throw;
             }

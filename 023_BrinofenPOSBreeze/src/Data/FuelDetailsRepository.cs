@@ -47,6 +47,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && connection != null)
+                {
+                    connection.Close();
+                }
                 if (DataHelper.HandleException(ex))
                 {
                     throw;

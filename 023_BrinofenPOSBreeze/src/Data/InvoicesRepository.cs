@@ -121,6 +121,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && connection != null)
+                {
+                    connection.Close();
+                }
                 // Suppressed errors return null.
                 if (DataHelper.HandleException(ex))
                 {
@@ -216,6 +220,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && connection != null)
+                {
+                    connection.Close();
+                }
                 // Suppressed errors return null.
                 if (DataHelper.HandleException(ex))
                 {

@@ -139,13 +139,17 @@ namespace Brinofen.POS.Breeze.Data
 			}
 			catch (Exception ex)
 			{
+				if (transaction == null && conn != null)
+				{
+					conn.Close();
+				}
 				if (DataHelper.HandleException(ex))
 				{
 					throw;
 				}
 			}
-			// Only reached when HandleException returns false; the connection opened above is then
-			// left to the garbage collector.
+			// Only reached when HandleException returns false; the connection opened above has
+			// already been closed in the catch block.
 			return null;
 		}
 
@@ -204,6 +208,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && conn != null)
+                {
+                    conn.Close();
+                }
                 if (DataHelper.HandleException(ex))
                 {
                     throw;

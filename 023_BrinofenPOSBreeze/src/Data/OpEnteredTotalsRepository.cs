@@ -149,6 +149,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // HandleException decides whether the error is rethrown; if it returns false, the
                 // method falls through to return null.
                 if (DataHelper.HandleException(ex))

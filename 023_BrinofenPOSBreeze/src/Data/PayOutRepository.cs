@@ -94,6 +94,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 if (DataHelper.HandleException(ex))
                     throw;
             }

@@ -128,6 +128,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // When HandleException returns false the error is swallowed and the method returns
                 // null.
                 if (DataHelper.HandleException(ex))

@@ -88,6 +88,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // HandleException returning false swallows the error and leads to the null return.
                 if (DataHelper.HandleException(ex))
                     throw;

@@ -109,6 +109,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // If HandleException returns false, the method returns null instead of rethrowing.
                 if (DataHelper.HandleException(ex))
                     throw;

@@ -83,8 +83,8 @@ namespace Brinofen.POS.Breeze.Data
             {
                 if (transaction == null)
                 {
-                    // The connection opened here is not closed in this method. CloseConnection
-                    // behaviour hands ownership to the reader.
+                    // The connection opened here is closed in this method only when the read
+                    // fails. Otherwise CloseConnection behaviour hands ownership to the reader.
                     connection = DataHelper.CreateDbConnection(BreezeConfiguration.BreezeConnectionString);
                     connection.Open();
                 }
@@ -152,6 +152,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && connection != null)
+                {
+                    connection.Close();
+                }
                 // Returns null instead of throwing when HandleException suppresses the error.
                 if (DataHelper.HandleException(ex))
                 {
@@ -264,6 +268,10 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (Exception ex)
             {
+                if (transaction == null && connection != null)
+                {
+                    connection.Close();
+                }
                 // Suppressed errors return null.
                 if (DataHelper.HandleException(ex))
                 {

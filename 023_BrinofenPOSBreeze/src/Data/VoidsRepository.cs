@@ -99,6 +99,8 @@ namespace Brinofen.POS.Breeze.Data
             }
             catch (System.Exception ex)
             {
+                if (transaction == null && idbcon != null)
+                    idbcon.Close();
                 // If HandleException returns false, execution falls through to the null return.
                 if (DataHelper.HandleException(ex))
                     throw;
