@@ -433,7 +433,8 @@ Partial Public Module Micros
     End Function
 
     ' SpeedOfServiceEvents, LoyaltyStatus and ControlEvent stood here a second time with fewer
-    ' members; the module builds the fuller copies in Micros.3.vb and Micros.2.vb.
+    ' members; the module builds the fuller copies in Micros.SalesRowsAndLoyalty.vb and
+    ' Micros.DrawerSkimAndChecks.vb.
 
     Private Function Micros3700_GetAuditInfoForTransactionItem(chkSeq As Integer, transSeq As Integer, detailId As Integer, ByRef dsAuditInfo As DataSet) As Boolean
 
