@@ -57,12 +57,11 @@ namespace Brinofen.Common.Data
 
 
         /// <summary>
-        /// The value is stored as-is, yet CommandTimeout is in seconds, so passing 30000 means
-        /// 30000 seconds.
+        /// The value is in seconds, as CommandTimeout takes it, and is stored as-is.
         /// </summary>
-        public virtual void SetCommandTimeout(IDbCommand command, int waitTimeMilliseconds)
+        public virtual void SetCommandTimeout(IDbCommand command, int waitTimeSeconds)
         {
-            command.CommandTimeout = waitTimeMilliseconds;
+            command.CommandTimeout = waitTimeSeconds;
         }
 
         public DbDataAdapter CreateDataAdapter(IDbCommand command)

@@ -11,9 +11,9 @@ namespace Brinofen.Common.Data
         IDbConnection CreateConnection(string connectionString);
         IDbCommand CreateCommand(string commandText, IDbConnection connection, IDbTransaction transaction = null);
         /// <summary>
-        /// The timeout is given in milliseconds, not the seconds that IDbCommand uses.
+        /// The timeout is given in seconds, as IDbCommand.CommandTimeout takes it.
         /// </summary>
-        void SetCommandTimeout(IDbCommand command, int waitTimeMilliseconds);
+        void SetCommandTimeout(IDbCommand command, int waitTimeSeconds);
         long GetLastInsertedIdentityValue(IDbCommand command);
         DbDataAdapter CreateDataAdapter(IDbCommand command);
         /// <summary>

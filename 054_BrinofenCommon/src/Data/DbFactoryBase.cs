@@ -62,9 +62,9 @@ namespace Brinofen.Common.Data
             return command;
         }
 
-        public virtual void SetCommandTimeout(IDbCommand command, int waitTimeMilliseconds)
+        public virtual void SetCommandTimeout(IDbCommand command, int waitTimeSeconds)
         {
-            command.CommandTimeout = waitTimeMilliseconds;
+            command.CommandTimeout = waitTimeSeconds;
         }
 
         /// <summary>
