@@ -224,19 +224,19 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 
         public List<Sales> ToSalesMain(TldCheck checkInfo, bool isNonSalesItem)
         {
-          decimal? nullable = this.ItemDiscount.HasValue ? new Decimal?(this.ItemDiscount.GetValueOrDefault() * (Decimal) checkInfo.Multiplier) : new Decimal?();
-          string empty;
+          decimal? itemDiscount = this.ItemDiscount.HasValue ? new Decimal?(this.ItemDiscount.GetValueOrDefault() * (Decimal) checkInfo.Multiplier) : new Decimal?();
+          string recordSubType;
             
           if (isNonSalesItem)
-              empty = Sales.GetRecordType<ItemRecordSubType>(ItemRecordSubType.NonSalesItem);
+              recordSubType = Sales.GetRecordType<ItemRecordSubType>(ItemRecordSubType.NonSalesItem);
           else
-              empty = string.Empty;
+              recordSubType = string.Empty;
 
-          int num = checkInfo.Multiplier;
+          int countMultiplier = checkInfo.Multiplier;
 
           if (checkInfo.IsPreviousDayTransaction && checkInfo.Multiplier == -1)
           {
-              num = NewPOSTLDConfiguration.NewPOSTLDRefundPreviousDaySalesItemMultiplyer == 0
+              countMultiplier = NewPOSTLDConfiguration.NewPOSTLDRefundPreviousDaySalesItemMultiplyer == 0
                   ? 0
                   : checkInfo.Multiplier;
           }
@@ -260,33 +260,33 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           long id = long.MinValue;
           string recordType = Sales.GetRecordType<SalesRecordType>(SalesRecordType.ItemSales);
           long transactionId = checkInfo.TransactionId;
-          string str = empty;
+          string str = recordSubType;
           int entityId = checkInfo.EntityId;
           int registerId = checkInfo.RegisterId;
           string dayStartDate = checkInfo.PollDate;
-          double num1 = this.PollCount * (double) num;
+          double salesCount = this.PollCount * (double) countMultiplier;
           Decimal pollAmount = this.PollAmount;
           int multiplier = checkInfo.Multiplier;
-          Decimal num2 = pollAmount * (Decimal) multiplier;
+          Decimal salesAmount = pollAmount * (Decimal) multiplier;
           int clerkId = checkInfo.ClerkId;
           string clerkName = checkInfo.ClerkName;
-          string empty1 = string.Empty;
-          int iRS = 0;
-          long int1 = Convert.ToInt64(this.code);
-          var local = this.type;
-          string str1 = local.ToString();
+          string customerId = string.Empty;
+          int synced = 0;
+          long pluCodeId = Convert.ToInt64(this.code);
+          var itemType = this.type;
+          string pluCode = itemType.ToString();
           int sequenceNo = this.SequenceNo;
           int salesLevel = 0;
           int applyTax = this.ApplyTax;
-          Decimal num3 = this.ItemTax * (Decimal) checkInfo.Multiplier;
+          Decimal salesTax = this.ItemTax * (Decimal) checkInfo.Multiplier;
           string posTransactionTypeOverride = string.Empty;
           DateTime now = DateTime.Now;
           string offerDetails = offerInfo;
-          long pooTransactionId = checkInfo.POSTransactionId;
+          long posTransactionId = checkInfo.POSTransactionId;
           int transactionVersion = checkInfo.TransactionVersion;
           string previousCheckNo = string.Empty;
-          long? local1 = this.ParentItemId;
-          long parentId = local1.HasValue ? local1.GetValueOrDefault() : (long) int.MinValue;
+          long? parentItemId = this.ParentItemId;
+          long parentId = parentItemId.HasValue ? parentItemId.GetValueOrDefault() : (long) int.MinValue;
           DateTime businessDay = checkInfo.BusinessDay;
           var salesItem = new Sales(id, 
               recordType, 
@@ -295,27 +295,27 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
               entityId, 
               registerId, 
               dayStartDate, 
-              num1, 
-              num2, 
+              salesCount, 
+              salesAmount, 
               clerkId, 
               clerkName, 
-              empty1, 
-              iRS, 
-              int1, 
-              str1, 
+              customerId, 
+              synced, 
+              pluCodeId, 
+              pluCode, 
               sequenceNo, 
               salesLevel, 
               applyTax, 
-              num3, 
+              salesTax, 
               posTransactionTypeOverride, 
               now, 
               offerDetails, 
-              pooTransactionId, 
+              posTransactionId, 
               transactionVersion, 
               previousCheckNo, 
               parentId, 
               businessDay,
-              nullable);
+              itemDiscount);
 
           salesItem.AdditionalInfo = this.AdditionalInfoXml;
 
