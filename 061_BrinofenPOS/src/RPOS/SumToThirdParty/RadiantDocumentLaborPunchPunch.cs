@@ -58,41 +58,41 @@ namespace Brinofen.POS.RPOS.SumToThirdParty
 
     public void ProcessPunch()
     {
-      string str1;
-      string str2 = this.PunchType;
+      string recordSubType;
+      string subTypeDescription = this.PunchType;
       switch (this.PunchType)
       {
         case "ClockIn":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.ClockIn);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.ClockIn);
           break;
         case "ClockOut":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.ClockOut);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.ClockOut);
           break;
         case "BreakOut":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.BreakOut);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.BreakOut);
           break;
         case "BreakIn":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.BreakIn);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.BreakIn);
           break;
         case "MealOut":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.MealOut);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.MealOut);
           break;
         case "MealIn":
-          str1 = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.MealIn);
+          recordSubType = EnumUtils<TAARecordSubType>.GetClassName(TAARecordSubType.MealIn);
           break;
         default:
-          str1 = "Undefined";
-          str2 = "Undefined Punch type " + this.PunchType;
+          recordSubType = "Undefined";
+          subTypeDescription = "Undefined Punch type " + this.PunchType;
           break;
       }
-      if (SalesMainService.CheckExists(this.EntityId, this.PunchTime.ToString("yyyy-MM-dd HH:mm:ss"), this.ReferenceID, EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.POSClockin), str1))
+      if (SalesMainService.CheckExists(this.EntityId, this.PunchTime.ToString("yyyy-MM-dd HH:mm:ss"), this.ReferenceID, EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.POSClockin), recordSubType))
         return;
       SalesList entity = new SalesList();
       entity.AddSalesRecord(new Sales()
       {
         RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.POSClockin),
         TransactionID = this.ReferenceID,
-        RecordSubType = str1,
+        RecordSubType = recordSubType,
         EntityID = this.EntityId,
         RegisterID = 0,
         PollDate = this.PunchTime.ToString("yyyy-MM-dd HH:mm:ss"),
@@ -110,7 +110,7 @@ namespace Brinofen.POS.RPOS.SumToThirdParty
         ItemTax = Decimal.Zero,
         PriceLevel = string.Empty,
         DateAdded = DateTime.Now,
-        SubTypeDescription = str2,
+        SubTypeDescription = subTypeDescription,
         POSTransactionID = this.ReferenceID,
         TransactionVersion = 0,
         SyncToken = (string) null,
