@@ -381,9 +381,9 @@ namespace Brinofen.POS.RPOS.TranToEI {
                 if (this.Total != null) {
                     LHTranBatchActiveStore_SalesTransactionTotal[] total = this.Total;
                     for (int i = 0; i < total.Length; i++) {
-                        LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
-                        if (string.Compare(evenItem.TotalType, "Debit", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
+                        LHTranBatchActiveStore_SalesTransactionTotal totalItem = total[i];
+                        if (string.Compare(totalItem.TotalType, "Debit", StringComparison.OrdinalIgnoreCase) == 0) {
+                            num = Math.Round(decimal.Parse(totalItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -400,9 +400,9 @@ namespace Brinofen.POS.RPOS.TranToEI {
                 if (this.Total != null) {
                     LHTranBatchActiveStore_SalesTransactionTotal[] total = this.Total;
                     for (int i = 0; i < total.Length; i++) {
-                        LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
-                        if (string.Compare(evenItem.TotalType, "Tax", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
+                        LHTranBatchActiveStore_SalesTransactionTotal totalItem = total[i];
+                        if (string.Compare(totalItem.TotalType, "Tax", StringComparison.OrdinalIgnoreCase) == 0) {
+                            num = Math.Round(decimal.Parse(totalItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -416,9 +416,9 @@ namespace Brinofen.POS.RPOS.TranToEI {
                 if (this.Total != null) {
                     LHTranBatchActiveStore_SalesTransactionTotal[] total = this.Total;
                     for (int i = 0; i < total.Length; i++) {
-                        LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
-                        if (string.Compare(evenItem.TotalType, "Credit", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
+                        LHTranBatchActiveStore_SalesTransactionTotal totalItem = total[i];
+                        if (string.Compare(totalItem.TotalType, "Credit", StringComparison.OrdinalIgnoreCase) == 0) {
+                            num = Math.Round(decimal.Parse(totalItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
@@ -432,9 +432,9 @@ namespace Brinofen.POS.RPOS.TranToEI {
                 if (this.Total != null) {
                     LHTranBatchActiveStore_SalesTransactionTotal[] total = this.Total;
                     for (int i = 0; i < total.Length; i++) {
-                        LHTranBatchActiveStore_SalesTransactionTotal evenItem = total[i];
-                        if (string.Compare(evenItem.TotalType, "Discount", StringComparison.OrdinalIgnoreCase) == 0) {
-                            num = Math.Round(decimal.Parse(evenItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
+                        LHTranBatchActiveStore_SalesTransactionTotal totalItem = total[i];
+                        if (string.Compare(totalItem.TotalType, "Discount", StringComparison.OrdinalIgnoreCase) == 0) {
+                            num = Math.Round(decimal.Parse(totalItem.TotalAmount, System.Globalization.CultureInfo.InvariantCulture), 2);
                             break;
                         }
                     }
