@@ -256,25 +256,20 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           }
 
           List<Sales> list = new List<Sales>();
-          List<Sales> salesList1 = list;
           long id = long.MinValue;
           string recordType = Sales.GetRecordType<SalesRecordType>(SalesRecordType.ItemSales);
           long transactionId = checkInfo.TransactionId;
-          string str = recordSubType;
           int entityId = checkInfo.EntityId;
           int registerId = checkInfo.RegisterId;
           string dayStartDate = checkInfo.PollDate;
           double salesCount = this.PollCount * (double) countMultiplier;
-          Decimal pollAmount = this.PollAmount;
-          int multiplier = checkInfo.Multiplier;
-          Decimal salesAmount = pollAmount * (Decimal) multiplier;
+          Decimal salesAmount = this.PollAmount * (Decimal) checkInfo.Multiplier;
           int clerkId = checkInfo.ClerkId;
           string clerkName = checkInfo.ClerkName;
           string customerId = string.Empty;
           int synced = 0;
           long pluCodeId = Convert.ToInt64(this.code);
-          var itemType = this.type;
-          string pluCode = itemType.ToString();
+          string pluCode = this.type.ToString();
           int sequenceNo = this.SequenceNo;
           int salesLevel = 0;
           int applyTax = this.ApplyTax;
@@ -291,7 +286,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           var salesItem = new Sales(id, 
               recordType, 
               transactionId, 
-              str, 
+              recordSubType, 
               entityId, 
               registerId, 
               dayStartDate, 
