@@ -125,7 +125,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
         {
           get
           {
-            return (this.bPPriceField != Decimal.Zero ? this.bPPriceField : this.FixedBDPrice) * (Decimal) (this.VoidParentId.HasValue ? -1 : 1);
+            return (this.bPPriceField != Decimal.Zero ? this.bPPriceField : this.FixedBDPrice) * (this.VoidParentId.HasValue ? -1 : 1);
           }
         }
 
@@ -135,7 +135,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           {
             double result = 0.0;
             double.TryParse(this.qty, out result);
-            return result * (double) (this.VoidParentId.HasValue ? -1 : 1);
+            return result * (this.VoidParentId.HasValue ? -1 : 1);
           }
         }
 
@@ -224,7 +224,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
 
         public List<Sales> ToSalesMain(TldCheck checkInfo, bool isNonSalesItem)
         {
-          decimal? itemDiscount = this.ItemDiscount.HasValue ? new Decimal?(this.ItemDiscount.GetValueOrDefault() * (Decimal) checkInfo.Multiplier) : new Decimal?();
+          decimal? itemDiscount = this.ItemDiscount.HasValue ? new Decimal?(this.ItemDiscount.GetValueOrDefault() * checkInfo.Multiplier) : new Decimal?();
           string recordSubType;
             
           if (isNonSalesItem)
@@ -262,8 +262,8 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           int entityId = checkInfo.EntityId;
           int registerId = checkInfo.RegisterId;
           string dayStartDate = checkInfo.PollDate;
-          double salesCount = this.PollCount * (double) countMultiplier;
-          Decimal salesAmount = this.PollAmount * (Decimal) checkInfo.Multiplier;
+          double salesCount = this.PollCount * countMultiplier;
+          Decimal salesAmount = this.PollAmount * checkInfo.Multiplier;
           int clerkId = checkInfo.ClerkId;
           string clerkName = checkInfo.ClerkName;
           string customerId = string.Empty;
@@ -273,7 +273,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           int sequenceNo = this.SequenceNo;
           int salesLevel = 0;
           int applyTax = this.ApplyTax;
-          Decimal salesTax = this.ItemTax * (Decimal) checkInfo.Multiplier;
+          Decimal salesTax = this.ItemTax * checkInfo.Multiplier;
           string posTransactionTypeOverride = string.Empty;
           DateTime now = DateTime.Now;
           string offerDetails = offerInfo;
@@ -281,7 +281,7 @@ namespace Brinofen.POS.NewPOSTLD.BusinessObjects
           int transactionVersion = checkInfo.TransactionVersion;
           string previousCheckNo = string.Empty;
           long? parentItemId = this.ParentItemId;
-          long parentId = parentItemId.HasValue ? parentItemId.GetValueOrDefault() : (long) int.MinValue;
+          long parentId = parentItemId.HasValue ? parentItemId.GetValueOrDefault() : int.MinValue;
           DateTime businessDay = checkInfo.BusinessDay;
           var salesItem = new Sales(id, 
               recordType, 

@@ -113,7 +113,7 @@ namespace Brinofen.POS.RPOS.SumToThirdParty
         SubTypeDescription = subTypeDescription,
         POSTransactionID = this.ReferenceID,
         TransactionVersion = 0,
-        SyncToken = (string) null,
+        SyncToken = null,
         ParentId = 0L,
         BusinessDay = this.PunchTime.Date
       });
