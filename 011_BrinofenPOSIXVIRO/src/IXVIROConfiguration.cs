@@ -96,8 +96,7 @@ public sealed class IXVIROConfiguration : MxAppSettingsBase
 
     /// <summary>
     /// Entries are separated by ';', a service type is separated from its labels by '=', and labels
-    /// are separated by ','. In the default value, "PickUp=PICK UP" is followed by a ';', so
-    /// "EatIn=EAT IN" is an entry of its own.
+    /// are separated by ','.
     /// </summary>
     public static string IXVIROServiceTypeMappings
     {

@@ -61,8 +61,7 @@ namespace Brinofen.POS.Obrerix.Data
             {
                 if (transaction == null)
                     DataHelper.CloseConnection(conn);
-                // Rethrows only when the handler says so; otherwise null is returned and the
-                // connection opened here is left to the caller's reader handling.
+                // Rethrows only when the handler says so; otherwise null is returned.
                 if (DataHelper.HandleException(ex)) throw;
             }
             return null;

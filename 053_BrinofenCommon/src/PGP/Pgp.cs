@@ -32,8 +32,8 @@ namespace Brinofen.Common.PGP
         {
             var outputFile = Path.Combine(outputFilePath, Path.GetFileName(inputFile) + (asciiArmour ? ".asc" : ".gpg"));
 
-            // Create truncates, so a longer existing file keeps none of its old trailing bytes
-            // after the new content.
+            // Create truncates an existing file, so none of its old bytes remain after the new
+            // content.
             using (var outputFileStream = File.Create(outputFile))
             {
                 EncryptAndSign(outputFileStream, new FileInfo(inputFile), recipientKey, asciiArmour);

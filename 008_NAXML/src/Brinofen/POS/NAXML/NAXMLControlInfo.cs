@@ -17,9 +17,6 @@ namespace Brinofen.POS.NAXML
         #endregion
 
         #region General Fields
-        /// <summary>
-        /// The general fields belong to each instance.
-        /// </summary>
         private Int64 TransactionID { get; set; }
         private Int64 POSTransactionID { get; set; }
         private int RegisterID { get; set; }
