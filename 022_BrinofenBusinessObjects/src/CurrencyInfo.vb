@@ -159,6 +159,8 @@ Public Class CurrencyInfo
                 resultDenominationSet.MajHalf = True
               Case 0.25
                 resultDenominationSet.MajQuarter = True
+              Case 1000
+                resultDenominationSet.Maj1000 = True
               Case 500
                 resultDenominationSet.Maj500 = True
               Case 200
@@ -195,10 +197,6 @@ Public Class CurrencyInfo
               Case 1
                 resultDenominationSet.Min1 = True
             End Select
-          ' Reached only when the first character is neither D nor d. That token has already
-          ' been added above, and returning here leaves every later token unparsed.
-          Case Else
-            Return resultDenominationSet
         End Select
       End If
     Next

@@ -1,0 +1,18 @@
+Imports Brinofen.BusinessObjects
+Imports Xunit
+
+Public Class CurrencyInfoTests
+
+    <Fact>
+    Public Sub DenominationSet_FlagsTheThousandNote_AndReadsOnPastAToken_ThatIsNeitherMajorNorMinor()
+        Dim reader As IDataReader = Query("SELECT 3 AS CurrencyID, 'CZK' AS CurrencyCode, 'Kc' AS Symbol, 'h' AS MinorSymbol, 'D1000,X5,D20R5,d50' AS DenominationSet")
+        reader.Read()
+        Dim denominations As DenominationSet = New CurrencyInfo(reader).GetDenominationSet()
+
+        Assert.True(denominations.Maj1000)
+        Assert.True(denominations.Maj20)
+        Assert.True(denominations.Min50)
+        Assert.Equal({"Maj1000", "X5", "Maj20", "Min50"}, denominations.Denominations.Cast(Of Denomination)().Select(Function(d) d.Code))
+    End Sub
+
+End Class
