@@ -104,11 +104,10 @@ Public Class WorkedShift
             End If
             ' The length check runs only when neither time equals DATE_NULL.
             If Me.PayEndTime <> RENVATEC.Utilities.MxConstants.DATE_NULL AndAlso Me.PayStartTime <> RENVATEC.Utilities.MxConstants.DATE_NULL Then
-                ' Reported but ret is not set to False, so IsValid can return True while this
-                ' message sits in ValidationErrors. A TotalDays of 1.0 (24 hours) passes, and 1.5
-                ' (36 hours) is reported.
+                ' A TotalDays of 1.0 (24 hours) passes, and 1.5 (36 hours) fails.
                 If Me.PayRange.Difference.TotalDays > 1 Then
                     Me.ValidationErrors.Add(New MxEvent(MxEvent.EventType.ErrorEvent, String.Format("Shift is greater than {0} day(s).", 1S)))
+                    ret = False
                 End If
             End If
             Return ret
