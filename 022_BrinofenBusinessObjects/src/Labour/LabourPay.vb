@@ -463,10 +463,10 @@ Namespace Labour
                 Throw New ShiftHoursAllocatedException(String.Format("Cannot allocate more hours in a labour time span as all hours have already been allocated. NetPayHours: {0}, HoursAllocated: {1}", contributingSpan.NetPayHours, Me.PayAllocations.TotalHours(isScheduled)))
             End If
 
-            ' Only the hours of this call are compared with NetPayHours, both rounded to five
-            ' decimals so binary noise cannot refuse an exact fit. For example 7.6000000000001
-            ' against 7.6 passes, while 7.60001 against 7.6 is refused.
-            If (Math.Round(hours, 5) > Math.Round(contributingSpan.NetPayHours, 5)) Then
+            ' The hours already allocated plus this call's are compared with NetPayHours, both
+            ' rounded to five decimals so binary noise cannot refuse an exact fit. For example
+            ' 7.6000000000001 against 7.6 passes, while 7.60001 against 7.6 is refused.
+            If (Math.Round(contributingSpan.HoursAllocated + hours, 5) > Math.Round(contributingSpan.NetPayHours, 5)) Then
                 Throw New ShiftHoursAllocatedException(String.Format("Cannot allocate more hours  in a labour time span as the new total would exceed NetPayhours.NetPayHours: {0}, NewAmount: {1}, HoursAllocated: {2}", contributingSpan.NetPayHours, hours, Me.PayAllocations.TotalHours(isScheduled)))
             End If
 

@@ -26,6 +26,8 @@ Public Class LabourPayTests
 
         Dim shift As AttendShift = ShiftFromDatabase("2024-03-04 09:00", "2024-03-04 17:30", 8)
         pay.AddHours(LabourPayCategory.Regular, shift, 6, 1D, shift.PayStartTime)
+        ' A later call may pay only the hours the shift has left.
+        Assert.Throws(Of ShiftHoursAllocatedException)(Sub() pay.AddHours(LabourPayCategory.Overtime, shift, 6, 1.5D, shift.PayStartTime.AddHours(6)))
         pay.AddHours(LabourPayCategory.Overtime, shift, 2, 1.5D, shift.PayStartTime.AddHours(6))
 
         Assert.Equal(6.0, pay(LabourPayCategory.Regular))
