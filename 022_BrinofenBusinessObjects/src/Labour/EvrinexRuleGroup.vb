@@ -35,8 +35,7 @@ Namespace Labour
         ''' <summary>
         ''' Each default appears four times: in these initializers, in the reader constructor, in
         ''' the dictionary constructor and in Empty. Changing one without the others makes groups
-        ''' built by different routes disagree. The validation checks also read these initializers
-        ''' directly.
+        ''' built by different routes disagree.
         ''' </summary>
         <DebuggerBrowsable(DebuggerBrowsableState.Never)> _
         Private _overtimeThreshold As Integer = 39
@@ -67,7 +66,7 @@ Namespace Labour
         <DebuggerBrowsable(DebuggerBrowsableState.Never)> _
         Private _proportionOfNightHoursWorkedToGetNightRateOnHoliday As Decimal = 0.67D
         ''' <summary>
-        ''' 360 minutes is the 6 hours the break check compares against the whole hours of a shift.
+        ''' 360 minutes is the 6 hours the break check compares against the total hours of a shift.
         ''' </summary>
         <DebuggerBrowsable(DebuggerBrowsableState.Never)> _
         Private _minutesWorkedForUnpaidBreak As Integer = 360
@@ -142,10 +141,6 @@ Namespace Labour
         End Sub
 
         Private Function GetTimeAndAttendanceExceptionReportData(ByVal exceptionList As List(Of ValidationResult), ByVal attendanceList As AttendShiftList) As Boolean
-            ' The thresholds below come from a freshly built instance, so the break and rest
-            ' checks use the field-initializer defaults (360 minutes, 11 hours), not the values
-            ' set on this group through its constructors or setters.
-            Dim globalDefaults As New EvrinexRuleGroup
             ' Only shifts returned by FindValidShifts are checked, and all four passes below use
             ' this same list.
             Dim validAttendanceList As AttendShiftList = attendanceList.FindValidShifts
@@ -156,12 +151,10 @@ Namespace Labour
                     If .PayStartTime <> MxConstants.DATETIME_NULL AndAlso .PayEndTime <> MxConstants.DATETIME_NULL Then
                         'Work time over 6 hours 
                         Dim shiftLength As TimeSpan = .PayEndTime.Subtract(.PayStartTime)
-                        ' Hours is the whole-hour part, not TotalHours, and 360 / 60 gives the
-                        ' Double 6. A shift of 5 h 59 min gives 5 and is not flagged; 6 h 0 min
-                        ' gives 6 and is. A fractional threshold needs a whole hour above it: 390
-                        ' minutes gives 6.5, so a 6 h 45 min shift is not flagged and only shifts
-                        ' of 7 whole hours or more are.
-                        If shiftLength.Hours >= globalDefaults.MinutesWorkedForUnpaidBreak / 60 Then
+                        ' TotalHours keeps fractions, and 360 / 60 gives the Double 6. A shift of
+                        ' 5 h 59 min is not flagged; 6 h 0 min is. With 390 minutes (6.5) a
+                        ' 6 h 45 min shift is flagged.
+                        If shiftLength.TotalHours >= Me.MinutesWorkedForUnpaidBreak / 60 Then
                             'Check for shift with no break to flag as exception
                             If .Breaks Is Nothing OrElse .Breaks.Count = 0 Then
                                 ' One exception is raised per qualifying shift; the same shift can
@@ -197,7 +190,7 @@ Namespace Labour
                         ' TotalHours keeps fractions. A shift ending 22:00 followed by one
                         ' starting 08:30 gives 10.5, below 11, and is flagged; a gap of exactly 11
                         ' hours is not.
-                        If timeBetweenShiftsSpan.TotalHours < globalDefaults.MinHoursBetweenShifts Then
+                        If timeBetweenShiftsSpan.TotalHours < Me.MinHoursBetweenShifts Then
                             ' The breach is reported against the later shift, so its pay times
                             ' appear in the report.
                             exceptionList.Add(CreateException(_entityInfoDictionary, nextAttendance, TimeAttendanceExceptionError.StaffBreachingWorkingTimeAct))
