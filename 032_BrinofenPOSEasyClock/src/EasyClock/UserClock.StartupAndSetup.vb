@@ -159,8 +159,8 @@ Partial Public Class UserClock
 
         Select Case _loginMethod
 
-            ' Card and barcode logins pick from a user list instead of typing a name.
-            Case LoginMethod.MagStripe, LoginMethod.BarCodeReader
+            ' The user list login picks from a list of users instead of typing a name.
+            Case LoginMethod.UserList
                 TextBoxUserName.Visible = False
                 ComboBoxUserList.Visible = True
 

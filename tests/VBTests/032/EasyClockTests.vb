@@ -81,6 +81,33 @@ Namespace EasyClockForms
         End Sub
 
         <Fact>
+        Public Sub UsersPickedFromTheListClockInAndOutAndAPressWithNoUserPickedIsRefused()
+            _database.Execute("INSERT INTO tbLocalUsers (UserId, UserName, UserPassword, EntityID, FirstName, LastName, POSIDName, EmployeeId) VALUES (502, 'bob', '" &
+                              EasyClock.UserClock.HashEncrypt("secret") & "', 42, 'Bob', 'Ray', '12', 12)")
+            _database.Execute("ALTER TABLE tbLocalUsers ADD IsManager BIT DEFAULT 0") ' as LiveLink's setup adds it; the list reads it
+            LiveLinkConfiguration.TimeClockLoginMethod = "UserList"
+            Try
+                Using clock As TimeClock = OpenClock()
+                    Dim list As ComboBox = Control(Of ComboBox)(clock, "ComboBoxUserList")
+                    Assert.True(list.Visible)
+                    list.SelectedItem = Nothing
+                    Click(clock, "ButtonStartShift", userName:="")
+                    For Each button As String In {"ButtonStartShift", "ButtonEndShift"}
+                        For Each user As Object In list.Items.Cast(Of Object).ToList()
+                            list.SelectedItem = user
+                            Click(clock, button, userName:="")
+                        Next
+                        Threading.Thread.Sleep(1100)
+                    Next
+                End Using
+            Finally
+                LiveLinkConfiguration.TimeClockLoginMethod = "UserName"
+            End Try
+            Assert.Equal({"You must select a user from the list"}, _messages)
+            Assert.Equal({"11|S", "12|S", "11|E", "12|E"}, _database.Rows("SELECT ClerkID, RecordSubType FROM tbSalesMain WHERE RecordType='T' ORDER BY SalesMainID").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", SalesDatabase.Fields(r))).ToArray())
+        End Sub
+
+        <Fact>
         Public Sub EmptyUserNameIsRefused()
             Using clock As TimeClock = OpenClock()
                 Click(clock, "ButtonStartShift", userName:="")
