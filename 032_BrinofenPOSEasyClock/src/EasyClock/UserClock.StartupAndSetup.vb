@@ -295,6 +295,7 @@ Partial Public Class UserClock
             Dim errorMessage As New StringBuilder(1024)
             Dim errorsFound As Boolean = False
             Dim punchInEarlyErrorFlag As Boolean = False
+            Dim shiftStartTime As DateTime
 
             For Each result In results
                 ' isOverridable stays True only if every failed rule allows a manager override.
@@ -304,12 +305,12 @@ Partial Public Class UserClock
                 errorsFound = True
 
                 ' The early clock-in choice is offered only when configuration allows it, the rule
-                ' failed with ClockIn_TooSoon, and no shift type is current on this form.
+                ' failed with ClockIn_TooSoon, and the punch is a start of shift.
                 If LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly AndAlso result.ErrorType = TimePunchValidationErrorType.TooEarly Then
-                    If _currentShiftType = ShiftType.NotSet Then
+                    If _currentShiftType = ShiftType.StartShift Then
                         punchInEarlyErrorFlag = True
 
-                        Dim shiftStartTime As DateTime = result.ShiftStartTime
+                        shiftStartTime = result.ShiftStartTime
 
                         __managerOverrideDetail = String.Format("{0} - {1}", result.ErrorMessage, "Employee clock in early")
                     End If
@@ -327,6 +328,7 @@ Partial Public Class UserClock
                 ' Clock in as scheduled accepts the punch at once, with no override and no
                 ' OK/Cancel prompt.
                 If action.IsClockInAsScheduled Then
+                    _capturedTime = shiftStartTime
                     Return True
                 End If
 
