@@ -445,7 +445,7 @@ Partial Public Class LiveLinkCore
             SuccessfulCommunications()
 
         Catch ex As Exception
-            RaiseEvent PingStatusEvent(Me, New PingEventArgs(True, ex.Message))
+            RaiseEvent PingStatusEvent(Me, New PingEventArgs(False, ex.Message))
         Finally
             _timerPing.Enabled = True
         End Try

@@ -55,7 +55,12 @@ Namespace Core
 
         ''' <summary>The fixture's settings with SignalRUrl at the central stand-in's hub, until disposed.</summary>
         Public Function HubConfig() As RunningConfig
-            Return New RunningConfig(_settings.Concat({"SignalRUrl", String.Format("http://127.0.0.1:{0}/", _central.Port)}).ToArray())
+            Return Config("SignalRUrl", String.Format("http://127.0.0.1:{0}/", _central.Port))
+        End Function
+
+        ''' <summary>The fixture's settings and the given ones (name, value, ...), until disposed.</summary>
+        Public Function Config(ParamArray settings As String()) As RunningConfig
+            Return New RunningConfig(_settings.Concat(settings).ToArray())
         End Function
 
         ''' <summary>The operations the central server received, in order.</summary>
@@ -191,6 +196,27 @@ Namespace Core
 
             Assert.Equal(2, _fixture.CentralCalls().Count(Function(c) c = "LiveLinkCommandResponse"))
             Assert.Equal(2, CInt(_fixture.Scalar("SELECT COUNT(*) FROM MPNC_TXN WHERE RECID IN (21, 22)")))
+        End Sub
+
+        <Fact>
+        Public Sub APingTheServerDoesNotAnswerIsReportedAsFailed()
+            Dim pings As New Concurrent.BlockingCollection(Of PingEventArgs)
+            Dim ping As PingEventArgs = Nothing
+            ' Pings run while offline cash-up is on and a ping interval is set, from the lease on (every 15 s at the least).
+            Using _fixture.Config("UseOfflineCashup", "true", "PingInterval", "15")
+                Dim core As New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
+                AddHandler core.PingStatusEvent, Sub(sender, args) pings.Add(args)
+                core.Initialise()
+                core.Start()
+                ' The server goes away once the lease is taken.
+                LiveLinkConfiguration.WebService_URL = "http://127.0.0.1:1/"
+                pings.TryTake(ping, 30000)
+                core.Stop()
+            End Using
+
+            Assert.NotNull(ping)
+            Assert.False(ping.PingStatus)
+            Assert.NotEmpty(ping.Message)
         End Sub
 
         Private Shared Function PrintLabelCommand(id As Integer) As String
