@@ -194,7 +194,7 @@ Partial Public Class LiveLinkCore
             table = Nothing
 
         Catch ex As Exception
-            LogEvent(EventLogEntryType.Warning, "Error retreiving commands with Exception: {1}", ex.ToString)
+            LogEvent(EventLogEntryType.Warning, "Error retreiving commands with Exception: {0}", ex.ToString)
         End Try
     End Function
 

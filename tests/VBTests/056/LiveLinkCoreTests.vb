@@ -88,6 +88,7 @@ Namespace Core
     End Class
 
     ''' <summary>One test a job of the core, through LiveLinkCore (and the service) as LiveLink.exe runs it.</summary>
+    <Collection("NLogConfiguration")>
     Public Class LiveLinkCoreTests
         Implements IClassFixture(Of CoreFixture)
 
@@ -217,6 +218,17 @@ Namespace Core
             Assert.NotNull(ping)
             Assert.False(ping.PingStatus)
             Assert.NotEmpty(ping.Message)
+        End Sub
+
+        <Fact>
+        Public Sub ACommandsTableThatCannotBeReadIsLogged()
+            Using log As New MemoryLog()
+                Using _fixture.Config("ConnectionString", "Server=127.0.0.1,1;Database=LiveLink;User ID=sa;Password=x;Encrypt=false")
+                    _fixture.Core.RunCommands()
+                End Using
+
+                Assert.Contains(log.Lines, Function(line) line.StartsWith("Warn|Error retreiving commands with Exception: System."))
+            End Using
         End Sub
 
         Private Shared Function PrintLabelCommand(id As Integer) As String
