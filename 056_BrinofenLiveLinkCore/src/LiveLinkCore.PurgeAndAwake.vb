@@ -129,7 +129,7 @@ Partial Public Class LiveLinkCore
             Case Else
                 ofSetRowString = String.Format("SET ROWCOUNT {0}{1} ", LiveLinkConfiguration.MaximumDeleteRowCount, vbCrLf)
                 deleteSetDateFormatSQL = "SET LANGUAGE us_english "
-                whereSQL = String.Format("(convert(DateTime,PollDate) < '{0}') ", Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now), "yyyyMMdd HH:mm")))
+                whereSQL = String.Format("(convert(DateTime,PollDate) < '{0}') {1}SET ROWCOUNT 0 ", Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now), "yyyyMMdd HH:mm")), vbCrLf)
         End Select
         ' Only synced rows are deleted; unsynced rows stay however old they are.
         whereSQL = String.Format("{0}{1}Delete From tbSalesMain Where (Synced <> 0) and {2}", ofSetRowString, deleteSetDateFormatSQL, whereSQL)
@@ -166,7 +166,7 @@ Partial Public Class LiveLinkCore
         ' A date-only format, so the cutoff is midnight of the day found by subtracting the
         ' days.
         whereSQL = String.Format("(convert(DateTime,CREATED_ON) < '{0}') ", Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now), "yyyyMMdd")))
-        whereSQL = String.Format("{0}{1}Delete From MPNC_TXN Where {2}", ofSetRowString, deleteSetDateFormatSQL, whereSQL)
+        whereSQL = String.Format("{0}{1}Delete From MPNC_TXN Where {2}{3}SET ROWCOUNT 0 ", ofSetRowString, deleteSetDateFormatSQL, whereSQL, vbCrLf)
         If Not RENVATECGeneric_Execute(LiveLinkConfiguration.MRDConnectionString, whereSQL, strError) Then
             LogEvent(EventLogEntryType.Error, "Error clearing obsolete MRD (MPNC_TXN) data - " & strError)
         End If

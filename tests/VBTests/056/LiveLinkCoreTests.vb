@@ -231,6 +231,20 @@ Namespace Core
             End Using
         End Sub
 
+        <Fact>
+        Public Sub EveryPurgeBatchThatCapsTheRowCountResetsIt()
+            Dim sqlLog As String = Path.Combine(_fixture.Folder, "sql.log")
+            Dim mark As Integer = File.ReadAllLines(sqlLog).Length
+
+            _fixture.Core.PurgeAllOldData(False, 7, "ALOHA", True)
+            _fixture.Core.PurgeOldMRDData(7)
+
+            ' The sales purge, the extended POS data purge and the MRD purge: each cap is followed by SET ROWCOUNT 0.
+            Dim counts As String() = File.ReadAllLines(sqlLog).Skip(mark).Where(Function(line) line.Contains("]   sql: SET ROWCOUNT")) _
+                .Select(Function(line) If(line.EndsWith(" 0"), "reset", "cap")).ToArray()
+            Assert.Equal({"cap", "reset", "cap", "reset", "cap", "reset"}, counts)
+        End Sub
+
         Private Shared Function PrintLabelCommand(id As Integer) As String
             Dim label As New PrintLabelRequest With {.Id = id, .ItemCode = "4011", .ItemDescription = "Chips", .BusinessDay = Date.Today}
             Return Newtonsoft.Json.JsonConvert.SerializeObject(New LiveLinkCommandRequest With {.CommandId = id, .Data = Newtonsoft.Json.JsonConvert.SerializeObject(label)})
