@@ -72,7 +72,8 @@ Public Class LiveSyncDataSend
                         If response4BO Is Nothing Then
                             'Invalid ID.  Nothing to send.
                             LiveSyncService.UpdateSynced(item.LiveSyncID.Value, LiveSyncService.SyncStatus.Error)
-                            Return False
+                            successful = False
+                            Continue For
                         End If
                         ' The response is rebuilt from the stored command response, using the
                         ' entity from the LiveSync item and this machine's uniqueID.

@@ -61,11 +61,12 @@ Namespace LiveLinkData
         End Sub
 
         <Fact>
-        Public Sub LiveSyncMarksAnUnknownTypeAsErrorAndLeavesAResponseTheLicenceStopsUnsynced()
+        Public Sub LiveSyncMarksAMissingResponseAndAnUnknownTypeAsErrorAndLeavesAResponseTheLicenceStopsUnsynced()
             Using database As New SalesDatabase(), central As New StandIn("eRetailer", """" & IO.Path.Combine(database.Folder, "eRetailer.log") & """")
                 Brinofen.POS.Common.LiveLinkConfiguration.WebService_URL = String.Format("http://127.0.0.1:{0}/eRetailer.asmx", central.Port)
                 Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
                 database.Execute("INSERT INTO tbSessionCommandResponse (SessionCommandID, EntityID, ResponseID, Response, Status, DateAdded) VALUES (12, 42, 3, 'done', 1, '2026-12-14 10:00:00')")
+                database.Execute("INSERT INTO tbLiveSync (EntityID, Type, HeaderID, Created, Synced) VALUES (42, 'SessionCommandResponse', 99, '2026-12-14 10:00:00', 0)")
                 database.Execute("INSERT INTO tbLiveSync (EntityID, Type, HeaderID, Created, Synced) VALUES (42, 'SessionCommandResponse', 1, '2026-12-14 10:00:00', 0)")
                 database.Execute("INSERT INTO tbLiveSync (EntityID, Type, HeaderID, Created, Synced) VALUES (42, 'Bogus', 1, '2026-12-14 10:00:00', 0)")
                 Dim statuses As New List(Of String)
@@ -73,7 +74,7 @@ Namespace LiveLinkData
                 Dim sent As Boolean = LiveSyncDataSend.SendLiveSync("machine-1", "session", 42, Sub(status, message) statuses.Add(status & ": " & message))
 
                 Assert.False(sent)
-                Assert.Equal({"0", "2"}, database.Rows("SELECT Synced FROM tbLiveSync ORDER BY LiveSyncID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()).ToArray())
+                Assert.Equal({"2", "0", "2"}, database.Rows("SELECT Synced FROM tbLiveSync ORDER BY LiveSyncID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()).ToArray())
                 Assert.Contains(statuses, Function(s) s.StartsWith("Error: Exception sending") AndAlso s.Contains("license key"))
             End Using
         End Sub
