@@ -761,6 +761,7 @@ Public Class MXDataServer
 
             'Return the error page to the component consumer
             sError = sErrorString & "dbsMX_ExecQuery: " & GenExcept.ToString()
+        Finally
 
             'Close the connection if it is open
             If Not oDataConnection Is Nothing AndAlso oDataConnection.State = ConnectionState.Open Then

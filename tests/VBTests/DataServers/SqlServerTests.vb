@@ -109,6 +109,22 @@ Namespace DataServers
             Assert.Equal("North", ds.Tables("Store").Rows(0)("StoreName"))
         End Sub
 
+        ''' <summary>Each call opens a connection of its own and gives it back, whether it fails or not: a pool of one serves them all.</summary>
+        <Fact>
+        Public Sub ExecQueryDataset_GivesBackItsConnection()
+            Dim dataServer As New MXDataServer.MXDataServer
+            Dim connect As String = _connect & ";Max Pool Size=1;Connect Timeout=3"
+            Dim sError As String = ""
+
+            Assert.Null(dataServer.dbsMX_ExecQueryDataset(connect, "SELECT StoreName FROM tbNoSuchTable", sError))
+            Assert.NotNull(dataServer.dbsMX_ExecQueryDataset(connect, "SELECT StoreName FROM tbStoreInfo", sError))
+            sError = ""
+            Dim ds As DataSet = dataServer.dbsMX_ExecQueryDataset(connect, "SELECT StoreName FROM tbStoreInfo", sError)
+
+            Assert.Equal("", sError)
+            Assert.Equal("North", ds.Tables(0).Rows(0)("StoreName"))
+        End Sub
+
         <Fact>
         Public Sub BadStatement_ReturnsFalseWithTheServerText()
             Dim sError As String = ""
