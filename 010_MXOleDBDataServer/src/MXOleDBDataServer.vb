@@ -610,6 +610,7 @@ Public Class MXOleDBDataServer
 
         Dim dbConnection As OleDb.OleDbConnection
         Dim dbDataAdapter As OleDb.OleDbDataAdapter
+        Dim dbCmdBuilder As OleDb.OleDbCommandBuilder
         Dim bRet As Boolean = False
         Dim i As Integer
 
@@ -619,6 +620,7 @@ Public Class MXOleDBDataServer
             For i = 0 To iTableCount - 1
                 dbDataAdapter = New OleDb.OleDbDataAdapter(sQry(i), sConnect)
 
+                dbCmdBuilder = New OleDb.OleDbCommandBuilder(dbDataAdapter)
                 dbDataAdapter.Update(dsDataSet, sTableName(i))
 
             Next i
