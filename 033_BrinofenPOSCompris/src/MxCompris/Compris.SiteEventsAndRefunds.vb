@@ -209,10 +209,10 @@ Namespace MxCompris
                 GetTransactionId(PosTransactionId, saleEvent.Time, saleEvent.TerminalId)
 
                 ' A non-zero ID means this POS ID, time and terminal already exist. The event is
-                ' treated as a duplicate and reported as a failure.
+                ' treated as a duplicate and counts as handled.
                 If TransactionId <> 0 Then
                     AlertAndLogEvent(EventLogEntryType.Warning, "Info: [SendSiteInfo] - SiteInfo Transaction ID already exists (POSTransactionId:{0} Time:{1:yyyy-MMM-dd HH:mm:ss}, TerminalID={2}", PosTransactionId, saleEvent.Time, saleEvent.TerminalId)
-                    Return False
+                    Return True
                 End If
 
                 With saleEvent.SiteInfo
