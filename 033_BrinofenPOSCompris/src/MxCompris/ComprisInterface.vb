@@ -700,8 +700,8 @@ Namespace MxCompris
         Public Total As New SaleTotal
 
         'Tax break down
-        Public TaxDetail As SaleTaxDetail
-        Public TaxDetailList As List(Of SaleTaxDetail)
+        Public TaxDetail As New SaleTaxDetail
+        Public TaxDetailList As New List(Of SaleTaxDetail)
 
         Public Items As New List(Of SaleItem)
         Public MealDeals As New ArrayList
@@ -744,8 +744,6 @@ Namespace MxCompris
         Public ReadOnly Property TaxAmount As Double Implements IComprisDetail.TaxAmount
 
             Get
-                ' TaxDetail has no initial value in this class, so reading TaxAmount before it is
-                ' assigned throws NullReferenceException.
                 Return Me.TaxDetail.Amount
             End Get
 
