@@ -362,7 +362,7 @@ Namespace MxCompris
         Function Compare(x As Object, y As Object) As Integer Implements System.Collections.IComparer.Compare
             Dim adjFirst As Adjective = CType(x, Adjective)
             Dim adjSecond As Adjective = CType(y, Adjective)
-            Return (adjFirst.SystemId < adjSecond.SystemId)
+            Return adjFirst.SystemId.CompareTo(adjSecond.SystemId)
         End Function
 
     End Class

@@ -106,6 +106,25 @@ Namespace ComprisImport
             End Using
         End Sub
 
+        <Fact>
+        Public Sub ItemWithTheSameAdjectivesInEitherOrderGetsOneCode()
+            Dim large As String = "<adjective><description>Large</description><system-id>5</system-id></adjective>"
+            Dim spicy As String = "<adjective><description>Spicy</description><system-id>3</system-id></adjective>"
+            LiveLinkConfiguration.ComprisSalesItemPLUCodeField = "AdjectiveIdWithPLUCodeId"
+            Try
+                Using database As New SalesDatabase()
+                    Dim folder As String = Import(database,
+                        Sale(101, "2020-03-01T12:05:00", 11, "Burger", "6.00", "0.48", "6.48", "cash", large & spicy),
+                        Sale(102, "2020-03-01T12:10:00", 11, "Burger", "6.00", "0.48", "6.48", "cash", spicy & large))
+
+                    Assert.Equal({2, 0}, Filed(folder))
+                    Assert.Equal({"3-5-11", "3-5-11"}, Rows(database, "PLUCode").Where(Function(code) code.EndsWith("-11")))
+                End Using
+            Finally
+                LiveLinkConfiguration.ComprisSalesItemPLUCodeField = "Description"
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
