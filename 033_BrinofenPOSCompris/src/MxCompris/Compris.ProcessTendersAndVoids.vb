@@ -212,7 +212,7 @@ OnExit:
         End Function
 
         Private Function ProcessSaleChargedTip(XmlElem As Xml.XmlNode) As Boolean
-
+            Return True
         End Function
 
         Private Function ProcessSalePostTenderVoid(XmlElem As Xml.XmlNode, voidType As String) As Boolean

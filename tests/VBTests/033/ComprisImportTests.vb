@@ -125,6 +125,16 @@ Namespace ComprisImport
             End Try
         End Sub
 
+        <Fact>
+        Public Sub SaleWithAChargedTipIsStored()
+            Using database As New SalesDatabase()
+                Dim folder As String = Import(database, Sale(101, "2020-03-01T12:05:00", 11, "Burger", "6.00", "0.48", "6.48", "cash", itemExtra:="<charged-tip type=""percent""><amount>1.00</amount></charged-tip>"))
+
+                Assert.Equal({1, 0}, Filed(folder))
+                Assert.Equal({"H||1|ORD101|0|6.48|1|0", "C|OperatorShift|1||1|1|1|0", "I||1|Burger|11|6|1|0", "F|T|1||0|0.48|0|0", "F|P|1||0|6.48|1|0"}, Rows(database))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
