@@ -78,7 +78,7 @@ Partial Public Class Compris
                 Return False
             End If
         Catch ex As Exception
-            AddTraining = True
+            AddTraining = False
             AlertAndLogEvent(EventLogEntryType.Error, "Exception: [AddTraining] - " & ex.Message)
         End Try
     End Function
