@@ -111,10 +111,10 @@ Public Class RMSPhysicalInventory
         '  If there are no entries, insert nothing.
         For Each categoryID As Long In _entries.Keys
             ' A distinct ID per category keeps each category's rows under a separate header
-            ' for the same take.
+            ' for the same take, so a category already stored is passed over on its own.
             Dim uniqueTransactionID As Long = CreateTransactionID(categoryID)
 
-            If RMS.CheckExists(RMS.RecordType.Header, uniqueTransactionID, _closeTime) Then Return True
+            If RMS.CheckExists(RMS.RecordType.Header, uniqueTransactionID, _closeTime) Then Continue For
 
             'Header
             RMS.AddRowDB(RMS.RecordType.Header,

@@ -81,4 +81,30 @@ Public Class RMSTests
         Assert.Equal(8, _db.Query("SELECT * FROM tbMxRMSTransaction").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub Process_WritesEachCategoryOfAStockTakeNotYetStored()
+        ' Take 1 counts a pen (category 1) and a gift wrap (category 2); category 1's header,
+        ' -100001 at the close time, is stored already.
+        _db.Execute(
+            "ALTER TABLE item ADD CategoryID int",
+            "UPDATE item SET CategoryID = ID - 10",
+            "CREATE TABLE category (ID int, Name nvarchar(30))",
+            "INSERT INTO category VALUES (1, 'Pens'), (2, 'Wrapping')",
+            "CREATE TABLE physicalInventory (ID int, OpenTime datetime, CloseTime datetime, Code nvarchar(20), Description nvarchar(30))",
+            $"INSERT INTO physicalInventory VALUES (1, '{_day} 17:00:00', '{_day} 18:00:00', 'T1', 'Stock take')",
+            "CREATE TABLE physicalInventoryEntry (ID int, PhysicalInventoryID int, ItemID int, CountTime datetime, QuantityCounted float)",
+            $"INSERT INTO physicalInventoryEntry VALUES (1, 1, 11, '{_day} 17:10:00', 40), (2, 1, 12, '{_day} 17:20:00', 6)",
+            $"INSERT INTO tbSalesMain (RecordType, RecordSubType, EntityID, TransactionID, PollDate, PollCount, PollAmount, Synced) VALUES ('H', '', 12, -100001, '{_day} 18:00:00', 0, 0, 0)")
+        LiveLinkConfiguration.RMSInventoryCountEnabled = True
+        Try
+            Assert.True(New MicrosoftRMS.RMS(12).Process())
+        Finally
+            LiveLinkConfiguration.RMSInventoryCountEnabled = False
+        End Try
+
+        Assert.Single(Rows(-100001))
+        Assert.Equal({"H//0.00/0/Stock take/0", "P/StockEntry/0.00/6/WRAP/12"}, Rows(-200001))
+        Assert.Single(_db.Query("SELECT * FROM tbMxRMSTransaction WHERE ID = 1 AND Type = 'PhysicalInventory'").Rows)
+    End Sub
+
 End Class
