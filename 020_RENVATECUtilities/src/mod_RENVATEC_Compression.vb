@@ -362,8 +362,8 @@ Public Module mod_RENVATEC_Compression
 
     ''' <summary>
     ''' Every input is written to the same output path. With replace False, only the first file is
-    ''' written if the output did not exist. With replace True, each file is written from the start
-    ''' of the same output.
+    ''' written if the output did not exist. With replace True, each file replaces the same output,
+    ''' so only the last one is kept.
     ''' </summary>
     Public Function GZipCompressFiles(ByVal fileNames As Dictionary(Of String, String),
                                   ByVal destinationDirectory As String,
@@ -387,7 +387,7 @@ Public Module mod_RENVATEC_Compression
                     Continue For
                 End If
                 Using compressFileStream As Stream = File.OpenRead(myKey)
-                    Using outFileStream As Stream = File.OpenWrite(fullZipFilename)
+                    Using outFileStream As Stream = File.Create(fullZipFilename)
                         Using zipFileStream As GZipCompressedStream = New GZipCompressedStream(outFileStream)
                             compressFileStream.CopyTo(zipFileStream)
                             zipFileStream.Flush()
