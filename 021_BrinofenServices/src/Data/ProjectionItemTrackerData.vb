@@ -48,8 +48,11 @@ Public Module ProjectionItemTrackerData
         Return DataUtility.ExecuteScalar("qryRENVATECProjectionItemTracker_TotalByType", transaction, DataUtility.Parameter("@DmpcItemTrackerType", dmpcItemTrackerType))
     End Function
 
-    Public Function qryRENVATECProjectionItemTracker_Update(ByVal itemID As Object, ByVal quantity As Object, ByVal isBackorder As Object, ByVal numberUpdated As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal reserved As Boolean = False) As Integer
-        Return DataUtility.ExecuteNonQuery("qryRENVATECProjectionItemTracker_Update", transaction, timeout, DataUtility.Parameter("@ItemID", itemID), DataUtility.Parameter("@Quantity", quantity), DataUtility.Parameter("@IsBackorder", isBackorder), DataUtility.Parameter("@NumberUpdated", numberUpdated))
+    Public Function qryRENVATECProjectionItemTracker_Update(ByVal itemID As Object, ByVal quantity As Object, ByVal isBackorder As Object, ByRef numberUpdated As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal reserved As Boolean = False) As Integer
+        Dim numberUpdatedParameter As SqlParameter = DataUtility.OutputParameter("@NumberUpdated", numberUpdated)
+        Dim executed As Integer = DataUtility.ExecuteNonQuery("qryRENVATECProjectionItemTracker_Update", transaction, timeout, DataUtility.Parameter("@ItemID", itemID), DataUtility.Parameter("@Quantity", quantity), DataUtility.Parameter("@IsBackorder", isBackorder), numberUpdatedParameter)
+        DataUtility.ReadOutput(numberUpdatedParameter, numberUpdated)
+        Return executed
     End Function
 
     Public Function qryRENVATECProjectionItemTracker_WasteExpired(ByVal itemID As Object, ByVal currentTime As Object, ByVal value3 As Object, ByRef returnVal As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal reserved As Boolean = False) As Integer
