@@ -170,12 +170,6 @@ Public Module ProjectionActionService
 
     Private Sub PerformActionRackOut(ByVal manager As IDmpcManager, ByVal action As Brinofen.BusinessObjects.DmpcAction)
 
-        ' A zero quantity returns before the cooker is released and before RackoutWaste is
-        ' recorded.
-        If action.ResolveQuantity = 0 Then
-            Exit Sub
-        End If
-
         Dim outValue As Double = 0
 
         Dim item As DmpcItem = manager.Items(action.ItemID)
@@ -187,8 +181,8 @@ Public Module ProjectionActionService
         ' resolving at 10:52 reads the "11:02" backorder.
         Dim backorder As Double = ProjectionItemTrackerService.GetByItemAndType(action.ItemID, "BackOrder", action.ResolveTime.AddMinutes(10).ToString("HH:mm"))
         ' Example: with backorder 6 and rack out 10, 4 becomes on-hand, a WASTE of 4 is
-        ' scheduled, and remaining stays 6. With rack out 4, remaining is 2. When they are
-        ' equal, remaining is 0 and no backorder update is made.
+        ' scheduled, and remaining stays 6. With rack out 4, remaining is 4 and the backorder
+        ' is reduced to 2. A zero rack out reduces nothing.
         Dim remaining As Double = backorder
         'has a backorder and the rackout will get rid of some or all of it
 
@@ -210,7 +204,7 @@ Public Module ProjectionActionService
                                         MxConstants.DATETIME_NULL))
         Else
             'reduce the backorder such that there is backorder left
-            remaining = backorder - action.ResolveQuantity
+            remaining = action.ResolveQuantity
         End If
 
         ' The tracker must report updating exactly remaining. A mismatch throws after any
