@@ -13,8 +13,7 @@ Public Module ProjectionItemTrackerService
         ' The tracker stores the change, not the new count. Setting 12 on hand to 9 records -3,
         ' and the audit logs the same -3.
         Dim adjustment As Integer = adjustedQuantityOnHand - currentQuanityOnHand
-        ' Expiry counts from the clock at call time, not from transactionTime.
-        Dim expiry As DateTime = DateTime.Now.AddMinutes(holdTime)
+        Dim expiry As DateTime = transactionTime.AddMinutes(holdTime)
         Insert(itemID, adjustment, expiry, transactionTime, "OnHand")
         ProjectionAuditService.AuditEvent(itemID, ProjectionAuditService.ProjectionAuditEvents.SetOnHand, adjustment)
         Return response

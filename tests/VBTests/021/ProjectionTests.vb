@@ -166,4 +166,12 @@ Public Class ProjectionTests
         Assert.Equal(0L, Convert.ToInt64(_db.Scalar("SELECT InUse FROM tbTestCooker WHERE CookerID = 3")))
     End Sub
 
+    <Fact>
+    Public Sub InsertOnHandAdjustment_RecordsTheChangeExpiringFromItsTransactionTime()
+        ' Setting 12 on hand to 9 at 10:00 with a hold time of 30 records -3 that expires at 10:30.
+        ProjectionItemTrackerService.InsertOnHandAdjustment(41, 12, 9, 30, New Date(2024, 1, 2, 10, 0, 0))
+        Assert.Equal(-3.0, Convert.ToDouble(_db.Scalar("SELECT Quantity FROM tbTestTracker WHERE ItemID = 41")))
+        Assert.Equal(New Date(2024, 1, 2, 10, 30, 0), Convert.ToDateTime(_db.Scalar("SELECT Expiry FROM tbTestTracker WHERE ItemID = 41")))
+    End Sub
+
 End Class
