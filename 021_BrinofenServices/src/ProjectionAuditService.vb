@@ -60,9 +60,9 @@ Public Module ProjectionAuditService
 
         Try
 
-            ' MinValue IDs and quantities and DATETIME_NULL mark an event that is not tied to
-            ' any action.
-            returnValue = ProjectionAuditData.qryRENVATECProjectionAudit_Insert(Long.MinValue, itemId, Integer.MinValue, Integer.MinValue, MxConstants.DATETIME_NULL, eventName.ToString.ToUpper(), Nothing, 0, False)
+            ' MinValue IDs and planned quantity and DATETIME_NULL mark an event that is not tied
+            ' to any action.
+            returnValue = ProjectionAuditData.qryRENVATECProjectionAudit_Insert(Long.MinValue, itemId, Integer.MinValue, actualQuantity, MxConstants.DATETIME_NULL, eventName.ToString.ToUpper(), Nothing, 0, False)
 
         Catch ex As Exception
 

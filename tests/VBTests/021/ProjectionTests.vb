@@ -21,6 +21,9 @@ Public Class ProjectionTests
         _db.Execute("CREATE PROCEDURE qryRENVATECProjectionItemTracker_Update (@ItemID int, @Quantity float, @IsBackorder bit, @NumberUpdated float OUTPUT) AS " &
                     "SET @NumberUpdated = @Quantity " &
                     "UPDATE tbTestTracker SET Quantity = Quantity - @Quantity WHERE ItemID = @ItemID AND Type = 'BackOrder'")
+        _db.Execute("IF OBJECT_ID(N'tbTestAudit', N'U') IS NULL CREATE TABLE tbTestAudit (ItemID int, ResolveQuantity int, EventString nvarchar(50))")
+        _db.Execute("CREATE PROCEDURE qryRENVATECProjectionAudit_Insert (@ActionID bigint, @ItemID int, @Quantity int, @ResolveQuantity int, @ActionTime datetime, @EventString nvarchar(50)) AS " &
+                    "INSERT INTO tbTestAudit VALUES (@ItemID, @ResolveQuantity, @EventString)")
         _db.Execute("CREATE PROCEDURE qryRENVATECProjectionCooker_SetInUse (@CookerID int, @Inuse bit) AS UPDATE tbTestCooker SET InUse = @Inuse WHERE CookerID = @CookerID")
     End Sub
 
@@ -168,10 +171,12 @@ Public Class ProjectionTests
 
     <Fact>
     Public Sub InsertOnHandAdjustment_RecordsTheChangeExpiringFromItsTransactionTime()
-        ' Setting 12 on hand to 9 at 10:00 with a hold time of 30 records -3 that expires at 10:30.
+        ' Setting 12 on hand to 9 at 10:00 with a hold time of 30 records -3 that expires at 10:30,
+        ' and the audit logs the same -3.
         ProjectionItemTrackerService.InsertOnHandAdjustment(41, 12, 9, 30, New Date(2024, 1, 2, 10, 0, 0))
         Assert.Equal(-3.0, Convert.ToDouble(_db.Scalar("SELECT Quantity FROM tbTestTracker WHERE ItemID = 41")))
         Assert.Equal(New Date(2024, 1, 2, 10, 30, 0), Convert.ToDateTime(_db.Scalar("SELECT Expiry FROM tbTestTracker WHERE ItemID = 41")))
+        Assert.Equal("SETONHAND -3", Convert.ToString(_db.Scalar("SELECT EventString || ' ' || ResolveQuantity FROM tbTestAudit WHERE ItemID = 41")))
     End Sub
 
 End Class
