@@ -68,9 +68,8 @@ Public Class EntityZoneService
         Try
             Using dr As IDataReader = qryRENVATECEntityZone_GetZoneIDsByEntityIDListZoneType_Reader(RENVATEC.Utilities.General.SplitIds(entityIDList, ","), zoneType, Nothing)
                 ' Returns Nothing, not an empty list, when no rows match.
-                If dr.Read Then
-                    resultlList = New EntityZoneList(dr)
-                End If
+                resultlList = New EntityZoneList(dr)
+                If resultlList.Count = 0 Then resultlList = Nothing
             End Using
         Catch ex As Exception
             If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then

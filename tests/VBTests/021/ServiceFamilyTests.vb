@@ -61,6 +61,18 @@ Public Class ServiceFamilyTests
     End Sub
 
     <Fact>
+    Public Sub EntityZone_ListsTheZonesOfTheListedEntitiesOrNothing()
+        _db.Execute("CREATE TABLE tbTestEntityZone (EntityID bigint, ZoneID int, ZoneType nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestEntityZone VALUES (601, 5, 'Ordering'), (602, 6, 'Labour'), (603, 7, 'Ordering')")
+        _db.Execute("CREATE PROCEDURE qryRENVATECEntityZone_GetZoneIDsByEntityIDListZoneType (@Value1 nvarchar(4000), @ZoneType nvarchar(50)) AS " &
+                    "SELECT EntityID, ZoneID FROM tbTestEntityZone WHERE ZoneType = @ZoneType AND ',' || @Value1 || ',' LIKE '%,' || EntityID || ',%'")
+
+        Dim zones As EntityZoneList = EntityZoneService.GetEntityZoneIDsByEntityIDListZoneType(New List(Of Long) From {601, 602}, "Ordering")
+        Assert.Equal(5, Assert.Single(zones).ZoneID)
+        Assert.Null(EntityZoneService.GetEntityZoneIDsByEntityIDListZoneType(New List(Of Long) From {602}, "Ordering"))
+    End Sub
+
+    <Fact>
     Public Sub CashDeposit_InsertWritesTheDepositAndHandsBackItsID()
         _db.Execute("CREATE TABLE tbTestDeposit (TransactionCashDepositID int IDENTITY(1,1) PRIMARY KEY, EntityID bigint, FiscalYear nvarchar(10), PeriodNo int, OperatorName nvarchar(50), DepositType nvarchar(50))")
         _db.Execute("INSERT INTO tbTestDeposit (EntityID) VALUES (0)")
