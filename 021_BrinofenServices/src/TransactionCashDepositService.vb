@@ -698,7 +698,7 @@ Public Class TransactionCashDepositService
         ' This runs after the Using block, so the reader above is disposed before the
         ' linked-deposit query opens its own reader. Being outside the Try, errors from the
         ' settings check or the linked total are not routed through the Service Policy.
-        If CashupSettingsService.CheckAllowPosIDAsRegisterNumberAndIsPollPosRegister(deposit) Then
+        If deposit IsNot Nothing AndAlso CashupSettingsService.CheckAllowPosIDAsRegisterNumberAndIsPollPosRegister(deposit) Then
             deposit.LinkedTotalBanking = CalculateLinkedTotalBanking(deposit)
         End If
 

@@ -86,4 +86,15 @@ Public Class ServiceFamilyTests
         Assert.Equal("41|2024|3|Clerk|Shift", Convert.ToString(_db.Scalar("SELECT EntityID || '|' || FiscalYear || '|' || PeriodNo || '|' || OperatorName || '|' || DepositType FROM tbTestDeposit WHERE TransactionCashDepositID = 2")))
     End Sub
 
+    <Fact>
+    Public Sub CashDeposit_GetDepositByIdReadsThatDepositOrNothing()
+        _db.Execute("CREATE TABLE tbTestDepositRead (TransactionCashDepositID bigint, EntityID bigint, ClerkName nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestDepositRead VALUES (9, 41, 'Ann')")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashDeposit_GetByTransactionCashDepositID (@Id bigint) AS " &
+                    "SELECT TransactionCashDepositID, EntityID, ClerkName FROM tbTestDepositRead WHERE TransactionCashDepositID = @Id")
+
+        Assert.Equal("Ann", TransactionCashDepositService.GetDepositById(9).ClerkName)
+        Assert.Null(TransactionCashDepositService.GetDepositById(10))
+    End Sub
+
 End Class
