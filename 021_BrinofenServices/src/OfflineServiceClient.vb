@@ -160,10 +160,10 @@ Public Class OfflineServiceClient
                 offlinedata.Banking = OfflineServiceShared.GetOfflineBankingByFloatCount(sync.HeaderId)
                 If offlinedata.Banking.BankingDetail.Count > 0 Then
                     ' The float count is reached through the first banking detail's
-                    ' BankingFloatCountID. It is loaded only when details exist.
+                    ' BankingFloatCountID. It and its movement are loaded only when details exist.
                     offlinedata.FloatCount = OfflineServiceShared.GetFloatCount(offlinedata.Banking.BankingDetail(0).Transaction.BankingFloatCountID)
+                    offlinedata.FloatMovement = OfflineServiceShared.GetOfflineFloatRecord(offlinedata.FloatCount.CashCount.TransactionCashCountID)
                 End If
-                offlinedata.FloatMovement = OfflineServiceShared.GetOfflineFloatRecord(offlinedata.FloatCount.CashCount.TransactionCashCountID)
                 Exit Select
 
             Case OfflineSyncType.FourEyesPendingFloatCount

@@ -55,6 +55,17 @@ Public Class OfflineCashupTests
     End Sub
 
     <Fact>
+    Public Sub UploadQueue_HandsOutABankingFloatCountWhoseBankingHasNoDetails()
+        _db.Execute("INSERT INTO tbOfflineSync (EntityID, SynchronisationType, HeaderID, SyncToken, Complete) VALUES (22, 'BankingFloatCount', 8, @p0, 0)", Guid.NewGuid())
+        _db.Execute("CREATE PROCEDURE qryRENVATECOffline_GetBankingByFloatCount (@BankingFloatCountID bigint) AS SELECT 70 AS BankingID, 22 AS EntityID")
+
+        Dim upload As OfflineCashManagementClientToServer = OfflineServiceClient.GetOfflineCashManagementDataForUploading(22, -1)
+        Assert.Equal(70L, upload.Banking.BankingHeader.BankingID)
+        Assert.Empty(upload.Banking.BankingDetail)
+        Assert.Null(upload.FloatCount)
+    End Sub
+
+    <Fact>
     Public Sub CashierShiftDeposit_FailsWithoutAnOpenPosDay()
         ' No take-a-number counter for the entity: the day number is 0 and the deposit is refused.
         Dim ex As Exception = Record.Exception(Function() TransactionCashDepositService.CreateCashierShiftDeposit("POS", 31, 4, 1, "2024", Date.Today, Date.Today, 1, 7, "Clerk", "7 Clerk", 1, Date.Now))
