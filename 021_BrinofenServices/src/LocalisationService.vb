@@ -251,13 +251,13 @@ Public Class LocalisationService
 	Public Shared Function GetCurrencyInfo(ByVal currencyCode As String) As BusinessObjects.CurrencyInfo
         Dim ci As CurrencyInfo = Nothing
 		Try
-            Dim dr As IDataReader
-            dr = qryRENVATECRegional_FindCurrencyInfoByCurrencyCode_Reader(currencyCode, Nothing)
+            Using dr As IDataReader = qryRENVATECRegional_FindCurrencyInfoByCurrencyCode_Reader(currencyCode, Nothing)
 
 			' Only the first matching row is used.
 			If dr.Read Then
                 ci = New CurrencyInfo(dr, True)
 			End If
+            End Using
 		Catch ex As Exception
 			If Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
 				Throw
