@@ -1304,7 +1304,9 @@ Public Class EntityService
     Dim returnValue As EntityList = Nothing
 
     Try
-      returnValue = New EntityList(EntityData.qryRENVATECEntity_GetEntitiesByEntityIDList_Reader(General.SplitIds(entityIdList, ",")))
+      Using reader As IDataReader = EntityData.qryRENVATECEntity_GetEntitiesByEntityIDList_Reader(General.SplitIds(entityIdList, ","))
+        returnValue = New EntityList(reader)
+      End Using
     Catch ex As Exception
       If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
     End Try
