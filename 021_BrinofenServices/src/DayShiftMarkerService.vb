@@ -487,9 +487,7 @@ Partial Public Class DayShiftMarkerService
     Try
       Dim selNode As XmlNode = response.AddReturn("selection")
       selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "EntityID", entityID.ToString))
-      ' In .NET custom formats, "/" and ":" stand for the current culture's separators, so the
-      ' text follows the server culture.
-      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "BusinessDate", calendarDate.ToString(FullDateTimeFormat)))
+      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "BusinessDate", calendarDate.ToString(FullDateTimeFormat, Globalization.CultureInfo.InvariantCulture)))
       Dim startDate As DateTime = DateTime.MinValue
       Dim endDate As DateTime = DateTime.MaxValue
       Dim dayList As MxDayList = ListDaysByCalendarDay(entityID, calendarDate, startDate, endDate)
@@ -501,8 +499,8 @@ Partial Public Class DayShiftMarkerService
       Dim dayShiftList As MxDayShiftList = ListDayShiftsByEntityDates(entityID, startDate, endDate)
       ' The period bounds are known only after the day lookup, so they are appended to the
       ' selection afterwards. All four lists use these same bounds.
-      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "StartDate", startDate.ToString(FullDateTimeFormat)))
-      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "EndDate", endDate.ToString(FullDateTimeFormat)))
+      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "StartDate", startDate.ToString(FullDateTimeFormat, Globalization.CultureInfo.InvariantCulture)))
+      selNode.Attributes.Append(XmlUtilities.CreateAttribute(response, "EndDate", endDate.ToString(FullDateTimeFormat, Globalization.CultureInfo.InvariantCulture)))
       Dim dayShiftsNode As XmlNode = response.AddReturn("dayShifts")
       For Each dayShift As MxDayShift In dayShiftList
         Dim dayShiftNode As XmlNode = dayShift.ToXmlNode(response, "dayShift", FullDateTimeFormat)
