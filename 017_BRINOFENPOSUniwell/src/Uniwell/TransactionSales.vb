@@ -275,9 +275,7 @@ Friend Class TransactionSales
         DataHelper.GetValue(Of Decimal)(reportData, 4, tempAmount)
         taxDetail.Amount += tempAmount
 
-        ' Assigned, not added, so TaxTotal holds the last tax record read, while every record
-        ' still adds its own Tax row.
-        transactionSalesReport.TaxTotal = taxDetail.Amount
+        transactionSalesReport.TaxTotal += taxDetail.Amount
         transactionSalesReport.DynamicData.Add(taxDetail)
 
         Return True
@@ -406,7 +404,7 @@ Friend Class TransactionSales
 
                 'and insert the header
                 DataHelper.AddRowDB(DataHelper.RecordType.Summary, "Close", entityID, transactionId, _registerID, _reportDate, 0, _
-                                String.Empty, 0, _mediaTransactionCount, String.Empty, 0, 0, _reportDate, 0, _taxTotal)
+                                String.Empty, _total, _mediaTransactionCount, String.Empty, 0, 0, _reportDate, 0, _taxTotal)
 
                 'now insert the detail
                 Dim count As Integer = 0

@@ -12,10 +12,10 @@ Namespace Uniwell
     ''' </summary>
     Public Class UniwellReportTests
 
-        ' Closing report: two major groups, a void and a discount summary line, media, tax, a paid-out
-        ' and one clerk. The trailing "@@" line ends the file.
+        ' Closing report: two major groups, a void and a discount summary line, media, two tax records,
+        ' a paid-out and one clerk. The trailing "@@" line ends the file.
         Private Const Z01 As String = "@@,Z01" & vbCrLf & "85,1,3,25.50" & vbCrLf & "85,2,2,10.00" & vbCrLf & "42,1,1.50,1" & vbCrLf &
-            "42,3,2.00,2" & vbCrLf & "4B,1,5,35.50" & vbCrLf & "12,1.00,0.50,0,0.25" & vbCrLf & "44,1,1,5.00" & vbCrLf & "51,5,12.00,3.00" & vbCrLf & "@@" & vbCrLf
+            "42,3,2.00,2" & vbCrLf & "4B,1,5,35.50" & vbCrLf & "12,1.00,0.50,0,0.25" & vbCrLf & "12,0.20,0,0,0.05" & vbCrLf & "44,1,1,5.00" & vbCrLf & "51,5,12.00,3.00" & vbCrLf & "@@" & vbCrLf
         Private Const Z06 As String = "@@,Z06" & vbCrLf & "31,48,3,12.50,2" & vbCrLf & "31,49,1,4.00,1" & vbCrLf & "@@" & vbCrLf
 
         Private Shared Sub Process(database As SalesDatabase, ParamArray files() As String)
@@ -36,12 +36,14 @@ Namespace Uniwell
             Using database As New SalesDatabase()
                 Process(database, "Z01_0123045_20200301_000000.REP", Z01, "Z06_0124045_20200301_000000.REP", Z06)
 
+                ' The store close carries the major groups' total and the tax of both records.
                 Assert.Equal({
-                    "Summary|Close||1|45|0|2020-03-01 00:00:00|0|5|0|1.75",
+                    "Summary|Close||1|45|0|2020-03-01 00:00:00|35.5|5|0|2",
                     "Control|Void||1|45|0|2020-03-01 00:00:00|1.5|1|0|0",
                     "Control|Discount||1|45|0|2020-03-01 00:00:00|2|2|1|0",
                     "Control|Tax||1|45|0|2020-03-01 00:00:00|1.75|0|2|0",
-                    "Control|PaidOut||1|45|0|2020-03-01 00:00:00|5|1|3|0",
+                    "Control|Tax||1|45|0|2020-03-01 00:00:00|0.25|0|3|0",
+                    "Control|PaidOut||1|45|0|2020-03-01 00:00:00|5|1|4|0",
                     "Summary|Close||1005|45|5|2020-03-01 00:00:00|0|0|0|0",
                     "Control|CashierSales|Type1|1005|45|5|2020-03-01 00:00:00|12|0|0|0",
                     "Control|CashierSales|Type2|1005|45|5|2020-03-01 00:00:00|3|0|1|0",
@@ -53,7 +55,7 @@ Namespace Uniwell
 
                 ' The same closing report polled again is already stored.
                 Process(database, "Z01_0123045_20200301_000000.REP", Z01)
-                Assert.Equal(11, Stored(database).Length)
+                Assert.Equal(12, Stored(database).Length)
             End Using
         End Sub
 
