@@ -168,6 +168,7 @@ Namespace Uniwell
 
                     ' Each segment opens its own connection and transaction. Segments stored
                     ' before a failure stay stored.
+                    Dim commitSegment As Boolean = True
                     Try
 
                         OpenSqlConnection()
@@ -182,13 +183,13 @@ Namespace Uniwell
 
                         LogEvent(EventLogEntryType.Error, "Uniwell: Exception occurred adding hourly segment (segment time: {0} Batch # {1}). Exception: {2}",
                                  time.ToString($"yyyy-MM-dd HH:mm:ss"), _batchNumber, ex.ToString)
-                        ' This flag is never reset. After one failure, every later segment's
-                        ' transaction is also closed with False, and the method returns False.
+                        ' Only this segment is rolled back; the method still returns False.
+                        commitSegment = False
                         atomic = False
 
                     Finally
 
-                        CloseSqlTransaction(atomic)
+                        CloseSqlTransaction(commitSegment)
                         CloseSqlConnection()
 
                     End Try

@@ -60,6 +60,19 @@ Namespace Uniwell
         End Sub
 
         <Fact>
+        Public Sub AnHourlySegmentThatFailsIsTheOnlyOneLost()
+            Using database As New SalesDatabase()
+                ' The database refuses the first segment's row (48); the second (49) is stored alone.
+                database.Execute("CREATE TABLE tbRefused (SequenceNo int NOT NULL)")
+                database.Execute("CREATE TRIGGER RefuseSegment ON tbSalesMain FOR INSERT AS INSERT INTO tbRefused (SequenceNo) SELECT NULL FROM inserted WHERE SequenceNo = 48")
+                Process(database, "Z06_0124045_20200301_000000.REP", Z06)
+
+                Assert.Equal({"Summary|Close||3|45|0|2020-03-01 12:15:00|4|0|49|0"}, Stored(database))
+                Assert.Single(Directory.GetFiles(Path.Combine(database.Folder, "Errors_bkp_" & Now.ToString("yyMM"))))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AReportWhoseNameHoldsNoDateGoesToErrors()
             Using database As New SalesDatabase()
                 Process(database, "Z01_0123045_latest.REP", Z01)
