@@ -1135,7 +1135,6 @@ Public Class Octane
                 Catch ex As IO.IOException
                     System.Threading.Thread.Sleep(1000)
                     status = False
-                    Exit For
                 End Try
 
                 If status Then
