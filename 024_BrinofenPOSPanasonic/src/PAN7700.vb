@@ -346,6 +346,7 @@ vbTab & "ON" & vbTab & "o.ejt_nid=t.ejt_nid " & vbCrLf & _
 vbTab & "WHERE " & vbCrLf & _
 vbTab & vbTab & "(o.ejo_bTraining = 0) " & vbCrLf & _
 vbTab & "AND" & vbTab & "(o.ejo_bAllVoid = 0) " & vbCrLf & _
+vbTab & "AND" & vbTab & "(o.ejo_bPaid = 1) " & vbCrLf & _
 vbTab & "AND" & vbTab & "(o.ejo_bOverring = 1) " & vbCrLf & _
 vbTab & "AND" & vbTab & "(ISNULL(o.IsSynced,0) = 99) " & vbCrLf & _
 ") " & vbCrLf & _

@@ -41,6 +41,8 @@ Namespace Panasonic
                 AddOrder(database, 1001, 1, "5.50", 1, 11, "5.50", "CASH")
                 AddOrder(database, 1002, 2, "3.20", 1, 12, "3.20", "EFT")
                 AddOrder(database, 1003, 1, "9.99", 0, 13, "9.99", "CASH")
+                ' The unpaid order is an overring: like its other rows, its Overring row waits until it is paid.
+                database.Execute("UPDATE SMP.dbo.EJOrder SET ejo_bOverring = 1 WHERE ejt_nID = 1003")
 
                 Assert.True(PAN7700.PAN7700_CreateStoredProcedures())
                 Assert.True(PAN7700.PAN7700_ImportData())
