@@ -137,7 +137,7 @@ Partial Public Class AlohaV2
 					' valid time, for example 12:00:00.
 					If Not (Hour = 0 AndAlso Minute = 0 AndAlso Second = 0) Then
 						Timestamp = String.Format("{0} {1:00}:{2:00}:{3:00}", CurrentDOB, Hour, Minute, Second)
-						InsertRow("S", "A", "AmountTender", CurrentCheck, CurrentTransactionTime, 0, 0, CurrentEmployee, CurrentEmployeeName, Format(Timestamp, "dd-MMM-yyyy HH:mm:ss"), 0, CurrentRegisterID, CurrentApplyTax, 0, CurrentDOB, 0, 0, CurrentTransactionVersion, "", Nothing)
+						InsertRow("S", "B", "AssemblyBump", CurrentCheck, CurrentTransactionTime, 0, 0, CurrentEmployee, CurrentEmployeeName, Format(Timestamp, "dd-MMM-yyyy HH:mm:ss"), 0, CurrentRegisterID, CurrentApplyTax, 0, CurrentDOB, 0, 0, CurrentTransactionVersion, "", Nothing)
 					End If
 					' driver out on delivery
 					Hour = CInt(EvalNull(Record.Item("DrvOutHour"), "0"))

@@ -73,6 +73,11 @@ Public Class AlohaV2RowTests
             Rows.Cast(Of DataRow)().Select(Function(r) String.Format(CultureInfo.InvariantCulture, "{0}/{1}/{2:0.00}/{3}/{4}/{5}/{6}", r.ItemArray)).ToArray()
     End Function
 
+    ''' <summary>The stored rows the query selects, each as its values joined by "/".</summary>
+    Private Function Stored(sql As String) As String()
+        Return _db.Query(sql).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("/", r.ItemArray.Select(Function(v) Convert.ToString(v, CultureInfo.InvariantCulture)))).ToArray()
+    End Function
+
     <Fact>
     Public Sub ClosedChecks_GetHeaderServiceTypeAndTenderRows_AndACheckWithoutItemsIsNotASale()
         WriteCheck(101, "04-Mar-2024 12:30", 7)
@@ -93,6 +98,17 @@ Public Class AlohaV2RowTests
         ' A closed check with no GNDITEM rows takes the void path, not the sale rows.
         Dim noItems As DataRow() = CType(GetType(AlohaV2).GetField("GNDITEM", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_import), DataSet).Tables(0).Select("CHECK = 103")
         Assert.False(CBool(Run("ShouldProcessTransaction", New Object() {noItems})))
+    End Sub
+
+    <Fact>
+    Public Sub TheRecordReadyTimeIsStoredAsTheAssemblyBump()
+        SetField("GNDTURN", Table("GNDTURN", "CHECK:Int32,DOB:DateTime,READYHOUR:Int32,READYMIN:Int32,READYSEC:Int32,DrvOutHour:Int32,DrvOutMin:Int32,DrvOutSec:Int32",
+                                  {104, #3/4/2024#, 12, 41, 5, 0, 0, 0}))
+        SetField("CurrentCheck", "104")
+        SetField("CurrentTransactionTime", "04-Mar-2024 12:30")
+        Run("InsertSOS", 0, 0, 0, 0)
+
+        Assert.Equal({"S/B/AssemblyBump/04-Mar-2024 12:41:05"}, Stored("SELECT RecordType, RecordSubType, SubTypeDescription, PLUCode FROM tbSalesMain WHERE TransactionID = 104"))
     End Sub
 
 End Class
