@@ -567,11 +567,9 @@ Partial Public Class AlohaV2
                 ' This sets a class field that stays set after this method and is read by later
                 ' inserts.
                 CurrentEmployee = Opn.Item("EMPLOYEE")
-                ' A missing employee ends the whole method, so the remaining openings in the loop
-                ' are not processed either.
                 If EMP.Tables("EMP").Select(String.Format("ID = {0}", CurrentEmployee)) Is Nothing Or EMP.Tables("EMP").Select(String.Format("ID = {0}", CurrentEmployee)).Count = 0 Then
                     LogEvent(EventLogEntryType.Error, "Process Cashier Open: No Employee record in EMP.DBF for employeeid {0}", CurrentEmployee)
-                    Exit Sub
+                    Continue For
                 End If
 
                 Dim empRow As DataRow = EMP.Tables("EMP").Select(String.Format("ID = {0}", CurrentEmployee))(0)

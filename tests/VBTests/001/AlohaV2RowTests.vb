@@ -111,4 +111,22 @@ Public Class AlohaV2RowTests
         Assert.Equal({"S/B/AssemblyBump/04-Mar-2024 12:41:05"}, Stored("SELECT RecordType, RecordSubType, SubTypeDescription, PLUCode FROM tbSalesMain WHERE TransactionID = 104"))
     End Sub
 
+    <Fact>
+    Public Sub ACashierOpenOfAnEmployeeMissingFromEMPSkipsOnlyThatOpen()
+        ' Employee 99's opening, the first, is missing from EMP.DBF; employee 7 opens at 09:05:10 in
+        ' shift 1 (09:00-17:00), whose checkout 1 closes at 17:00.
+        SetField("EMP", Table("EMP", "ID:Int32,FIRSTNAME:String,LASTNAME:String", {7, "ANN", "LEE"}))
+        SetField("TIME", Table("TIME", "DATE:DateTime,EMPLOYEE:Int32,SYSDATEIN:DateTime,INHOUR:Int32,INMINUTE:Int32,SYSDATEOUT:DateTime,OUTHOUR:Int32,OUTMINUTE:Int32,SHIFT_ID:Int32",
+                               {#3/4/2024#, 7, #3/4/2024#, 9, 0, #3/4/2024#, 17, 0, 1}))
+        SetField("GNDDRWR", Table("GNDDRWR", "DOB:DateTime,STATE:Int32,ACCTIME:Int32,EMPLOYEE:Int32,SYSDATE:DateTime,HOUR:Int32,MINUTE:Int32,SECOND:Int32",
+                                  {#3/4/2024#, 3, 1, 99, #3/4/2024#, 8, 1, 0}, {#3/4/2024#, 3, 2, 7, #3/4/2024#, 9, 5, 10}))
+        SetField("GNDSALE", Table("GNDSALE", "EMPLOYEE:Int32,TYPE:Int32,DOB:DateTime,SHIFT:Int32,TYPEID2:Int32,ORDERHOUR:Int32,ORDERMIN:Int32",
+                                  {7, 22, #3/4/2024#, 2, 1, 17, 0}))
+        Run("ProcessCashierOpen")
+
+        ' Employee 7, shift 1 (stored as 2), checkout 1: transaction 3 00007 02 01.
+        Assert.Equal({"OperatorEvents/OperatorEvent/7/ANN LEE/04-Mar-2024 09:05:10", "OperatorShift/OperatorShift/7/ANN LEE/04-Mar-2024 09:05:10", "OperatorShift/CashierOpen/7/ANN LEE/04-Mar-2024 09:05:10"},
+                     Stored("SELECT RecordType, RecordSubType, ClerkID, ClerkName, PollDate FROM tbSalesMain WHERE TransactionID = 3000070201 ORDER BY SalesMainID"))
+    End Sub
+
 End Class
