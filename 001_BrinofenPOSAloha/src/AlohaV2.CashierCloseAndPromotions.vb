@@ -45,11 +45,9 @@ Partial Public Class AlohaV2
                     CurrentEmployee = CType(dr("EMPLOYEE"), Integer)
                     Dim drEMP() As DataRow = EMP.Tables("EMP").Select(String.Format("ID = {0}", CurrentEmployee))
 
-                    ' Exit Sub leaves the whole loop, so closes on later rows, for any employee,
-                    ' are not processed in this run.
                     If drEMP Is Nothing = True Or drEMP.Count = 0 Then
                         LogEvent(Diagnostics.EventLogEntryType.Error, "Process Cashier Close: No Employee record in EMP.DBF for employeeid {0}", CurrentEmployee)
-                        Exit Sub
+                        Continue For
                     End If
 
                     With drEMP(0)
