@@ -224,7 +224,7 @@ Partial Public Class AlohaV2
                     VoidReason = EvalNull(VoidRow.Item("REASON"))
                     Amount = CType(EvalNull(VoidRow.Item("PRICE"), "0"), Double)
 
-                    InsertRow("F", "V", "ItemVoid", CurrentCheck, CurrentTransactionTime, Qty, Amount, CurrentEmployee, CurrentEmployeeName, VoidReason, ItemId, CurrentRegisterID, CurrentApplyTax,
+                    InsertRow("F", "V", "ItemVoid", CurrentCheck, CurrentTransactionTime, 1, Amount, EmployeeId, ManagerId, VoidReason, ItemId, CurrentRegisterID, CurrentApplyTax,
                               0, CurrentDOB, 0, 0, CurrentTransactionVersion)
 
                     ' Items are matched to the void by ENTRYID. Note that GNDITEM uses the DOB
@@ -431,7 +431,7 @@ Partial Public Class AlohaV2
                 ' item row above carries the raw ITEM number.
                 If RemoveDiscountInItem Then
                     InsertRow("F", "NonSales", "NonSales", CurrentCheck, CurrentTransactionTime, Qty, Amount, CurrentEmployee, CurrentEmployeeName, GetPLUCode(ItemRow), itemID,
-                              CurrentRegisterID, 0, 0, 0, CurrentDOB, 0, 0, CurrentTransactionVersion, String.Empty, SalesMainId)
+                              CurrentRegisterID, 0, 0, 0, CurrentDOB, 0, 0, CurrentTransactionVersion, String.Empty, SalesLineId)
                 End If
 
                 Dim ProWres() As DataRow = GNDLINEPRO.Tables("GNDLINEPRO").Select(String.Format("ENTRYID = {0} AND TYPE = {1}", SalesId, 2))

@@ -129,4 +129,45 @@ Public Class AlohaV2RowTests
                      Stored("SELECT RecordType, RecordSubType, ClerkID, ClerkName, PollDate FROM tbSalesMain WHERE TransactionID = 3000070201 ORDER BY SalesMainID"))
     End Sub
 
+    <Fact>
+    Public Sub EachItemVoidCountsOneAndNamesItsEmployeeAndManager()
+        SetField("GNDVOID", Table("GNDVOID", "DATE:DateTime,CHECK:Int32,EMPLOYEE:Int32,MANAGER:String,ITEM:Int32,REASON:String,PRICE:Double,ENTRYID:Int32",
+                                  {#3/4/2024#, 105, 21, "31", 5001, "WRONG", 4.5, 1}, {#3/4/2024#, 105, 22, "32", 5002, "SPILT", 2.0, 2}))
+        SetField("GNDITEM", Table("GNDITEM", "DOB:DateTime,CHECK:Int32,ENTRYID:Int32,ITEM:Int32,QUANTITY:Double,MODCODE:Int32,DISCPRIC:Double",
+                                  {#3/4/2024#, 105, 1, 5001, 3.0, 0, 4.5}, {#3/4/2024#, 105, 2, 5002, 1.0, 0, 2.0}))
+        SetField("CurrentCheck", "105")
+        SetField("CurrentTransactionTime", "04-Mar-2024 14:00")
+        SetField("CurrentEmployee", 7)
+        SetField("CurrentEmployeeName", "EMP 7")
+        Run("InsertVoids", True)
+
+        Assert.Equal({"1/21/31/WRONG", "1/22/32/SPILT"},
+                     Stored("SELECT PollCount, ClerkID, ClerkName, PLUCode FROM tbSalesMain WHERE TransactionID = 105 AND SubTypeDescription = 'ItemVoid' ORDER BY SalesMainID"))
+    End Sub
+
+    <Fact>
+    Public Sub ARevenueItemsPromoAndModifiersHangOffTheItemRowNotItsNonSalesRow()
+        SetField("GNDITEM", Table("GNDITEM", "DOB:DateTime,CHECK:Int32,ENTRYID:Int32,ITEM:Int32,LONGNAME:String,QUANTITY:Double,MODCODE:Int32,PRICE:Double,DISCPRIC:Double,TAXID:Int32,TYPE:Int32,INCLTAX:Double,PARENTMOD:Int32,REVITEM:String",
+                                  {#3/4/2024#, 106, 1, 5003, "GIFT CARD", 1.0, 0, 6.0, 6.0, 0, 0, 0.0, 0, "Y"}))
+        SetField("GNDVOID", Table("GNDVOID", "DATE:DateTime,CHECK:Int32,ENTRYID:Int32"))
+        SetField("GNDLINEPRO", Table("GNDLINEPRO", "ENTRYID:Int32,TYPE:Int32,NAME:String,TYPEID:Int32,AMT:Double,ID:Int32,CHECKID:Int32", {1, 2, "HAPPY HOUR", 9, 1.5, 1, 106}))
+        SetField("GNDLINECMP", Table("GNDLINECMP", "ENTRYID:Int32,NAME:String,TYPEID:Int32,AMT:Double,ID:Int32"))
+        SetField("TAX", Table("TAX", "ID:Int32,NAME:String"))
+        SetField("CurrentCheck", "106")
+        SetField("CurrentTransactionTime", "04-Mar-2024 15:00")
+        Dim item As DataRow = CType(GetType(AlohaV2).GetField("GNDITEM", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_import), DataSet).Tables(0).Rows(0)
+        Dim args As Object() = {item, 0, 0, 0L, 0}
+        Brinofen.POS.Common.LiveLinkConfiguration.AlohaItemLevelPromoComp = True
+        Try
+            Run("InsertItem", args)
+        Finally
+            Brinofen.POS.Common.LiveLinkConfiguration.AlohaItemLevelPromoComp = False
+        End Try
+
+        ' The item row's id goes back to Process as the parent of the modifiers that follow.
+        Dim itemId As String = _db.Query("SELECT SalesMainID FROM tbSalesMain WHERE TransactionID = 106 AND RecordType = 'I'").Rows(0)(0).ToString()
+        Assert.Equal(itemId, args(4).ToString())
+        Assert.Equal({"F/NonSales/", "F/Free/" & itemId}, Stored("SELECT RecordType, RecordSubType, ParentID FROM tbSalesMain WHERE TransactionID = 106 AND RecordType = 'F' ORDER BY SalesMainID"))
+    End Sub
+
 End Class
