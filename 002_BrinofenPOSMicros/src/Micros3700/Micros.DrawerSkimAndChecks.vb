@@ -396,7 +396,7 @@ Partial Public Module Micros
         For Each sales In salesList.Where(Function(x) x.OriginalParentId.HasValue)
             Dim originalParentId As Long = sales.OriginalParentId.Value
             ' A link that finds no match in the list leaves ParentId as Nothing.
-            Dim parentSales = salesList.FirstOrDefault(Function(x) x.TransactionVersion = originalParentId)
+            Dim parentSales = salesList.FirstOrDefault(Function(x) x.OriginalSalesMainId = originalParentId)
 
             sales.ParentId = If(parentSales Is Nothing, Nothing, parentSales.SalesMainId)
 
@@ -409,7 +409,7 @@ Partial Public Module Micros
         ' SalesMainId.
         For Each sales In salesList.Where(Function(x) x.RecordType = "IV" AndAlso x.OriginalFlag.HasValue)
             Dim originalFlag As Long = sales.OriginalFlag.Value
-            Dim voidSales = salesList.FirstOrDefault(Function(x) x.TransactionVersion = originalFlag)
+            Dim voidSales = salesList.FirstOrDefault(Function(x) x.OriginalSalesMainId = originalFlag)
             sales.Flag = If(voidSales Is Nothing, Nothing, voidSales.SalesMainId)
 
             UpdateSalesMainFlagToDatabase(sales.SalesMainId.Value, sales.Flag.Value)

@@ -2,6 +2,7 @@ Imports System.Data.Odbc
 Imports System.Globalization
 Imports System.IO
 Imports Brinofen.LiveLink.Core
+Imports Brinofen.POS.Common
 Imports Brinofen.POS.Micros.Micros3700
 Imports Xunit
 
@@ -107,6 +108,28 @@ Public Class Micros3700Tests
 
         Assert.Equal(1, checks) ' the first check is not imported again
         Assert.Equal("H/VER2/1/5.50/0/5.50//0", Rows(2)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ImportData_ReversesACheckEditedAfterItWasImported_WithItsLinksOnTheReversalsRows()
+        ' The Fries line is voided (its void line shares dtl_id 2), so the check also has an IV row flagged to the Fries.
+        LiveLinkConfiguration.MicrosItemVoidEnabled = True
+        Execute("INSERT INTO micros.dtl VALUES (1, 5, 2, 0, 'A', 'M', -1, -5.50, -0.50, 'F', 0, 0, 'T', 'F'); INSERT INTO micros.mi_dtl VALUES (1, 5, 2, 1, 0, 0);" &
+                "UPDATE micros.chk_dtl SET num_dtl = 5 WHERE chk_seq = 1")
+        Dim checks As Integer
+        Assert.True(ImportDay(checks))
+
+        Execute("UPDATE micros.chk_dtl SET ob_ccs11_chk_edited = 'T', num_dtl = 6 WHERE chk_seq = 1")
+        Assert.True(ImportDay(checks))
+
+        ' Version 1 reverses version 0: its discount hangs on its own Burger, its IV row on its own void line and is flagged to its own Fries.
+        Dim reversal = Execute("SELECT SalesMainID, RecordType, PLUCode, ParentID, Flag, Synced FROM custom.tbSalesMain WHERE TransactionID = 1 AND TransactionVersion = 1 ORDER BY SalesMainID").Rows.Cast(Of DataRow)().ToArray()
+        Dim id = Function(type As String, code As String) reversal.First(Function(r) r("RecordType").ToString() = type AndAlso r("PLUCode").ToString() = code)("SalesMainID")
+        Assert.Equal(id("I", "Burger"), reversal.Single(Function(r) r("PLUCode").ToString() = "Staff 10%")("ParentID"))
+        Dim voidRow = reversal.Single(Function(r) r("RecordType").ToString() = "IV")
+        Assert.Equal(id("I", "Fries"), voidRow("Flag"))
+        Assert.Equal(reversal.Last(Function(r) r("RecordType").ToString() = "I")("SalesMainID"), voidRow("ParentID"))
+        Assert.All(reversal, Sub(r) Assert.Equal(0, CInt(r("Synced"))))
     End Sub
 
 End Class
