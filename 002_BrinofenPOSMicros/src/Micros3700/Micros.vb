@@ -84,9 +84,7 @@ Namespace Micros3700
                 SQL1.Append("AND (C.ob_ccs05_chk_cancelled = 'F') ")
                 SQL1.Append("AND (C.training_status = 0) ")
 
-                ' The table name here is written out rather than built from TablePrefix. Keep it
-                ' in step with TablePrefix.
-                SQL1.Append(GetRevenueCentreFilter(RevenueCentreFilterObjNumList, "micros.chk_dtl"))
+                SQL1.Append(GetRevenueCentreFilter(RevenueCentreFilterObjNumList, "C"))
 
 
                 ' We are excluding the closed checks based on the sequence no  which we

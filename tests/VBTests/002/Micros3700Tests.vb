@@ -79,9 +79,9 @@ Public Class Micros3700Tests
             Rows.Cast(Of DataRow)().Select(Function(r) String.Format(CultureInfo.InvariantCulture, "{0}/{1}/{2}/{3:0.00}/{4}/{5}/{6}/{7}", r.ItemArray)).ToArray()
     End Function
 
-    Private Shared Function ImportDay(ByRef checks As Integer) As Boolean
+    Private Shared Function ImportDay(ByRef checks As Integer, Optional revenueCentreFilter As String = "") As Boolean
         Dim timeRecords, noSales, controlInfos As Integer
-        Return Micros.Micros3700_ImportData(Micros.Micros3700_GetLatestClosedCheck("").Date, 1001, "VER2", checks, timeRecords, noSales, False, "", controlInfos)
+        Return Micros.Micros3700_ImportData(Micros.Micros3700_GetLatestClosedCheck("").Date, 1001, "VER2", checks, timeRecords, noSales, False, revenueCentreFilter, controlInfos)
     End Function
 
     <Fact>
@@ -108,6 +108,17 @@ Public Class Micros3700Tests
 
         Assert.Equal(1, checks) ' the first check is not imported again
         Assert.Equal("H/VER2/1/5.50/0/5.50//0", Rows(2)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ImportData_WithARevenueCentreFilter_ImportsTheCentresChecks()
+        Execute("CREATE TABLE micros.rvc_def (rvc_seq int, obj_num int); INSERT INTO micros.rvc_def VALUES (1, 10)")
+        Dim checks As Integer
+
+        Assert.True(ImportDay(checks, "10"))
+
+        Assert.Equal(1, checks)
+        Assert.Equal("H/VER2/1/15.40/0/0.00//0", Rows(1)(0))
     End Sub
 
     <Fact>
