@@ -93,7 +93,7 @@ Namespace Micros3700
          Dim transactionId = CreateTransactionID()
 
          ' If the check returns False, nothing is written and the transaction is not marked.
-         If Micros.CheckMicrosUnique("C", subType.ToString(), transactionId, entityId, 0, _closeTime, 0) Then
+         If Micros.CheckMicrosUnique("C", subType.ToString(), transactionId, entityId, 0, pollDate, 0) Then
             ' `And` rather than `AndAlso` means the detail row is still attempted after a failed
             ' header. Either failure marks the whole transaction as an error.
             result = result And Micros.ImportMicrosRow("H", "VER2", transactionId, entityId, 0, pollDate, 0, 0, 0, String.Empty, String.Empty, 0, 0, String.Empty, 0, 0, 0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)

@@ -143,4 +143,19 @@ Public Class Micros3700Tests
         Assert.All(reversal, Sub(r) Assert.Equal(0, CInt(r("Synced"))))
     End Sub
 
+    <Fact>
+    Public Sub ShiftsWrittenOnce_AreNotWrittenAgainOnTheNextPass()
+        Execute("CREATE TABLE micros.shift_rvc_emp_ttl (em_ttl_repl_seq int, emp_seq int, shift_seq int, shift_start_time datetime, shift_end_time datetime, net_sls_ttl decimal(12,2));" &
+                "INSERT INTO micros.shift_rvc_emp_ttl VALUES (15, 1, 1, '2026-12-14 09:00:00', '2026-12-14 17:00:00', 25.00)")
+
+        ' As Micros3700_ImportData adds each record it has collected.
+        For pass As Integer = 1 To 2
+            Dim shifts As New List(Of IMicros3700)
+            MicrosEmpShift.GetShifts(shifts, #12/14/2026#, "micros.")
+            shifts.ForEach(Sub(shift) shift.Add(1001))
+        Next
+
+        Assert.Equal({"H/VER2/0/0.00/0///0", "C/CashierOpen/1/0.00/0///0", "H/VER2/0/0.00/0///0", "C/CashierClose/1/25.00/0///0"}, Rows(-1999985))
+    End Sub
+
 End Class
