@@ -191,11 +191,10 @@ Public Module Micros9700
             SQL &= " JOIN MCRSPOS.microsdb.menu_Item_detail AS d ON c.checkdetailid = d.checkdetailid" & vbNewLine
             SQL &= " JOIN MCRSPOS.microsdb.menu_item_definition AS n ON n.MenuItemDefID = d.MenuItemDefID" & vbNewLine
             SQL &= " JOIN MCRSPOS.microsdb.menu_item_master AS a ON n.MenuItemMasterID = a.MenuItemMasterID" & vbNewLine
-            ' A detail row matches this branch when either total or salesCount is zero or more,
-            ' and the refund branch below when either is negative. A row with total -5 and
-            ' salesCount 1 therefore matches both and is read twice. A row where both are NULL
+            ' A detail row matches this branch when both total and salesCount are zero or more,
+            ' and the refund branch below when either is negative. A row where both are NULL
             ' matches neither.
-            SQL &= " WHERE (total >= 0 OR salesCount >= 0) AND m.CheckNumber = @CheckNumber" & vbNewLine
+            SQL &= " WHERE (total >= 0 AND salesCount >= 0) AND m.CheckNumber = @CheckNumber" & vbNewLine
             SQL &= " AND substring(m.status,18,1) <> '1'" & vbNewLine
             SQL &= "" & vbNewLine
             SQL &= " UNION ALL" & vbNewLine
@@ -627,21 +626,20 @@ Public Module Micros9700
         End If
     End Function
     ''' <summary>
-    ''' The current culture must use "." as the decimal separator. A comma separator would turn 1.5
-    ''' into "1,5" and split it into two values.
+    ''' The invariant culture always writes "." as the decimal separator, so 1.5 never becomes "1,5".
     ''' </summary>
     Private Function SQLEncode(ByVal sql As Double, Optional ByVal IncludeComma As Boolean = True) As String
         If IncludeComma = True Then
-            Return sql.ToString() & ", "
+            Return sql.ToString(Globalization.CultureInfo.InvariantCulture) & ", "
         Else
-            Return sql.ToString()
+            Return sql.ToString(Globalization.CultureInfo.InvariantCulture)
         End If
     End Function
     Private Function SQLEncode(ByVal sql As Single, Optional ByVal IncludeComma As Boolean = True) As String
         If IncludeComma = True Then
-            Return sql.ToString() & ", "
+            Return sql.ToString(Globalization.CultureInfo.InvariantCulture) & ", "
         Else
-            Return sql.ToString()
+            Return sql.ToString(Globalization.CultureInfo.InvariantCulture)
         End If
     End Function
     ''' <summary>

@@ -80,4 +80,33 @@ Public Class Micros9700Tests
         Assert.Equal(11, _db.Query("SELECT * FROM tbSalesMain").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub ImportData_ReadsALineOfNegativeTotalAndPositiveCountOnce_AsARefund()
+        _db.Execute("INSERT INTO check_detail VALUES (23, 2, 1, '2024-03-04 13:07:00')", "INSERT INTO menu_Item_detail VALUES (23, 2, 1, 1, -3.0)")
+        Assert.True(Micros9700.Micros9700_CreateStoredProcedures())
+        Dim checks, timeRecords As Integer
+
+        Assert.True(Micros9700.Micros9700_ImportData(#3/4/2024#, 12, "VER2", checks, timeRecords, False))
+
+        Assert.Equal({"F//-3.00/7002/Fries/501/Ann Lee/4"}, Rows(1002).Where(Function(r) r.Contains("/-3.00/")).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ImportData_WritesAmountsWithAPoint_UnderACultureOfDecimalCommas()
+        Assert.True(Micros9700.Micros9700_CreateStoredProcedures())
+        Dim checks, timeRecords As Integer
+        Dim culture = CType(CultureInfo.InvariantCulture.Clone(), CultureInfo)
+        culture.NumberFormat.NumberDecimalSeparator = ","
+        Dim original = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = culture
+        Try
+            Assert.True(Micros9700.Micros9700_ImportData(#3/4/2024#, 12, "VER2", checks, timeRecords, False))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = original
+        End Try
+
+        Assert.Contains("F/P/9.90/1/Cash/501/Ann Lee/4", Rows(1001))
+        Assert.Contains("F/T/0.30/0//501/Ann Lee/4", Rows(1002))
+    End Sub
+
 End Class
