@@ -1181,11 +1181,10 @@ Public Class ParExalt4
 
             ' Track transactions that have been sent with the same POSTransactionId that is more than a specified number of hours apart.
             If (LiveLinkConfiguration.ParExaltValidateTransactionTime AndAlso serviceTime.type = TimeStamp.OrderTotal) Then
-                ' TimeSpan.Hours is the hours part only, 0 to 23, and negative when the stamp
-                ' is earlier: a gap of 26 hours gives 2 and does not pass a threshold of 3.
+                ' TotalHours is the whole gap, negative when the stamp is earlier.
                 ' When the shift happens, the first poll date is kept in replacedPollDate so
                 ' ProcessSale can still match it.
-                If serviceTime.time.Subtract(dataTransaction.sale.pollDate).Hours > LiveLinkConfiguration.ParExaltValidateTransactionTimeThreshold Then
+                If serviceTime.time.Subtract(dataTransaction.sale.pollDate).TotalHours > LiveLinkConfiguration.ParExaltValidateTransactionTimeThreshold Then
                     dataTransaction.sale.replacedPollDate = dataTransaction.sale.pollDate
                     dataTransaction.sale.pollDate = serviceTime.time
                 End If
@@ -2280,14 +2279,14 @@ Public Class ParExalt4
             ProcessParsedData(dataTransaction)
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception occurred processing parsed data:[{0}].{1}{1}Exception:{1}{1}{2}", data, vbCrLf, ex.ToString)
-            ' The staged rows of the current transaction are removed in CloseDB, yet True is
-            ' still returned below, so the packet is not re-queued.
+            ' The staged rows of the current transaction are removed in CloseDB, and False is
+            ' returned below, so the packet is re-queued.
             commit = False
         Finally
             CloseDB(commit)
         End Try
 
-        Return True
+        Return commit
 
     End Function
 

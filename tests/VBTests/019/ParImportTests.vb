@@ -96,6 +96,33 @@ Namespace Par
                 "H||502|8||1|3.5|0", "I||502|8|FRIES|1|3|0", "S|FirstItem|502|8|FirstItem|0|0|0"}, Rows())
         End Sub
 
+        <Fact>
+        Public Sub Exalt4_TakesTheOrderTotalsTimeAsPollDate_WhenItIsMoreThanTheThresholdAfterTheFirstItem()
+            ' The order is totalled 26 hours after its first item: more than the threshold of 6, though its hours part is 2.
+            LiveLinkConfiguration.ParExaltValidateTransactionTime = True
+            Try
+                Assert.True(New ParExalt4(12, _db.ConnectionString).ProcessDataPacket(String.Concat(Packets.Take(10)).Replace("|11,1", "|3,1,6,024,3,16,13,58,0|11,1")))
+            Finally
+                LiveLinkConfiguration.ParExaltValidateTransactionTime = False
+            End Try
+
+            Assert.Equal(#3/16/2024 1:58:00 PM#, CDate(_db.Rows("SELECT PollDate FROM tbSalesMain WHERE RecordType = 'H'").Rows(0)(0)))
+        End Sub
+
+        <Fact>
+        Public Sub Exalt4_ReturnsFalseForAPacketItCouldNotWrite_SoThatItIsGivenAgain()
+            Dim packet As String = String.Concat(Packets.Take(10))
+            Dim parser As New ParExalt4(12, _db.ConnectionString)
+            ' The store row that hands out transaction ids cannot be read.
+            _db.Execute("ALTER TABLE tbStoreInfo RENAME TO tbStoreInfoAway")
+
+            Assert.False(parser.ProcessDataPacket(packet))
+
+            _db.Execute("ALTER TABLE tbStoreInfoAway RENAME TO tbStoreInfo")
+            Assert.True(parser.ProcessDataPacket(packet))
+            Assert.Equal(1, _db.Rows("SELECT * FROM tbSalesMain WHERE RecordType = 'H' AND Synced = 0").Rows.Count)
+        End Sub
+
     End Class
 
 End Namespace
