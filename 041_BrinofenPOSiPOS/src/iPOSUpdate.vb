@@ -159,7 +159,7 @@ Public Class iPOSProduct
   )
 
                 If LiveLinkConfiguration.iPOSProductsMxCodeEnabled Then
-                    sql.AppendFormat("{0} {1}", _
+                    sql.AppendFormat(", {0} {1}", _
   Product.MxCode, _
   ControlChars.CrLf _
   )

@@ -1,3 +1,4 @@
+Imports Brinofen.BusinessObjects.BaseSystem.Polling.iPOS
 Imports Brinofen.POS.Common
 Imports Brinofen.POS.iPOS
 Imports LiveLink.VBTests.PosImports
@@ -109,7 +110,27 @@ Namespace iPOSImport
             End Using
         End Sub
 
+        <Fact>
+        Public Sub ProductUpdateWithMxCodesWritesEachProductWithItsCode()
+            LiveLinkConfiguration.iPOSProductsMxCodeEnabled = True
+            _database.Execute("DROP TABLE Products")
+            _database.Execute("CREATE TABLE Products (ProductKey INT, ProductName VARCHAR(50), ProductCode VARCHAR(20), Abbreviation VARCHAR(20), DepartmentKey INT, ProductGroupKey INT, Active INT, Child INT, Target VARCHAR(20), " &
+                              "Qty INT, Price MONEY, Cost MONEY, TaxRate FLOAT, Variable INT, Percentage INT, DisplayOrder INT, Barcode VARCHAR(20), script VARCHAR(50), tooltip VARCHAR(50), BaseUnits VARCHAR(20), " &
+                              "Amount FLOAT, CountFactor FLOAT, CountUnits VARCHAR(20), Yield FLOAT, BuildTo FLOAT, AutoOrder INT, MxCode INT)")
+            Dim import As New iPOS(42, _database.ConnectionString) ' as 056 ProcessiPOS makes it, which points the iPOS statements at its database
+            Dim update As New iPOSProduct()
+            ' The list GetUpdate takes from the central server's reply, whose compression the placeholder licence refuses here.
+            GetType(iPOSProduct).GetField("_productList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(update, New ProductList From {
+                New Product With {.ProductKey = 10, .ProductName = "Margherita", .DepartmentKey = 1, .Price = 15D, .MxCode = 501},
+                New Product With {.ProductKey = 11, .ProductName = "Garlic Bread", .DepartmentKey = 1, .Price = 3.5D, .MxCode = 502}})
+
+            Assert.True(update.ApplyUpdate())
+
+            Assert.Equal({"10|Margherita|15|501", "11|Garlic Bread|3.5|502"}, Rows("SELECT ProductKey, ProductName, Price, MxCode FROM Products ORDER BY ProductKey"))
+        End Sub
+
         Public Sub Dispose() Implements IDisposable.Dispose
+            LiveLinkConfiguration.iPOSProductsMxCodeEnabled = False
             LiveLinkConfiguration.iPOSSQLDataAccessEnabled = False
             _database.Dispose()
         End Sub
