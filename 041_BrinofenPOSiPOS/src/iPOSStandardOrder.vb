@@ -409,7 +409,7 @@ Public Class iPOSStandardOrder
             '---- Bug 54770, handle a transaction with only discount, no line item. 
             '---- Created because a lot of items were added to the cart to satisfy the 
             '---- threshold but then all we were left with was the discount.
-            If (Not hasDiscount And hasItems) Then
+            If (Not hasDiscount Or hasItems) Then
                 '---- Insert tender record.
                 AddRowDB("F", "Payment", _orderKey, _workStation, _transactionDate,
                          _staffKey, _staffName, 0, _totalSales, 1, _cashType, 0, _customerKey,

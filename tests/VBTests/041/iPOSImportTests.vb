@@ -129,8 +129,24 @@ Namespace iPOSImport
             Assert.Equal({"10|Margherita|15|501", "11|Garlic Bread|3.5|502"}, Rows("SELECT ProductKey, ProductName, Price, MxCode FROM Products ORDER BY ProductKey"))
         End Sub
 
+        <Fact>
+        Public Sub StandardModeOrderWithItemsAndADiscountKeepsItsPayment()
+            LiveLinkConfiguration.iPOSStandardMode = True
+            _database.Execute("INSERT INTO Departments VALUES (36, 'Discounts')")
+            _database.Execute("INSERT INTO Products VALUES (20, 'Staff 10%', 36)")
+            AddOrder(1001, 3, 5, 0, 16.65D, "2026-12-14 12:00:00.000", "2026-12-14 12:10:00.000")
+            _database.Execute("INSERT INTO Transactions VALUES (1, 1001, 1, 'S', '', 1, 18.5, 18.5, 0, 0, 10, 5)")
+            _database.Execute("INSERT INTO Transactions VALUES (2, 1001, 2, 'S', '', 1, -1.85, -1.85, 0, 0, 20, 5)")
+
+            Assert.True(New iPOS(42, _database.ConnectionString).Process(_day))
+
+            Assert.Equal({"I|Item|18.5", "F|Discount|-1.85", "F|Tax|1.5", "F|Payment|16.65"},
+                         Rows("SELECT RecordType, RecordSubType, PollAmount FROM tbSalesMain WHERE RecordType IN ('I', 'F') AND TransactionID = 1001 ORDER BY SalesMainID"))
+        End Sub
+
         Public Sub Dispose() Implements IDisposable.Dispose
             LiveLinkConfiguration.iPOSProductsMxCodeEnabled = False
+            LiveLinkConfiguration.iPOSStandardMode = False
             LiveLinkConfiguration.iPOSSQLDataAccessEnabled = False
             _database.Dispose()
         End Sub
