@@ -204,11 +204,11 @@ Partial Public Class LiveLinkCore
             While currentDate <= Date.Now.Date
 
                 '	each day needs to be processed, bail if any single day fails so we can try again next pass
-                ' Unlike NewPOS, a failed day does not end this loop. ProcessDate is moved only to
-                ' the days that succeed.
                 If importConfiguration.Import.Process(currentDate) Then
                     importConfiguration.Import.SetLastQueryDate(currentDate)
                     Me.ProcessDate = currentDate
+                Else
+                    Exit While
                 End If
 
                 currentDate = currentDate.AddDays(1)

@@ -245,6 +245,31 @@ Namespace Core
             Assert.Equal({"cap", "reset", "cap", "reset", "cap", "reset"}, counts)
         End Sub
 
+        <Fact>
+        Public Sub AnIPOSDayThatFailsIsImportedOnTheNextPoll()
+            ' Yesterday's order has a line of a type the import does not know, so that day fails; today's order is good.
+            iPOSImport.iPOSImportTests.CreateTables(Sub(sql) _fixture.Scalar(sql))
+            For Each order In {New With {.Key = 2001, .Day = Date.Today.AddDays(-1), .Type = "Z"}, New With {.Key = 2002, .Day = Date.Today, .Type = "S"}}
+                _fixture.Scalar(String.Format("INSERT INTO Orders (OrderKey, WorkStation, Status, TotalSales, TotalTax, TotalTend, TotalCash, DriverKey, StaffKey, CustomerKey, OrderDteTme, PaidDteTme, OrderTypeKey, CompanyCar, StartTme, MakeTme, Monitor) " &
+                                              "VALUES ({0}, 1, 1, 15, 1.5, 15, 0, 0, 5, 300, '{1:yyyy-MM-dd} 12:00:00', '{1:yyyy-MM-dd} 12:10:00', 3, 0, 0, 0, 2)", order.Key, order.Day))
+                _fixture.Scalar(String.Format("INSERT INTO Transactions VALUES ({0}, {0}, 1, '{1}', '', 1, 15, 15, 0, 0, 10, 5)", order.Key, order.Type))
+            Next
+
+            Using _fixture.Config("iPOSEnabled", "true", "iPOSGatewayEnabled", "true", "iPOSPollInterval", "0", "iPOSDaysToRecover", "1", "iPOSSQLDataAccessEnabled", "true", "iPOSStandardMode", "true")
+                Dim core As New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
+                Threading.Tasks.Task.Run(Sub() core.Initialise()).Wait()
+                core.EntityID = 1001
+
+                core.PollData(Nothing, Nothing)
+                Assert.Equal(0, CInt(_fixture.Scalar("SELECT COUNT(*) FROM tbSalesMain WHERE TransactionID = 2001")))
+                _fixture.Scalar("UPDATE Transactions SET TranType = 'S' WHERE OrderKey = 2001")
+                core.PollData(Nothing, Nothing)
+                core.Stop()
+            End Using
+
+            Assert.Equal("2001|2002", _fixture.Scalar("SELECT GROUP_CONCAT(TransactionID, '|') FROM (SELECT DISTINCT TransactionID FROM tbSalesMain WHERE RecordType = 'H' AND TransactionID IN (2001, 2002) ORDER BY TransactionID)"))
+        End Sub
+
         Private Shared Function PrintLabelCommand(id As Integer) As String
             Dim label As New PrintLabelRequest With {.Id = id, .ItemCode = "4011", .ItemDescription = "Chips", .BusinessDay = Date.Today}
             Return Newtonsoft.Json.JsonConvert.SerializeObject(New LiveLinkCommandRequest With {.CommandId = id, .Data = Newtonsoft.Json.JsonConvert.SerializeObject(label)})
