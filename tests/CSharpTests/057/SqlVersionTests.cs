@@ -47,6 +47,7 @@ namespace LiveLink.Tests.MSBuild
         {
             if (!_server.HasExited) _server.Kill();
             _server.WaitForExit();
+            SqlConnection.ClearAllPools(); // a later stand-in may be given this port: no pooled connection to this one may be reused
             Directory.Delete(_dir, true);
         }
 

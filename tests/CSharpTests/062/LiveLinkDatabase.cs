@@ -66,6 +66,7 @@ namespace LiveLink.Tests.ServicesLiveLink
             if (!_server.HasExited)
                 _server.Kill();
             _server.WaitForExit();
+            System.Data.SqlClient.SqlConnection.ClearAllPools(); // a later stand-in may be given this port: no pooled connection to this one may be reused
             Directory.Delete(_directory, true);
         }
     }

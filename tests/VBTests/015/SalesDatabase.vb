@@ -80,6 +80,7 @@ Namespace PosImports
         Public Sub Dispose() Implements IDisposable.Dispose
             If Not _server.HasExited Then _server.Kill()
             _server.WaitForExit()
+            SqlConnection.ClearAllPools() ' a later stand-in may be given this port: no pooled connection to this one may be reused
             Directory.Delete(Folder, True)
         End Sub
 

@@ -58,6 +58,7 @@ Namespace DataServers
         Public Sub Dispose() Implements IDisposable.Dispose
             If Not _standIn.HasExited Then _standIn.Kill()
             _standIn.WaitForExit()
+            SqlConnection.ClearAllPools() ' a later stand-in may be given this port: no pooled connection to this one may be reused
             Directory.Delete(_folder, True)
         End Sub
 
