@@ -3,7 +3,8 @@
 // (051's PARTld and PARTldDays hand on to PARTld and PARTldDays here). Its business days are the files of
 // PARTld.DayFolder (by default the TLD folder beside the program), one per day, named yyyyMMdd with any extension,
 // one data packet a line. It captures nothing live: recovering a day hands that day's packets to every capturing
-// server's RecoveryIndication, as the server does once a recovery has gathered them.
+// server's RecoveryIndication, as the server does once a recovery has gathered them: later, on a thread of its own,
+// after StartRecovery has returned.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -97,8 +98,11 @@ namespace TLDServ
             PARTld[] servers;
             lock (PARTld.Capturing)
                 servers = PARTld.Capturing.ToArray();
-            foreach (PARTld server in servers)
-                server.Recovered(this);
+            System.Threading.ThreadPool.QueueUserWorkItem(state =>
+            {
+                foreach (PARTld server in servers)
+                    server.Recovered(this);
+            });
         }
 
         private class DataItem : TLDSERVLib.PARTldDayDataItem

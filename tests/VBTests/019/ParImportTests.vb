@@ -86,6 +86,8 @@ Namespace Par
 
             Try
                 Assert.True(configuration.Start(12, "", ""))
+                ' The server hands the recovered day over once StartRecovery has returned.
+                Threading.SpinWait.SpinUntil(Function() Rows().Length = 9, 10000)
             Finally
                 configuration.Stop(12)
             End Try
