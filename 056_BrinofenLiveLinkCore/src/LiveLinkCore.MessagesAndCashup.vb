@@ -125,12 +125,16 @@ Partial Public Class LiveLinkCore
     End Function
 
     ''' <summary>
-    ''' With the TLD server the listener that Start began imports as records arrive. Otherwise each
+    ''' With the TLD server the listener that Start began imports as records arrive, and each poll
+    ''' runs its status check, which recovers days again by its rules. Otherwise each
     ''' poll imports the exported PAR files in PARImportFilePath and moves each to
     ''' PARArchiveFolderPath.
     ''' </summary>
     Private Sub ProcessPar(ByVal importConfiguration As PARExaltConfiguration)
-        If importConfiguration.UseTLDServer Then Return
+        If importConfiguration.UseTLDServer Then
+            If importConfiguration.TLDServer IsNot Nothing Then importConfiguration.TLDServer.CheckStatus()
+            Return
+        End If
         If importConfiguration.ImportFile Is Nothing Then importConfiguration.ImportFile = New ParFile(LiveLinkConfiguration.ConnectionString)
         Directory.CreateDirectory(LiveLinkConfiguration.PARArchiveFolderPath)
         For Each fileName As String In Directory.GetFiles(LiveLinkConfiguration.PARImportFilePath)

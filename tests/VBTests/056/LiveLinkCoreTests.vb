@@ -270,6 +270,35 @@ Namespace Core
             Assert.Equal("2001|2002", _fixture.Scalar("SELECT GROUP_CONCAT(TransactionID, '|') FROM (SELECT DISTINCT TransactionID FROM tbSalesMain WHERE RecordType = 'H' AND TransactionID IN (2001, 2002) ORDER BY TransactionID)"))
         End Sub
 
+        <Fact>
+        Public Sub AParDayWithADataErrorIsRecoveredAgainAtTheNextPoll()
+            ' The TLD server stand-in holds today with orders 801 and 802; 802's item row is refused until the trigger goes.
+            TLDServ.PARTld.DayFolder = Path.Combine(_fixture.Folder, "TLD")
+            Directory.CreateDirectory(TLDServ.PARTld.DayFolder)
+            File.WriteAllLines(Path.Combine(TLDServ.PARTld.DayFolder, Date.Today.ToString("yyyyMMdd") & ".tld"), {801, 802}.Select(Function(order) String.Format(
+                "|90,1,1,20240315120000|111,1,{0},2,0,0,0|47,1,7,ANN|3,1,1,024,3,15,11,58,0|1,1,1,0,0,0,0,0,BURGER,7.50|8,1,7.50|9,1,7.50|11,1", order)))
+            _fixture.Scalar("CREATE TABLE tbRefused (POSTransactionID int NOT NULL)")
+            _fixture.Scalar("CREATE TRIGGER Refuse802 ON tbSalesMain FOR INSERT AS INSERT INTO tbRefused SELECT NULL FROM inserted WHERE POSTransactionID = 802 AND RecordType = 'I'")
+            Dim stored As Func(Of Integer, Boolean) = Function(order) CInt(_fixture.Scalar("SELECT COUNT(*) FROM tbSalesMain WHERE RecordType = 'I' AND POSTransactionID = " & order)) = 1
+
+            Using log As New MemoryLog(), settings As RunningConfig = _fixture.Config("POSType", "PAREXALT4", "PAREnabled", "true", "PARGatewayEnabled", "true", "PARPollInterval", "0", "PARTLDUseServer", "true", "PARTLDListen", "true", "PARRecoveryMinimumInterval", "0")
+                Dim core As New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) Return)
+                Threading.Tasks.Task.Run(Sub() core.Initialise()).Wait()
+                core.EntityID = 1001
+                ' The start-up recovery stores 801 and flags the day's data error.
+                core.Start()
+                Assert.True(Threading.SpinWait.SpinUntil(Function() log.Lines.ToArray().Any(Function(line) line.StartsWith("Error|Recovery Event - error for day")), 30000))
+                Assert.True(stored(801))
+                _fixture.Scalar("DROP TRIGGER Refuse802")
+
+                Assert.True(Threading.SpinWait.SpinUntil(Function()
+                                                             core.PollData(Nothing, Nothing)
+                                                             Return stored(802)
+                                                         End Function, 20000))
+                core.Stop()
+            End Using
+        End Sub
+
         Private Shared Function PrintLabelCommand(id As Integer) As String
             Dim label As New PrintLabelRequest With {.Id = id, .ItemCode = "4011", .ItemDescription = "Chips", .BusinessDay = Date.Today}
             Return Newtonsoft.Json.JsonConvert.SerializeObject(New LiveLinkCommandRequest With {.CommandId = id, .Data = Newtonsoft.Json.JsonConvert.SerializeObject(label)})
