@@ -35,11 +35,12 @@ Public Module DataUtility
     End Function
 
     ''' <summary>
-    ''' An input/output parameter; ReadOutput hands its returned value back to the caller's variable.
+    ''' An output parameter (its type and size from value, which is not sent); ReadOutput hands its
+    ''' returned value back to the caller's variable.
     ''' </summary>
     Public Function OutputParameter(ByVal name As String, ByVal value As Object) As SqlParameter
-        Dim p As New SqlParameter(name, DbValue(value))
-        p.Direction = ParameterDirection.InputOutput
+        Dim p As New SqlParameter(name, value)
+        p.Direction = ParameterDirection.Output
         If value Is Nothing OrElse TypeOf value Is String Then p.Size = 4000
         Return p
     End Function
