@@ -20,6 +20,7 @@ Public Module AuditService
         item.AuditTitle = title
         item.AuditDetails = details
         item.EventEntityID = eventEntityID
+        item.EventEntityLocalDateTime = RENVATEC.Utilities.MxConstants.DATETIME_NULL
         If user IsNot Nothing Then
             item.UserName = user.UserName
             item.FullName = user.FirstandLastName

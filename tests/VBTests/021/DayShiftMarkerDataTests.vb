@@ -66,4 +66,24 @@ Public Class DayShiftMarkerDataTests
         Assert.Equal("Monday", Values(response, "/response/days/day/@Title"))
     End Sub
 
+    <Fact>
+    Public Sub UpdateData_ReplacesThePeriodsMarkersAndShifts()
+        _db.Execute("INSERT INTO tbTestDay (EntityID, DayOpen, DayClose, CalendarDay, Title) VALUES (1002, '2026-12-14 06:00:00', '2026-12-15 06:00:00', '2026-12-14', 'Monday')")
+        _db.Execute("INSERT INTO tbTestMarker (MarkerType, EntityID, Description, MarkerDateTime) VALUES (3, 1002, 'old', '2026-12-14 07:00:00')")
+        _db.Execute("INSERT INTO tbTestShift (EntityID, ShiftType, ShiftOpen, ShiftClose, ClerkName) VALUES (1002, 1, '2026-12-14 08:00:00', '2026-12-14 12:00:00', 'Bob')")
+        Dim response As MarkerResponseDocument = Request("<request operation='UpdateData'><selection EntityId='1002' BusinessDate='2026-12-14'/><markers>" &
+            "<m MarkerType='3' EntityID='1002' Description='open' MarkerDateTime='2026-12-14 06:00:00'/><m MarkerType='3' EntityID='1002' Description='next' MarkerDateTime='2026-12-15 06:00:00'/></markers>" &
+            "<shifts><s EntityID='1002' ShiftType='1' ShiftOpen='2026-12-14 09:00:00' ShiftClose='2026-12-14 17:00:00' ClerkName='Ann'/></shifts></request>")
+        Assert.True(response.Success, response.Message)
+        Assert.Equal("open,next", Values(response, "/response/markers/dayShiftMarker/@Description"))
+        Assert.Equal("Ann", Values(response, "/response/shifts/shift/@ClerkName"))
+        Assert.Equal("2026/12/14 06:00:00", Values(response, "/response/days/day/@DayOpen"))
+    End Sub
+
+    <Fact>
+    Public Sub PregenerateDays_MarksTodayAndTheDaysInAdvance()
+        DayShiftMarkerService.PregenerateDays(1003)
+        Assert.Equal(2L, Convert.ToInt64(_db.Scalar("SELECT COUNT(*) FROM tbTestMarker WHERE EntityID = 1003 AND MarkerType = 3")))
+    End Sub
+
 End Class
