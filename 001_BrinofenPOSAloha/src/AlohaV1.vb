@@ -180,7 +180,7 @@ Public Class AlohaV1
 
                                     Else
 
-                                        AlohaInsertPettyCash(StrAlohaConnect, sCurrentDOB, AlohaRow.Item("Check"), sEntityID, sCurrentTransactionTime, sFieldListInsert, False)
+                                        AlohaInsertPettyCash(StrAlohaConnect, sCurrentDOB, AlohaRow.Item("Check"), sEntityID, String.Empty, sFieldListInsert, False)
 
                                     End If
 
@@ -1795,7 +1795,7 @@ Public Class AlohaV1
                         Dim sSubTypeDescription As String = "Dispatch"
                         Dim sPollCount As String = 0
                         Dim sPollAmount As String = 0
-                        Dim sClerkId As String = modLiveLink.EvalNull(AlohaRow.Item("Driver"), "0").ToString
+                        Dim sClerkId As String = modLiveLink.EvalNull(GNDTurnRow.Item("Driver"), "0").ToString
                         Dim sClerkName As String = "Null"
                         Dim sCustomerId As String = "Null"
                         Dim sSynced As String = "100"
@@ -1878,7 +1878,7 @@ Public Class AlohaV1
                     ' If start time is greater than end time we are going across days.
                     If CDate(sEnd) < CDate(sStart) Then
                         Dim dtPollDate As DateTime = CDate(sCurrentDOB)
-                        sPollDateTime = dtPollDate.AddDays(1).Date.ToString
+                        sPollDateTime = Format(dtPollDate.AddDays(1).Date, "dd-MMM-yyyy")
                     End If
 
                     sPollDateTime = Format(CDate(sPollDateTime & " " & sEnd), "dd-MMM-yyyy HH:mm")
