@@ -265,7 +265,7 @@ Partial Public Class AlohaV2
                     ' cash query. The exception text is logged and the result is cleared.
                     fileCopyErrorMsg = "Client uses GNDPETTYCASH, but error with file access while trying to copy it. Skipping. Location: " + sourceFile
 
-                    LogEvent(EventLogEntryType.Error, fileCopyErrorMsg, ex.ToString())
+                    LogEvent(EventLogEntryType.Error, "{0}{1}Exception: {2}", fileCopyErrorMsg, ControlChars.NewLine + ControlChars.NewLine, ex.ToString())
                     GetGrindDataDBF = False
                 End Try
             End If
@@ -358,7 +358,7 @@ Partial Public Class AlohaV2
 
                 tblSalesDateMin = Nothing
                 If (RENVATECGeneric_OleDB_ListAll(DBFConnection, ADJTIME_MinMax_Query, "ADJTIME", tblSalesDateMin, ErrMsg) = False) Then
-                    LogEvent(EventLogEntryType.Warning, "Get Grind Data (ADJTIME - Min/Max Dates) Error: {0}{1}Query: {2}", ErrMsg, ControlChars.NewLine + ControlChars.NewLine, ADJTIME_Query)
+                    LogEvent(EventLogEntryType.Warning, "Get Grind Data (ADJTIME - Min/Max Dates) Error: {0}{1}Query: {2}", ErrMsg, ControlChars.NewLine + ControlChars.NewLine, ADJTIME_MinMax_Query)
 
                 Else
                     If tblSalesDateMin IsNot Nothing Then
