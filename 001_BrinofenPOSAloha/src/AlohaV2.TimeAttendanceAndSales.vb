@@ -323,11 +323,11 @@ Partial Public Class AlohaV2
         Dim revenueID As Integer = 0
         Dim revenueName As String = String.Empty
         Try
-            ' Any failure here is ignored. The amount returned is whatever insertAmount held
+            ' Any failure here is logged. The amount returned is whatever insertAmount held
             ' at that point, starting from 0.
             GetSalesAmountAndServiceType(insertAmount, serviceTypeEnumeration, revenueID, revenueName)
         Catch ex As Exception
-            'Swallow exception
+            LogEvent(EventLogEntryType.Error, "Get Sales Amount - Get NetSales Amount Failed. Exception: {0}", ex.ToString)
         End Try
         Return insertAmount
     End Function
