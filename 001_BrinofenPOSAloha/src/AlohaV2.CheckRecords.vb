@@ -31,8 +31,8 @@ Partial Public Class AlohaV2
 
     ''' <summary>
     ''' Fills deliveryGridInfo.AdditionalInfo with the serialized delivery details. On an order ID
-    ''' below zero it returns before serializing, so AdditionalInfo stays as the caller left it and
-    ''' InsertDeliveryInfo writes nothing.
+    ''' below zero, or one with no order header row, it returns before serializing, so
+    ''' AdditionalInfo stays as the caller left it and InsertDeliveryInfo writes nothing.
     ''' </summary>
     Private Sub GetDeliveryInfo(ByRef deliveryGridInfo As SaleDeliveryGrid)
         ' Late-bound Object, so the property assignments below are resolved at run time.
@@ -70,6 +70,8 @@ Partial Public Class AlohaV2
                 ' row.
                 OrderAddressID = rows(0)("OrderAddressID")
                 GuestID = rows(0)("GuestID")
+            Else
+                Return
             End If
 
             'ORDERADDRESS
@@ -108,7 +110,7 @@ Partial Public Class AlohaV2
         End Try
 
         ' Runs after the Try block, so it is reached on success and after a logged exception, but
-        ' not after the early return.
+        ' not after the early returns.
         Dim serializer As Object = New Brinofen.Common.Serialization.SerializationHelper()
         deliveryGridInfo.AdditionalInfo = serializer.SerializeToXmlDocument(deliveryInfo)
     End Sub
