@@ -20,7 +20,7 @@ Namespace Micros3700
         End Function
 
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            Dim rightCK As CompositeKey = CType(obj, CompositeKey)
+            Dim rightCK As CompositeKey = TryCast(obj, CompositeKey)
             Return If(rightCK IsNot Nothing, _sequenceNo = rightCK._sequenceNo AndAlso _transactionSeq = rightCK._transactionSeq, False)
         End Function
     End Class
