@@ -229,9 +229,11 @@ Partial Public Module Micros
         Static _dDelay As Date = Now
         Try
             If DateDiff(DateInterval.Second, _dDelay, Now) >= 1 Then
+                If LogStatus IsNot Nothing Then LogStatus(Msg)
                 ' Lets pending UI messages run during the long import loops. Any error from
                 ' DoEvents is swallowed.
                 Application.DoEvents()
+                _dDelay = Now
             End If
         Catch ex As Exception
         End Try
@@ -400,7 +402,9 @@ Partial Public Module Micros
 
             sales.ParentId = If(parentSales Is Nothing, Nothing, parentSales.SalesMainId)
 
-            UpdateParentIdToDatabase(sales.SalesMainId.Value, sales.ParentId.Value)
+            If sales.ParentId.HasValue Then
+                UpdateParentIdToDatabase(sales.SalesMainId.Value, sales.ParentId.Value)
+            End If
         Next
     End Sub
 
