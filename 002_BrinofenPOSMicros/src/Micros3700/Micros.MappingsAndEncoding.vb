@@ -237,6 +237,9 @@ Partial Public Module Micros
                     Catch ex As ArgumentException
                         ' DO NOTHING, LET BE 0/"NULL"
                         modLiveLink.LogEvent("PrepareSurchargeCategoryMappings: Error loading Surcharge Category Mappings", EventLogEntryType.Error, 0)
+                    Catch ex As InvalidCastException
+                        ' DO NOTHING, LET BE 0/"NULL"
+                        modLiveLink.LogEvent("PrepareSurchargeCategoryMappings: Error loading Surcharge Category Mappings", EventLogEntryType.Error, 0)
                     End Try
 
                 End If
