@@ -439,6 +439,7 @@ Namespace Micros3700
                                 recordsAdded += 1
                                 MarkReadytoSend(noSalesTransactionId)
                             End If
+                            recordsProcessed += 1
                             If CancelFlag Then
                                 ShowProgress("User cancelled. No Sales processed: " & recordsProcessed.ToString)
                                 Exit For
