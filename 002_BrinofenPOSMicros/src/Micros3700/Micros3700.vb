@@ -1195,12 +1195,12 @@ Partial Public Module Micros
                                 End If
                             End If
                             If LiveLinkConfiguration.MicrosApplyTransactionDiscountToItems Then
-                                If chk_num_dtl > 0 AndAlso Not itemSales.ContainsKey(chk_num_dtl) Then
+                                If salesMainItemCreatedId.HasValue AndAlso chk_num_dtl > 0 AndAlso Not itemSales.ContainsKey(chk_num_dtl) Then
                                     itemSales.Add(chk_num_dtl, New SalesMain(salesMainItemCreatedId.Value, ctr_ID, rcType))
                                 End If
                             End If
                             If LiveLinkConfiguration.MicrosItemVoidEnabled Then
-                                If chk_num_dtl > 0 AndAlso Not itemSalesForVoid.ContainsKey(chk_num_dtl) Then
+                                If salesMainItemCreatedId.HasValue AndAlso chk_num_dtl > 0 AndAlso Not itemSalesForVoid.ContainsKey(chk_num_dtl) Then
                                     itemSalesForVoid.Add(chk_num_dtl, New SalesMain(salesMainItemCreatedId.Value, ctr_ID, rcType))
                                 End If
                             End If
