@@ -275,7 +275,7 @@ Namespace Micros3700
                                     ' rewritten to point at the merged row.
                                     itemMapping.ModifierDetailSeq = MxDataUtility.TryGetValueFromRow(Of Integer?)(grandParentRow, "ModifierDetailSeq", Nothing)
 
-                                    combineParentRecord.ParentUniqueId = parentOfParentRecord.UniqueId
+                                    microsRows.First(Function(m) m.UniqueId = parentItemMapping.UniqueId).ParentUniqueId = parentOfParentRecord.UniqueId
                                 Else
                                     ' The grandparent was already merged with another row, so this
                                     ' row takes the merged details itself, and the grandparent
