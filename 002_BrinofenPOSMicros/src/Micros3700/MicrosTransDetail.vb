@@ -130,7 +130,7 @@ Namespace Micros3700
          list.AppendLine("ON TM.tmed_seq = TD.tmed_seq ")
          list.AppendFormat("AND TM.type = '{0}' {1}", EnumUtils(Of TmedType).GetClassName([type]), vbCrLf)
          If LiveLinkConfiguration.MicrosRegisterIdUseObjectNumber Then
-            list.AppendLine(" JOIN micros.uws_def UWS on T.uws_seq = UWS.uws_seq ")
+            list.AppendFormat(" JOIN {0}uws_def UWS on T.uws_seq = UWS.uws_seq {1}", tablePrefix, vbCrLf)
          End If
          list.AppendFormat("LEFT OUTER JOIN {0}ref_dtl R {1}", tablePrefix, vbCrLf)
          list.AppendLine("ON R.trans_seq = T.trans_seq ")
