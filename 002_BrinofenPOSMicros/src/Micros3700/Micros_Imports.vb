@@ -84,6 +84,8 @@ Partial Public Module Micros
 
                     End If
 
+                    rowCount += 1
+
                     If CancelFlag = True Then
                         ShowProgress("User cancelled. Cancelled Sales processed: " & rowCount.ToString())
                         Exit For
