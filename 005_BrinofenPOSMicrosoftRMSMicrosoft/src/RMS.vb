@@ -143,7 +143,7 @@ Public Class RMS
             ' older than that same midnight, so a purged record is never read and sent again.
             ' A setting of 0 or less means no filter and no purge.
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sql.AppendFormat("AND [transaction].Time>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"), vbCrLf)
+                sql.AppendFormat("AND [transaction].Time>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyyMMdd"), vbCrLf)
             End If
             sql.AppendLine("ORDER BY [transaction].Time ")
 
@@ -198,7 +198,7 @@ Public Class RMS
             sql.AppendFormat("AND [tbMxRMSTransaction].Type='{0}' {1}", RMSType.DropPayout, vbCrLf)
             sql.AppendLine("WHERE [tbMxRMSTransaction].ID IS NULL ")
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sql.AppendFormat("AND [dropPayout].Time>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"), vbCrLf)
+                sql.AppendFormat("AND [dropPayout].Time>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyyMMdd"), vbCrLf)
             End If
             sql.AppendFormat("ORDER BY [dropPayout].Time {0}", vbCrLf)
 
@@ -242,7 +242,7 @@ Public Class RMS
             ' Open batches are not read until they have a closing time.
             sql.AppendLine("AND [batch].ClosingTime IS NOT NULL ")
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sql.AppendFormat("AND [batch].ClosingTime>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"), vbCrLf)
+                sql.AppendFormat("AND [batch].ClosingTime>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyyMMdd"), vbCrLf)
             End If
             sql.AppendLine("ORDER BY [batch].OpeningTime ")
 
@@ -279,15 +279,17 @@ Public Class RMS
             sql.AppendFormat(", [timeCard].TimeIn {0}", vbCrLf)
             sql.AppendFormat(", [timeCard].TimeOut {0}", vbCrLf)
             sql.AppendFormat(", [timeCard].Hours {0}", vbCrLf)
+            sql.AppendFormat(", CASE WHEN EXISTS (SELECT 1 FROM [tbMxRMSTransaction] [s] WHERE [s].ID=[timeCard].ID AND [s].Type='{0}' AND [s].TransactionDate=[timeCard].TimeIn) THEN 1 ELSE 0 END [StartSynced] {1}", RMSType.TimeCard, vbCrLf)
             sql.AppendFormat("FROM [timeCard] {0}", vbCrLf)
             sql.AppendFormat("LEFT JOIN [cashier] {0}", vbCrLf)
             sql.AppendFormat("ON [cashier].ID=[timeCard].CashierID {0}", vbCrLf)
             sql.AppendFormat("LEFT JOIN [tbMxRMSTransaction] {0}", vbCrLf)
             sql.AppendFormat("ON [tbMxRMSTransaction].ID=[timeCard].ID {0}", vbCrLf)
             sql.AppendFormat("AND [tbMxRMSTransaction].Type='{0}' {1}", RMSType.TimeCard, vbCrLf)
+            sql.AppendFormat("AND [tbMxRMSTransaction].TransactionDate=CASE WHEN [timeCard].TimeOut>[timeCard].TimeIn THEN [timeCard].TimeOut ELSE [timeCard].TimeIn END {0}", vbCrLf)
             sql.AppendFormat("WHERE [tbMxRMSTransaction].ID IS NULL {0}", vbCrLf)
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sql.AppendFormat("AND [timeCard].TimeIn>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"), vbCrLf)
+                sql.AppendFormat("AND [timeCard].TimeIn>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyyMMdd"), vbCrLf)
             End If
             sql.AppendFormat("ORDER BY [timeCard].TimeIn, [timeCard].TimeOut {0}", vbCrLf)
 
@@ -295,15 +297,17 @@ Public Class RMS
                 Throw New MxException(String.Format("Microsoft RMS: Error occurred getting timecards. SQL Error: {0}", sqlErr))
             End If
 
-            ' Each card yields a start-shift record. It yields an end-shift record only when
-            ' TimeOut is later than TimeIn. Both records share the card ID and type and differ
-            ' only in Time. That is why the tracking table's unique key includes
-            ' TransactionDate.
+            ' Each card yields a start-shift record unless one is already tracked. It yields an
+            ' end-shift record only when TimeOut is later than TimeIn. Both records share the card
+            ' ID and type and differ only in Time. That is why the tracking table's unique key
+            ' includes TransactionDate.
             For Each row As DataRow In data.Tables("timeCard").Rows
                 Try
                     Dim timeIn As DateTime = MxDataUtility.DateTimeValue(row("TimeIn"))
                     Dim timeOut As DateTime = MxDataUtility.DateTimeValue(row("TimeOut"))
-                    _rmsDataList.Add(New RMSTimeCard(row, timeIn, RecordSubType.StartShift))
+                    If CInt(row("StartSynced")) = 0 Then
+                        _rmsDataList.Add(New RMSTimeCard(row, timeIn, RecordSubType.StartShift))
+                    End If
                     If timeOut > timeIn Then
                         _rmsDataList.Add(New RMSTimeCard(row, timeOut, RecordSubType.EndShift))
                     End If
@@ -343,7 +347,7 @@ Public Class RMS
             sql.AppendLine("AND [tbMxRMSTransaction].ID IS NULL ")
 
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sql.AppendFormat("AND [PhysicalInventory].CloseTime>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"), vbCrLf)
+                sql.AppendFormat("AND [PhysicalInventory].CloseTime>='{0}' {1}", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyyMMdd"), vbCrLf)
             End If
             sql.AppendFormat("ORDER BY [PhysicalInventory].CloseTime, [PhysicalInventory].OpenTime {0}", vbCrLf)
 
@@ -592,7 +596,7 @@ Public Class RMS
             OpenRmsSqlConnection()
             ' No transaction is used here.
             Dim command As New SqlCommand("DELETE FROM tbMxRMSTransaction WHERE TransactionDate<@TransactionDate", _sqlConnection)
-            command.Parameters.AddWithValue("@TransactionDate", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).ToString("yyyy-MM-dd"))
+            command.Parameters.AddWithValue("@TransactionDate", DateTime.Now.AddDays(0 - LiveLinkConfiguration.DaysBeforeObsolete).Date)
             command.ExecuteNonQuery()
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Microsoft RMS: Failed to clear obsolete data from table tbMxRMSTransaction {0}{0}Exception:{0}{1}", vbCrLf, ex.ToString())

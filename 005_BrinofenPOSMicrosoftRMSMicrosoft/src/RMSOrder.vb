@@ -262,7 +262,7 @@ Public Class RMSOrder
             ' are read. The time of day is dropped, so the cutoff starts at midnight. A value
             ' of zero or less reads all history.
             If LiveLinkConfiguration.DaysBeforeObsolete > 0 Then
-                sqlCmd.AppendFormat("AND [orderHistory].Date>='{0}' {1}", DateTime.Now.AddDays(LiveLinkConfiguration.DaysBeforeObsolete * -1).ToString("yyyy-MM-dd"), vbNewLine)
+                sqlCmd.AppendFormat("AND [orderHistory].Date>='{0}' {1}", DateTime.Now.AddDays(LiveLinkConfiguration.DaysBeforeObsolete * -1).ToString("yyyyMMdd"), vbNewLine)
             End If
             ' dataList receives entries oldest first.
             sqlCmd.AppendFormat("ORDER BY [orderHistory].Date {0}", vbNewLine)

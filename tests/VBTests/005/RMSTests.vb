@@ -107,4 +107,16 @@ Public Class RMSTests
         Assert.Single(_db.Query("SELECT * FROM tbMxRMSTransaction WHERE ID = 1 AND Type = 'PhysicalInventory'").Rows)
     End Sub
 
+    <Fact>
+    Public Sub Process_WritesTheShiftEndOfACardFirstReadWhileItsCashierWasClockedIn()
+        _db.Execute("UPDATE timeCard SET TimeOut = NULL, Hours = 0")
+        Assert.True(New MicrosoftRMS.RMS(12).Process())
+        Assert.Equal({"T/S/0.00/0//0"}, Rows(91))
+
+        _db.Execute($"UPDATE timeCard SET TimeOut = '{_day} 16:00:00', Hours = 8")
+        Assert.True(New MicrosoftRMS.RMS(12).Process())
+
+        Assert.Equal({"T/S/0.00/0//0", "T/E/0.00/8//0"}, Rows(91))
+    End Sub
+
 End Class
