@@ -354,7 +354,7 @@ Public MustInherit Class [SalesRecord]
     ''' open it first. Failures from ExecuteNonQuery are not caught here and reach the caller.
     ''' </summary>
     Public Sub Import(ByVal Connection As SqlConnection)
-        Dim Command As New SqlCommand("INSERT INTO [tbSalesMain] " & _
+        Using Command As New SqlCommand("INSERT INTO [tbSalesMain] " & _
               "(RecordType, TransactionID, RecordSubType, EntityID, RegisterID, PollDate, PollCount, " & _
               "PollAmount, ClerkID, ClerkName, CustomerID, Synced, PluCodeID, PluCode, SequenceNO, " & _
               "Flag, ApplyTax, DateAdded, SubTypeDescription, POSTransactionID) VALUES " & _
@@ -369,9 +369,8 @@ Public MustInherit Class [SalesRecord]
         Command.Parameters.Add("@EntityID", CObj(EntityId))
         Command.Parameters.Add("@RegisterID", CObj(RegisterId))
         ' PollDate is sent as text, not as a date. "MMM" takes the month abbreviation from the
-        ' current culture and the seconds are the finest part kept. With a non-English
-        ' culture, SQL Server may not parse the string.
-        Command.Parameters.Add("@PollDate", CObj(PollDate.ToString("dd-MMM-yyyy HH:mm:ss")))
+        ' invariant culture and the seconds are the finest part kept.
+        Command.Parameters.Add("@PollDate", CObj(PollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         Command.Parameters.Add("@PollCount", CObj(PollCount))
         Command.Parameters.Add("@PollAmount", CObj(PollAmount))
         Command.Parameters.Add("@ClerkID", CObj(ClerkId))
@@ -386,5 +385,6 @@ Public MustInherit Class [SalesRecord]
         Command.Parameters.Add("@SubTypeDescription", CObj(SubTypeDescription))
         Command.Parameters.Add("@POSTransactionID", CObj(POSTransactionID))
         Command.ExecuteNonQuery()
+        End Using
     End Sub
 End Class

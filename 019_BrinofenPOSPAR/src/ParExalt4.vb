@@ -1989,7 +1989,7 @@ Public Class ParExalt4
                 .Add(New SqlParameter("@RegisterID", data.registerId))
                 ' PollDate is compared as the same dd-MMM-yyyy HH:mm:ss text that AddRowDB
                 ' stores.
-                .Add(New SqlParameter("@PollDate", data.pollDate.ToString("dd-MMM-yyyy HH:mm:ss")))
+                .Add(New SqlParameter("@PollDate", data.pollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
                 .Add(New SqlParameter("@Synced", CInt(ParExalt4.Synced.TemporarySynced)))
             End With
             ' The Overring row follows at version 1 with a count of 1. The copied rows keep
@@ -2438,8 +2438,8 @@ Public Class ParExalt4
         sqlcmd.Parameters.Add(New SqlParameter("@RegisterID", registerId))
         sqlcmd.Parameters.Add(New SqlParameter("@POSTransactionID", posTransactionId))
         ' Must give the same text that AddServiceTimes writes; the MMM part follows the
-        ' current culture.
-        sqlcmd.Parameters.Add(New SqlParameter("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss")))
+        ' invariant culture.
+        sqlcmd.Parameters.Add(New SqlParameter("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         If registerIdMode = RegisterIdMode.START_ORDER_TLD_transitionalmode Then sqlcmd.Parameters.Add(New SqlParameter("@HighWaterMark", _registerModeHighWaterMark))
         maxPOSTransactionId = CType(sqlcmd.ExecuteScalar, Long)
 
@@ -2597,8 +2597,8 @@ Public Class ParExalt4
         command.Parameters.Add(New SqlParameter("@EntityID", entityId))
         command.Parameters.Add(New SqlParameter("@RegisterID", registerId))
         ' Dates are stored as dd-MMM-yyyy HH:mm:ss text, so milliseconds are dropped and the
-        ' month name follows the current culture.
-        command.Parameters.Add(New SqlParameter("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss")))
+        ' month name follows the invariant culture.
+        command.Parameters.Add(New SqlParameter("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         command.Parameters.Add(New SqlParameter("@PollCount", pollCount))
         command.Parameters.Add(New SqlParameter("@PollAmount", pollAmount))
         command.Parameters.Add(New SqlParameter("@ClerkID", clerkId))

@@ -436,7 +436,7 @@ Public Class ParImport
         End If
 
         ParameterList.Add(New KeyValue("@EntityID", entityID))
-        ParameterList.Add(New KeyValue("@PollDate", pollDate))
+        ParameterList.Add(New KeyValue("@PollDate", CDate(pollDate).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         ParameterList.Add(New KeyValue("@SubTypeDescription", subTypeDescription))
         ' POSTransactionID = 0 limits the match to control records, which are written here
         ' with order number 0. Unlike the order check, rows in any Synced state match.
@@ -468,7 +468,7 @@ Public Class ParImport
         End If
 
         ParameterList.Add(New KeyValue("@EntityID", entityID))
-        ParameterList.Add(New KeyValue("@PollDate", pollDate))
+        ParameterList.Add(New KeyValue("@PollDate", CDate(pollDate).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         ParameterList.Add(New KeyValue("@SubTypeDescription", subTypeDescription))
         ParameterList.Add(New KeyValue("@ClerkID", clerkID))
         UniqueID = SqlExecuteScalar("SELECT COALESCE(MAX(SalesMainID), -1) FROM [tbSalesMain] WHERE (CONVERT(DATETIME,PollDate) = CONVERT(DATETIME,@PollDate)) AND (EntityID = @EntityID) AND (SubTypeDescription = @SubTypeDescription) AND (ClerkID = @ClerkID) AND (POSTransactionID = 0)", ParameterList)
@@ -1426,7 +1426,7 @@ Public Class ParImport
                                     Dim params As New ArrayList
                                     params.Add(New KeyValue("@EntityID", MyEntityId))
                                     params.Add(New KeyValue("@RegisterID", TransactionContext.StartOrderTldRegister))
-                                    params.Add(New KeyValue("@PollDate", FileContext.BlockSequencerDate.ToString("dd-MMM-yyyy HH:mm:ss")))
+                                    params.Add(New KeyValue("@PollDate", FileContext.BlockSequencerDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
                                     params.Add(New KeyValue("@POSTransactionID", TransactionContext.StartOrderTldOrderNumber))
                                     ' Only header rows with Synced 0 or 1 count as imported.
                                     ' Rows still at 100 from an order that was never released

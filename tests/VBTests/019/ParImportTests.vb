@@ -73,6 +73,24 @@ Namespace Par
         End Sub
 
         <Fact>
+        Public Sub ParFile_SkipsTheOrdersItImportedBefore_OnAThreadWithAGermanCulture()
+            Dim file As String = Path.Combine(_db.Folder, "export.txt")
+            IO.File.WriteAllLines(file, Packets)
+            For run As Integer = 1 To 2
+                Dim importer As New ParFile(_db.ConnectionString)
+                Dim imported As Boolean
+                ' As with the TLD server's events, the import runs on a thread other than the one that built the importer.
+                Dim worker As New Threading.Thread(Sub() imported = importer.Import(file))
+                worker.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("de-CH")
+                worker.Start()
+                worker.Join()
+                Assert.True(imported)
+            Next
+
+            Assert.Equal(13, Rows().Length)
+        End Sub
+
+        <Fact>
         Public Sub TldServerListener_RecoversTheServersDays_OnStart_ThroughTheExalt4Parser()
             ' The server's day: one packet an order, and the undefined message as a packet of its own.
             TLDServ.PARTld.DayFolder = Path.Combine(_db.Folder, "TLD")
