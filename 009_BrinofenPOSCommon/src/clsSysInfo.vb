@@ -40,7 +40,8 @@ Public Class clsSysInfo
 
         ' Each property sits in its own Try, so one missing value sets only that field to
         ' "Unknown". With several instances, the last one wins.
-        For Each objMgmt In objOS.Get()
+        Using colOS As ManagementObjectCollection = objOS.Get()
+        For Each objMgmt In colOS
             Try
                 m_strOSName = objMgmt("name").ToString
             Catch ex As Exception
@@ -62,8 +63,10 @@ Public Class clsSysInfo
                 m_strWindowsDir = "Unknown"
             End Try
         Next
+        End Using
 
-        For Each objMgmt In objCS.Get()
+        Using colCS As ManagementObjectCollection = objCS.Get()
+        For Each objMgmt In colCS
             Try
                 m_strManufacturer = objMgmt("manufacturer").ToString
             Catch ex As Exception
@@ -86,9 +89,11 @@ Public Class clsSysInfo
                 m_strTPM = "Unknown"
             End Try
         Next
+        End Using
 
         intCounter = 1
-        For Each objMgmt In objLD.Get()
+        Using colLD As ManagementObjectCollection = objLD.Get()
+        For Each objMgmt In colLD
             Try
                 Dim strDisk As String
                 ' If MediaType is missing, ToString throws. The outer Catch then skips the disk
@@ -149,6 +154,11 @@ Public Class clsSysInfo
                 'We'll leave the label default text
             End Try
         Next
+        End Using
+
+        objOS.Dispose()
+        objCS.Dispose()
+        objLD.Dispose()
     End Sub
 
     Dim _comExceptionThrown As Boolean = False
@@ -256,7 +266,7 @@ Public Class clsSysInfo
                 End If
             End If
 
-            MxLogger.LogInformationToTrace("SysInfo.vb -> End -> Filter:", Filter.ToString)
+            MxLogger.LogInformationToTrace("SysInfo.vb -> End -> Filter: {0}", Filter.ToString)
         Catch ex As Exception
             MxLogger.LogInformationToTrace("Exception getting filtered SysInfo (filter={0}). Exception: {1}", Filter, ex.ToString)
             'Ignore any issue instantiating the class. If we cannot get the SysInfo, then so be it. We should not throw an exception.
