@@ -463,9 +463,10 @@ Public Module modLiveLink
     ''' <remarks></remarks>
     Public Function RegRead(ByVal Hive As RegistryKey, ByVal SubKey As String, ByVal Name As String, Optional ByVal DefaultValue As String = "") As String
         Try
-            Dim key As RegistryKey = Hive.OpenSubKey(SubKey, False)
-            If key Is Nothing Then Return DefaultValue
-            Return key.GetValue(Name, DefaultValue)
+            Using key As RegistryKey = Hive.OpenSubKey(SubKey, False)
+                If key Is Nothing Then Return DefaultValue
+                Return key.GetValue(Name, DefaultValue)
+            End Using
         Catch ex As Exception
             ' {2} is the line break, used twice for a blank line in the event log; LogToTrace
             ' flattens it to spaces.
@@ -489,7 +490,9 @@ Public Module modLiveLink
             ' to write under HKLM, returns False with nothing logged.
             Dim key As RegistryKey = Hive.OpenSubKey(SubKey, True)
             If key Is Nothing Then key = Hive.CreateSubKey(SubKey)
-            key.SetValue(Name, Value)
+            Using key
+                key.SetValue(Name, Value)
+            End Using
             Return True
         Catch ex As Exception
             Return False
