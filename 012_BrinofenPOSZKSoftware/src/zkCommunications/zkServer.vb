@@ -92,7 +92,9 @@ Namespace zkCommunications
             If _zkMutex IsNot Nothing Then
 
                 Try
-                    _zkMutex.ReleaseMutex()
+                    If _mutexOwner Then
+                        _zkMutex.ReleaseMutex()
+                    End If
                     _zkMutex.Close()
                 Catch ex As Exception
                     retVal = False
@@ -308,11 +310,11 @@ Namespace zkCommunications
             Try
                 Dim timeout As New TimeSpan(0, 0, 0, 0, timeoutMilliseconds)
 
-                _updateLock.AcquireReaderLock(_connectionWaitTimeout)
-
                 If _updateCompleteEvent.WaitOne(timeout) = False Then
                     Return False
                 End If
+
+                _updateLock.AcquireReaderLock(_connectionWaitTimeout)
 
                 If _updateLock.IsReaderLockHeld Then
                     hasLock = _updateLock.UpgradeToWriterLock(_writerLockTimeout)
@@ -440,6 +442,7 @@ Namespace zkCommunications
 
             If GetMessage(clientStream, request) = False Then
                 clientConnection.Close()
+                Return PollStatus.ConnectionLost
             End If
 
             Return PollStatus.RequestReceived
@@ -489,8 +492,11 @@ Namespace zkCommunications
                                     _updateCompleteEvent.Set()
                                 Catch ex As Exception
                                     LogEvent(System.Diagnostics.EventLogEntryType.Error, "ZK Communications: Exception occurred setting update completed event. Exception: {0}", ex.ToString())
+                                    _updateCompleteEvent.Set()
                                 Finally
-                                    _updateLock.ReleaseWriterLock()
+                                    If _updateLock.IsWriterLockHeld Then
+                                        _updateLock.ReleaseWriterLock()
+                                    End If
                                 End Try
 
                             End If
@@ -599,7 +605,7 @@ Namespace zkCommunications
                     Do
                         chunkRead = stream.Read(chunk, 0, Math.Min(chunk.Length, requestContentSize - CInt(contentStream.Length)))
                         contentStream.Write(chunk, 0, chunkRead)
-                    Loop While chunkRead > 0 AndAlso contentStream.Length < requestContentSize AndAlso stream.DataAvailable
+                    Loop While chunkRead > 0 AndAlso contentStream.Length < requestContentSize
 
                     actualLengthRead = CInt(contentStream.Length)
                     contentBuffer = contentStream.ToArray()
@@ -845,8 +851,8 @@ Namespace zkCommunications
                         End If
 
                     Case zkFingerPrint.InOutMode.E ' ClockOut
-                        'The previous state should not be BreakOut or ClockOut but cannot be none/initial
-                        If prevState <> zkFingerPrint.InOutMode.K AndAlso prevState <> 0 Then
+                        'The previous state should be BreakOut or ClockIn but cannot be none/initial
+                        If prevState <> zkFingerPrint.InOutMode.K AndAlso prevState <> zkFingerPrint.InOutMode.S Then
                             returnStatus = zkResponse.Status.UseLocalRules
                         End If
 
@@ -929,7 +935,7 @@ Namespace zkCommunications
                         statusMsg = String.Empty
                     Else
 
-                        LogEvent(System.Diagnostics.EventLogEntryType.SuccessAudit, "ZK Communications: manager not authorised checking" _
+                        LogEvent(System.Diagnostics.EventLogEntryType.FailureAudit, "ZK Communications: manager not authorised checking" _
                                  & " manager details for override")
                         statusMsg = String.Format("Not authorised")    'Manager is not authorised for the time-clock itself"
                     End If

@@ -164,6 +164,18 @@ Namespace ZKSoftware
         End Sub
 
         <Fact>
+        Public Sub ServerAnswersAPunchWhoseBodyArrivesInTwoSegments()
+            WithServer(Sub(stream)
+                           Dim body As Byte() = Encoding.ASCII.GetBytes(Punch(7, 11, 0))
+                           stream.Write(BitConverter.GetBytes(IPAddress.HostToNetworkOrder(body.Length)), 0, 4)
+                           stream.Write(body, 0, 10)
+                           Thread.Sleep(500)
+                           stream.Write(body, 10, body.Length - 10)
+                           Assert.Equal("requestid=7" & vbCrLf & "status=3" & vbCrLf & "statusmsg=" & vbCrLf & "displaytime=5" & vbCrLf, Receive(stream))
+                       End Sub)
+        End Sub
+
+        <Fact>
         Public Sub RemoteValidationAsksTheCentralServerAndTheCompressionLicenceStopsTheAnswer()
             LiveLinkConfiguration.ZKRemoteValidation = True
             Try
