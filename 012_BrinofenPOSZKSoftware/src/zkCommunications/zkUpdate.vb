@@ -126,7 +126,12 @@ Namespace zkCommunications
             Using fs As IO.FileStream = file.OpenRead
                 ' CInt throws OverflowException for files larger than Integer.MaxValue bytes.
                 Array.Resize(_updateData, CInt(file.Length))
-                fs.Read(_updateData, 0, CInt(fs.Length))
+                Dim offset As Integer = 0
+                Do While offset < _updateData.Length
+                    Dim count As Integer = fs.Read(_updateData, offset, _updateData.Length - offset)
+                    If count = 0 Then Throw New IO.EndOfStreamException()
+                    offset += count
+                Loop
             End Using
         End Sub
 
