@@ -181,6 +181,8 @@ Public Class zkFingerPrint
                     ' Parse out any request parameters and set off a request
                     If commandParts.Length > 2 Then
                         _requestParameters = New List(Of String)(commandParts.Skip(2))
+                    Else
+                        _requestParameters = New List(Of String)()
                     End If
                     handledCommand = Me.ExecuteRequest(commandType)
                 End If
@@ -212,6 +214,10 @@ Public Class zkFingerPrint
         ' happens before the Try, so the Finally release does not run for it.
         If zkFingerPrint.GetMutex(_zkMutex, _hasMutexOwner) = False Then
             modLiveLink.LogEvent(EventLogEntryType.Warning, "ZK Fingerprint: Call to execute request:[{0}] was not run, because a request is already processing on the device", requestType.ToString)
+            If _zkMutex IsNot Nothing Then
+                _zkMutex.Close()
+                _zkMutex = Nothing
+            End If
             Return False
         End If
         Try

@@ -103,7 +103,8 @@ Partial Public Class zkUsersForm
 
         Try
             If (Not zkFingerPrint.GetMutex(_zkMutex, _mutexOwner)) Then
-                zkFingerPrint.ReleaseMutex(_zkMutex)
+                _zkMutex.Close()
+                _zkMutex = Nothing
                 Return False
             End If
 
