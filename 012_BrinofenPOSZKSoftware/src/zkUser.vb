@@ -88,6 +88,7 @@ Public Class zkUser
     Public Property Privilege() As UserPrivilege
         Get
             Try
+                If Not [Enum].IsDefined(GetType(UserPrivilege), _privilege) Then Return UserPrivilege.Unknown
                 Return CType(_privilege, UserPrivilege)
             Catch ex As Exception
                 Return UserPrivilege.Unknown
@@ -138,10 +139,9 @@ Public Class zkUser
     End Sub
 
     Public Overrides Function Equals(obj As Object) As Boolean
-        ' Any argument that is not a zkUser, including Nothing, throws InvalidCastException
-        ' instead of returning False.
+        ' Any argument that is not a zkUser, including Nothing, returns False.
         If Not TypeOf (obj) Is zkUser Then
-            Throw New InvalidCastException("The 'obj' argument is not a zkUser object.")
+            Return False
         Else
             Return Equals(CType(obj, zkUser))
         End If
