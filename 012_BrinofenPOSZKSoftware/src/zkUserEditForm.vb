@@ -7,10 +7,10 @@ Public Class zkUserEditForm
     Private _userIndex As Integer
     Private _userAction As zkUser.UserStatus
     ''' <summary>
-    ''' Starts True and is set False only by Cancel, so closing the window any other way reports
-    ''' True.
+    ''' Starts False and is set True only by Save, so closing the window any other way reports
+    ''' False.
     ''' </summary>
-    Private _savedResult As Boolean = True
+    Private _savedResult As Boolean = False
 
     Public ReadOnly Property SavedResult() As Boolean
         Get
@@ -19,7 +19,7 @@ Public Class zkUserEditForm
     End Property
 
     ''' <summary>
-    ''' For Add, the entry at userIndex is the new user; Cancel removes it from the list.
+    ''' For Add, the entry at userIndex is the new user; closing without Save removes it from the list.
     ''' </summary>
     Public Sub New(userList As List(Of zkUser), userIndex As Integer, action As zkUser.UserStatus)
         _userList = userList
@@ -93,6 +93,7 @@ Public Class zkUserEditForm
                     _userList(_userIndex).Enabled = checkEnabled.Checked
                     _userList(_userIndex).Privilege = CType(ComboBoxSecurity.SelectedItem, zkUser.UserPrivilege)
 
+                    _savedResult = True
                     Me.Close()
                 End If
             Catch ex As Exception
@@ -103,12 +104,14 @@ Public Class zkUserEditForm
 
     Private Sub ButtonCancel_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCancel.Click
         ' Nothing is written before Save, so an edited entry stays as it was; only an added entry
-        ' has to be removed.
-        If _userAction = zkUser.UserStatus.Add Then
-            _userList.RemoveAt(_userIndex)
-        End If
-
+        ' has to be removed, which is done when the form closes.
         _savedResult = False
         Me.Close()
+    End Sub
+
+    Private Sub zkUserEditForm_FormClosed(sender As System.Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If Not _savedResult AndAlso _userAction = zkUser.UserStatus.Add Then
+            _userList.RemoveAt(_userIndex)
+        End If
     End Sub
 End Class
