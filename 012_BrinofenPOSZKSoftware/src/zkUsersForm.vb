@@ -96,7 +96,7 @@ Partial Public Class zkUsersForm
         Dim status As Boolean = True
 
         If String.IsNullOrEmpty(_ipaddress) Then
-            MessageBox.Show("IP Address", "IP address must be set",
+            MessageBox.Show("IP address must be set", "IP Address",
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End If
@@ -189,6 +189,8 @@ Partial Public Class zkUsersForm
             While (_zkDevice.GetAllUserID(_zkDevice.MachineNumber, userEnrollNumber, userMachineNumber, userBackupNumber, userPrivilege, userEnable))
                 userName = String.Empty
                 userPassword = String.Empty
+                userPIN2 = 0
+                userEnabled = (userEnable <> 0)
 
                 ' Get the users information
                 If _zkDevice.GetUserInfo(userMachineNumber, userEnrollNumber, userName, userPassword, userPrivilege, userEnabled) Then
@@ -479,7 +481,14 @@ Partial Public Class zkUsersForm
             Return ipAddress
         End If
 
-        Return String.Format("{0}.{1}.{2}.{3}", CInt(values(0).Trim()), CInt(values(1).Trim()), CInt(values(2).Trim()), CInt(values(3).Trim()))
+        Dim parts(3) As Integer
+        For i As Integer = 0 To 3
+            If Not Integer.TryParse(values(i).Trim(), parts(i)) Then
+                Return ipAddress
+            End If
+        Next
+
+        Return String.Format("{0}.{1}.{2}.{3}", parts(0), parts(1), parts(2), parts(3))
     End Function
 #End Region
 
@@ -726,6 +735,11 @@ Partial Public Class zkUsersForm
     Private Sub menuItemAddUser_Click(sender As Object, e As EventArgs) Handles menuItemAddUser.Click, menuItemNewUser.Click
         If (_userList Is Nothing) Then
             _userList = New List(Of zkUser)
+        End If
+
+        If _zkDevice Is Nothing Then
+            statusBar.Text = "Can not add user! Not connected"
+            Return
         End If
 
         Dim newUser As New zkUser(String.Empty, String.Empty, 0, 0, _zkDevice.MachineNumber, 0, 0, True)
