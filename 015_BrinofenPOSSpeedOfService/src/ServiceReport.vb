@@ -29,6 +29,7 @@ Public Class ServiceReport
             ' Waits at most 10 seconds. On timeout nothing is read or saved.
             If (reportProcess.WaitForExit(10000) = False) Then
                 LogEvent(EventLogEntryType.Error, "Speed of service report execution timed out.")
+                reportProcess.Kill()
                 reportProcess.Dispose()
                 Return False
             End If
@@ -66,7 +67,7 @@ Public Class ServiceReport
 
     ''' <summary>
     ''' Next version for the shared service TransactionID. If the highest saved version is 4, this
-    ''' returns 5. With no rows it returns 0, and it also returns 0 when the query fails.
+    ''' returns 5. With no rows it returns 0. A failed query is logged and rethrown.
     ''' </summary>
     Private Shared Function GetServiceVersion(ByVal dbConnection As SqlClient.SqlConnection) As Integer
         Dim returnValue As Integer = 0
@@ -83,7 +84,7 @@ Public Class ServiceReport
             End If
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception: Occurred atttempting to get last TransactionVersion for service report. {0}", ex.ToString)
-            returnValue = 0
+            Throw
         End Try
 
         Return returnValue
@@ -179,9 +180,8 @@ Public Class ServiceReport
             dbCommand.Parameters.AddWithValue("@PLUCodeID", 0)
             dbCommand.Parameters.AddWithValue("@PollAmount", pollAmount)
             dbCommand.Parameters.AddWithValue("@PollCount", 0)
-            ' Sent as text for SQL Server to convert. The month abbreviation follows the current
-            ' thread culture.
-            dbCommand.Parameters.AddWithValue("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss"))
+            ' Sent as a DateTime value, so no text conversion depends on culture or language.
+            dbCommand.Parameters.AddWithValue("@PollDate", pollDate)
 
             ' An insert that affects no rows counts as a failure.
             If (dbCommand.ExecuteNonQuery <= 0) Then
