@@ -154,7 +154,7 @@ Public Class DataHelper
         Try
             ' Parse the batch number from the filename
             Dim arParts() As String = Path.GetFileName(report.FileName).Split(Char.Parse("_"))
-            If arParts.Length <> 4 AndAlso arParts(1).Length <> 7 Then
+            If arParts.Length <> 4 OrElse arParts(1).Length <> 7 Then
                 modLiveLink.LogEvent(EventLogEntryType.Warning, "Uniwell: Error parsing batch number from filename ({0}). Expected format Z000_000000_yyyyMMdd_000000.REP", report.FileName)
                 report.BatchNumber = 0
                 Return
@@ -172,7 +172,7 @@ Public Class DataHelper
         Try
             ' Parse the registerID from the filename
             Dim arParts() As String = Path.GetFileName(report.FileName).Split(Char.Parse("_"))
-            If arParts.Length <> 4 AndAlso arParts(1).Length <> 7 Then
+            If arParts.Length <> 4 OrElse arParts(1).Length <> 7 Then
                 modLiveLink.LogEvent(EventLogEntryType.Warning, "Uniwell: Error parsing registerID from filename ({0}). Expected format Z000_000000_yyyyMMdd_000000.REP", report.FileName)
                 report.RegisterID = 0
                 Return
@@ -236,7 +236,7 @@ Public Class DataHelper
         ' Read the report file line by line (rows are in the format &H?? = <values>)
         Using reader As StreamReader = File.OpenText(report.FileName)
             Dim data As String = reader.ReadLine
-            While Not reader.EndOfStream
+            While data IsNot Nothing
                 Try
                     Dim dataHandler As ReportDataHandler
                     Dim reportData As List(Of String) = Nothing

@@ -73,6 +73,16 @@ Namespace Uniwell
         End Sub
 
         <Fact>
+        Public Sub TheLastLineOfAReportWithoutTheClosingLineIsStored()
+            Using database As New SalesDatabase()
+                Process(database, "Z06_0124045_20200301_000000.REP", Z06.Replace(vbCrLf & "@@" & vbCrLf, vbCrLf))
+
+                Assert.Equal({"Summary|Close||3|45|0|2020-03-01 12:00:00|12.5|0|48|0",
+                              "Summary|Close||3|45|0|2020-03-01 12:15:00|4|0|49|0"}, Stored(database))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AReportWhoseNameHoldsNoDateGoesToErrors()
             Using database As New SalesDatabase()
                 Process(database, "Z01_0123045_latest.REP", Z01)
