@@ -85,8 +85,8 @@ Namespace Uniwell
 
         Public Overrides Function Equals(obj As Object) As Boolean
 
-            ' Any other type, including Nothing, throws instead of returning False.
-            If Not TypeOf obj Is ReportDetail Then Throw New InvalidCastException("The 'obj' argument is not a ReportDetail object.")
+            ' Any other type, including Nothing, returns False.
+            If Not TypeOf obj Is ReportDetail Then Return False
 
             Return Equals(CType(obj, ReportDetail))
 
