@@ -24,7 +24,7 @@ Public Class ParFile
     End Sub
 
     Public Function Import(ByVal FilePath As String) As Boolean
-        Dim sr As IO.StreamReader
+        Dim sr As IO.StreamReader = Nothing
         Dim importLine As String
         Dim Counter As Integer = 0
 
@@ -63,6 +63,7 @@ Public Class ParFile
             ' Counter is the last line read before the exception. It is 0 if opening the file
             ' failed.
             LogEvent("PARFile.Import error: " & ex.Message & vbCrLf & "File: '" & FileName & "' - line " & Counter.ToString & "]", EventLogEntryType.Error, 0)
+            If sr IsNot Nothing Then sr.Close()
             Return False
         End Try
     End Function
