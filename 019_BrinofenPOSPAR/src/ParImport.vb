@@ -215,7 +215,7 @@ Public Class ParImport
     Private FileContext As ParContextFile
     Private TransactionContext As ParContextTransaction
     ''' <summary>
-    ''' Holds the last value from a GROSS_ORDER_TOTAL line; it is not reset between orders.
+    ''' Holds the last value from a GROSS_ORDER_TOTAL line; it is reset at START_ORDER_TLD.
     ''' </summary>
     Private GrossOrderTotal As Double = 0.0#
     ''' <summary>
@@ -541,9 +541,12 @@ Public Class ParImport
     Private Sub MarkUnfinishedRecordsAsErrors(ByVal NewConnection As Boolean)
         MyConnection = New SqlClient.SqlConnection(MyConnectionString)
         MyConnection.Open()
-        MarkUnfinishedRecordsAsErrors()
-        MyConnection.Close()
-        MyConnection = Nothing
+        Try
+            MarkUnfinishedRecordsAsErrors()
+        Finally
+            MyConnection.Close()
+            MyConnection = Nothing
+        End Try
     End Sub
 
     Private Sub MarkUnfinishedRecordsAsErrors()
@@ -590,7 +593,7 @@ Public Class ParImport
     End Sub
 
     Public Sub ImportEnd(Optional ByVal PersistantConnection As Boolean = False) Implements IPar.ImportEnd
-        If PersistantConnection Then
+        If PersistantConnection AndAlso MyConnection IsNot Nothing Then
             MyConnection.Close()
         End If
     End Sub
@@ -607,6 +610,7 @@ Public Class ParImport
         Dim ParDataElement As String
 
         'Open connection
+        If MyConnection IsNot Nothing Then MyConnection.Close()
         MyConnection = New SqlClient.SqlConnection(MyConnectionString)
         MyConnection.Open()
 
@@ -1404,10 +1408,10 @@ Public Class ParImport
                                 'A new one must be created when a message 5,1,18 is encountered.
                                 'A second instance of this transaction must not be created.
                                 MarkUnfinishedRecordsAsErrors()
-                                ' Only the calculated total is reset here. GrossOrderTotal
-                                ' keeps the value from the last GROSS_ORDER_TOTAL line until
-                                ' another one arrives.
+                                ' Both totals are reset here, so an order without its own
+                                ' GROSS_ORDER_TOTAL line is compared against 0.
                                 MxCalculatedTransactionTotalIncGST = 0.0#
+                                GrossOrderTotal = 0.0#
                                 TransactionContext = New ParContextTransaction(0)
                                 TransactionContext.StartOrderTldOrderNumber = CInt(ItemArray(2))
                                 TransactionContext.StartOrderTldRegister = CInt(ItemArray(3))
@@ -1579,13 +1583,14 @@ Public Class ParImport
                                 TransactionContext.CashierLoggedInEmployeeNumber = CInt(ItemArray(2))
                                 TransactionContext.CashierLoggedInEmployeeName = CStr(ItemArray(3))
                                 ' Changing BlockSequencerDate makes DoRecordImported stamp the
-                                ' header and the CashierClose row with the close time. It
-                                ' stays changed for later orders in the file until the next
-                                ' BLOCK_SEQUENCER line.
+                                ' header and the CashierClose row with the close time. The
+                                ' block date is restored afterwards for later orders.
+                                Dim BlockDate As Date = FileContext.BlockSequencerDate
                                 FileContext.BlockSequencerDate = CDate(strDateTime)
                                 'Create a header
                                 DoRecordImported(FileContext, TransactionContext, New ParRecordHeader)
                                 DoRecordImported(FileContext, TransactionContext, New ParRecordControl("CCL", Nothing, CSng(ItemArray(10)), CSng(ItemArray(11)), 0, "", "CashierClose"))
+                                FileContext.BlockSequencerDate = BlockDate
                                 MarkReadytoSend()
 
                             Case ParMessage.CASHIER_MISC_TLD
@@ -1711,10 +1716,8 @@ SkipImport:
     Private Function GetNetValue(ByVal GrossAmount As Double) As Double
         Dim RoundedTax As Double
         RoundedTax = GrossAmount / 11
-        ' The 0.001 nudge rounds a share at half a cent up instead of to even. For example,
-        ' 0.495 / 11 = 0.045 becomes 0.046 and rounds to 0.05, giving a net of 0.445.
-        RoundedTax += 0.001
-        RoundedTax = Math.Round(RoundedTax, 2)
+        ' A share at half a cent rounds up instead of to even.
+        RoundedTax = Math.Round(RoundedTax, 2, MidpointRounding.AwayFromZero)
 
         Return GrossAmount - RoundedTax
     End Function

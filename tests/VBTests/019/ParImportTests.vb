@@ -91,6 +91,17 @@ Namespace Par
         End Sub
 
         <Fact>
+        Public Sub ParFile_KeepsTheBlockDateForAnOrderAfterACashierClose()
+            Dim file As String = Path.Combine(_db.Folder, "export.txt")
+            ' Ann closes her shift at 18:30 between the two orders of the 12:00 block.
+            IO.File.WriteAllLines(file, Packets.Take(11).Concat({"|149,1,7,ANN,024,3,15,18,30,0,100.00,5.00"}).Concat(Packets.Skip(11)))
+
+            Assert.True(New ParFile(_db.ConnectionString).Import(file))
+
+            Assert.Equal(#3/15/2024 12:00:00 PM#, CDate(_db.Rows("SELECT PollDate FROM tbSalesMain WHERE RecordType = 'H' AND POSTransactionID = 502").Rows(0)(0)))
+        End Sub
+
+        <Fact>
         Public Sub TldServerListener_RecoversTheServersDays_OnStart_ThroughTheExalt4Parser()
             ' The server's day: one packet an order, and the undefined message as a packet of its own.
             TLDServ.PARTld.DayFolder = Path.Combine(_db.Folder, "TLD")
