@@ -70,7 +70,8 @@ Public Class ParTLDDayServer
 
             For i = NumDays - 1 To 0 Step -1
                 Day = DayList(i)
-                If Day Is Nothing = False Then NumDaysProcessed += 1
+                If Day Is Nothing Then Continue For
+                NumDaysProcessed += 1
 
                 Day.FilterType = TLDSERVLib.PAR_CAP_TYPE.CAP_NONE
                 Day.DataOrder = TLDSERVLib.PAR_SORT_TYPE.PSTNORMAL
