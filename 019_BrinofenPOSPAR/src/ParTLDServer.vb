@@ -209,7 +209,7 @@ Public Class ParTLDServer
 		sb.AppendFormat(" Days To Recover On Start:[{0}] {1}", Me.daysToRecoverOnStartUp, vbNewLine)
 		sb.AppendFormat(" Days To Recover On Error:[{0}] {1}", Me.daysToRecoverOnError, vbNewLine)
 		sb.AppendFormat(" Recovery Max Run Time:[{0}] {1}", Me.recoveryMaxRunTime, vbNewLine)
-		sb.AppendFormat(" Lock Timeout:[{0}] {1}", Me.lockTimeout.Minutes, vbNewLine)
+		sb.AppendFormat(" Lock Timeout:[{0}] {1}", Me.lockTimeout.TotalMinutes, vbNewLine)
 		sb.AppendFormat(" Cache Transactions:[{0}] {1}", Me.cacheTransactions, vbNewLine)
 		sb.AppendFormat(" Clear Transaction Cache:[{0}] {1}", Me.clearTransactionCache, vbNewLine)
 		sb.AppendFormat(" Clear Cache While Recovering:[{0}] {1}", Me.clearCacheWhileRecovering, vbNewLine)
@@ -874,7 +874,7 @@ Public Class ParTLDServer
 
 								' A false result flags a data error for the day, which
 								' CheckDayRecovery can later turn into another recovery.
-								If Not par.ProcessDataPacket(tldDayDataItem.Data, Me.CreateDayKey(BUSDay, TLDDay, REDDay), Me.cacheTransactions) Then
+								If Not par.ProcessDataPacket(tldDayDataItem.Data, Me.CreateDayKey(BUSDay, REDDay, TLDDay), Me.cacheTransactions) Then
 									Common.modLiveLink.LogEvent(EventLogEntryType.Error, "Recovery Event - error for day:[{0:yyyy-MMM-dd HH:mm:ss}] record sequence [{1}]", recDay.BUSDay, tldDayDataItem.SeqNum)
 									Me.UpdateDayDataError(BUSDay, REDDay, TLDDay, True)
 								End If
@@ -957,7 +957,7 @@ Public Class ParTLDServer
 			For i = 0 To myDays.Count - 1
 				myDay = myDays.Item(i)
 				If Not myDay Is Nothing Then
-					If myDay.TLDDay <> TLDDay Then
+					If myDay.TLDDay = TLDDay Then
 						myDay.StartRecovery()
 						Return True
 					End If
