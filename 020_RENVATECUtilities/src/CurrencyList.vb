@@ -147,7 +147,11 @@ Public Class EnumFixedLengthField
     Public Shared Sub GetField(Of T)(ByVal data As String, ByVal enumValue As T, ByRef fieldValue As DateTime)
         Dim valueData As String = String.Empty
         GetField(Of T)(data, enumValue, valueData)
-        fieldValue = valueData ' implicit conversion
+        If String.IsNullOrEmpty(valueData) Then
+            fieldValue = Nothing
+        Else
+            fieldValue = valueData ' implicit conversion
+        End If
     End Sub
 
     ''' <summary>
