@@ -48,7 +48,9 @@ Public Class HttpDownload
             Dim bytData() As Byte = New Byte(intBlock) {}
             ' FileMode.Create truncates an existing file, so a failed download can leave a
             ' partial file behind.
-            Dim fs As New IO.FileStream(LocalFile, IO.FileMode.Create, IO.FileAccess.Write)
+            Dim fs As IO.FileStream = Nothing
+            Try
+            fs = New IO.FileStream(LocalFile, IO.FileMode.Create, IO.FileAccess.Write)
 
             Do
                 ' A read of zero bytes marks the end of the response stream. The zero-length
@@ -58,13 +60,15 @@ Public Class HttpDownload
                 fs.Write(bytData, 0, intLen)
             Loop Until intLen = 0
 
+            Finally
             ' Cleanup.
-            fs.Close()
+            If fs IsNot Nothing Then fs.Close()
             refStream.Close()
             refHTTPRes.Close()
+            End Try
 
             ' Blank string = success.
-            If intFileLen > 0 And intFileLen = intTotal Or intFileLen = 0 Then
+            If intFileLen > 0 And intFileLen = intTotal Or intFileLen <= 0 Then
                 blnAns = True
             Else
                 blnAns = False
