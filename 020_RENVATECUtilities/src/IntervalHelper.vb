@@ -33,7 +33,7 @@ Public Class IntervalHelper
     ''' <param name="date"></param>
     ''' <returns></returns>
     Public Shared Function GetInterval(ByVal [date] As DateTime) As String
-        Return [date].ToString("HH:mm")
+        Return [date].ToString("HH:mm", DateTimeFormatInfo.InvariantInfo)
     End Function
 
     ''' <summary>
