@@ -34,7 +34,7 @@ Public Class MxLoggerExceptionConfigProvider
         If IsLiveLinkProcess Then
             fileTarget.FileName = "${basedir}/Logs/trace.log"
             fileTarget.Layout = "${longdate} UTC|${logger}|${level}|${message}|${machinename}|${assembly-version}|${processid}|${processname}"
-            fileTarget.ArchiveFileName = "${basedir}/Logs/archive/trace.{{#}}.log"
+            fileTarget.ArchiveFileName = "${basedir}/Logs/archive/trace.{#}.log"
             fileTarget.ArchiveNumbering = ArchiveNumberingMode.Rolling
         End If
 
