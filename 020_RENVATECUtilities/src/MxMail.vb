@@ -95,8 +95,7 @@ Public Module MxMail
          attachments As Dictionary(Of String, String), _
   Optional isBodyHTML As Boolean = False, _
   Optional smtpServer As String = "localhost")
-        Dim smtpClient As SmtpClient
-        smtpClient = New SmtpClient(smtpServer)
+        Using smtpClient As New SmtpClient(smtpServer)
         ' Disposing the message also disposes its attachments, which releases the file handles
         ' after sending.
         Using message = New System.Net.Mail.MailMessage
@@ -125,6 +124,7 @@ Public Module MxMail
                 End If
             End Try
         End Using
+        End Using
     End Sub
 
     ''' <summary>
@@ -136,9 +136,9 @@ Public Module MxMail
     Public Sub SendEmailMessage(message As MailMessage, smtpServer As String)
         ' The message is not disposed here, so the caller keeps ownership of it and its
         ' attachments.
-        Dim smtpClient = New SmtpClient(smtpServer)
+        Using smtpClient = New SmtpClient(smtpServer)
         With message
-            If String.IsNullOrEmpty(message.From.ToString) Then
+            If message.From Is Nothing OrElse String.IsNullOrEmpty(message.From.ToString) Then
                 message.From = New MailAddress("DoNotReply@mailer.example")
             End If
         End With
@@ -149,6 +149,7 @@ Public Module MxMail
                 Throw New MxMailException("Could not send from server: " & smtpClient.Host, ex)
             End If
         End Try
+        End Using
 
     End Sub
     Public Sub SendEmailMessage(message As MailMessage)
