@@ -66,11 +66,12 @@ Public Class ManageFiles
                             ' For example, C:\in\a.txt becomes
                             ' C:\in\Archive\yyyyMMdd_HHmmss_a.txt, with the clock read separately
                             ' for each file.
-                            File.Move(sFilePath, Replace(sFilePath, Path.GetFileName(sFilePath), "Archive\" & Format(Now(), "yyyyMMdd_HHmmss_") & Path.GetFileName(sFilePath)))
+                            File.Move(sFilePath, Path.Combine(Path.GetDirectoryName(sFilePath), "Archive\" & Format(Now(), "yyyyMMdd_HHmmss_") & Path.GetFileName(sFilePath)))
                         Else
-                            File.Move(sFilePath, Replace(sFilePath, Path.GetFileName(sFilePath), "Archive\" & Path.GetFileName(sFilePath)))
+                            File.Move(sFilePath, Path.Combine(Path.GetDirectoryName(sFilePath), "Archive\" & Path.GetFileName(sFilePath)))
                         End If
                     Next
+                    Return True
 
                 End If
             End If
@@ -90,9 +91,9 @@ Public Class ManageFiles
         ' TextLineReadArray must already be an array, even an empty one, because its Length is
         ' read. Any failure is reported through sError rather than thrown.
         Try
-            Dim sr As StreamReader = File.OpenText(sFileToReadWithPath)
-            sr.BaseStream.Seek(0, SeekOrigin.Begin)
             Dim lineIndex As Integer = 0
+            Using sr As StreamReader = File.OpenText(sFileToReadWithPath)
+            sr.BaseStream.Seek(0, SeekOrigin.Begin)
             Do Until sr.Peek() < 0
                 If TextLineReadArray.Length <= lineIndex Then
                     ' Grows by 501 slots at a time, so the array is not copied for every line. For
@@ -103,6 +104,7 @@ Public Class ManageFiles
                 lineIndex += 1
             Loop
             sr.Close()
+            End Using
             ' Trims the spare slots. An empty file leaves a zero-length array.
             ReDim Preserve TextLineReadArray(lineIndex - 1)
         Catch ex As Exception
@@ -289,7 +291,7 @@ Public Class ManageFiles
             ' Fallback: the file is moved under an .er2 extension. If that also fails, the result
             ' is an empty string.
             Try
-                NewFileWithPath = Path.Combine(ArchiveDir, Path.ChangeExtension(OriginalFileWithPath, ".er2"))
+                NewFileWithPath = Path.Combine(ArchiveDir, Path.ChangeExtension(Path.GetFileName(OriginalFileWithPath), ".er2"))
                 File.Move(OriginalFileWithPath, NewFileWithPath)
             Catch exe As Exception
                 NewFileWithPath = String.Empty
