@@ -67,6 +67,12 @@ Public Class Range(Of T As IComparable(Of T))
 		Return Me = objCompare
 	End Function
 
+	Public Overrides Function GetHashCode() As Integer
+		Dim startHash As Integer = If(Start Is Nothing, 0, Start.GetHashCode())
+		Dim endHash As Integer = If([End] Is Nothing, 0, [End].GetHashCode())
+		Return startHash Xor (endHash << 1)
+	End Function
+
 	Public Property [End]() As T
 		Get
 			Return _end
@@ -170,6 +176,8 @@ Public Class Range(Of T As IComparable(Of T))
 			Else
 				intersect.[End] = other.[End]
 			End If
+		ElseIf Me = other AndAlso Start.CompareTo([End]) < 0 Then
+			intersect = New Range(Of T)(other)
 		End If
 
 		Return intersect
