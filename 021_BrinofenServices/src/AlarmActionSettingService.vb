@@ -17,6 +17,9 @@ Public Module AlarmActionSettingService
                 Next
             End Using
         Catch ex As Exception
+            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
+                Throw
+            End If
         End Try
 
         Return c
