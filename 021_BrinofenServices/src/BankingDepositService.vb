@@ -244,6 +244,7 @@ Public Class BankingDepositService
     Public Shared Function UpdateDispatchedStatus(ByVal bankingDepositList As BankingDepositList, ByVal entityID As Long, ByVal authoriserUsername As String, ByVal isLostOptionUsed As Boolean, ByVal updateBagNoFromDispatchRefNum As Boolean) As Integer
         'this method will loop through each item in bankingDepositlist and convert it to bankingDeposit and update in RENVATECBankingDeposit table
         'Perform auditing by insert data in RENVATECAuditLog and RENVATECAuditLogDetail
+        Dim myResult As Integer = -1
         Dim transaction As SqlClient.SqlTransaction = DataUtility.BeginTransaction()
         ' Any exception that reaches this block triggers the rollback. An error inside the
         ' per-deposit overload only gets here if the policy rethrows it.
@@ -284,6 +285,7 @@ Public Class BankingDepositService
             ' The audit below runs after the commit, so it is not part of the database
             ' transaction.
             DataUtility.CommitTransaction(transaction)
+            myResult = totalDispatchedAmountIDs.Count + totalLostAmountIDs.Count
 
             'audit  
             Dim description As String = "Banking Deposit Dispatched"
@@ -308,6 +310,7 @@ Public Class BankingDepositService
                 Throw
             End If
         End Try
+        Return myResult
     End Function
     Public Shared Function UpdateBagNumber(ByVal bankingDeposit As BankingDeposit, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As Integer
         Dim myResult As Integer = -1
@@ -334,7 +337,7 @@ Public Class BankingDepositService
             End If
         End Try
         ' The setting is read on every call. When it is on, one user lookup runs per deposit.
-        If BankingService.BankingSettings_ListByEntityID(entityID).ShowDispatchedAuthorizerFullName Then
+        If retval IsNot Nothing AndAlso BankingService.BankingSettings_ListByEntityID(entityID).ShowDispatchedAuthorizerFullName Then
 
             For Each deposit As BankingDeposit In retval
                 Dim userName As String = UserService.GetByUserName(deposit.DispatchedUserName).FirstandLastName
