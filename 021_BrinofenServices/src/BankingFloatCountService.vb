@@ -137,7 +137,7 @@ Public Class BankingFloatCountService
 			' count reference and petty cash arguments all get MinValue, matching the
 			' summary's "only update the cash data".
 			rowCount = BankingFloatCountData.qryRENVATECBankingFloatCount_Update(floatCountRefID, count.AmountToCompare, count.Total, count.Variance,
-			 Double.MinValue, Double.MinValue, Long.MinValue, Long.MinValue, Long.MinValue, floatcountID, transaction, 0, False)
+			 Double.MinValue, Double.MinValue, Long.MinValue, Long.MinValue, Double.MinValue, floatcountID, transaction, 0, False)
 		Catch ex As Exception
 			If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
 		End Try
