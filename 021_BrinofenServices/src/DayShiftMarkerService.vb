@@ -703,7 +703,7 @@ Partial Public Class DayShiftMarkerService
         dayIds.Add(CreateOpenDay(transaction, entityId))
       ElseIf (Not .LowerBoundExists And Not .MidBoundExists And .UpperBoundExists) Then
         ' no markers. we add a left open day
-        dayIds.Add(CreateLeftOpenDay(transaction, entityId, .UpperMarker, rule, .MidPosCalendarDay))
+        dayIds.Add(CreateLeftOpenDay(transaction, entityId, .UpperMarker, rule, .UpperPosCalendarDay))
       ElseIf (Not .LowerBoundExists And .MidBoundExists And Not .UpperBoundExists) Then
         ' add a left open day and a right open day
         dayIds.Add(CreateLeftOpenDay(transaction, entityId, .MidMarker, rule, .MidPosCalendarDay))
@@ -715,7 +715,7 @@ Partial Public Class DayShiftMarkerService
         dayIds.Add(CreateDay(transaction, entityId, .MidMarker, .UpperMarker, .UpperPosCalendarDay, rule))
 
       ElseIf (.LowerBoundExists And Not .MidBoundExists And Not .UpperBoundExists) Then
-        dayIds.Add(CreateRightOpenDay(transaction, entityId, .LowerMarker, rule, .MidPosCalendarDay))
+        dayIds.Add(CreateRightOpenDay(transaction, entityId, .LowerMarker, rule, .LowerPosCalendarDay))
 
       ElseIf (.LowerBoundExists And Not .MidBoundExists And .UpperBoundExists) Then
         dayIds.Add(CreateDay(transaction, entityId, .LowerMarker, .UpperMarker, .UpperPosCalendarDay, rule))
