@@ -244,6 +244,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -273,6 +274,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -304,6 +306,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -385,6 +388,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -413,6 +417,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -467,6 +472,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -496,6 +502,7 @@ Public Module OfflineSettingsService
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -517,12 +524,13 @@ Public Module OfflineSettingsService
 
         Try
             SystemService.DeleteAll(tx)
-            ' The result is True only when the insert returns a positive count. returnValue starts
-            ' as True, so it keeps that value when the exception policy swallows an error.
+            ' The result is True only when the insert returns a positive count. returnValue is set
+            ' to False when the exception policy swallows an error.
             returnValue = SystemService.Insert(mxSystem, tx) > 0
             CommitTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
+            returnValue = False
 
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
