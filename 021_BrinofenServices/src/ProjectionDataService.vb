@@ -54,7 +54,11 @@ Public Module ProjectionDataService
     ''' </summary>
     Public Function GetProjectedBetweenIntervals(ByVal itemID As Integer, ByVal interval1 As String, ByVal interval2 As String) As Double
         Dim projectedToInterval1 As Double = GetProjectionTotalByInterval(itemID, interval1, False)
-        Return GetProjectionTotalByInterval(itemID, interval2, False) - projectedToInterval1
+        Dim projectedToInterval2 As Double = GetProjectionTotalByInterval(itemID, interval2, False)
+        ' An interval without a projection row counts as nothing projected yet.
+        If projectedToInterval1 = Double.MinValue Then projectedToInterval1 = 0
+        If projectedToInterval2 = Double.MinValue Then projectedToInterval2 = 0
+        Return projectedToInterval2 - projectedToInterval1
     End Function
     Public Function GetByInterval(ByVal itemID As Integer, ByVal interval As String) As DataRow
         Dim results As DataSet = Nothing
@@ -105,9 +109,9 @@ Public Module ProjectionDataService
         ' Adjust applies the same guard.
         If adjustment > 0 And adjustment <> 1 Then
             Dim simulated As Double = SimulateAdjustment(itemId, interval, adjustment, window)
-            ' The adjustment is written only when the simulated result stays below the absolute
-            ' tolerance. Otherwise nothing is stored and only the log records why.
-            If simulated < absoluteTolerance Then
+            ' The adjustment is written only when the simulated result stays within the absolute
+            ' tolerance of the original total. Otherwise nothing is stored and only the log records why.
+            If Math.Abs(simulated - totalProjected) < absoluteTolerance Then
                 Dim adjusted As Double = Adjust(itemId, interval, adjustment, window)
                 MxClientLogger.LogInfo("Update projections complete. Adjustment: {0}, Adjusted: {1}, Weight: {2}, Sold: {3}, Projected To Interval: {4}, Projected Total: {5})", adjustment, adjusted, calculator.AdjustmentWeight.ToString("0.00"), actualSold.ToString("0.00"), projectedToInterval.ToString("0.00"), projectedTotal)
             Else

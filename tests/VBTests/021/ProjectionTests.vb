@@ -108,6 +108,7 @@ Public Class ProjectionTests
         Implements IProjectionData
 
         Public ReadOnly Adjustments As New List(Of String)
+        Public MissingInterval As String
 
         Public Function qryRENVATECProjectionData_Adjust(itemId As Integer, startInterval As String, endInterval As String, adjustment As Double, simulate As Boolean, ByRef adjusted As Double) As Integer Implements IProjectionData.qryRENVATECProjectionData_Adjust
             Adjustments.Add(String.Format("{0}-{1} x{2} {3}", startInterval, endInterval, adjustment.ToString(Globalization.CultureInfo.InvariantCulture), If(simulate, "simulated", "stored")))
@@ -118,7 +119,7 @@ Public Class ProjectionTests
         Public Function qryRENVATECProjectionData_GetProjectionTotalByInterval(itemID As Integer, interval As String, original As Boolean) As DataSet Implements IProjectionData.qryRENVATECProjectionData_GetProjectionTotalByInterval
             Dim ds As New DataSet()
             ds.Tables.Add().Columns.Add("Quantity", GetType(Double))
-            ds.Tables(0).Rows.Add(If(interval = ProjectionDataService.MaxInterval, 500.0, 100.0))
+            If interval <> MissingInterval Then ds.Tables(0).Rows.Add(If(interval = ProjectionDataService.MaxInterval, 500.0, 100.0))
             Return ds
         End Function
 
@@ -133,17 +134,29 @@ Public Class ProjectionTests
 
     <Theory>
     <InlineData(1.0, 60, "23:30-00:30 x0.75 simulated|23:30-00:30 x0.75 stored")>
-    <InlineData(0.5, 0, "23:30-23:55 x0.75 simulated")>
+    <InlineData(0.5, 0, "23:30-23:55 x0.75 simulated|23:30-23:55 x0.75 stored")>
+    <InlineData(0.05, 0, "23:30-23:55 x0.75 simulated")>
     Public Sub UpdateProjection_StoresTheAdjustmentOnlyWithinTolerance(ByVal tolerance As Double, ByVal window As Integer, ByVal expected As String)
         ' 50 sold against 100 projected with weight 0.5 gives a factor of 0.75; the simulated day
-        ' total (500 - 50) must stay below tolerance x 500. The window wraps at midnight, and 0
-        ' runs to the end of the day.
+        ' total (500 - 50) must stay within tolerance x 500 of the original 500. The window wraps
+        ' at midnight, and 0 runs to the end of the day.
         Dim data As New FakeProjectionData()
         ProjectionDataService.Data = data
         Try
             Dim adjuster As New DynamicProjectionAdjuster(4) With {.AdjustmentWeight = 0.5}
             ProjectionDataService.UpdateProjection(7, 50, New DateTime(2024, 1, 2, 23, 30, 0), adjuster, tolerance, window)
             Assert.Equal(expected, String.Join("|", data.Adjustments))
+        Finally
+            ProjectionDataService.Data = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GetProjectedBetweenIntervals_CountsAnIntervalWithoutARowAsNothingProjected()
+        ' No row yet for 06:00, and 100 projected to 06:30.
+        ProjectionDataService.Data = New FakeProjectionData() With {.MissingInterval = "06:00"}
+        Try
+            Assert.Equal(100.0, ProjectionDataService.GetProjectedBetweenIntervals(7, "06:00", "06:30"))
         Finally
             ProjectionDataService.Data = Nothing
         End Try
