@@ -14,7 +14,7 @@ Public Module ProjectionItemTrackerService
         ' and the audit logs the same -3.
         Dim adjustment As Integer = adjustedQuantityOnHand - currentQuanityOnHand
         Dim expiry As DateTime = transactionTime.AddMinutes(holdTime)
-        Insert(itemID, adjustment, expiry, transactionTime, "OnHand")
+        response = Insert(itemID, adjustment, expiry, transactionTime, "OnHand")
         ProjectionAuditService.AuditEvent(itemID, ProjectionAuditService.ProjectionAuditEvents.SetOnHand, adjustment)
         Return response
     End Function
