@@ -123,6 +123,7 @@ Public Class ReferenceDataService
     Public Shared Sub ClearCache(ByVal key As ReferenceCacheKey)
         ' The dictionary is fetched fresh, because the one-hour expiry may already have removed
         ' it. In that case there is nothing to clear.
+        SyncLock _cacheLock
         _cache = ServiceCache.GetReferenceData("")
         If (Not _cache Is Nothing) Then
             ' Only the entry for the current thread's UI culture is removed. Clearing Currency
@@ -139,6 +140,7 @@ Public Class ReferenceDataService
                 End Try
             End If
         End If
+        End SyncLock
     End Sub
 
 
@@ -1245,6 +1247,8 @@ Public Class ReferenceDataService
     ''' </summary>
     Private Shared Function GetTextFromValue(ByVal list As ReferenceDataList, ByVal value As Long) As String
 
+        If list Is Nothing Then Return (String.Empty)
+
         For Each rd As ReferenceData In list
             If (rd.Value = value) Then
                 Return (rd.Text)
@@ -1273,6 +1277,7 @@ Public Class ReferenceDataService
     ''' each cached lookup and of ClearCache.
     ''' </summary>
     Private Shared _cache As Dictionary(Of String, ReferenceDataList)
+    Private Shared ReadOnly _cacheLock As New Object
 
     ''' <summary>
     ''' Returns the list for the key in the current UI culture, loading it on first use. The
@@ -1289,6 +1294,7 @@ Public Class ReferenceDataService
 
         ' The field is reloaded from ServiceCache on every call, so after the hourly expiry it
         ' points to the new dictionary and not the old one.
+        SyncLock _cacheLock
         _cache = ServiceCache.GetReferenceData("")
         If _cache Is Nothing Then
             _cache = New Dictionary(Of String, ReferenceDataList)
@@ -1337,6 +1343,8 @@ Public Class ReferenceDataService
                 End If
             End Try
         End If
+
+        End SyncLock
 
         'Outta here
         Return (referenceDataList)
