@@ -390,8 +390,9 @@ Public Class TransactionCashCountService
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
             End If
+            Return -1
         End Try
-        ' Returns the header's ID as it stands, including after a swallowed error.
+        ' Returns the header's ID as it stands, or -1 after a swallowed error.
         Return countHeader.TransactionCashCountID
     End Function
 
