@@ -805,10 +805,23 @@ Public Class TransactionCashDepositService
         Dim storeDayOpen As DateTime, storeDayClose As DateTime
         MXDayService.GetForCalendarDay(entityId, closeDate, storeDayOpen, storeDayClose)
 
-        ' If a deposit already exists for this entity and close date, its ID is reused and
-        ' only the totals are recalculated. Repeated store closes for a date therefore do not
-        ' insert a second row.
+        ' If a store close deposit already exists for this entity and close date, its ID is
+        ' reused and only the totals are recalculated. Repeated store closes for a date
+        ' therefore do not insert a second row.
         Dim cd As TransactionCashDeposit = GetByEntityCashDepositDate(entityId, closeDate)
+        Dim storeCloseType As String = EnumUtils(Of CashDepositType).GetDescription(CashDepositType.StoreClose)
+        If cd IsNot Nothing AndAlso cd.Type <> storeCloseType Then
+            cd = Nothing
+            Dim deposits As TransactionCashDepositList = ListAllByEntityIDDate_Reader(entityId, closeDate)
+            If deposits IsNot Nothing Then
+                For Each d As TransactionCashDeposit In deposits
+                    If d.Type = storeCloseType Then
+                        cd = d
+                        Exit For
+                    End If
+                Next
+            End If
+        End If
         Dim cashDepositId As Long = 0
         If cd Is Nothing Then
 

@@ -97,4 +97,24 @@ Public Class ServiceFamilyTests
         Assert.Null(TransactionCashDepositService.GetDepositById(10))
     End Sub
 
+    <Fact>
+    Public Sub CashDeposit_StoreCloseGetsItsOwnDepositBesideACashierDeposit()
+        _db.Execute("CREATE TABLE tbTestStoreClose (TransactionCashDepositID int IDENTITY(1,1) PRIMARY KEY, EntityID bigint, Type nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestStoreClose (EntityID, Type) VALUES (42, 'Cashier Close')")
+        _db.Execute("CREATE PROCEDURE qryMMSMXDay_ListByCalendarDay (@EntityID bigint, @CalendarDay datetime, @PeriodOpen datetime OUTPUT, @PeriodClose datetime OUTPUT) AS " &
+                    "SELECT @PeriodOpen = '2024-01-02 06:00:00', @PeriodClose = '2024-01-03 06:00:00'")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashDeposit_GetByEntityCashDepositDate (@EntityId bigint, @CashDepositDate datetime) AS " &
+                    "SELECT TransactionCashDepositID, Type FROM tbTestStoreClose WHERE EntityID = @EntityId")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashDeposit_ListaLLByEntityIDDate (@EntityID bigint, @Thedate datetime) AS " &
+                    "SELECT TransactionCashDepositID, Type FROM tbTestStoreClose WHERE EntityID = @EntityID")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashDeposit_InsertWithShift (@EntityID bigint, @DepositType nvarchar(50)) AS " &
+                    "INSERT INTO tbTestStoreClose (EntityID, Type) VALUES (@EntityID, @DepositType) SELECT SCOPE_IDENTITY() AS keycolumn")
+
+        ' The cashier deposit of the day stays as it is, and the store close gets a row of its own.
+        Dim storeCloseId As Long
+        Assert.True(TransactionCashDepositService.CreateStoreCloseDeposit(42, 4, 1, #1/1/2024#, #12/31/2024#, 1, "2024", #1/2/2024#, storeCloseId))
+        Assert.Equal(2L, storeCloseId)
+        Assert.Equal("Store Close", Convert.ToString(_db.Scalar("SELECT Type FROM tbTestStoreClose WHERE TransactionCashDepositID = 2")))
+    End Sub
+
 End Class
