@@ -245,7 +245,9 @@ Public Class UserService
 
 
             Catch ex As Exception
-                result = 0
+                If ExceptionPolicy.HandleException(ex, "Service Policy") Then
+                    Throw
+                End If
             End Try
         End If
         Return result
@@ -301,7 +303,7 @@ Public Class UserService
         Dim user As String
         Dim userFullName As String
         Dim details As String
-        password = HashEncrypt(password.ToLower)
+        password = HashEncrypt(Trim(password.ToLower))
 
         Try
             qryRENVATECUser_InsertDetails_Extra( _
@@ -784,8 +786,10 @@ Public Class UserService
                 result = CheckUniques(userName)
             End If
 
-        Catch
-            Return False
+        Catch ex As Exception
+            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
+                Throw
+            End If
         End Try
 
         If result IsNot Nothing Then
@@ -1847,7 +1851,7 @@ Public Class UserService
     End Function
 
     Public Shared Function ChangePassword(ByVal userName As String, password As String) As Boolean
-        Dim encryptedPassword As String = HashEncrypt(password.ToLower)
+        Dim encryptedPassword As String = HashEncrypt(Trim(password.ToLower))
         Return qryRENVATECUser_SetPassword(userName, encryptedPassword, Nothing, 0, False) = 1
     End Function
 #End Region
