@@ -94,7 +94,7 @@ Public Class ActionItemInstance
             Return (Me.Flags And InstanceFlags.EntityNotifiedOverdueOrder) = InstanceFlags.EntityNotifiedOverdueOrder
         End Get
         Set(value As Boolean)
-            Me.Flags = Me.Flags Or InstanceFlags.EntityNotifiedOverdueOrder
+            If value Then Me.Flags = Me.Flags Or InstanceFlags.EntityNotifiedOverdueOrder Else Me.Flags = Me.Flags And Not InstanceFlags.EntityNotifiedOverdueOrder
         End Set
     End Property
     Public Property VendorNotifiedNotPlaced As Boolean
@@ -102,7 +102,7 @@ Public Class ActionItemInstance
             Return (Me.Flags And InstanceFlags.VendorNotifiedNotPlaced) = InstanceFlags.VendorNotifiedNotPlaced
         End Get
         Set(value As Boolean)
-            Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedNotPlaced
+            If value Then Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedNotPlaced Else Me.Flags = Me.Flags And Not InstanceFlags.VendorNotifiedNotPlaced
         End Set
     End Property
 
@@ -111,7 +111,7 @@ Public Class ActionItemInstance
             Return (Me.Flags And InstanceFlags.VendorNotifiedPlaced) = InstanceFlags.VendorNotifiedPlaced
         End Get
         Set(value As Boolean)
-            Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedPlaced
+            If value Then Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedPlaced Else Me.Flags = Me.Flags And Not InstanceFlags.VendorNotifiedPlaced
         End Set
     End Property
 
@@ -120,7 +120,7 @@ Public Class ActionItemInstance
             Return (Me.Flags And InstanceFlags.VendorNotifiedNotRequired) = InstanceFlags.VendorNotifiedNotRequired
         End Get
         Set(value As Boolean)
-            Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedNotRequired
+            If value Then Me.Flags = Me.Flags Or InstanceFlags.VendorNotifiedNotRequired Else Me.Flags = Me.Flags And Not InstanceFlags.VendorNotifiedNotRequired
         End Set
     End Property
 
