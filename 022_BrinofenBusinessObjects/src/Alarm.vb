@@ -141,6 +141,7 @@ Public Class Alarm
     End Sub
 
     Public Sub [Stop]()
+        If Me._alarmTimer IsNot Nothing Then Me._alarmTimer.Stop()
         Me.SwitchingDevice.Switch(Me.Address, False)
         Me.IsOn = False
         MxClientLogger.LogInfo("(AlarmManager) " + ToString() + " - STOPPED")
