@@ -14,12 +14,15 @@ Public Class AlarmActionSettingCollection
 	''' A repeated Action makes Add throw.
 	''' </summary>
 	Public Sub New(ByVal reader As IDataReader)
-		Do While reader.Read
-			Add(New AlarmActionSetting(reader, False))
-		Loop
-		If reader.IsClosed = False Then
-			reader.Close()
-		End If
+		Try
+			Do While reader.Read
+				Add(New AlarmActionSetting(reader, False))
+			Loop
+		Finally
+			If reader.IsClosed = False Then
+				reader.Close()
+			End If
+		End Try
 	End Sub
 
 End Class
