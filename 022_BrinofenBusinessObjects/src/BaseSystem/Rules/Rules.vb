@@ -87,7 +87,7 @@ Namespace BaseSystem.Rules
             ' Two rule sets are equal when the id text plus the RuleData XML text match, e.g. id 5
             ' with "<g/>" gives "5<g/>" on both sides. Name, zone, entity, employee and the
             ' in-memory RuleGroups are not compared.
-            Return ruleSet1.LabourRulesetId.ToString() & ruleSet1.RuleData.Value.ToString() = ruleSet2.LabourRulesetId.ToString() & ruleSet2.RuleData.Value.ToString()
+            Return ruleSet1.LabourRulesetId.ToString() & If(ruleSet1.RuleData Is Nothing, String.Empty, ruleSet1.RuleData.Value.ToString()) = ruleSet2.LabourRulesetId.ToString() & If(ruleSet2.RuleData Is Nothing, String.Empty, ruleSet2.RuleData.Value.ToString())
         End Operator
 
         Public Shared Operator <>(ruleSet1 As LabourRulesetBase, ruleSet2 As LabourRulesetBase) As Boolean
