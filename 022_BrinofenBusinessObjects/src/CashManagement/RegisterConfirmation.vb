@@ -221,9 +221,9 @@ Public Class CashCountDetailList
     ''' </summary>
     Public Function FindDetail(ByVal code As String) As CashCountDetail
         For Each detail As CashCountDetail In Me
-            ' The comparison is case-sensitive. A detail with a Nothing code throws here.
+            ' The comparison is case-sensitive. A detail with a Nothing code matches only a Nothing code.
             ' Detail codes are Nothing when loaded from a row or reader without that column.
-            If detail.DenominationCode.Equals(code) Then Return detail
+            If String.Equals(detail.DenominationCode, code) Then Return detail
         Next
         Return Nothing
     End Function
