@@ -7,6 +7,7 @@ Imports RENVATEC.Utilities
 Imports System.Reflection
 Imports System.Diagnostics
 Imports System.Xml.Serialization
+Imports System.Threading
 
 ''' <summary>
 ''' A person record whose fields are loaded from a data reader, a dictionary, another Contact or a
@@ -959,8 +960,8 @@ Public Class Contact
     Public Shared ReadOnly Property Empty() As Contact
         Get
             If _empty Is Nothing Then
-                _empty = New Contact()
-                With _empty
+                Dim created As New Contact()
+                With created
                     .ContactID = Long.MinValue
                     .ContactName = String.Empty
                     .Title = String.Empty
@@ -1000,6 +1001,7 @@ Public Class Contact
                     .UserPassword = String.Empty
                     .IdForModule = Long.MinValue
                 End With
+                Interlocked.CompareExchange(_empty, created, Nothing)
             End If
             Return _empty
         End Get
