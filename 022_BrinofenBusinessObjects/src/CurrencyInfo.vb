@@ -115,6 +115,7 @@ Public Class CurrencyInfo
         Integer.TryParse(denomination.Substring(denomination.IndexOf("R") + 1), replacement)
         denomination = denomination.Substring(0, denomination.IndexOf("R"))
       End If
+      If denomination.Length = 0 Then Continue For
       Dim valueString As String = denomination.Substring(1)
       ' A token whose value is not numeric, such as a bare "D", is skipped without error.
       If IsNumeric(valueString) Then

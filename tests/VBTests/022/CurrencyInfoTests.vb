@@ -15,4 +15,13 @@ Public Class CurrencyInfoTests
         Assert.Equal({"Maj1000", "X5", "Maj20", "Min50"}, denominations.Denominations.Cast(Of Denomination)().Select(Function(d) d.Code))
     End Sub
 
+    <Fact>
+    Public Sub DenominationSet_WithATrailingComma_StillBuildsFromTheOtherTokens()
+        Dim reader As IDataReader = Query("SELECT 3 AS CurrencyID, 'CZK' AS CurrencyCode, 'Kc' AS Symbol, 'h' AS MinorSymbol, 'D1000,d50,' AS DenominationSet")
+        reader.Read()
+        Dim denominations As DenominationSet = New CurrencyInfo(reader).GetDenominationSet()
+
+        Assert.Equal({"Maj1000", "Min50"}, denominations.Denominations.Cast(Of Denomination)().Select(Function(d) d.Code))
+    End Sub
+
 End Class
