@@ -73,12 +73,12 @@ Imports RENVATEC.Utilities
         Set(value As Integer())
             ' Writes back through DaysOfWeek so the string and the Items snapshot follow.
             ' Example: {1, 3, 5} gives "1#3#5"; an empty array gives an empty string.
-            _weekDays = value
             Dim sb As New System.Text.StringBuilder
-            For Each dayOfWeek As Integer In _weekDays
+            For Each dayOfWeek As Integer In value
                 sb.AppendFormat("{0}{1}", IIf(sb.Length = 0, "", "#"), dayOfWeek)
             Next
             DaysOfWeek = sb.ToString
+            _weekDays = value
         End Set
     End Property
 
@@ -252,6 +252,7 @@ Imports RENVATEC.Utilities
         End Get
         Set(ByVal Value As String)
             _daysOfWeek = Value
+            _weekDays = Nothing
             _items = Nothing
         End Set
     End Property
