@@ -128,11 +128,12 @@ Public Class DmpcAction
         Select Case Me.Action
             Case ActionRackOut
                 ' Pan count is taken from the current resolved quantity, which is the user value
-                ' if present. The check below is against the original Quantity.
+                ' if present. The check below is against the original Quantity: either a pan is
+                ' already off, or the proposal takes at least one off.
                 Dim originalPans As Integer = CInt(Me.ResolveQuantity / divisor)
                 If Me.CanChangeQuantity(proposedQuantity, cookerDetail) Then
                     If (Me.Quantity - proposedQuantity) Mod divisor = 0 Then
-                        If originalPans + 1 <= Me.Quantity / divisor Then
+                        If originalPans + 1 <= Me.Quantity / divisor OrElse CInt(proposedQuantity / divisor) + 1 <= Me.Quantity / divisor Then
                             canAdjust = True
                         End If
                     End If
