@@ -16,11 +16,14 @@ Public Class DmpcItemList
     ''' </summary>
     Public Sub New(ByVal reader As IDataReader)
         Dim item As DmpcItem
-        While reader.Read
-            item = New DmpcItem(reader, False)
-            MyBase.Add(item)
-        End While
-        If reader.IsClosed = False Then reader.Close()
+        Try
+            While reader.Read
+                item = New DmpcItem(reader, False)
+                MyBase.Add(item)
+            End While
+        Finally
+            If reader.IsClosed = False Then reader.Close()
+        End Try
     End Sub
 
     Public Function ToBusinessObjectList() As List(Of MxBusinessObject)
