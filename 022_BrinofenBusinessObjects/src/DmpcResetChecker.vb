@@ -19,6 +19,7 @@ Public Class DmpcResetChecker
     Private _backorderDateList As List(Of DateTime)
     Private _checkInterval As Long
     Private _isChecking As Boolean
+    Private ReadOnly _tickLock As New Object
 
 #Region " Ctors "
 
@@ -123,6 +124,7 @@ Public Class DmpcResetChecker
     Private Sub CheckTimer_Tick(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
         System.Threading.Thread.CurrentThread.CurrentCulture = RENVATEC.Utilities.General.CreateCulture("en-AU")
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-AU", False)
+        SyncLock _tickLock
         TickCounter += 1
         RENVATEC.Utilities.MxClientLogger.LogInfo("(ResetLevelsChecker) TickCounter={0}", TickCounter)
         ' Only the oldest backorder is recorded each tick. A tick with none adds nothing, so that
@@ -131,7 +133,7 @@ Public Class DmpcResetChecker
 
         If oldestBO.HasValue Then
             BackorderDateList.Add(oldestBO.Value)
-            RENVATEC.Utilities.MxClientLogger.LogInfo("(ResetLevelsChecker) Added oldest backorder to list date={0}", oldestBO.Value.ToString("dd/MM/yyyy hh:mm:ss.fff"))
+            RENVATEC.Utilities.MxClientLogger.LogInfo("(ResetLevelsChecker) Added oldest backorder to list date={0}", oldestBO.Value.ToString("dd/MM/yyyy HH:mm:ss.fff"))
         Else
             RENVATEC.Utilities.MxClientLogger.LogInfo("(ResetLevelsChecker) No backorders found.")
         End If
@@ -152,6 +154,7 @@ Public Class DmpcResetChecker
                 StopChecking()
             End If
         End If
+        End SyncLock
 
     End Sub
 
