@@ -138,7 +138,7 @@ Public Class DmpcXmlData
             si.Adjusted += newAdjusted
 
             If Not simulate Then
-                xpi.Current.SelectSingleNode("Adjusted").SetValue(newAdjusted.ToString)
+                xpi.Current.SelectSingleNode("Adjusted").SetValue(XmlConvert.ToString(newAdjusted))
                 adjDelta += newAdjusted - currAdjusted
             End If
 
