@@ -203,7 +203,7 @@ Public Class DropManager
             ' throw an exception. This differes from non droppable items as starvation of dropped
             ' items should be transparent to the user, whereas starvation of non drop items 
             ' breaks the service passed to a requesting  system and requires some feedback. 
-            If resolveTime <> MxConstants.DATETIME_NULL Then
+            If resolveTime <> MxConstants.DATETIME_NULL AndAlso resolveTime <> dropTime Then
                 Throw New NoCookersException
             End If
         End If
