@@ -175,7 +175,7 @@ Public Class DynamicProjectionAdjuster
         trendAdjustment = 1 + ((max - min) / max * factor * Me.AdjustmentWeight)
         ' Floors the multiplier at 0.1. For example, projected 100, actual 0 and weight 1
         ' gives 1 - 1 = 0, which becomes 0.1.
-        If trendAdjustment <= 0 Then trendAdjustment = 0.1
+        If trendAdjustment < 0.1 Then trendAdjustment = 0.1
 
         ' The variance is a percentage of the larger value: 50 / 100 × 100 = 50.
         Me.ReCalulateWeight((max - min) / max * 100, factor)
