@@ -140,9 +140,9 @@ Namespace Labour
                 Return _payRate
             End Get
             Set(ByVal value As Nullable(Of Decimal))
-                ' The HasValue clause catches a change from Nothing to a value. Lifted <> returns
+                ' The HasValue clauses catch a change to or from Nothing. Lifted <> returns
                 ' Nothing when either operand is Nothing, and If treats that as False.
-                If Not _payRate.HasValue() AndAlso value.HasValue() OrElse _payRate <> value Then
+                If Not _payRate.HasValue() AndAlso value.HasValue() OrElse _payRate.HasValue() AndAlso Not value.HasValue() OrElse _payRate <> value Then
                     _payRate = value
                     OnPropertyChanged("PayRate")
                     _items = Nothing
@@ -155,7 +155,7 @@ Namespace Labour
                 Return _isPrimary
             End Get
             Set(ByVal value As Nullable(Of Boolean))
-                If Not _isPrimary.HasValue() AndAlso value.HasValue() OrElse _isPrimary <> value Then
+                If Not _isPrimary.HasValue() AndAlso value.HasValue() OrElse _isPrimary.HasValue() AndAlso Not value.HasValue() OrElse _isPrimary <> value Then
                     _isPrimary = value
                     OnPropertyChanged("IsPrimary")
                     _items = Nothing
@@ -168,7 +168,7 @@ Namespace Labour
                 Return _priority
             End Get
             Set(ByVal value As Nullable(Of Integer))
-                If Not _priority.HasValue() AndAlso value.HasValue() OrElse _priority <> value Then
+                If Not _priority.HasValue() AndAlso value.HasValue() OrElse _priority.HasValue() AndAlso Not value.HasValue() OrElse _priority <> value Then
                     _priority = value
                     OnPropertyChanged("Priority")
                     _items = Nothing
@@ -181,7 +181,7 @@ Namespace Labour
                 Return _age
             End Get
             Set(ByVal value As Nullable(Of Integer))
-                If Not _age.HasValue() AndAlso value.HasValue() OrElse _age <> value Then
+                If Not _age.HasValue() AndAlso value.HasValue() OrElse _age.HasValue() AndAlso Not value.HasValue() OrElse _age <> value Then
                     _age = value
                     OnPropertyChanged("Age")
                     _items = Nothing
@@ -194,7 +194,7 @@ Namespace Labour
                 Return _frequency
             End Get
             Set(ByVal value As Nullable(Of Integer))
-                If Not _frequency.HasValue() AndAlso value.HasValue() OrElse _frequency <> value Then
+                If Not _frequency.HasValue() AndAlso value.HasValue() OrElse _frequency.HasValue() AndAlso Not value.HasValue() OrElse _frequency <> value Then
                     _frequency = value
                     OnPropertyChanged("Frequency")
                     _items = Nothing
@@ -246,7 +246,7 @@ Namespace Labour
                 Return _payAllBreaksFrom
             End Get
             Set(ByVal value As Nullable(Of DateTime))
-                If Not _payAllBreaksFrom.HasValue() AndAlso value.HasValue() OrElse _payAllBreaksFrom <> value Then
+                If Not _payAllBreaksFrom.HasValue() AndAlso value.HasValue() OrElse _payAllBreaksFrom.HasValue() AndAlso Not value.HasValue() OrElse _payAllBreaksFrom <> value Then
                     _payAllBreaksFrom = value
                     OnPropertyChanged("PayAllBreaksFrom")
                     _items = Nothing
