@@ -34,9 +34,9 @@ Public Class LabourHoursImport
         End Get
         Set(ByVal value As Nullable(Of Long))
             ' A lifted <> on Nullable(Of Long) yields Nothing when either side has no value, and
-            ' If treats Nothing as False. The first clause is what lets a value replace an empty
-            ' field. EmployeeID and JobID work the same way.
-            If (Not _entityID.HasValue AndAlso value.HasValue) OrElse _entityID <> value Then
+            ' If treats Nothing as False. The first two clauses let a value replace an empty
+            ' field and Nothing clear a set one. EmployeeID and JobID work the same way.
+            If (Not _entityID.HasValue AndAlso value.HasValue) OrElse (_entityID.HasValue AndAlso Not value.HasValue) OrElse _entityID <> value Then
                 _entityID = value
                 OnPropertyChanged("EntityID")
             End If
@@ -51,7 +51,7 @@ Public Class LabourHoursImport
             Return _employeeID
         End Get
         Set(ByVal value As Nullable(Of Long))
-            If (Not _employeeID.HasValue AndAlso value.HasValue) OrElse _employeeID <> value Then
+            If (Not _employeeID.HasValue AndAlso value.HasValue) OrElse (_employeeID.HasValue AndAlso Not value.HasValue) OrElse _employeeID <> value Then
                 _employeeID = value
                 OnPropertyChanged("EmployeeID")
             End If
@@ -64,7 +64,7 @@ Public Class LabourHoursImport
             Return _jobID
         End Get
         Set(ByVal value As Nullable(Of Long))
-            If (Not _jobID.HasValue AndAlso value.HasValue) OrElse _jobID <> value Then
+            If (Not _jobID.HasValue AndAlso value.HasValue) OrElse (_jobID.HasValue AndAlso Not value.HasValue) OrElse _jobID <> value Then
                 _jobID = value
                 OnPropertyChanged("JobID")
             End If
