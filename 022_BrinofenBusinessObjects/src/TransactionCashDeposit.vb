@@ -39,7 +39,7 @@ Partial Public Class TransactionCashDeposit
         End Get
     End Property
 
-    <DependsOn("Amt_Skims", "CashFloat2", "CashDeposit", "EFTPOS", "Cheque", "Accounts", "Vouchers", "VoucherCheques", "PettyCash", "OtherUnpaid", "CashOut", "RegisterSales")> _
+    <DependsOn("Amt_Skims", "CashFloat2", "CashDeposit", "EFTPOS", "Cheque", "Accounts", "Vouchers", "VoucherCheques", "PettyCash", "OtherUnpaid", "CashOut", "PaidIn", "RegisterSales")> _
     Public ReadOnly Property CashOverShort() As Double
         Get
             ' Reading this property also stores the result in CashOver. Positive means over,
@@ -61,7 +61,7 @@ Partial Public Class TransactionCashDeposit
     End Property
 
 
-    <DependsOn("Amt_Skims", "CashFloat2", "CashDeposit", "EFTPOS", "Accounts", "Vouchers", "VoucherCheques", "PettyCash", "OtherUnpaid", "CashOut", "RegisterSales", _
+    <DependsOn("Amt_Skims", "CashFloat2", "CashDeposit", "EFTPOS", "Accounts", "Vouchers", "VoucherCheques", "PettyCash", "OtherUnpaid", "CashOut", "PaidIn", "RegisterSales", _
                "Vouchers", "VouchersPolled", "VoucherCheques", "VoucherChequesPolled", "Cheque", "ChequesPolled")> _
     Public ReadOnly Property CashOverShortDetailCash() As Double
         Get
