@@ -73,6 +73,10 @@ Public Class ValidationException
         Dim result = New StringBuilder()
 
 
+        If Me._validationObject Is Nothing Then
+            Return MyBase.ToString()
+        End If
+
         For Each evt As MxEvent In Me._validationObject.ValidationErrors.ToArray
             result.Append(evt.Text + "<BR>")
 
