@@ -1131,7 +1131,7 @@ vbTab & "Synced=99 " & vbCrLf & _
                 If Not modLiveLink.RENVATECGeneric_Execute( _
                     "UPDATE " & smpDatabaseName & ".[dbo].[EJOrder] " & _
                     "SET IsSynced=1 " & _
-                    "WHERE ejo_dtStartTime < '" & DateTime.Now.AddDays(-DaysInRear).ToString("dd/MMM/yyyy") & "'", errMsg) Then
+                    "WHERE ejo_dtStartTime < '" & DateTime.Now.AddDays(-DaysInRear).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'", errMsg) Then
                     ' This point is reached only when both ADDs succeeded, which means only on
                     ' the call that created the column. Later calls fail on the existing
                     ' column and skip the backfill. The cutoff string has no time part, so the

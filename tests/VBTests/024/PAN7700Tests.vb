@@ -57,6 +57,34 @@ Namespace Panasonic
             End Using
         End Sub
 
+        <Fact>
+        Public Sub FirstSetupUnderAnotherCultureMarksOldOrdersSynced()
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            Using database As New SalesDatabase()
+                LiveLinkConfiguration.PanasonicDatabaseName = "SMP"
+                CreateJournal(database)
+                AddOrder(database, 1001, 1, "5.50", 1, 11, "5.50", "CASH")
+                database.Execute("UPDATE SMP.dbo.EJOrder SET ejo_dtStartTime = '" & DateTime.Now.AddDays(-30).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'")
+                AddOrder(database, 1002, 2, "3.20", 1, 12, "3.20", "EFT")
+                database.Execute("UPDATE SMP.dbo.EJOrder SET ejo_dtStartTime = '" & DateTime.Now.AddDays(-1).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' WHERE ejt_nID = 1002")
+                ' A first install: the journal has no IsSynced column yet.
+                database.Execute("ALTER TABLE SMP.dbo.EJOrder DROP COLUMN IsSynced")
+
+                Try
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+                    ' Setup runs again at the next start, when the column is already there.
+                    PAN7700.PAN7700_CreateStoredProcedures()
+                    Assert.True(PAN7700.PAN7700_CreateStoredProcedures())
+                    Assert.True(PAN7700.PAN7700_ImportData())
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = culture
+                End Try
+
+                ' The month-old order was there before the install: only the new one is copied.
+                Assert.Equal({"1002"}, database.Rows("SELECT DISTINCT TransactionID FROM tbSalesMain").Rows.Cast(Of DataRow)().Select(Function(row) String.Join(" ", SalesDatabase.Fields(row))).ToArray())
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
