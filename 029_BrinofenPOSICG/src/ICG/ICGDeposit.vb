@@ -322,7 +322,7 @@ Namespace ICG
 
       Catch ex As Exception
         modLiveLink.LogEvent(EventLogEntryType.Error, "Exception [ICG]: {0}", ex.ToString)
-        bSuccess = True
+        bSuccess = False
       Finally
         ' Disconnect from the database
         ICGProcess.CloseSqlConnection()
