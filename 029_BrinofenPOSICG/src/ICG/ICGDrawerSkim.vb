@@ -321,7 +321,7 @@ Namespace ICG
 
       Catch ex As Exception
         modLiveLink.LogEvent(EventLogEntryType.Error, "Exception [ICG]: {0}", ex.ToString)
-        bSuccess = True
+        bSuccess = False
       Finally
         ' Disconnect from the database
         ICGProcess.CloseSqlConnection()
