@@ -267,6 +267,8 @@ Namespace ICG
                     ' Check - Update transaction versions
                     If Not UpdateTransactionVersion(_transactionID, _transactionDate, _posRegisterID, versionNumber) Then
                         'update failed because there is no previous version or version update failed, mark as failed
+                        doTransaction = False
+                        added = False
                         Return False
                     End If
                 End If
@@ -505,7 +507,7 @@ Namespace ICG
                 End If
             Catch ex As Exception
                 LogEvent(EventLogEntryType.Error, "Exception [ICG]: {0}", ex.ToString)
-                success = True
+                success = False
             Finally
                 CloseSqlConnection()
             End Try
