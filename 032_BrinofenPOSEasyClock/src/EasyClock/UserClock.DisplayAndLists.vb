@@ -227,6 +227,8 @@ Partial Public Class UserClock
                 shiftTypeString = "Break Ended"
             Case ShiftType.RestPauseStart
                 shiftTypeString = "Paid Rest Pause Taken"
+            Case ShiftType.RestPauseEnd
+                shiftTypeString = "Paid Rest Pause Ended"
             Case Else
                 shiftTypeString = "Unknown"
         End Select
