@@ -189,7 +189,7 @@ Namespace EasyClock
                         If _lastOrder <> TimePunchOrder.ReverseEmployee Then
                             punches.Reverse()
                         Else
-                            _lastOrder = TimePunchOrder.Employee
+                            order = TimePunchOrder.Employee
                         End If
                 End Select
 
