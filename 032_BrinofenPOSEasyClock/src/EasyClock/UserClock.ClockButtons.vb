@@ -262,7 +262,7 @@ Namespace EasyClock
                         MinimalResetValues()
                         Return
                     End If
-                ElseIf lastShiftType = ShiftType.RestPauseEnd And LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly Then
+                ElseIf lastShiftType = ShiftType.RestPauseEnd Then
                     Dim lastShiftTime As DateTime = GetLastShiftTime(user.EmployeeID, Nothing)
 
                     If lastShiftTime >= DateTime.Now Then
@@ -403,7 +403,8 @@ Namespace EasyClock
                 Dim lastShiftType = GetLastShiftType(user.EmployeeID)
 
                 ' A rest pause is allowed after StartShift, EndBreak, or a RestPauseEnd, provided
-                ' that the relevant punch time has passed when early clock-in is on.
+                ' that the RestPauseEnd time has passed, and the StartShift time when early
+                ' clock-in is on.
                 If lastShiftType = ShiftType.NotSet Or lastShiftType = ShiftType.EndShift Then
                     MessageBox.Show("You have no open shift. You can not take a rest pause", "Rest Pause", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     MinimalResetValues()
@@ -424,7 +425,7 @@ Namespace EasyClock
                     MessageBox.Show("You are still on a rest pause. You can not take another rest pause", "Rest Pause", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     MinimalResetValues()
                     Return
-                ElseIf lastShiftType = ShiftType.RestPauseEnd And LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly Then
+                ElseIf lastShiftType = ShiftType.RestPauseEnd Then
                     Dim lastShiftTime As DateTime = GetLastShiftTime(user.EmployeeID, Nothing)
 
                     If lastShiftTime >= DateTime.Now Then
@@ -575,8 +576,10 @@ Namespace EasyClock
 
             Do While CheckCount < MaxAttempts
                 If RetreiveCommands(Applications.EasyClock, CommandID) = Commands.RefreshComboBox Then
-                    SetUserList()
-                    ButtonRefreshUsers.Enabled = True
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    SetUserList()
+                                                    ButtonRefreshUsers.Enabled = True
+                                                End Sub))
                     ' Passes back the CommandID as left by RetreiveCommands, so the command that
                     ' triggered this refresh is updated.
                     UpdateCommand(CommandID)
@@ -586,7 +589,7 @@ Namespace EasyClock
                 Threading.Thread.Sleep(5000) 'wait 5 seconds before checking again
             Loop
             ' The button is also re-enabled on timeout so the user can retry.
-            ButtonRefreshUsers.Enabled = True
+            Me.Invoke(New MethodInvoker(Sub() ButtonRefreshUsers.Enabled = True))
             MessageBox.Show("User refresh timed out. Please try again.")
         End Sub
 #End Region
