@@ -102,8 +102,10 @@ Namespace EasyClock
             Dim ds As DataSet
             Dim retVal As String = String.Empty
             Dim result As Commands
-            modLiveLink.RENVATECGeneric_ListAll(LiveLinkConfiguration.Use_ODBC_DB_Connect,
-                                           sql, "tbCommands", ds, retVal, True)
+            If Not modLiveLink.RENVATECGeneric_ListAll(LiveLinkConfiguration.Use_ODBC_DB_Connect,
+                                           sql, "tbCommands", ds, retVal, True) OrElse ds Is Nothing Then
+                Return result
+            End If
 
             Dim dt As DataTable = ds.Tables("tbCommands")
 
@@ -145,15 +147,17 @@ Namespace EasyClock
             Dim attempts As Integer = 0
             Do Until attempts >= retryCounter
                 If Not IsSyncUsersRequested() Then
-                    SetUserList()
-                    Me.ButtonRefreshUsers.Enabled = True
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    SetUserList()
+                                                    Me.ButtonRefreshUsers.Enabled = True
+                                                End Sub))
                     Exit Sub
                 End If
                 attempts += 1
                 System.Threading.Thread.Sleep(1000)
             Loop
 
-            Me.ButtonRefreshUsers.Enabled = True
+            Me.Invoke(New MethodInvoker(Sub() Me.ButtonRefreshUsers.Enabled = True))
             MessageBox.Show("User refresh timed out. Please try again.")
         End Sub
 
