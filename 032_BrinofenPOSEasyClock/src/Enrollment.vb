@@ -66,8 +66,7 @@ Public Class Enrollment
 #End Region
 
     Private Sub Enrollment_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Capture starts when the form loads, before the access code is checked.
-        Init()
+        ' Capture starts once the access code has been accepted.
     End Sub
 
 #Region "Protected Methods"
@@ -76,6 +75,10 @@ Public Class Enrollment
     '''   Process processing work
     ''' </summary>
     Protected Sub ProcessFingerprintInput(ByVal sample As DPFP.Sample)
+        ' The reader is shared with the clock, so scans reach this form while the access code
+        ' is still asked for. They are ignored until Init has created the enroller.
+        If _enroller Is Nothing Then Return
+
         ' Every sample counts, even one whose features come back empty; only counts 1 to 4 have a
         ' picture box.
         count += 1
@@ -148,7 +151,13 @@ Public Class Enrollment
     Protected Sub DrawPicture(ByVal pictureBox As PictureBox, ByVal sample As DPFP.Sample)
         ' 244 x 273 matches the size of each picture box.
         Dim picture As Image = FingerprintReaderHelper.ConvertSampleToBitmap(sample, 244, 273)
-        pictureBox.Image = picture
+        If pictureBox.InvokeRequired Then
+            pictureBox.Invoke(New MethodInvoker(Sub()
+                                                    pictureBox.Image = picture
+                                                End Sub))
+        Else
+            pictureBox.Image = picture
+        End If
     End Sub
 
 #End Region
@@ -219,6 +228,7 @@ Public Class Enrollment
             btnAccessCode.Visible = False
             pbFingerPrint1.Visible = True
             lblPlaceFinger.Visible = True
+            Init()
             ' 1019 x 433 fits four 244 x 273 boxes at 250-pixel steps, the last ending at x 998,
             ' plus the OK button at y 356.
             Me.Height = 433
