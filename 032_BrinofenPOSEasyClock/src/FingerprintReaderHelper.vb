@@ -43,7 +43,9 @@ Public Class FingerprintReaderHelper
         ' bmp is filled through the output parameter.
         converter.ConvertToPicture(Sample, bmp)
 
-        Return ResizeImage(bmp, width, height)
+        Using bmp
+            Return ResizeImage(bmp, width, height)
+        End Using
     End Function
 
     ''' <summary>
