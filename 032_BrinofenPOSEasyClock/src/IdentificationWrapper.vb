@@ -50,6 +50,7 @@ Public Class IdentificationWrapper
         Dim identificationResult As New BiometricItem
         Dim _features As DPFP.FeatureSet
         _features = FingerprintReaderHelper.ExtractFeatures(sample, DPFP.Processing.DataPurpose.Verification)
+        If _features Is Nothing Then Return identificationResult
 
         For Each user As BiometricUser In _userList
             Dim result As New Verification.Result()
