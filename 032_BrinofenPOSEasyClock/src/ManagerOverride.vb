@@ -242,8 +242,8 @@ Public Class ManagerOverride
     End Sub
 
     Private Sub SetDisplayTime()
-        ' "HH" is the 24-hour hour, so at 2:30 in the afternoon this shows "14:30 PM".
-        TextBoxCurrentTime.Text = Format(Now, "HH:mm tt")
+        ' "hh" is the 12-hour hour, so at 2:30 in the afternoon this shows "02:30 PM".
+        TextBoxCurrentTime.Text = Format(Now, "hh:mm tt")
         LabelDate.Text = Format(Now, "dddd, dd-MMM-yyyy")
     End Sub
 
