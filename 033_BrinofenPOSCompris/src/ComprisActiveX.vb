@@ -48,7 +48,7 @@ Public Class ComprisActiveX
             EODPostScript = ScriptPostEOD
 
             Dim fs As System.IO.FileStream = System.IO.File.Open(POSConfigFile, IO.FileMode.Open)
-            Dim sr As New System.IO.StreamReader(fs)
+            Using sr As New System.IO.StreamReader(fs)
             Dim strData As String = sr.ReadLine()
             ' -1 means no POSCOUNT value has been found yet. A count of zero or more read from the
             ' file is kept as read.
@@ -71,7 +71,7 @@ Public Class ComprisActiveX
                 TotalTerminals = RegisterCount
                 LogEvent("Error: Failed to initialize terminal count.", EventLogEntryType.Error)
             End If
-            sr.Close()
+            End Using
         Catch ex As Exception
             ' Reached on a missing config file, a non-numeric count or any other setup error.
             TotalTerminals = RegisterCount
@@ -250,7 +250,7 @@ Public Class ComprisActiveX
         Try
             If Not String.IsNullOrEmpty(Script) Then
                 LogEvent("COMPRIS - Running script=[" & Script & "]")
-                If Shell("""" & Script & """", AppWinStyle.MinimizedNoFocus, LiveLinkConfiguration.ComprisActiveScriptBlockingEnabled) = 0 Then
+                If Shell("""" & Script & """", AppWinStyle.MinimizedNoFocus, LiveLinkConfiguration.ComprisActiveScriptBlockingEnabled) = 0 AndAlso Not LiveLinkConfiguration.ComprisActiveScriptBlockingEnabled Then
                     LogEvent("Error: [COMPRIS] - Script failed to run=[" & Script & "]", EventLogEntryType.Error)
                     rtn = False
                 End If
