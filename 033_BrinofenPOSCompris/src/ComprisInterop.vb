@@ -134,7 +134,7 @@ Public Class ComprisInterop
                 Dim regProcess As Process = New Process()
                 regProcess.StartInfo.FileName = "regsvr32"
                 ' /s suppresses regsvr32's dialog boxes.
-                regProcess.StartInfo.Arguments = String.Format(" /s {0}", LiveLinkConfiguration.ComprisPddFilesDLL)
+                regProcess.StartInfo.Arguments = String.Format(" /s ""{0}""", pddFilesFullPath)
                 regProcess.StartInfo.UseShellExecute = False
                 regProcess.StartInfo.CreateNoWindow = True
 
