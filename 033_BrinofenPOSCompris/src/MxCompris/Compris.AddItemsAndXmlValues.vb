@@ -353,10 +353,12 @@ Namespace MxCompris
                 End If
 
                 ' Key by the TransactionID from the voidDetail
-                AddRowDB("C", "R", "RefundedOrderIndicator", voidDetail.TransactionId, voidDetail.TerminalId, 0, voidDetail.Time,
+                If Not AddRowDB("C", "R", "RefundedOrderIndicator", voidDetail.TransactionId, voidDetail.TerminalId, 0, voidDetail.Time,
                          If(LiveLinkConfiguration.ComprisExcludeTaxFromRefund, amount - voidDetail.TaxAmount, amount),
                             1, voidType, CInt(If(LiveLinkConfiguration.ComprisUseTransactionIdToMapOriginalTransaction, Row.Item("TransactionID"), Row.Item("POSTransactionID"))), OperatorID, OperatorName, False, Nothing,
-                         SequenceNo, 0, CType(0, SalesServiceType), False, 0, BusinessDate, Nothing)
+                         SequenceNo, 0, CType(0, SalesServiceType), False, 0, BusinessDate, Nothing) Then
+                    RetValue = False
+                End If
 
             Catch ex As Exception
                 RetValue = False
