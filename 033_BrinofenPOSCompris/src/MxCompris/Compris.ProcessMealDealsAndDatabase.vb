@@ -260,7 +260,7 @@ Namespace MxCompris
             Try
                 Return CInt([Enum].Parse(GetType(ServiceType), serviceMapping, True))
             Catch ex As Exception
-                AlertAndLogEvent(EventLogEntryType.Warning, "Compris service mappings in configuration file are invalid.{0} is not a valid key, (value is {1}), Error: {2}", serviceMapping(0), serviceMapping(1), ex)
+                AlertAndLogEvent(EventLogEntryType.Warning, "Compris service mappings in configuration file are invalid.{0} is not a valid key, Error: {1}", serviceMapping, ex)
             End Try
             Return -1
         End Function
