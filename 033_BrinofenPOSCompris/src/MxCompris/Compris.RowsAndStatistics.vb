@@ -28,8 +28,7 @@ Partial Public Class Compris
 
 		Try
 
-			Dim InsertRowCommand As IDbCommand
-			InsertRowCommand = DBFactory.CreateCommand("INSERT INTO [tbSalesMain] " +
+			Using InsertRowCommand As IDbCommand = DBFactory.CreateCommand("INSERT INTO [tbSalesMain] " +
 			"(RecordType, TransactionID, RecordSubType, EntityID, RegisterID, " +
 			"PollDate, PollCount, PollAmount, ClerkID, ClerkName, CustomerID, Synced, " +
 			"PluCodeID, PluCode, SequenceNO, Flag, PriceLevel, ApplyTax, DateAdded, SubTypeDescription, " +
@@ -77,6 +76,7 @@ Partial Public Class Compris
 			' The identity is read through the same command, connection and transaction as the
 			' insert.
 			RowId = DBFactory.GetLastInsertedIdentityValue(InsertRowCommand)
+			End Using
 		Catch ex As Exception
 			Me.AlertAndLogEvent(EventLogEntryType.Error, "Exception: [AddComboRowDB] - " & ex.Message)
 		End Try
@@ -92,9 +92,7 @@ Partial Public Class Compris
 
 		Dim Result As Boolean = True
 		Try
-			Dim UpdateRowCommand As IDbCommand
-
-			UpdateRowCommand = DBFactory.CreateCommand("UPDATE [tbSalesMain] " +
+			Using UpdateRowCommand As IDbCommand = DBFactory.CreateCommand("UPDATE [tbSalesMain] " +
 			"SET RecordType=@RecordType, RecordSubType=@RecordSubType, " +
 			"EntityID=@EntityID, RegisterID=@RegisterID, PollDate=@PollDate, " +
 			"PollCount=@PollCount, PollAmount=@PollAmount, ClerkID=@ClerkID, " +
@@ -134,6 +132,7 @@ Partial Public Class Compris
 			CreateParameter(UpdateRowCommand, "@POSTransactionID", POSTransactionId)
 			CreateParameter(UpdateRowCommand, "@TransactionVersion", TransactionVersion)
 			UpdateRowCommand.ExecuteNonQuery()
+			End Using
 		Catch ex As Exception
 			Result = False
 			Me.AlertAndLogEvent(EventLogEntryType.Error, "Exception: [UpdateRow] - " & ex.Message)
@@ -150,10 +149,11 @@ Partial Public Class Compris
 			' POSTransactionID and Flag from the version-0 'H' row of the same TransactionId. If
 			' that header row does not exist, the join matches nothing and no row changes.
 			If Me.TransactionVersion < 0 Then
-				Dim UpdateRowCommand As IDbCommand = DBFactory.CreateCommand("UPDATE tbSalesMain SET tbSalesMain.PollDate = Sale.PollDate, tbSalesMain.RegisterID = Sale.RegisterID, tbSalesMain.POSTransactionID = Sale.POSTransactionID, tbSalesMain.Flag = Sale.Flag FROM tbSalesMain JOIN tbSalesMain Sale ON tbSalesMain.TransactionId = Sale.TransactionId WHERE tbSalesMain.TransactionVersion = @TransactionVersion AND Sale.RecordType = 'H' AND Sale.TransactionId = @TransactionId AND Sale.TransactionVersion = 0 ", Me.DBConnection, Me.DBTransaction)
+				Using UpdateRowCommand As IDbCommand = DBFactory.CreateCommand("UPDATE tbSalesMain SET tbSalesMain.PollDate = Sale.PollDate, tbSalesMain.RegisterID = Sale.RegisterID, tbSalesMain.POSTransactionID = Sale.POSTransactionID, tbSalesMain.Flag = Sale.Flag FROM tbSalesMain JOIN tbSalesMain Sale ON tbSalesMain.TransactionId = Sale.TransactionId WHERE tbSalesMain.TransactionVersion = @TransactionVersion AND Sale.RecordType = 'H' AND Sale.TransactionId = @TransactionId AND Sale.TransactionVersion = 0 ", Me.DBConnection, Me.DBTransaction)
 				CreateParameter(UpdateRowCommand, "@TransactionID", TransactionId)
 				CreateParameter(UpdateRowCommand, "@TransactionVersion", TransactionVersion)
 				UpdateRowCommand.ExecuteNonQuery()
+				End Using
 			End If
 		Catch ex As Exception
 			Result = False
@@ -169,12 +169,13 @@ Partial Public Class Compris
 			' Only for a negative TransactionVersion. The cashier is written onto every row of the
 			' current version of this TransactionId, not onto a single row.
 			If Me.TransactionVersion < 0 Then
-				Dim updateRowCommand As IDbCommand = DBFactory.CreateCommand("UPDATE tbSalesMain SET ClerkID = @ClerkID, ClerkName = @ClerkName WHERE TransactionVersion = @TransactionVersion AND TransactionId = @TransactionId ", Me.DBConnection, Me.DBTransaction)
+				Using updateRowCommand As IDbCommand = DBFactory.CreateCommand("UPDATE tbSalesMain SET ClerkID = @ClerkID, ClerkName = @ClerkName WHERE TransactionVersion = @TransactionVersion AND TransactionId = @TransactionId ", Me.DBConnection, Me.DBTransaction)
 				CreateParameter(updateRowCommand, "@TransactionID", TransactionId)
 				CreateParameter(updateRowCommand, "@TransactionVersion", Me.TransactionVersion)
 				CreateParameter(updateRowCommand, "@ClerkID", clerkID)
 				CreateParameter(updateRowCommand, "@ClerkName", clerkName)
 				updateRowCommand.ExecuteNonQuery()
+				End Using
 			End If
 		Catch ex As Exception
 			result = False
