@@ -207,6 +207,8 @@ Namespace MxCompris
                 ' The error folder is purged on the same retention period as the archive.
                 DeleteArchivedXmlFiles(XmlFileErrorPath)
 
+                retVal = True
+
             Else
 
                 ' Failed to retrieve the list of files.
