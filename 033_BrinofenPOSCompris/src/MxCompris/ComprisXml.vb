@@ -201,6 +201,8 @@ Partial Public Class Compris
 
         For Each dr In Ds.Tables("tbSalesMain").Rows
 
+            NewParentId = 0
+
             ' A ParentId is remapped only if its parent was copied earlier in this loop. This
             ' relies on the ParentId, SalesMainId order of the query.
             If Not TypeOf dr.Item("ParentID") Is DBNull Then
