@@ -79,6 +79,7 @@ Namespace MxCompris.Reports
                 Else
                     _sqlTransaction.Rollback()
                 End If
+                _sqlTransaction = Nothing
             End If
         End Sub
 
@@ -349,7 +350,7 @@ Namespace MxCompris.Reports
 
         ''' <summary>
         ''' Must run on the open Brinofen connection, inside the current transaction. A failed query
-        ''' returns False, so the rows are then written.
+        ''' throws, so the rows are then not written.
         ''' </summary>
         Private Function CheckExists(recordType As String, transactionID As Integer) As Boolean
             Dim exists As Boolean
@@ -367,7 +368,7 @@ Namespace MxCompris.Reports
 
             If Not Compris.SqlCommand_List(sqlCommand, "tbSalesMain", errorText, data) Then
                 LogEvent(Diagnostics.EventLogEntryType.Error, "Compris DCR: Failed to check if record exists (Type:{0} TransactionID:{1}. SQL Error: {2}", recordType, transactionID, errorText)
-                exists = False
+                Throw New InvalidOperationException(errorText)
             ElseIf data Is Nothing OrElse data.Tables("tbSalesMain").Rows.Count <= 0 Then
                 exists = False
             Else
