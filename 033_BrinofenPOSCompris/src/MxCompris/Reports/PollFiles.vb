@@ -104,6 +104,7 @@ Public Class PollFiles
             Catch ex As Exception
                 modLiveLink.LogEvent(EventLogEntryType.Error, "(Compris Poll Files) Exception occurred processing poll file ({0}). Exception: {1}", file, ex.ToString())
                 fileStatus = ArchiveStatus.Errors
+                allSucessful = False
             Finally
                 ' perform file management processes
                 If fileStatus <> ArchiveStatus.NoAction Then
