@@ -2053,7 +2053,9 @@ Public Class Intouch
                                 ' the header and on every other row of the order.
                                 transactionRecord.TerminalId = paymentRecord.TerminalNumber
                                 transactionRecord.EmpId = paymentRecord.CashierId
+                                DBOpen()
                                 transactionRecord.EmpName = Me.LookupCashierName(paymentRecord)
+                                DBClose()
                             End If
 
                             If Not String.IsNullOrEmpty(LiveLinkConfiguration.IntouchDiscountPaymentKey) AndAlso LiveLinkConfiguration.IntouchDiscountPaymentKey.ToLower() = paymentRecord.Description.ToLower() Then
@@ -5046,7 +5048,10 @@ Public Class Intouch
                     Dim NewTransactionVersion As Integer = CInt(row("TransactionVersion")) + 1
                     Dim Flag As Integer = CInt(row("Flag"))
 
-                    AddRowDB(RecordType, RecordSubType, SubTypeDescription, InternalTransactionId, RegisterId, CustomerId, PollDate, PollAmount, PollCount, PLUCode, PLUCodeId, ClerkId, ClerkName, ApplyTax, ItemTax, SequenceNo, NewTransactionVersion, Flag)
+                    If Not (AddRowDB(RecordType, RecordSubType, SubTypeDescription, InternalTransactionId, RegisterId, CustomerId, PollDate, PollAmount, PollCount, PLUCode, PLUCodeId, ClerkId, ClerkName, ApplyTax, ItemTax, SequenceNo, NewTransactionVersion, Flag)) Then
+                        success = False
+                        Exit Try
+                    End If
 
                 Next
 
