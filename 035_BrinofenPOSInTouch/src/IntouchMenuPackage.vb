@@ -92,7 +92,7 @@ Public Class IntouchMenuPackage
                                                                              OptionValue,
                                                                              SessionCommandType.MenuPackage,
                                                                              InTouchResponse.CreateXMLResponse(),
-                                                                             SessionProcessStatus.Failure,
+                                                                             SessionProcessStatus.Success,
                                                                              Date.Now))
 
                     status = True

@@ -9,6 +9,7 @@ End Enum
 ''' Status stored with a menu package response, on the values of SessionCommandResponse.ResponseStatus.
 ''' </summary>
 Public Enum SessionProcessStatus As Byte
+    Success = SessionCommandResponse.ResponseStatus.Success
     Failure = SessionCommandResponse.ResponseStatus.Error
 End Enum
 
