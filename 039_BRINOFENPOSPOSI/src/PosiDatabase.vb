@@ -28,6 +28,7 @@ Public Class PosiDatabase
         Dim MyLastSequenceNo As Long
 
         MyLocalConnection = New OdbcConnection(ConnectionString)
+        Try
         MyLocalConnection.Open()
 
         MyConnection = New SqlConnection(MyConnectionString)
@@ -91,8 +92,10 @@ Public Class PosiDatabase
             Call New SqlCommand("Update tbSalesMain Set Synced=0 Where Synced=100", MyConnection).ExecuteNonQuery()
         Next
 
-        MyConnection.Close()
-        MyLocalConnection.Close()
+        Finally
+            If MyConnection IsNot Nothing Then MyConnection.Close()
+            MyLocalConnection.Close()
+        End Try
 
     End Sub
 End Class
