@@ -156,10 +156,10 @@ Public Class iPOSDayRec
         sql.AppendLine("WHERE ")
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             'Use single quotes for SQL queries
-            sql.AppendFormat(vbTab & "CashRec.CashRecDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat(vbTab & "CashRec.CashRecDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
             'Use pound signs for Access queries
-            sql.AppendFormat(vbTab & "CashRec.CashRecDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat(vbTab & "CashRec.CashRecDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
 
         sql.AppendLine("ORDER BY ")

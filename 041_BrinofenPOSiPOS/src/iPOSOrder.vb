@@ -1662,16 +1662,16 @@ Public Class iPOSOrder
         ' Access.
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled = True Then
             ' SQL only...
-            sql.AppendFormat("  ((Orders.OrderDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.OrderDteTme < '{0}') {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("OR  (Orders.PaidDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.PaidDteTme < '{0}')) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat("  ((Orders.OrderDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.OrderDteTme < '{0}') {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("OR  (Orders.PaidDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.PaidDteTme < '{0}')) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
             ' Access compatible...
-            sql.AppendFormat("  ((Orders.OrderDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.OrderDteTme < #{0}#) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("OR  (Orders.PaidDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.PaidDteTme < #{0}#)) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat("  ((Orders.OrderDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.OrderDteTme < #{0}#) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("OR  (Orders.PaidDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.PaidDteTme < #{0}#)) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
 
         ' A failed query throws, carrying the date and the SQL error text, unlike the per-row

@@ -562,12 +562,12 @@ Public Class iPOSStandardOrder
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             ' The window covers one day from orderDate up to, but not including, orderDate
             ' plus one day. The SQL path quotes the dates as strings.
-            sql.AppendFormat("  ((Orders.OrderDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.OrderDteTme < '{0}')) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat("  ((Orders.OrderDteTme >= '{0}' {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.OrderDteTme < '{0}')) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
             ' The other path uses # delimiters, the Access/Jet date literal form.
-            sql.AppendFormat("  ((Orders.OrderDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND   Orders.OrderDteTme < #{0}#)) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat("  ((Orders.OrderDteTme >= #{0}# {1}", orderDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND   Orders.OrderDteTme < #{0}#)) {1}", orderDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
 
         If ListAll(sql.ToString(), "Orders", data, sqlError) = False Then

@@ -149,6 +149,20 @@ Namespace iPOSImport
                          Rows("SELECT RecordType, RecordSubType, PollAmount FROM tbSalesMain WHERE RecordType IN ('I', 'F') AND TransactionID = 1001 ORDER BY SalesMainID"))
         End Sub
 
+        <Fact>
+        Public Sub DayCloseIsReadUnderAGermanCulture()
+            _database.Execute("INSERT INTO CashRec VALUES (3, '14-Dec-2026 00:00:00', 43.5)")
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                Assert.True(New iPOS(42, _database.ConnectionString).Process(_day))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+
+            Assert.Equal({"1000003|DayClose|43.5"}, Rows("SELECT TransactionID, RecordSubType, PollAmount FROM tbSalesMain WHERE RecordType = 'C'"))
+        End Sub
+
         Public Sub Dispose() Implements IDisposable.Dispose
             LiveLinkConfiguration.iPOSProductsMxCodeEnabled = False
             LiveLinkConfiguration.iPOSStandardMode = False
