@@ -188,15 +188,15 @@ Public Class iPOSDriverRec
         sql.AppendLine("WHERE ")
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             'Use single quotes for SQL queries
-            sql.AppendFormat(vbTab & "DriverRec.DriverRecDte >= '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat(vbTab & "DriverRec.DriverRecDte >= '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
             ' The range is half-open, from queryDate up to but not including queryDate plus one
             ' day. A 06:00 query covers up to 05:59:59 the next day, and a midnight query covers
             ' exactly one calendar day.
-            sql.AppendFormat("AND DriverRec.DriverRecDte < '{0}' {1}", queryDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat("AND DriverRec.DriverRecDte < '{0}' {1}", queryDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
             'Use pound signs for Access queries
-            sql.AppendFormat(vbTab & "DriverRec.DriverRecDte >= #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
-            sql.AppendFormat("AND DriverRec.DriverRecDte < #{0}# {1}", queryDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            sql.AppendFormat(vbTab & "DriverRec.DriverRecDte >= #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("AND DriverRec.DriverRecDte < #{0}# {1}", queryDate.AddDays(1).ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
         sql.AppendLine("ORDER BY ")
         sql.AppendLine(vbTab & "DriverRec.DriverRecDte ")
