@@ -669,7 +669,7 @@ Public Class iPOSOrder
                 Return False
             End If
 
-            If _bumpDteTme <> bumpTime Then
+            If _monitor <> 0 AndAlso _bumpDteTme <> bumpTime Then
                 Return False
             End If
 
@@ -1377,7 +1377,7 @@ Public Class iPOSOrder
         If _bumpDteTme <> Nothing AndAlso _monitor <> 0 Then
 
             ' A bump time is written only when the order has a make monitor. Equals(DataSet)
-            ' still compares the bump time.
+            ' compares the bump time only in that case.
             iPOS.AddRowDB("S",
                           "BumpTime",
                           _orderKey,

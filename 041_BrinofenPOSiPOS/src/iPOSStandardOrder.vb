@@ -312,7 +312,7 @@ Public Class iPOSStandardOrder
             End Select
         Next
 
-        If _bumpDteTme <> bumpTime Then
+        If _monitor <> 0 AndAlso _bumpDteTme <> bumpTime Then
             Return False
         End If
 

@@ -150,6 +150,18 @@ Namespace iPOSImport
         End Sub
 
         <Fact>
+        Public Sub BumpedOrderWithoutAMakeMonitorIsNotWrittenAgain()
+            AddOrder(1001, 3, 5, 0, 18.5D, "2026-12-14 12:00:00.000", "2026-12-14 12:10:00.000")
+            _database.Execute("UPDATE Orders SET Monitor = 0, BumpDteTme = '2026-12-14 12:05:00.000'")
+            _database.Execute("INSERT INTO Transactions VALUES (1, 1001, 1, 'S', '', 1, 18.5, 18.5, 0, 0, 10, 5)")
+
+            Assert.True(New iPOS(42, _database.ConnectionString).Process(_day))
+            Assert.True(New iPOS(42, _database.ConnectionString).Process(_day))
+
+            Assert.Equal({"0|18.5"}, Rows("SELECT TransactionVersion, PollAmount FROM tbSalesMain WHERE RecordType = 'H' ORDER BY SalesMainID"))
+        End Sub
+
+        <Fact>
         Public Sub DayCloseIsReadUnderAGermanCulture()
             _database.Execute("INSERT INTO CashRec VALUES (3, '14-Dec-2026 00:00:00', 43.5)")
             Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
