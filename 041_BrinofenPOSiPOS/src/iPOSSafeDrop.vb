@@ -145,10 +145,10 @@ Public Class iPOSSafeDrop
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             ' Only rows whose SafeDropDte equals queryDate to the second are read. SQL Server
             ' takes the date as a quoted string and Access takes it between # signs. MMM
-            ' follows the current culture's month names.
-            cql.AppendFormat("	SafeDrops.SafeDropDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            ' uses the invariant culture's month names.
+            cql.AppendFormat("	SafeDrops.SafeDropDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
-            cql.AppendFormat("	SafeDrops.SafeDropDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss"), vbCrLf)
+            cql.AppendFormat("	SafeDrops.SafeDropDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
         cql.AppendLine("ORDER BY ")
         cql.AppendLine("	SafeDrops.SafeDropDte ")
