@@ -95,8 +95,8 @@ Public Class iPOSUpdateHelper
         If value = Nothing Then
             Return nullValue
         End If
-        ' No format provider is passed, so the date text follows the current culture.
-        Return String.Format("#{0}#", value)
+        ' The invariant culture is passed, so the date text is always month-first.
+        Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "#{0:MM/dd/yyyy HH:mm:ss}#", value)
     End Function
 
     Friend Shared Function AccessEncode(ByVal value As String) As String
@@ -105,7 +105,7 @@ Public Class iPOSUpdateHelper
             Return nullValue
         End If
         ' Quotes are doubled, so it's becomes 'it''s'. Bare line feeds become CR LF.
-        Return String.Format("'{0}'", value.Replace("'", "''")).Replace(vbLf, vbCrLf)
+        Return String.Format("'{0}'", value.Replace("'", "''")).Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
     End Function
 
     Friend Shared Function GetBooleanValue(ByVal value As Boolean) As String
