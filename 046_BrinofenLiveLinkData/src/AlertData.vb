@@ -196,6 +196,7 @@ Public Class AlertData
             LogEvent(EventLogEntryType.Error, "Failed to set 'Synced' for alert transaction. SQL:{0}{0}{1}{0}Error:{0}{0}{2}", vbNewLine, _SQL, _error)
             Throw New MxException("Failed to set 'Synced' for alert transaction.")
         End If
+        _result = True
         Return _result
 
     End Function
