@@ -97,6 +97,8 @@ Public MustInherit Class SummaryDataBase
 			LogEvent(EventLogEntryType.Error, "Failed to set 'Synced' for summary transaction. SQL:{0}{0}{1}{0}Error:{0}{0}{2}", vbCrLf, SQLStatement, LastSQLError)
 			Throw New MxException("Failed to set 'Synced' for summary transaction.")
 		End If
+
+		Return True
 	End Function
 
 	''' <summary>
@@ -258,7 +260,7 @@ Public Class SummaryWithDateAdded
 		SQLStatement.AppendFormat("AND RegisterID = {0} {1}", registerID, vbCrLf)
 		' The unseparated yyyyMMdd form is read the same way by SQL Server whatever its
 		' language or date settings.
-		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
+		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss.fff"), vbCrLf)
 
 		Return SQLStatement.ToString()
 	End Function
@@ -273,7 +275,7 @@ Public Class SummaryWithDateAdded
 		SQLStatement.AppendFormat("AND TransactionVersion = {0} {1}", transactionVersion, vbCrLf)
 		SQLStatement.AppendFormat("AND PollDate = '{0}' {1}", EscapeSql(pollDate), vbCrLf)
 		SQLStatement.AppendFormat("AND RegisterID = {0} {1}", registerID, vbCrLf)
-		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
+		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss.fff"), vbCrLf)
 		' Leaves an existing token in place, so a transaction picked up again keeps the token
 		' it already has.
 		SQLStatement.AppendLine("AND SyncToken IS NULL ")
@@ -293,7 +295,7 @@ Public Class SummaryWithDateAdded
 		SQLStatement.AppendFormat("AND PollDate = '{0}' {1}", EscapeSql(pollDate), vbCrLf)
 		SQLStatement.AppendFormat("AND RegisterID = {0} {1}", registerID, vbCrLf)
 		SQLStatement.AppendFormat("AND TransactionVersion = {0} {1}", transactionVersion, vbCrLf)
-		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
+		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss.fff"), vbCrLf)
 		SQLStatement.AppendLine("AND Synced=0 ")
 		SQLStatement.AppendLine("UNION SELECT 2 AS [Order], * ")
 		SQLStatement.AppendLine("FROM tbSalesMain ")
@@ -302,7 +304,7 @@ Public Class SummaryWithDateAdded
 		SQLStatement.AppendFormat("AND PollDate = '{0}' {1}", EscapeSql(pollDate), vbCrLf)
 		SQLStatement.AppendFormat("AND RegisterID = {0} {1}", registerID, vbCrLf)
 		SQLStatement.AppendFormat("AND TransactionVersion = {0} {1}", transactionVersion, vbCrLf)
-		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
+		SQLStatement.AppendFormat("AND DateAdded = '{0}' {1}", dateAdded.ToString("yyyyMMdd HH:mm:ss.fff"), vbCrLf)
 		SQLStatement.AppendLine("AND Synced=0 ")
 		SQLStatement.AppendLine("ORDER BY [Order] ")
 

@@ -44,6 +44,21 @@ Namespace LiveLinkData
         End Sub
 
         <Fact>
+        Public Sub SummaryAddedWithMillisecondsIsLoadedAndMarkedSynced()
+            Using database As New SalesDatabase()
+                database.Execute("INSERT INTO tbSalesMain (RecordType, TransactionID, TransactionVersion, PollDate, RegisterID, PollAmount, Synced, DateAdded) VALUES ('Summary', 501, 0, '2026-12-14 10:00:00', 2, 30, 0, '2026-12-14 10:05:00.250')")
+                database.Execute("INSERT INTO tbSalesMain (RecordType, TransactionID, TransactionVersion, PollDate, RegisterID, PollAmount, Synced, DateAdded) VALUES ('Item', 501, 0, '2026-12-14 10:00:00', 2, 30, 0, '2026-12-14 10:05:00.250')")
+
+                Dim headers As DataTable = SendDataHelper.GetHeaders(SendDataHelper.LiveLinkDataType.SummaryWithDateAdded, 10)
+                Dim item As ILiveLinkData = SendDataHelper.Create(SendDataHelper.LiveLinkDataType.SummaryWithDateAdded, headers.Rows(0))
+                Assert.Equal({"Summary", "Item"}, item.Data.Rows.Cast(Of DataRow).Select(Function(r) r("RecordType").ToString()).ToArray())
+
+                item.UpdateSynced(SendDataHelper.Synced.Success)
+                Assert.Equal({"1", "1"}, database.Rows("SELECT Synced FROM tbSalesMain ORDER BY SalesMainID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()).ToArray())
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AlertStampedOnAnEarlierPassKeepsItsTokenAndIsMatchedBySalesMainID()
             Using database As New SalesDatabase()
                 database.Execute("INSERT INTO tbSalesMain (RecordType, RecordSubType, TransactionID, PollDate, Synced, SyncToken, DateAdded) VALUES ('Alert', 'Door', 7, '2026-12-14 09:00:00', 0, 'earlier-token', '2026-12-14 09:00:00')")
