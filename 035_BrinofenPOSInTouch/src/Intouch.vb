@@ -3949,7 +3949,7 @@ Public Class Intouch
 
             Using cmd As New SqlClient.SqlCommand(sql.ToString(), DBConnection, DBTransaction)
 
-                cmd.Parameters.AddWithValue("@PollDate", transactionTime.ToString("dd-MMM-yyyy HH:mm:ss"))
+                cmd.Parameters.AddWithValue("@PollDate", transactionTime.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 cmd.Parameters.AddWithValue("@ClerkID", clerkId)
 
                 Dim clerkName As String = MxDataUtility.StringValue(cmd.ExecuteScalar(), String.Empty)
@@ -5105,7 +5105,7 @@ Public Class Intouch
                 cmd.Parameters.AddWithValue("@RecordSubType", If(String.IsNullOrEmpty(MxDataUtility.StringValue(RecordSubType)), String.Empty, MxDataUtility.StringValue(RecordSubType)))
                 cmd.Parameters.AddWithValue("@EntityID", _entityId)
                 cmd.Parameters.AddWithValue("@RegisterID", RegisterId)
-                cmd.Parameters.AddWithValue("@PollDate", PollDate.ToString("dd-MMM-yyyy HH:mm:ss"))
+                cmd.Parameters.AddWithValue("@PollDate", PollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 cmd.Parameters.AddWithValue("@PollCount", PollCount)
                 cmd.Parameters.AddWithValue("@PollAmount", PollAmount)
                 cmd.Parameters.AddWithValue("@ClerkID", ClerkId)

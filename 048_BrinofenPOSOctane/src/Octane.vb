@@ -841,9 +841,9 @@ Public Class Octane
                 Command.Parameters.AddWithValue("@RecordSubType", MxDataUtility.StringValue(recordSubType, String.Empty))
                 Command.Parameters.AddWithValue("@EntityID", Me.EntityId)
                 Command.Parameters.AddWithValue("@RegisterID", registerId)
-                ' PollDate is sent as text using the current culture's month abbreviation, which
+                ' PollDate is sent as text using the invariant culture's month abbreviation, which
                 ' the server must be able to read back.
-                Command.Parameters.AddWithValue("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss"))
+                Command.Parameters.AddWithValue("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 Command.Parameters.AddWithValue("@PollCount", pollCount)
                 Command.Parameters.AddWithValue("@PollAmount", pollAmount)
                 Command.Parameters.AddWithValue("@ClerkID", clerkId)

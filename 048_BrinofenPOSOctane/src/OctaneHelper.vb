@@ -153,7 +153,7 @@ Public MustInherit Class OctaneExport
     Public Overridable Function CheckUnique(entityId As Long, connection As SqlClient.SqlConnection, transaction As SqlClient.SqlTransaction) As Boolean Implements IOctaneExport.CheckUnique
         Dim retVal As Boolean = True
         Try
-            Dim sqlCommand As New SqlClient.SqlCommand("SELECT TOP 1 SalesMainID FROM tbSalesMain WHERE RecordType='H' AND TransactionID=@TransactionID AND PollDate=@PollDate AND PLUCode=@PLUCode AND PLUCodeId=@PLUCodeId ORDER BY TransactionVersion DESC", connection, transaction)
+            Using sqlCommand As New SqlClient.SqlCommand("SELECT TOP 1 SalesMainID FROM tbSalesMain WHERE RecordType='H' AND TransactionID=@TransactionID AND PollDate=@PollDate AND PLUCode=@PLUCode AND PLUCodeId=@PLUCodeId ORDER BY TransactionVersion DESC", connection, transaction)
 
             sqlCommand.Parameters.AddWithValue("@EntityID", entityId)
             sqlCommand.Parameters.AddWithValue("@TransactionID", TransactionID)
@@ -165,6 +165,7 @@ Public MustInherit Class OctaneExport
             If RENVATEC.Utilities.MxDataUtility.LongValue(CLng(sqlCommand.ExecuteScalar), 0) > 0 Then
                 retVal = False
             End If
+            End Using
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception: [OctaneExport->CheckUnique] - Error with TransactionId:[{0}] PollDate:[{1}] RecordType:[{2}] BusinessDay:[{3}].{4}{4}Exception:{4}{4}{5}", TransactionID, StartTime, RecordType, BusinessDay, vbCrLf, ex.ToString())
             ' A failed lookup reports the record as not unique, so it is treated like a duplicate
@@ -208,9 +209,9 @@ Public MustInherit Class OctaneExport
                 sqlCommand.Parameters.AddWithValue("@RecordSubType", RENVATEC.Utilities.MxDataUtility.StringValue(recordSubType, String.Empty))
                 sqlCommand.Parameters.AddWithValue("@EntityID", entityId)
                 sqlCommand.Parameters.AddWithValue("@RegisterID", registerId)
-                ' The date is sent as text. The month abbreviation follows the process's current
+                ' The date is sent as text. The month abbreviation is taken from the invariant
                 ' culture, so the database must be able to parse it.
-                sqlCommand.Parameters.AddWithValue("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss"))
+                sqlCommand.Parameters.AddWithValue("@PollDate", pollDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 sqlCommand.Parameters.AddWithValue("@PollCount", pollCount)
                 sqlCommand.Parameters.AddWithValue("@PollAmount", pollAmount)
                 sqlCommand.Parameters.AddWithValue("@ClerkID", clerkId)
