@@ -165,7 +165,7 @@ Public Class DorlezaConfiguration
         ' Cleared even if some Stop calls threw, since those errors are only logged.
         _consumersEnabled = False
 
-        Return False
+        Return True
     End Function
 
     ''' <summary>
@@ -209,6 +209,6 @@ Public Class DorlezaConfiguration
             LogEvent(EventLogEntryType.Error, "Exception occurred keeping alive the QST Timer DORLEZA consumer. Exception: {0}", ex.ToString)
         End Try
 
-        Return False
+        Return True
     End Function
 End Class
