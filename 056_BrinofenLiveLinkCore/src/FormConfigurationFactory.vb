@@ -92,11 +92,12 @@ Public Class DORLEZAControllerFormConfiguration
   Private Sub RunDORLEZAController()
     Dim hasLock As Boolean = False
     Dim OneInstanceMutex As Threading.Mutex
+    Dim controller As DORLEZAController = _dorlezaController
     Try
       OneInstanceMutex = DORLEZAController.GetMutexLock(hasLock)
       If (hasLock) Then
         If (OneInstanceMutex IsNot Nothing) Then
-          System.Windows.Forms.Application.Run(_dorlezaController)
+          System.Windows.Forms.Application.Run(controller)
           modLiveLink.LogEvent(EventLogEntryType.Information, "DORLEZA Controller closed")
         End If
       Else
@@ -105,8 +106,12 @@ Public Class DORLEZAControllerFormConfiguration
     Catch ex As Exception
       modLiveLink.LogEvent(EventLogEntryType.Error, "Exception occurred in DORLEZA Controller applciation. Exception: {0}", ex.ToString())
     Finally
-      _dorlezaController.Dispose()
-      _dorlezaController = Nothing
+      If (controller IsNot Nothing) Then
+        controller.Dispose()
+      End If
+      If (_dorlezaController Is controller) Then
+        _dorlezaController = Nothing
+      End If
       ' hasLock is passed so the release can tell whether the lock was actually acquired.
       DORLEZAController.ReleaseMutexLock(hasLock, OneInstanceMutex)
     End Try
