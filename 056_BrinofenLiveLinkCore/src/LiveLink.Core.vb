@@ -82,7 +82,7 @@ Partial Public Class LiveLinkCore
   End Sub
 
   ''' <summary>
-  ''' This overload does not take the _processing lock, so it can run at the same time as a timer
+  ''' This overload takes the _processing lock, so it does not run at the same time as a timer
   ''' poll or another forced operation.
   ''' </summary>
   Public Sub ForceImport(ByVal importType As LiveLinkImportType) Implements ILiveLinkCore.ForceImport
@@ -105,7 +105,15 @@ Partial Public Class LiveLinkCore
       End If
     End With
 
-    RunImport(_importConfigurationList.Item(importType), True)
+    If _processing.TryLock Then
+      Try
+        RunImport(_importConfigurationList.Item(importType), True)
+      Finally
+        _processing.Unlock()
+      End Try
+    Else
+      LogStatus.Invoke("Error...", "Failed to run import! a process is already running")
+    End If
   End Sub
 
   ''' <summary>
