@@ -79,6 +79,7 @@ Partial Public Class LiveLinkCore
                     _pluMapXmlDoc.Load(IO.Path.Combine(Application.StartupPath, _pluMapFile))
                 Catch eX As Exception
                     LogEvent("Error: Failed to read PLU Mappings from file:[" & IO.Path.Combine(Application.StartupPath, _pluMapFile) & "] - Exception: " & eX.Message, EventLogEntryType.Error, 0)
+                    _pluMapXmlDoc = Nothing
                     Exit Sub
                 End Try
             End If
@@ -285,10 +286,10 @@ Partial Public Class LiveLinkCore
                                     If item Is Nothing Then
                                         LogStatus("Warning...", String.Format("Failed to match result to transaction ({0}). TransactionID: {1}", dataType, result("TransactionID")))
                                     Else
-                                        ' Every matched result is marked synced, including
-                                        ' Unreceived, Invalid and WrongStore. Only Success
-                                        ' adds to successCount.
-                                        item.UpdateSynced()
+                                        ' Every matched result is marked synced, except
+                                        ' Unsynced, which stays unsynced. Only Sync adds to
+                                        ' successCount.
+                                        If result("Result") <> LiveLinkTransactionResponseCode.Unsynced Then item.UpdateSynced()
                                         Select Case True
                                             Case result("Result") = LiveLinkTransactionResponseCode.Unsynced
                                                 LogStatus("", String.Format("Warning: Transaction [{0}] remains unsynced.", item.TransactionID))
