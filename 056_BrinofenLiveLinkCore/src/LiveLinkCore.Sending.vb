@@ -433,9 +433,11 @@ Partial Public Class LiveLinkCore
                         Next Arecord
 
 
-                        ' Every loaded row is sent, not only the RecordCount rows handled by the
-                        ' loop above, so the count logged and compared below is the loaded row
-                        ' count.
+                        ' Rows past the RecordCount rows given a local token by the loop above are
+                        ' dropped, so only those rows are sent and counted below.
+                        For r As Integer = AttendanceData.Tables("AttendanceData").Rows.Count - 1 To RecordCount Step -1
+                            AttendanceData.Tables("AttendanceData").Rows.RemoveAt(r)
+                        Next r
                         If AttendanceData.Tables("AttendanceData").Rows.Count > 0 Then
                             LogStatus.Invoke("Sending attendance data to server...", "Attendance Batch " & a.ToString & ". Sending " & AttendanceData.Tables("AttendanceData").Rows.Count & " records")
                             GetLease(True)
@@ -451,7 +453,7 @@ Partial Public Class LiveLinkCore
                                     Case POS.Common.eRetailer.LiveLinkResponseCode.Success
                                         If Not (.ResponseData Is Nothing) Then
 
-                                            ' Compared against all loaded rows, not RecordCount.
+                                            ' Compared against the rows sent.
                                             If .ResponseData.Tables("AttendanceDataResults").Rows.Count <> AttendanceData.Tables("AttendanceData").Rows.Count Then
                                                 LogStatus.Invoke("Warning ...", "Response count differs from attendance records sent")
                                                 BackOffCommunications(False, -1)
@@ -632,9 +634,20 @@ Partial Public Class LiveLinkCore
 
         posType = LiveLinkConfiguration.POSType.Trim.ToUpper
 
-        ' Deserialization sits outside the Try. Malformed POSData throws out of SendExtendedData,
-        ' which skips the remaining fingerprint items.
-        Dim fingerPrint As UserFingerprint = JsonConvert.DeserializeObject(Of UserFingerprint)(fingerprintItem.POSData)
+        ' Malformed or empty POSData is treated as a failed send for this item.
+        Dim fingerPrint As UserFingerprint
+        Try
+            fingerPrint = JsonConvert.DeserializeObject(Of UserFingerprint)(fingerprintItem.POSData)
+        Catch sex As Exception
+            fingerPrint = Nothing
+            LogStatus.Invoke("Error ...", sex.Message)
+        End Try
+        If fingerPrint Is Nothing Then
+            extendedPosResponse = New LiveLinkResponse()
+            extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
+            ProcessExtendedPOSDataResponse(extendedPosResponse, fingerprintItem)
+            Exit Sub
+        End If
 
         LogStatus.Invoke("User Fingerprint", "Sending data for user " & fingerPrint.UserId)
 

@@ -299,6 +299,20 @@ Namespace Core
             End Using
         End Sub
 
+        <Fact>
+        Public Sub AFingerprintWithAnEmptyPayloadDoesNotStopTheFingerprintSync()
+            For Each payload In {"", "{""EntityId"":1001,""UserId"":77,""Fingerprint"":""AAEC""}"}
+                _fixture.Scalar(String.Format("INSERT INTO tbExtendedPOSData (ActionTypeId, EntityId, POSTransactionId, BusinessDay, TransactionDate, DateAdded, POSData, Synced) " &
+                                              "VALUES (2, 1001, 0, '{0:yyyy-MM-dd}', '{0:yyyy-MM-dd}', '{0:yyyy-MM-dd}', '{1}', 0)", Date.Today, payload))
+            Next
+
+            _fixture.Core.SendExtendedData(_fixture.Core.LiveLinkID, _fixture.Core.SessionKey, Brinofen.BusinessObjects.LiveLink.ExtendedPOSData.ActionTypeEnum.UserFingerprint)
+
+            ' The empty one is set aside as failed and the next one is sent.
+            Assert.Equal(0, CInt(_fixture.Scalar("SELECT COUNT(*) FROM tbExtendedPOSData WHERE ActionTypeId = 2 AND Synced = 0")))
+            Assert.Contains("UpdateUserFingerprint", _fixture.CentralCalls())
+        End Sub
+
         Private Shared Function PrintLabelCommand(id As Integer) As String
             Dim label As New PrintLabelRequest With {.Id = id, .ItemCode = "4011", .ItemDescription = "Chips", .BusinessDay = Date.Today}
             Return Newtonsoft.Json.JsonConvert.SerializeObject(New LiveLinkCommandRequest With {.CommandId = id, .Data = Newtonsoft.Json.JsonConvert.SerializeObject(label)})
