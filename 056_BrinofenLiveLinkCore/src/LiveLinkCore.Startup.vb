@@ -380,17 +380,20 @@ Partial Public Class LiveLinkCore
         If _initialised Then
             LogEvent("Live Link Already Initialised", EventLogEntryType.Information)
         Else
+            Dim initialiseCompleted As Boolean = False
             Try
                 Initialise()
+                initialiseCompleted = True
             Catch ex As Exception
                 LogEvent(EventLogEntryType.Error, "Exception occurred initialising LiveLink: {0}", ex.ToString)
             Finally
-                ' On success the timer stays off and Start runs. On failure the timer is
-                ' re-enabled, so Initialise is retried every 60 seconds until it succeeds.
+                ' On success the timer stays off and Start runs. If Initialise throws, the timer
+                ' is re-enabled, so Initialise is retried every 60 seconds until it succeeds.
+                ' After a config migration the timer stays off until the restart.
                 If _initialised Then
                     _timerDelayedInitialise.Enabled = False
                     Start()
-                Else
+                ElseIf Not initialiseCompleted Then
                     _timerDelayedInitialise.Enabled = True
                 End If
             End Try
@@ -408,10 +411,9 @@ Partial Public Class LiveLinkCore
             configMigrator.MigrateAppSettings(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "appSettings.config"))
             LogEvent("LiveLink configuration has been migrated to new format. See trace.log  in livelink directory for details.", EventLogEntryType.Information)
             RaiseEvent RestartEvent(Me, New EventArgs())
-            ' The migration path marks the core as initialised although it returns False. The
-            ' delayed-initialise handler checks only _initialised, so it still calls Start
-            ' after a migration.
-            _initialised = True
+            ' The migration path leaves the core uninitialised and returns False, so the
+            ' delayed-initialise handler neither calls Start nor retries after a migration.
+            _initialised = False
             Return False
         End If
 
