@@ -84,7 +84,7 @@ Partial Public Class LiveLinkCore
                     Try
                         dataPurgeMethod = LiveLinkConfiguration.DataPurgeMethod
                     Catch ex As Exception
-                        LogStatus.Invoke("Error...", $"Unknown data purge method [{LiveLinkConfiguration.DataPurgeMethod}]. Using default method.")
+                        LogStatus.Invoke("Error...", $"Unknown data purge method [{ex.Message}]. Using default method.")
                     End Try
                 End If
                 ' Both cutoffs are midnight today minus the days: with 7, everything before
@@ -385,7 +385,7 @@ Partial Public Class LiveLinkCore
                 LogStatus("", "Retrieving user list")
                 Dim result As POS.Common.eRetailer.LiveLinkResponse = WebService.GetUsers(_liveLinkID, _sessionKey, EntityID)
                 If result.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Success Then
-                    ReplaceLocalUsers(CType(result.ResponseData, DataSet))
+                    isSuccess = ReplaceLocalUsers(CType(result.ResponseData, DataSet))
                 Else
 
                     LogStatus("", "Failed to retrieve user list")
