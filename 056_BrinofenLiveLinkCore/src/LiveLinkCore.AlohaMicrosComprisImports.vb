@@ -353,8 +353,8 @@ Partial Public Class LiveLinkCore
             Dim controlInfoRecordsProcessed As Integer = 0
             Dim TotalControlInfoRecordsProcessed As Integer = 0
 
-            ' If the latest check cannot be read, this is Date.MinValue. Subtracting days from it
-            ' throws, and the outer Catch logs the error.
+            ' If the latest check cannot be read, the exception reaches the outer Catch, which
+            ' logs the error.
             Dim LatestClosedCheck As Date = GetLatestMicrosClosedCheck.Date
             Dim StartDate As Date
 
@@ -454,11 +454,12 @@ Partial Public Class LiveLinkCore
                 Case "MICROS9700"
                     Return Brinofen.POS.Micros.Micros9700.Micros9700_ImportData(TradingDate, storeEntityId, MicrosGatewayVersion, ChecksProcessed, TimeRecordsProcessed, MicrosUseCheckDetailTax)
             End Select
-            ' An unknown POS type returns False. Exceptions are swallowed and also yield False, so
+            ' An unknown POS type returns False. Exceptions are logged and also yield False, so
             ' the caller logs them as an error or a cancel.
             Return False
         Catch ex As Exception
-
+            LogEvent(EventLogEntryType.Error, "Exception: [MicrosImportData]  {0}{1}{1}{2}", ex.Message, vbCrLf, ex.StackTrace)
+            LogStatus("Error", ex.Message)
         End Try
 
     End Function
@@ -473,10 +474,9 @@ Partial Public Class LiveLinkCore
                     Return Brinofen.POS.Micros.Micros9700.Micros9700_GetLatestClosedCheck()
             End Select
         Catch ex As Exception
-
+            Throw
         End Try
-        ' Returning Nothing from a Date function gives Date.MinValue, for an unknown POS type or
-        ' after an exception.
+        ' Returning Nothing from a Date function gives Date.MinValue, for an unknown POS type.
         Return Nothing
     End Function
 
@@ -501,6 +501,10 @@ Partial Public Class LiveLinkCore
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception: [ProcessCompris]  {0}{1}{1}{2}", ex.Message, vbCrLf, ex.StackTrace)
             LogStatus("Error", ex.Message)
+            If importConfiguration.Import IsNot Nothing Then
+                importConfiguration.Import.Dispose()
+                importConfiguration.Import = Nothing
+            End If
         Finally
             SetStatus("")
         End Try
