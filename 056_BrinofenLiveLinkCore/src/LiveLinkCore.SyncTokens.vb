@@ -102,7 +102,7 @@ Partial Public Class LiveLinkCore
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
                             ' SYN-12893 : Filtering based on business day from Polldate 
                             sql &= String.Format(" AND (BusinessDay = '{0}')", SqlText(String.Format("{0:yyyy-MM-dd}", HeaderRow("BusinessDay"))))
-                        Case "MICROS", "PIXELPOINT", "PCAMERICA", "SIGNATURE", "COMPRIS", "PAREXALT4", "SILVERWARE"
+                        Case "MICROS", "PIXELPOINT", "PCAMERICA", "SIGNATURE", "COMPRIS", "INTOUCH", "PAREXALT4", "SILVERWARE", "OCTANE"
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
                         Case "NEWPOS", "IPOS"
                             ' Special case for NewPOS and iPOS, they use same code
