@@ -166,6 +166,7 @@ Partial Public Class LiveLinkCore
                     sRC = sbTransactionSql.ToString()
             End Select
         Catch ex As Exception
+            LogEvent("Error building transaction select for POS type " & sPosType & vbNewLine & "Exception: " & ex.Message, EventLogEntryType.Warning, 0)
             sRC = ""
         End Try
         Return sRC
