@@ -274,6 +274,9 @@ Partial Public Class LiveLinkCore
             End Select
 
         Catch ex As Exception
+            modLiveLink.LogEvent("Error adjusting schema (FixSchema)" _
+                                 & vbCrLf & "Error: " & ex.Message,
+                                 EventLogEntryType.Error)
         End Try
 
     End Sub
