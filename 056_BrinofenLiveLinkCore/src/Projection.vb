@@ -31,6 +31,7 @@ Public Class Projection
                 If Not RENVATECGeneric_Execute(sqlCommand, errMsg) Then
                     errorOccurred = True
                     LogEvent(String.Format("Error updating projection.{2}{2}Query: {0}{2}{2}Error: {1}", sqlCommand, errMsg, vbCrLf), EventLogEntryType.Error, 0)
+                    Continue For
                 End If
 
                 ' Get the existing data in the table and store in a dataset
