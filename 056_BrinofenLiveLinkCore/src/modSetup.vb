@@ -277,7 +277,7 @@ Module modSetup
                 coll.Add(sql)
                 sql = "ALTER DATABASE [" + databaseIdentifier + "] SET AUTO_CREATE_STATISTICS ON"
                 coll.Add(sql)
-                sql = "ALTER DATABASE [" + databaseIdentifier + "] SET AUTO_UPDATE_STATISTICS OFF"
+                sql = "ALTER DATABASE [" + databaseIdentifier + "] SET AUTO_UPDATE_STATISTICS ON"
                 coll.Add(sql)
             End If
 
