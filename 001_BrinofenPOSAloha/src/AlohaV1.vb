@@ -716,7 +716,7 @@ Public Class AlohaV1
                         sSQL = sSQL & "'PettyCash', " 'Record SubType description
                         sSQL = sSQL & sEntityID & ", " 'EntityID
                         sSQL = sSQL & "0, " 'Register ID
-                        ' Changed to the nearest PO/PI station open date time if available on 4/29/2013 per feature request in Mantis 4068.
+                        ' The nearest PO/PI station open date time if available.
                         sSQL = sSQL & "'" & sCurrentTransactionTime & "', " 'Poll data
                         sSQL = sSQL & modLiveLink.EvalNull(AlohaRow.Item("COUNT"), "0").ToString & ", " 'poll count
                         sSQL = sSQL & modLiveLink.EvalNull(AlohaRow.Item("AMOUNT"), "0").ToString & ", " 'Poll amount
