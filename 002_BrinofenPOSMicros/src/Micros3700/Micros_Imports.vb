@@ -38,7 +38,7 @@ Partial Public Module Micros
                     sProcessStage = "Cancelled Sales query returned positive row count"
 
                     ShowProgress("Cancelled Sales processed: 0" & " (Trading Date: " & Format(tradingDate, "yyyy-MM-dd") & ")")
-                    MarkAsError(0, 0) '// #62532
+                    MarkAsError(0, 0)
                 End If
 
                 sProcessStage = "Start of Cancelled Sales processing"
@@ -67,7 +67,7 @@ Partial Public Module Micros
                         ImportMicrosRow( _
                                          "C", "CancelledSale", transactionId, EntityId, CInt(EvalNull(.Item("RegisterId"), "0")), CDate(.Item("start_Date_tm")), 1, Convert.ToDouble(cancelledValue), CInt(EvalNull(.Item("emp_seq"), "0")), Trim(String.Format("{0} {1}", EvalNull(.Item("first_name")), EvalNull(.Item("last_name")))), "", 0, 0, "0", 0, CInt(EvalNull(.Item("Chk_Num"))), 0, businessDate, Nothing, Nothing, Nothing, Nothing, Nothing)
 
-                        ' (US:#24026) Import Micros Cancel Stored Value transaction 
+                        ' Import Micros Cancel Stored Value transaction
                         If Brinofen.POS.Common.LiveLinkConfiguration.MicrosStoredValueValidationEnabled Then
                             bResult = bResult And
                                           ImportMicrosRow(
