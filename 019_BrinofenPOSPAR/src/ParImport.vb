@@ -881,7 +881,7 @@ Public Class ParImport
                                     Case "8"
                                         DoRecordImported(FileContext, TransactionContext, New ParRecordService("O", Nothing, ItemArray(2), 0, 0, sDatetime, "OverringOrder"))
                                     Case "9" 'Assuming at this stage, that what this message is trying to keep is a store of the
-                                        '9th pressings of tender - although i'm not sure at what time, 9th tender press can end the transaction.   See #524
+                                        '9th pressings of tender - although i'm not sure at what time, 9th tender press can end the transaction.
                                         DoRecordImported(FileContext, TransactionContext, New ParRecordService("D", Nothing, ItemArray(2), 0, 0, sDatetime, "DrawerClose"))
                                     Case "10"
                                         DoRecordImported(FileContext, TransactionContext, New ParRecordService("B", Nothing, ItemArray(2), 0, 0, sDatetime, "AssemblyBump"))
@@ -917,7 +917,6 @@ Public Class ParImport
                                     GrossOrderTotal = 0
                                 End If
 
-                                'See #504
                                 TransactionContext.GrossOrderTotalGrossOrderTotal = CSng(GrossOrderTotal)
                                 ' For training only the Training row is written and the line
                                 ' ends; the control row is not written.
@@ -929,7 +928,7 @@ Public Class ParImport
                                     DoRecordImported(FileContext, TransactionContext, New ParRecordControl("Q", Nothing, 0, GrossOrderTotal, ParMessage.GROSS_ORDER_TOTAL, "", "GrossOrderTotal"))
                                 End If
                             Case ParMessage.AMOUNT_TENDERED
-                                '#A82 Transaction is completed.  Money has changed fists
+                                'Transaction is completed.  Money has changed fists
                                 TransactionContext.Tendered = True
 
                             Case ParMessage.CHANGE_AMOUNT
@@ -1046,10 +1045,8 @@ Public Class ParImport
                             Case ParMessage.FIXED_MANAGER_DOLLAR_DISCOUNT
                             Case ParMessage.OPEN_MANAGER_DOLLAR_DISCOUNT
                             Case ParMessage.FIXED_PLUS_PERCENT_MARKUP
-                                'See #526
                             Case ParMessage.OPEN_PLUS_PERCENT_MARKUP
                             Case ParMessage.PLUS_PERCENT_TOTAL
-                                'See #469
                                 TransactionContext.PlusPercentTotalPlusPercentMarkupTotal = CSng(ItemArray(2))
                             Case ParMessage.ORDER_PHONED_IN_INDICATOR
                             Case ParMessage.REFUNDED_ORDER_INDICATOR
@@ -1361,7 +1358,6 @@ Public Class ParImport
                             Case ParMessage.POS_LOYALTY_DISCOUNT
                             Case ParMessage.POS_FOREIGN_CURRENCY
                             Case ParMessage.BLOCK_SEQUENCER
-                                'See #637
                                 FileContext.BlockSequencerSequence = CInt(ItemArray(2))
                                 ' This date becomes PollDate for most records and is part of
                                 ' the duplicate key at START_ORDER_TLD, so it must be set
@@ -1391,7 +1387,6 @@ Public Class ParImport
                             Case ParMessage.POS_NATIVE
                             Case ParMessage.GUEST_RECEIPT_FOOTER
                             Case ParMessage.GUEST_RECEIPT_FOOTER_DBLW
-                                'See #517
                             Case ParMessage.OFFLINE_SALES_INDICATOR
                             Case ParMessage.COLOMBIA_ORDER_NUMBER_TLD
                             Case ParMessage.COLOMBIA_GUEST_RECEIPT_TLD
@@ -1554,8 +1549,8 @@ Public Class ParImport
                                 If TransactionContext.RegisterTypeRegisterType = 5 Or TransactionContext.StartOrderTldRejournal <> 0 Then
                                     GoTo SkipImport
                                 End If
-                                'See #737 range 1 to 49 => 0c, 50 to 99 => 50c
-                                DoRecordImported(FileContext, TransactionContext, New ParRecordFinancial("9", 0, CSng(ItemArray(2)), CInt(142), "", "Rounding"))
+                                'Range 1 to 49 => 0c, 50 to 99 => 50c
+                                DoRecordImported(FileContext, TransactionContext, New ParRecordFinancial("9", 0, CSng(ItemArray(2)), 142, "", "Rounding"))
 
                             Case ParMessage.VAT_TAX_REDUCTION
                                 'VAT Tax when an item is discounted
@@ -1762,7 +1757,7 @@ SkipImport:
         ' the close time before writing.
         Select Case Record.SubTypeDescription
             Case "EndOfBusiness", "StartOfBusiness", "ShiftClose", "DrawerPull"
-                'See #25 Change import logic to perform multiple imports if required.
+                'Change import logic to perform multiple imports if required.
             Case Else
                 Record.PollDate = FileContext.BlockSequencerDate
         End Select
