@@ -1564,7 +1564,6 @@ Public Class ParExalt4
                         AddSale(sale)
                     End If
                 Else
-                    'NOTE: Git Issue - #70
                     'As per Pending Reports, training orders to be grossed.
                     AddTraining(sale)
                 End If
