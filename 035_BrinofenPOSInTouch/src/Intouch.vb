@@ -565,7 +565,7 @@ Public Class Intouch
             Intouch.GetValue(lines, PaymentIndex.DrawerPullNumber, DrawerPullNumber)
             Intouch.GetValue(lines, PaymentIndex.CashBack, CashBack)
 
-            ' MM.Int.Rev.8.x [21] MX is robust at handling multiple transactions of bleeds and pay outs, and so we can have unique id with reference number
+            ' MX is robust at handling multiple transactions of bleeds and pay outs, and so we can have unique id with reference number
             UniquePaymentId = Intouch.CreateUniqueId(Me.Time, Me.PaymentRecordNumber, UniqueIdType.Payment)
 
         End Sub
@@ -659,7 +659,7 @@ Public Class Intouch
 
             End If
 
-            ' MM.Int.Rev.8.x [21] MX is robust at handling multiple transactions of bleeds and pay outs, and so we can have unique id with reference number
+            ' MX is robust at handling multiple transactions of bleeds and pay outs, and so we can have unique id with reference number
             UniquePullId = Intouch.CreateUniqueId(Me.PullDateTime, Me.PullRecordNumber, UniqueIdType.DrawerPull)
 
         End Sub
@@ -1197,7 +1197,7 @@ Public Class Intouch
         ' batch in both folders.
         Dim importFile As String = System.IO.Path.Combine(workingExportPath, fileNameWithoutExtension)
 
-        'MM.Int.Rev.6.0 [07.c] - Dont copy files that are already exist
+        'Dont copy files that are already exist
         If ((System.IO.File.Exists(headerFile & HeaderExtension)) _
             AndAlso (_fileExportInfo.ContainsKey(fileNameWithoutExtension) AndAlso _
             _fileExportInfo(fileNameWithoutExtension).HeaderLastModified = System.IO.File.GetLastWriteTime(headerFile & HeaderExtension))) Then
@@ -1241,7 +1241,7 @@ Public Class Intouch
                     ' of MMP checks base.MMP next to the header.
                     timeStampCheckExtension = "." & LiveLinkConfiguration.IntouchTimeStampCheckFile
 
-                    'MM.Int.Rev.6.0 [07.c] - Check the timestamp directly from time file.
+                    'Check the timestamp directly from time file.
                     'We presume that the data file is a mirror of the time stamp check file. 
                     If (System.IO.File.Exists(importFile & HeaderExtension)) _
                         AndAlso (System.IO.File.Exists(importFile & timeStampCheckExtension)) _
@@ -1452,7 +1452,6 @@ Public Class Intouch
 
                     Application.DoEvents()
 
-                    ' MM.Int.Rev.8.0 [Task 16190]
                     ' Paid Glues represent individual payments in accounts in Payments records
                     ' PayGlues collects Payment Record Numbers (store-based) and relates them to a TransactionRecordNumber (store-based).
                     If Not (ProcessPayGlue()) Then
@@ -1480,7 +1479,6 @@ Public Class Intouch
 
                     Application.DoEvents()
 
-                    ' MM.Int.Rev.8.0 [Task 22218]
                     If DrawerPullsEnabled Then
                         If Not (ProcessDrawerPulls()) Then
 
@@ -2068,7 +2066,7 @@ Public Class Intouch
                             ' Add this payment to the MX transaction object
                             transactionRecord.Payments.Add(paymentRecord)
 
-                            ' MM.Int.Rev.8.1 [Task 36321] - Loyalty Customer Info and Linked Data Lookup
+                            ' Loyalty Customer Info and Linked Data Lookup
 
                             If (paymentRecord.TypeCode = PaymentType.HouseCharge) Then
 
@@ -3300,7 +3298,6 @@ Public Class Intouch
                         ' Extra drawer skim
                         recordSubType = FinancialRecordType.DrawerSkim
                     Case PaymentType.PaidOut
-                        ' MM.Int.Rev.8.2 [36] PIR#11
                         recordSubType = FinancialRecordType.PaidOut
                     Case Else
                         recordSubType = FinancialRecordType.Payment
@@ -4741,7 +4738,7 @@ Public Class Intouch
                     Exit Try
             End Select
             ' Process this punch if we haven't already
-            ' MM.Int.Rev.8.2 PIR#12 - only if the time and employee matches
+            ' Only if the time and employee matches
             If (CheckNewAttendance(AttendanceRecord.Name, AttendanceRecord.EmployeeNumber, AttendanceRecord.PunchTime, recordSubType)) Then
                 '-----------------------------------------------
                 ' Time Attendance Start
@@ -4796,8 +4793,8 @@ Public Class Intouch
         Dim success As Boolean = True
         Try
             DBConnection.Open()
-            'MM.Int.Rev.7.2 [41] PIR#27 - Reading Uncommitted was causing sometimes tbSalesMain to be locked by other process
-            '                           - And we sometimes loose money of that Transaction Sales because it goes in infinitely waiting
+            'Reading Uncommitted was causing sometimes tbSalesMain to be locked by other process
+            'And we sometimes loose money of that Transaction Sales because it goes in infinitely waiting
             DBTransaction = DBConnection.BeginTransaction(IsolationLevel.ReadCommitted)
         Catch ex As System.Exception
             success = False
