@@ -179,7 +179,6 @@ OnExit:
         ''' to Items.
         ''' </summary>
         Private Function ProcessSalesSurchargeAsSalesItem(XmlElem As Xml.XmlNode, ByRef Items As List(Of SaleItem)) As Boolean
-            Dim ret As Boolean = True
             Dim newSurcharge As New SaleItem With {.Description = "Surcharge", .IsSurcharge = True}
             ' Quantity stays 1 when the message has no quantity element.
             newSurcharge.Quantity = 1
@@ -208,7 +207,7 @@ OnExit:
             newSurcharge.UnitPriceNet = Convert.ToDouble(newSurcharge.NetPrice)
             newSurcharge.CalculateTax()
             Items.Add(newSurcharge)
-            Return ret
+            Return True
         End Function
 
         Private Function ProcessSaleChargedTip(XmlElem As Xml.XmlNode) As Boolean
