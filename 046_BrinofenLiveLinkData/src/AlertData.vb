@@ -186,7 +186,6 @@ Public Class AlertData
 
     Public Function UpdateSynced(syncValue As SendDataHelper.Synced) As Boolean Implements ILiveLinkData.UpdateSynced
 
-        Dim _result As Boolean
         Dim _error As String
         Dim _SQL As String
 
@@ -196,8 +195,7 @@ Public Class AlertData
             LogEvent(EventLogEntryType.Error, "Failed to set 'Synced' for alert transaction. SQL:{0}{0}{1}{0}Error:{0}{0}{2}", vbNewLine, _SQL, _error)
             Throw New MxException("Failed to set 'Synced' for alert transaction.")
         End If
-        _result = True
-        Return _result
+        Return True
 
     End Function
 
