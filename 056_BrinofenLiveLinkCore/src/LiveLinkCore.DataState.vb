@@ -414,7 +414,7 @@ Partial Public Class LiveLinkCore
             Case "PARJOURNAL", "PAN7700"
                 Return "SalesData" & "-" & Format(CDate(HeaderRow("PollDate")), "yyyyMMdd") & "-" & HeaderRow("TransactionID").ToString()
 
-                '2016/04/25 [TFS 12827] (Unify filename formatting for Radiant/RPOS)
+                'Unify filename formatting for Radiant/RPOS
             Case "RADIANT", "RPOS"
                 Return $"SalesData-{Format(CDate(HeaderRow("BusinessDay")), "yyyyMMdd")}-{CDate(HeaderRow("PollDate")):yyyyMMddHHmmss}-{HeaderRow("TransactionID")}-{HeaderRow("TransactionVersion")}"
             Case Else

@@ -29,32 +29,30 @@ Partial Public Class LiveLinkCore
                         Case "ALOHA"
                             sql &= " AND (CONVERT(DATETIME, PollDate)='" & Format(CDate(HeaderRow("PollDate")), "dd-MMM-yyyy HH:mm:ss") & "') "
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
-                            ' SYN-12893 : Filtering based on business day from Polldate 
+                            ' Filtering based on business day from Polldate 
                             sql &= String.Format(" AND (BusinessDay = '{0}')", SqlText(String.Format("{0:yyyy-MM-dd}", HeaderRow("BusinessDay"))))
                         Case "MICROS", "PIXELPOINT", "PCAMERICA", "SIGNATURE", "COMPRIS", "INTOUCH", "PAREXALT4", "SILVERWARE", "OCTANE"
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
 
                         Case "NEWPOS", "IPOS"
                             ' Special case for NewPOS and iPOS, they use same code
-                            ' SO-NEWPOS-261 : NewPOS/SOS Multiple rows preference between transaction in Sales Feed
+                            ' NewPOS/SOS Multiple rows preference between transaction in Sales Feed
                             sql &= String.Format(" AND (RegisterID = {0})", HeaderRow("RegisterID"))
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
 
                         Case "MICROSOFTRMS"
-                            ' SYN-11592 : MS RMS : No Offset in PollDate so excluded from processedb filter. For now only filtering on Transaction Version.
+                            ' MS RMS : No Offset in PollDate so excluded from processedb filter. For now only filtering on Transaction Version.
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
                         Case "ICG"
                             sql &= String.Format(" AND (TransactionVersion = {0}) ", MxDataUtility.IntegerValue(HeaderRow("TransactionVersion"), 0))
-                            ' DE14231
                             sql &= String.Format(" AND (PollDate = '{0}') ", SqlText(HeaderRow("PollDate").ToString))
-                            ' SSIM-10283
                             sql &= String.Format(" AND (SubTypeDescription = '{0}') ", SqlText(HeaderRow("SubTypeDescription").ToString))
                         Case "RADIANT", "RPOS"
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
-                            ' SSIM-10360 : Filtering based on business day from Polldate 
+                            ' Filtering based on business day from Polldate 
                             sql &= String.Format(" AND (BusinessDay = '{0}')", SqlText(String.Format("{0:yyyy-MM-dd}", HeaderRow("BusinessDay"))))
                         Case "PARJOURNAL", "PAN7700"
                             ' No additional filter
@@ -100,31 +98,29 @@ Partial Public Class LiveLinkCore
                         Case "ALOHA"
                             sql &= " AND (CONVERT(DATETIME, PollDate)='" & Format(CDate(HeaderRow("PollDate")), "dd-MMM-yyyy HH:mm:ss") & "') "
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
-                            ' SYN-12893 : Filtering based on business day from Polldate 
+                            ' Filtering based on business day from Polldate 
                             sql &= String.Format(" AND (BusinessDay = '{0}')", SqlText(String.Format("{0:yyyy-MM-dd}", HeaderRow("BusinessDay"))))
                         Case "MICROS", "PIXELPOINT", "PCAMERICA", "SIGNATURE", "COMPRIS", "INTOUCH", "PAREXALT4", "SILVERWARE", "OCTANE"
                             sql &= " AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ")"
                         Case "NEWPOS", "IPOS"
                             ' Special case for NewPOS and iPOS, they use same code
-                            ' SO-NEWPOS-261 : NewPOS/SOS Multiple rows preference between transaction in Sales Feed
+                            ' NewPOS/SOS Multiple rows preference between transaction in Sales Feed
                             sql &= String.Format(" AND (RegisterID = {0})", HeaderRow("RegisterID"))
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
 
                         Case "MICROSOFTRMS"
-                            ' SYN-11592 : MS RMS : No Offset in PollDate so excluded from processedb filter. For now only filtering on Transaction Version.
+                            ' MS RMS : No Offset in PollDate so excluded from processedb filter. For now only filtering on Transaction Version.
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
                         Case "ICG"
                             sql &= String.Format(" AND (TransactionVersion = {0}) ", MxDataUtility.IntegerValue(HeaderRow("TransactionVersion"), 0))
-                            ' DE14231
                             sql &= String.Format(" AND (PollDate = '{0}') ", SqlText(HeaderRow("PollDate").ToString))
-                            ' SSIM-10283
                             sql &= String.Format(" AND (SubTypeDescription = '{0}') ", SqlText(HeaderRow("SubTypeDescription").ToString))
                         Case "RADIANT", "RPOS"
                             sql &= String.Format(" AND (PollDate = '{0}')", SqlText(HeaderRow("PollDate")))
                             sql &= String.Format(" AND (TransactionVersion = {0})", HeaderRow("TransactionVersion"))
-                            ' SSIM-10360 : Filtering based on business day from Polldate 
+                            ' Filtering based on business day from Polldate 
                             sql &= String.Format(" AND (BusinessDay = '{0}')", SqlText(String.Format("{0:yyyy-MM-dd}", HeaderRow("BusinessDay"))))
                         Case "PARJOURNAL", "PAN7700"
                             ' No additional filter

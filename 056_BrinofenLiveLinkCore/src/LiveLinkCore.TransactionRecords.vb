@@ -50,7 +50,7 @@ Partial Public Class LiveLinkCore
                     sRC = sRC & $" AND (BusinessDay = '{HeaderRow("BusinessDay"):yyyy-MM-dd}')"
                     sRC = sRC & "UNION ALL Select 2 as myOrder, " & sFieldList & " from tbSalesMain Where (TransactionID=" & lTransactionID & ") AND (TransactionVersion=" & HeaderRow("TransactionVersion").ToString & ") and (RecordType <> 'H') AND (Synced = 0) "
                     sRC = sRC & "AND (CONVERT(DATETIME, PollDate)='" & Format(CDate(HeaderRow("PollDate")), "dd-MMM-yyyy HH:mm:ss") & "') "
-                    'LL-258 Need all the IV record for the transaction.
+                    'Need all the IV record for the transaction.
                     sRC = sRC & " AND (RecordType IN ('H', 'I', 'F', 'C', 'X', 'S', 'V', 'M', 'IM', 'SI', 'TLD', 'FUEL', 'VALIDATION', 'P', 'IV', 'STOREDVALUE', 'DELIVERYGRID')) "
                     sRC = sRC & $" AND (BusinessDay = '{HeaderRow("BusinessDay"):yyyy-MM-dd}')"
                     'Need sort in order to build the hierarchical structure on the web. 
@@ -64,7 +64,6 @@ Partial Public Class LiveLinkCore
 
                     sRC = "Select 1 as myOrder, " & sFieldList & " from tbSalesMain Where (TransactionId =" & lTransactionID & ") AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ") AND (RecordType = 'H') AND (Synced = 0) "
                     sRC = sRC & "UNION ALL Select 2 as myOrder, " & sFieldList & " from tbSalesMain Where (TransactionId =" & lTransactionID & ") AND (TransactionVersion = " & HeaderRow("TransactionVersion").ToString & ") AND (RecordType <> 'H') AND (Synced = 0) "
-                    'LL-1085
                     sRC = sRC & " AND (RecordType IN ('H', 'I', 'F', 'C', 'X', 'S', 'V', 'M', 'IM', 'SI', 'TLD', 'FUEL', 'VALIDATION', 'P', 'IV', 'STOREDVALUE', 'DELIVERYGRID')) "
                     'Need sort in order to build the hierarchical structure on the web. 
                     If UseODBC Then
@@ -102,7 +101,7 @@ Partial Public Class LiveLinkCore
                     sRC = sbTransactionSql.ToString
                 Case "ICG"
                     '-- ICG can split a transaction into multiple subtypes. The fix is we need send new sales to PosBO
-                    '-- based on different subtype. LL-292
+                    '-- based on different subtype.
                     Dim sbTransactionSql As New StringBuilder(1024)
 
                     Dim sPollDateString As String = EscapeSqlLiteral(HeaderRow("PollDate").ToString)
