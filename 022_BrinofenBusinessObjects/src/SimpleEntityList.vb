@@ -21,8 +21,8 @@ Public Class SimpleEntityList
 #Region " Methods "
 
     ''' <summary>
-    ''' Deserialise reads GZip input, so for a round trip the bytes returned here must be
-    ''' GZip-compressed XML of this list.
+    ''' Plain XML of this list, as the other Serialise methods give. Deserialise reads GZip input,
+    ''' so the sender compresses these bytes first.
     ''' </summary>
     Public Function Serialise() As Byte()
 
