@@ -137,7 +137,7 @@ Public Module modLiveLink
 
     'UseODBC flag to check if the call is for ODBC or Commserver-SQL connection
     Public Function RENVATECGeneric_ListAll(ByVal UseODBC As Boolean, ByVal sQry As String, ByVal sTableName As String, ByRef ds As DataSet, ByRef sError As String, ByVal bNoMSA As Boolean) As Boolean
-        'PTR-167817 Changes for ODBC connection to get store list 
+        'Changes for ODBC connection to get store list 
         If UseODBC Then
             Dim sServer As New MXODBCServer.MXODBCServer
             If bNoMSA = True Then
@@ -159,7 +159,7 @@ Public Module modLiveLink
     End Function
     'UseODBC flag to check if the call is for ODBC or Commserver-SQL connection
     Public Function RENVATECGeneric_Execute(ByVal UseODBC As Boolean, ByVal sQry As String, ByRef sError As String) As Boolean
-        'PTR-167817 Changes for ODBC connection to execute query
+        'Changes for ODBC connection to execute query
         If UseODBC Then
             Dim sServer As New MXODBCServer.MXODBCServer
             Return sServer.svrMXODBC_Execute(LiveLinkConfiguration.ODBC_DB_Connect, sQry, sError)
