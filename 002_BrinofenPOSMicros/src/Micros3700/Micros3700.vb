@@ -53,7 +53,7 @@ Partial Public Module Micros
             Dim clerkId As Integer
             Dim clerkName As String = String.Empty
             Dim posId As Integer
-            Dim firstTreDate As Date
+            Dim detailPollDate As Date
             Dim checkNumber As Integer = 0
             Dim businessDay As Date?
             Dim itemCount As Integer = 0
@@ -765,10 +765,10 @@ Partial Public Module Micros
 
                     posId = CInt(EvalNull(drDtl("RegisterId")))
 
-                    firstTreDate = CDate(drDtl("PollDate"))
-                    Dim firstTreCount As Double = CDbl(EvalNull(drDtl("PollCount")))
-                    Dim firstTreAmount As Double = CDbl(EvalNull(drDtl("PollAmount")))
-                    Dim firstTreTax As Double = CDbl(EvalNull(drDtl("Tax")))
+                    detailPollDate = CDate(drDtl("PollDate"))
+                    Dim detailPollCount As Double = CDbl(EvalNull(drDtl("PollCount")))
+                    Dim detailPollAmount As Double = CDbl(EvalNull(drDtl("PollAmount")))
+                    Dim detailTax As Double = CDbl(EvalNull(drDtl("Tax")))
 
                     If LiveLinkConfiguration.MicrosAlternateClerkID Then
                         clerkId = CInt(EvalNull(drDtl("ClerkId2")))
@@ -834,7 +834,7 @@ Partial Public Module Micros
 
                                 ' Item tax is summed into the "Item sum" tax row written after the
                                 ' loop.
-                                checkTaxTotal = checkTaxTotal + firstTreTax
+                                checkTaxTotal = checkTaxTotal + detailTax
 
                             Case "D"
 
@@ -846,7 +846,7 @@ Partial Public Module Micros
                                         fdActivity = "G"
 
                                         ' Service charges are written tax-inclusive.
-                                        firstTreAmount = firstTreAmount + firstTreTax
+                                        detailPollAmount = detailPollAmount + detailTax
 
                                     Case "D"
 
@@ -857,7 +857,7 @@ Partial Public Module Micros
                                         ' from ref3.
                                         priceLevel = TryGetValueFromRow(Of String)(drDtl, "ref2", Nothing)
 
-                                        checkTaxTotal += firstTreTax
+                                        checkTaxTotal += detailTax
 
                                     Case Else
 
@@ -887,7 +887,7 @@ Partial Public Module Micros
                                                     transactionId,
                                                     EntityId,
                                                     posId,
-                                                    firstTreDate,
+                                                    detailPollDate,
                                                     0,
                                                     0,
                                                     clerkId,
@@ -966,7 +966,7 @@ Partial Public Module Micros
                                     salesMainItemUpdate = parentSale.SalesMainID
                                     fdType = "IM"
 
-                                    If LiveLinkConfiguration.MicrosModifiersWithValueAsNormalItems AndAlso firstTreAmount <= 0 Then
+                                    If LiveLinkConfiguration.MicrosModifiersWithValueAsNormalItems AndAlso detailPollAmount <= 0 Then
                                         ' For zero or negative modifiers, the PLU id and code are
                                         ' made parent-specific. For example, id 12 with parent id
                                         ' 345 becomes 1200345, and code "ABC" becomes "ABC:" plus
@@ -1012,8 +1012,8 @@ Partial Public Module Micros
 
                                     receiptTtlKey = rcType
                                     receiptTtlText = modifierPrefixOverrideLevel
-                                    receiptTtlPrice = firstTreAmount
-                                    receiptTtlTax = firstTreTax
+                                    receiptTtlPrice = detailPollAmount
+                                    receiptTtlTax = detailTax
                                     receiptTtlCount = itemDiscountTax
 
                                     createItem = False
@@ -1030,8 +1030,8 @@ Partial Public Module Micros
                                 rcType = receiptTtlKey & "-" & rcType
                                 priceLevel = receiptTtlText
 
-                                firstTreAmount = receiptTtlPrice + firstTreAmount
-                                firstTreTax = receiptTtlTax + firstTreTax
+                                detailPollAmount = receiptTtlPrice + detailPollAmount
+                                detailTax = receiptTtlTax + detailTax
 
                                 Dim count = If(receiptTtlCount.HasValue, receiptTtlCount.Value, 0)
                                 itemDiscountTax = count + itemDiscountTax
@@ -1064,9 +1064,9 @@ Partial Public Module Micros
                                                     transactionId,
                                                     EntityId,
                                                     CInt(EvalNull(drDtl("RegisterId"))),
-                                                    firstTreDate,
-                                                    firstTreCount,
-                                                    firstTreAmount,
+                                                    detailPollDate,
+                                                    detailPollCount,
+                                                    detailPollAmount,
                                                     clerkId,
                                                     clerkName,
                                                     TryGetValueFromRow(Of String)(drDtl, "ref", Nothing),
@@ -1087,7 +1087,7 @@ Partial Public Module Micros
                             Dim dsAudit As DataSet = Nothing
                             Dim reasonText As String = Nothing
                             ' Return reasons are looked up only for negative, non-void items.
-                            If Not RecordAsVoid AndAlso firstTreAmount < 0 AndAlso LiveLinkConfiguration.MicrosVoidAndReturnReasonsEnabled Then
+                            If Not RecordAsVoid AndAlso detailPollAmount < 0 AndAlso LiveLinkConfiguration.MicrosVoidAndReturnReasonsEnabled Then
                                 Micros3700_GetAuditInfoForTransactionItem(transactionId, transactionSequence, chk_num_dtl, dsAudit)
                                 If dsAudit.Tables(0).Rows.Count > 0 Then
                                     reasonText = EvalNull(dsAudit.Tables(0).Rows(0)("ReasonText"))
@@ -1099,9 +1099,9 @@ Partial Public Module Micros
                                              transactionId,
                                              EntityId,
                                              posId,
-                                             firstTreDate,
-                                             firstTreCount,
-                                             firstTreAmount,
+                                             detailPollDate,
+                                             detailPollCount,
+                                             detailPollAmount,
                                              clerkId,
                                              clerkName,
                                              rcType,
@@ -1115,7 +1115,7 @@ Partial Public Module Micros
                                              itemDiscount,
                                              salesMainItemUpdate,
                                              reasonText,
-                                             CalculateItemTax(firstTreTax, itemDiscountTax),
+                                             CalculateItemTax(detailTax, itemDiscountTax),
                                              Nothing)
 
                             ' A voided item is written twice: first as the sale, then as a
@@ -1144,7 +1144,7 @@ Partial Public Module Micros
                                     ' The reason is looked up again for negative voids unless the
                                     ' flag is "E". Otherwise reasonText keeps any value read
                                     ' before the item was written.
-                                    If LiveLinkConfiguration.MicrosVoidAndReturnReasonsEnabled AndAlso firstTreAmount < 0 AndAlso
+                                    If LiveLinkConfiguration.MicrosVoidAndReturnReasonsEnabled AndAlso detailPollAmount < 0 AndAlso
                                         voidFlag <> "E" Then
                                         Micros3700_GetAuditInfoForTransactionItem(transactionId, transactionSequence, chk_num_dtl, dsAudit)
                                         If dsAudit.Tables(0).Rows.Count > 0 Then
@@ -1161,9 +1161,9 @@ Partial Public Module Micros
                                                             transactionId,
                                                             EntityId,
                                                             posId,
-                                                            firstTreDate,
-                                                            -firstTreCount,
-                                                            -firstTreAmount,
+                                                            detailPollDate,
+                                                            -detailPollCount,
+                                                            -detailPollAmount,
                                                             clerkId,
                                                             clerkName,
                                                             rcType,
@@ -1182,7 +1182,7 @@ Partial Public Module Micros
 
                             End If 'Record item reversal
 
-                            result = result And ProcessLoyaltyCard(drDtl, transactionId, EntityId, posId, firstTreDate, firstTreCount, firstTreAmount, clerkId, clerkName, rcType, ctr_ID, applyTax, priceLevel, dtl_row_seq_no, checkNumber, transactionVersion, businessDay, cardNumber)
+                            result = result And ProcessLoyaltyCard(drDtl, transactionId, EntityId, posId, detailPollDate, detailPollCount, detailPollAmount, clerkId, clerkName, rcType, ctr_ID, applyTax, priceLevel, dtl_row_seq_no, checkNumber, transactionVersion, businessDay, cardNumber)
 
                             ' A missing item id turns the result False.
                             If Not salesMainItemCreatedId.HasValue Then
@@ -1238,9 +1238,9 @@ Partial Public Module Micros
                                                             transactionId,
                                                             EntityId,
                                                             posId,
-                                                            firstTreDate,
-                                                            firstTreCount,
-                                                            firstTreAmount,
+                                                            detailPollDate,
+                                                            detailPollCount,
+                                                            detailPollAmount,
                                                             clerkId,
                                                             clerkName,
                                                             rcType,
@@ -1254,7 +1254,7 @@ Partial Public Module Micros
                                                             Nothing,
                                                             salesMainItemUpdate,
                                                             Nothing,
-                                                            firstTreTax,
+                                                            detailTax,
                                                             Nothing)
 
                     End If
@@ -1271,7 +1271,7 @@ Partial Public Module Micros
                 End If
 
                 ' Apply the loyalty benefits associated with the check
-                result = result And ProcessLoyaltyBenefit(loyaltyBenefits, transactionId, EntityId, posId, firstTreDate, 1, 0, clerkId, clerkName, checkNumber, transactionVersion, businessDay, cardNumber)
+                result = result And ProcessLoyaltyBenefit(loyaltyBenefits, transactionId, EntityId, posId, detailPollDate, 1, 0, clerkId, clerkName, checkNumber, transactionVersion, businessDay, cardNumber)
 
                 ' Import the item sum
                 If checkTaxTotal <> 0 Then
@@ -1284,7 +1284,7 @@ Partial Public Module Micros
                                         transactionId,
                                         EntityId,
                                         posId,
-                                        firstTreDate,
+                                        detailPollDate,
                                         0,
                                         checkTaxTotal,
                                         clerkId,
