@@ -66,7 +66,7 @@ Partial Public Module Micros
                     Dim submissionRecordType As String = Sales.GetRecordType(FinancialRecordSubType.DrawerSkim)
                     Dim saleDrDrawerSkim = dr
                     transactionId = GenerateTransactionId(ControlEvent.DrawerSkim, registerId, pollDate)
-                    Dim tradingDate1 As Date? = MxDataUtility.TryGetValueFromRow(Of Date?)(dr, "business_date", Nothing)
+                    Dim businessDate As Date? = MxDataUtility.TryGetValueFromRow(Of Date?)(dr, "business_date", Nothing)
                     ' A false result here means the row is not written and not counted, so
                     ' re-running the same trading date does not import a skim twice.
                     If CheckMicrosUnique("H", submissionRecordType, transactionId, entityId, registerId, pollDate, 0) Then
@@ -74,7 +74,7 @@ Partial Public Module Micros
                             saveSuccess = ImportMicrosRow("H", submissionRecordType, transactionId, entityId, registerId, pollDate, 0D, 0D,
                                                      CInt(EvalNull(saleDrDrawerSkim.Item("emp_seq"), "0")),
                                                      Trim(String.Format("{0} {1}", EvalNull(saleDrDrawerSkim.Item("first_name")), EvalNull(saleDrDrawerSkim.Item("last_name")))),
-                                                     String.Empty, 0, 0, "0", 0, transactionId, 0, tradingDate1, Nothing, Nothing, Nothing, Nothing, Nothing)
+                                                     String.Empty, 0, 0, "0", 0, transactionId, 0, businessDate, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                         End If
                         ' The C row is written only when the H row succeeded. It carries quantity
@@ -83,7 +83,7 @@ Partial Public Module Micros
                             saveSuccess = ImportMicrosRow("C", submissionRecordType, transactionId, entityId, registerId, pollDate, 1D, pollAmount,
                                                           CInt(EvalNull(saleDrDrawerSkim.Item("emp_seq"), "0")),
                                                           Trim(String.Format("{0} {1}", EvalNull(saleDrDrawerSkim.Item("first_name")), EvalNull(saleDrDrawerSkim.Item("last_name")))),
-                                                          String.Empty, 0, 0, "0", 1, transactionId, 0, tradingDate1, Nothing, Nothing, Nothing, Nothing, Nothing)
+                                                          String.Empty, 0, 0, "0", 1, transactionId, 0, businessDate, Nothing, Nothing, Nothing, Nothing, Nothing)
                         End If
                     Else
                         saveSuccess = False

@@ -107,7 +107,7 @@ Namespace Micros3700
          Dim list As New StringBuilder(1024)
          Dim errMsg As String = String.Empty
          Dim data As DataSet = Nothing
-         Dim methodParamEndDate = queryDate.AddDays(1)
+         Dim endDate = queryDate.AddDays(1)
 
          ' Negating trans_seq must match the join to tbSalesmain below, or already imported
          ' transactions would be selected again.
@@ -143,7 +143,7 @@ Namespace Micros3700
          ' Training transactions are never imported.
          list.AppendLine("AND T.training_status = 0 ")
          list.AppendFormat("AND T.start_Date_tm >= '{0}' {1}", queryDate.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
-         list.AppendFormat("AND T.start_Date_tm < '{0}' {1}", methodParamEndDate.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
+         list.AppendFormat("AND T.start_Date_tm < '{0}' {1}", endDate.ToString("yyyyMMdd HH:mm:ss"), vbCrLf)
          ' The revenue centre filter is appended after the date conditions, so it extends the
          ' WHERE clause.
          list.Append(Micros.GetRevenueCentreFilter(revenueCentreFilterObjNumList, "T"))
