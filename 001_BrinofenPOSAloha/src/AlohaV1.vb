@@ -77,7 +77,7 @@ Public Class AlohaV1
 
         Dim AlohaErrorMessage As String = String.Empty
         Dim dsAlohaData As DataSet, dsProcessed As DataSet
-        Dim dsAlohaDatai As DataSet, dsTurn As DataSet
+        Dim dsAlohaItems As DataSet, dsTurn As DataSet
         Dim AlohaRow As DataRow, SubRow As DataRow
         Dim sSQL As String
         Dim sCurrentDOB As String = ""
@@ -137,10 +137,10 @@ Public Class AlohaV1
                                 sSQL = sSQL & "ON G.ITEM = I.ID "
                                 sSQL = sSQL & "WHERE (check  = " & AlohaRow.Item("Check") & ") "
 
-                                If Brinofen.POS.Common.modLiveLink.RENVATECGeneric_OleDB_ListAll(StrAlohaConnect, sSQL, SourceItemFile, dsAlohaDatai, AlohaErrorMessage) Then
-                                    If dsAlohaDatai.Tables(SourceItemFile).Rows.Count > 0 Then
+                                If Brinofen.POS.Common.modLiveLink.RENVATECGeneric_OleDB_ListAll(StrAlohaConnect, sSQL, SourceItemFile, dsAlohaItems, AlohaErrorMessage) Then
+                                    If dsAlohaItems.Tables(SourceItemFile).Rows.Count > 0 Then
 
-                                        AlohaRow = dsAlohaDatai.Tables(SourceItemFile).Rows(0)
+                                        AlohaRow = dsAlohaItems.Tables(SourceItemFile).Rows(0)
 
                                         sCurrentDOB = Format(CDate(AlohaRow.Item("DOB")), "dd-MMM-yyyy")
                                         sCurrentTransactionTime = sCurrentDOB & " " & Format(CInt(modLiveLink.EvalNull(AlohaRow.Item("HOUR"))), "00") & ":" & Format(CInt(modLiveLink.EvalNull(AlohaRow.Item("MINUTE"))), "00")
@@ -169,7 +169,7 @@ Public Class AlohaV1
                                         End If
 
                                         ' ITEMS/line items
-                                        For Each ItemRow As DataRow In dsAlohaDatai.Tables(SourceItemFile).Rows
+                                        For Each ItemRow As DataRow In dsAlohaItems.Tables(SourceItemFile).Rows
                                             System.Windows.Forms.Application.DoEvents()
                                             AlohaInsertItem(ItemRow, sEntityID, sCurrentTransactionTime, sFieldListInsert)
                                             Threading.Thread.Sleep(5)
