@@ -834,11 +834,11 @@ Public Class AlohaV1
             Dim sPollCount As String
             Dim sPollAmount As String
 
-            If modLiveLink.EvalNull(Aloharow.Item("TYPE"), CStr(0)).ToString = "0" Then
+            If modLiveLink.EvalNull(Aloharow.Item("TYPE"), "0").ToString = "0" Then
                 sPollCount = modLiveLink.EvalNull(Aloharow.Item("QUANTITY")).ToString
                 sPollAmount = modLiveLink.EvalNull(Aloharow.Item("DISCPRIC"), "0").ToString
             Else
-                sPollCount = modLiveLink.EvalNull(Aloharow.Item("QUANTITY"), CStr(0)).ToString.Trim
+                sPollCount = modLiveLink.EvalNull(Aloharow.Item("QUANTITY"), "0").ToString.Trim
                 sPollAmount = modLiveLink.EvalNull(Aloharow.Item("DISCPRIC"), "0").ToString.Trim
             End If
 
@@ -927,11 +927,11 @@ Public Class AlohaV1
             ' Make the discount entry if there is one
             ' Discount value in discpric
             If Not modLiveLink.EvalNull(Aloharow.Item("PRICE"), "0").ToString.Trim = modLiveLink.EvalNull(Aloharow.Item("DISCPRIC"), "0").ToString.Trim And _
-               modLiveLink.EvalNull(Aloharow.Item("TYPE"), CStr(0)).ToString = "0" Then
+               modLiveLink.EvalNull(Aloharow.Item("TYPE"), "0").ToString = "0" Then
                 sRecordType = "F"
                 sRecordSubType = "D"
                 sSubTypeDescription = "Discount"
-                sPollCount = modLiveLink.EvalNull(Aloharow.Item("QUANTITY"), CStr(0)).ToString
+                sPollCount = modLiveLink.EvalNull(Aloharow.Item("QUANTITY"), "0").ToString
                 sPollAmount = Val(modLiveLink.EvalNull(Aloharow.Item("PRICE"), "0")) - Val(modLiveLink.EvalNull(Aloharow.Item("DISCPRIC"), "0"))
                 If VoidItem Then
                     sPollCount = -(Val(sPollCount).ToString.Trim)
@@ -1037,7 +1037,7 @@ Public Class AlohaV1
 
                 ' In Aloha, sign of record determined by TYPE: 0 - charge, 3 - void.
                 ' Outbound: Changes class of amount rather than sign, change TYPE to class value for processing here.
-                If modLiveLink.EvalNull(AlohaRow.Item("TYPE"), CStr(0)).ToString = "0" Then
+                If modLiveLink.EvalNull(AlohaRow.Item("TYPE"), "0").ToString = "0" Then
                     ' Applying original amount, poll count is a positive value.
                     sPollCount = "1"
                     sPollAmount = modLiveLink.EvalNull(GNDTNDR.Tables(0).Rows(j).Item("AMOUNT"), "0").ToString
@@ -1236,7 +1236,7 @@ Public Class AlohaV1
                     sSQL = sSQL & "FROM GNDITEM.DBF G "
                     sSQL = sSQL & "LEFT OUTER JOIN ITM.DBF I ON G.ITEM = I.ID "
                     sSQL = sSQL & "WHERE DOB = #" & sCurrentDOB & "# and Check = " & sCurrentCheck
-                    sSQL = sSQL & " AND ENTRYID = " & modLiveLink.EvalNull(GNDVOID.Tables(0).Rows(j).Item("ENTRYID"), CStr(0)).ToString
+                    sSQL = sSQL & " AND ENTRYID = " & modLiveLink.EvalNull(GNDVOID.Tables(0).Rows(j).Item("ENTRYID"), "0").ToString
 
                     ' Get the records
                     If Brinofen.POS.Common.modLiveLink.RENVATECGeneric_OleDB_ListAll(sConnect, sSQL, "GNDVOIDItem", GNDVOIDItem, sqlError) Then

@@ -307,8 +307,8 @@ Partial Public Module Micros
                 ' For example, service 3 and channel 2 give 3 << 8 = 768, and 768 Or 2 = 770. A
                 ' channel above 255 would overlap the service bits. If either input is Nothing,
                 ' the result is Nothing.
-                Dim serviceTypeTemp = CType(serviceType << 8, Int32?)
-                Dim FlagForHeader = CType(serviceTypeTemp Or orderChannel, Int32?)
+                Dim serviceTypeTemp = serviceType << 8
+                Dim FlagForHeader = serviceTypeTemp Or orderChannel
                 Return CType(FlagForHeader, Int64?)
             ElseIf (LiveLinkConfiguration.MicrosServiceTypeEnabled And Not LiveLinkConfiguration.MicrosOrderChannelEnabled) Then
                 Return CType(serviceType, Int64?)

@@ -423,13 +423,13 @@ Namespace Micros3700
                             ' The header and its "C" detail row share the negative id. The last id
                             ' argument turns it back into the positive trans_seq.
                             result = result And ImportMicrosRow("H", String.Empty, _
-                                                                noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), CStr(0))), CDate(row.Item("start_Date_tm")), _
-                                                                msgCount, 0, CInt(EvalNull(row.Item("emp_seq"), CStr(0))), _
+                                                                noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), "0")), CDate(row.Item("start_Date_tm")), _
+                                                                msgCount, 0, CInt(EvalNull(row.Item("emp_seq"), "0")), _
                                                                 Trim(String.Format("{0} {1}", EvalNull(row.Item("first_name")), EvalNull(row.Item("last_name")))), _
-                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
-                            result = result And ImportMicrosRow("C", "NoSale", noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), CStr(0))), CDate(row.Item("start_Date_tm")), 1, 0, CInt(EvalNull(row.Item("emp_seq"), CStr(0))), _
+                                                                String.Empty, 0, 0, "0", 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
+                            result = result And ImportMicrosRow("C", "NoSale", noSalesTransactionId, entityId, CInt(EvalNull(row.Item("RegisterId"), "0")), CDate(row.Item("start_Date_tm")), 1, 0, CInt(EvalNull(row.Item("emp_seq"), "0")), _
                                                                 Trim(String.Format("{0} {1}", EvalNull(row.Item("first_name")), EvalNull(row.Item("last_name")))), _
-                                                                String.Empty, 0, 0, CStr(0), 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
+                                                                String.Empty, 0, 0, "0", 0, CInt(row.Item("TransactionId") * -1), transactionId, occupancyDate, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                             ' add to recordsAdded and update Synced in tbSalesMain upon successful commit
                             If result Then
