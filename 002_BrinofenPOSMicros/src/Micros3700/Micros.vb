@@ -130,9 +130,9 @@ Namespace Micros3700
 
                 processStage = "Initial query built"
 
-                Dim s As String = String.Empty
+                Dim errmsg As String = String.Empty
 
-                If RENVATECGeneric_ListAll(True, SQL1.ToString, "ClosedChecks", ChecksTable, s, True) Then
+                If RENVATECGeneric_ListAll(True, SQL1.ToString, "ClosedChecks", ChecksTable, errmsg, True) Then
                     processStage = "Closed check query executed"
                     If ChecksTable.Tables("ClosedChecks").Rows.Count > 0 Then
                         processStage = "Closed check query returned positive row count"
@@ -195,7 +195,7 @@ Namespace Micros3700
                         NoSaleRecordsProcessed = MicrosImport_NoSales_Data(TradingDate, EntityId, RevenueCentreFilterObjNumList)
                     End If
                 Else
-                    LogEvent("Micros Import Data SQL Error (Get Closed Checks): " & s & vbCrLf & vbCrLf & "Query: " & SQL1.ToString, EventLogEntryType.Error)
+                    LogEvent("Micros Import Data SQL Error (Get Closed Checks): " & errmsg & vbCrLf & vbCrLf & "Query: " & SQL1.ToString, EventLogEntryType.Error)
                     result = False
                 End If
 
