@@ -531,16 +531,16 @@ Partial Public Class AlohaV2
                     ' under the configured PLU, with count 1 and the same amount. When no PLU
                     ' is configured, no item row is written.
                     If (Not String.IsNullOrEmpty(pluCode)) Then
-                        Dim aplu As Integer = 0
-                        ' A PLU that is not an integer leaves aplu at 0, while the PLU text is
+                        Dim pluCodeId As Integer = 0
+                        ' A PLU that is not an integer leaves pluCodeId at 0, while the PLU text is
                         ' still passed.
-                        Integer.TryParse(pluCode, aplu)
+                        Integer.TryParse(pluCode, pluCodeId)
 
                         InsertRow("I",
                                   String.Empty,
                                   String.Empty,
                                   CLng(CurrentCheck),
-                                  CurrentTransactionTime, 1, amount, CurrentEmployee, CurrentEmployeeName, pluCode, aplu, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion, "", Nothing)
+                                  CurrentTransactionTime, 1, amount, CurrentEmployee, CurrentEmployeeName, pluCode, pluCodeId, CurrentRegisterID, 0, 0, CDate(CurrentDOB), 0, 0, CurrentTransactionVersion, "", Nothing)
                     End If
 
                 Next
