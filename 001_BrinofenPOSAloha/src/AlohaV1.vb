@@ -1895,13 +1895,13 @@ Public Class AlohaV1
             bSkipRow = False
             If drExistingTARecords.Length > 0 Then
 
-                Dim bTmpSkip As Boolean = False
+                Dim bExistingMatch As Boolean = False
                 For Each drExistingRecord As DataRow In drExistingTARecords
-                    Dim dtmpDT As DateTime = CDate(Format(CDate(drExistingRecord.Item("PollDate")), "dd-MMM-yyyy HH:mm"))
-                    bTmpSkip = bTmpSkip OrElse DateTime.Compare(dtmpDT, sPollDateTime) = 0
+                    Dim dtExistingPollDate As DateTime = CDate(Format(CDate(drExistingRecord.Item("PollDate")), "dd-MMM-yyyy HH:mm"))
+                    bExistingMatch = bExistingMatch OrElse DateTime.Compare(dtExistingPollDate, sPollDateTime) = 0
                 Next
 
-                bSkipRow = Not bTmpSkip
+                bSkipRow = Not bExistingMatch
 
             Else
 
