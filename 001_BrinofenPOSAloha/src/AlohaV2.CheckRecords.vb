@@ -309,25 +309,25 @@ Partial Public Class AlohaV2
             Dim rowsGNDSALE() As DataRow
             Dim amount As Double
             Dim description As String
-            Dim msr As DataRow
+            Dim gndsaleRow As DataRow
 
             rowsGNDSALE = GNDSALE.Tables("GNDSALE").Select(String.Format("CHECK = {0} AND TYPE = {1} AND DOB = '{2}'", CurrentCheck, taxType, CurrentDOB))
 
             If (rowsGNDSALE IsNot Nothing) Then
                 Dim taxOption As Integer
 
-                For Each msr In rowsGNDSALE
+                For Each gndsaleRow In rowsGNDSALE
                     Dim count As Integer = 0
                     ' One tax record is written per matching GNDSALE row, with count always 0. A
                     ' null AMOUNT becomes 0.
-                    amount = EvalNull(msr("AMOUNT"), "0")
+                    amount = EvalNull(gndsaleRow("AMOUNT"), "0")
 
                     ' This test reads the configured primary tax type, not the taxType argument,
                     ' so the additional-type pass follows the same rule.
                     If LiveLinkConfiguration.AlohaTaxTypeID = 2 OrElse LiveLinkConfiguration.AlohaTaxTypeID = 33 Then
                         'AlohaTaxTypeID can have value of YS type codes 
                         'or Quantum type codes
-                        taxOption = EvalNull(msr("TYPEID"), "0")
+                        taxOption = EvalNull(gndsaleRow("TYPEID"), "0")
                         description = GetTaxDescription(taxOption)
                     Else
                         taxOption = 0
