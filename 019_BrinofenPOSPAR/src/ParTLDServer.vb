@@ -382,12 +382,12 @@ Public Class ParTLDServer
 
 		Dim i As Integer
 
-		Dim temp = daysToRecover
-		If temp > tldDays.Count Then
-			temp = tldDays.Count
+		Dim dayCount = daysToRecover
+		If dayCount > tldDays.Count Then
+			dayCount = tldDays.Count
 		End If
 
-		For i = temp - 1 To 0 Step -1
+		For i = dayCount - 1 To 0 Step -1
 			tldDay = tldDays.Item(i)
 
 			If Not tldDay Is Nothing Then
@@ -559,7 +559,7 @@ Public Class ParTLDServer
 		AndAlso Me.posClosingTime.AddMinutes(Me.cacheClearDelayOnClose) < DateTime.Now Then
 			Dim recoveriesUnderway As Boolean = False
 			Dim recoveryUnderwayDetails As String = String.Empty
-			Dim temp As ParTLDServer.DayRecoveryStatus
+			Dim dayStatus As ParTLDServer.DayRecoveryStatus
 
 			' When clearing during recovery is allowed, recoveriesUnderway stays False and the
 			' cache is cleared without looking at any day.
@@ -581,17 +581,17 @@ Public Class ParTLDServer
 						Try
 							Me.GetStatusLock(key)
 
-							temp = CType(Me.recoveryDetails(key), ParTLDServer.DayRecoveryStatus)
+							dayStatus = CType(Me.recoveryDetails(key), ParTLDServer.DayRecoveryStatus)
 
-							If temp.recovering OrElse temp.recoveryTriggered Then
+							If dayStatus.recovering OrElse dayStatus.recoveryTriggered Then
 								recoveriesUnderway = True
-								sb.AppendFormat("BUS Day:[{1}]{0}Recovering:[{2}]{0}Recovery Start:[{3:yyyy-MMM-dd HH:mm:ss}]{0}Recovery Triggered:[{4}]{0}Triggered At:[{5:yyyy-MMM-dd HH:mm:ss}]{0}{0}", vbNewLine, key, temp.recovering, temp.recoveringStart, temp.recoveryTriggered, temp.recoveryTriggeredTime)
+								sb.AppendFormat("BUS Day:[{1}]{0}Recovering:[{2}]{0}Recovery Start:[{3:yyyy-MMM-dd HH:mm:ss}]{0}Recovery Triggered:[{4}]{0}Triggered At:[{5:yyyy-MMM-dd HH:mm:ss}]{0}{0}", vbNewLine, key, dayStatus.recovering, dayStatus.recoveringStart, dayStatus.recoveryTriggered, dayStatus.recoveryTriggeredTime)
 							End If
 
 						Catch e As Exception
 							Common.modLiveLink.LogEvent(EventLogEntryType.Error, "Exception occured while checking recovery status for Key:[{0}].{1}{1}Exception:{1}{1}{2}", key, vbNewLine, e.ToString)
 						Finally
-							Me.SetDayStatus(temp)
+							Me.SetDayStatus(dayStatus)
 							Me.ReleaseStatusLock()
 						End Try
 					End If
