@@ -337,18 +337,18 @@ Partial Public Class DayShiftMarkerService
   End Function
 
   Public Shared Function ListOpenCashierShifts(ByVal entityID As Long, ByVal openDate As DateTime, ByVal closeDate As DateTime, Optional transaction As SqlClient.SqlTransaction = Nothing) As MxShiftList
-    Dim shMgrs As MxShiftList = Nothing
+    Dim openShifts As MxShiftList = Nothing
     Try
       ' Only cashier shifts are listed.
       Using rdr As IDataReader = MXShiftData.qryMMSMXShift_ListOpenShiftsForDay_Reader(entityID, openDate, closeDate, MxShift.MxShiftType.CashierShift, transaction)
-        shMgrs = New MxShiftList(rdr)
+        openShifts = New MxShiftList(rdr)
       End Using
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
         Throw
       End If
     End Try
-    Return shMgrs
+    Return openShifts
   End Function
   'FO-4492
   Public Shared Function CountOpenShiftByUserId(ByVal entityID As Long, ByVal openDate As DateTime, ByVal closeDate As DateTime, userID As Long, Optional transaction As SqlClient.SqlTransaction = Nothing) As Integer
@@ -819,11 +819,11 @@ Partial Public Class DayShiftMarkerService
       Case CalendarDayRuleType.UseLastDay
         calendarDay = endTime
       Case CalendarDayRuleType.UseMidPointStartBias
-        Dim ms As Double = endTime.Subtract(startTime).TotalHours / 2
-        calendarDay = startTime.AddHours(Math.Min(ms, 12))
+        Dim halfSpanHours As Double = endTime.Subtract(startTime).TotalHours / 2
+        calendarDay = startTime.AddHours(Math.Min(halfSpanHours, 12))
       Case CalendarDayRuleType.UseMidPointEndBias
-        Dim ms As Double = endTime.Subtract(startTime).TotalHours / 2
-        calendarDay = endTime.AddHours(-Math.Min(ms, 12))
+        Dim halfSpanHours As Double = endTime.Subtract(startTime).TotalHours / 2
+        calendarDay = endTime.AddHours(-Math.Min(halfSpanHours, 12))
       Case CalendarDayRuleType.UsePosCalendarDayExtended, CalendarDayRuleType.UsePosCalendarDay
         calendarDay = posCalendarDay
     End Select
