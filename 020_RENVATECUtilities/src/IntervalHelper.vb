@@ -47,13 +47,13 @@ Public Class IntervalHelper
 
 
         ' The date part comes from today, so only the time of day is meaningful in the result.
-        Dim date0 = BuildDate(DateTime.Now, interval)
-        Dim date1 = date0.AddMinutes(minutes)
+        Dim intervalDate = BuildDate(DateTime.Now, interval)
+        Dim shiftedDate = intervalDate.AddMinutes(minutes)
         ' Only the weekday is compared. For example, "23:30" plus 45 gives "00:15" with
         ' spansDay True, and a negative shift past midnight also counts. A shift of exactly
         ' whole weeks reports False.
-        spansDay = (date1.DayOfWeek <> date0.DayOfWeek)
-        AddMinutes = GetInterval(date1)
+        spansDay = (shiftedDate.DayOfWeek <> intervalDate.DayOfWeek)
+        AddMinutes = GetInterval(shiftedDate)
 
     End Function
 
