@@ -153,10 +153,10 @@ Public Module ProjectionDataService
         ' The fixed date only lets the "HH:mm" string be parsed for minute arithmetic. The format
         ' below discards the date part.
         Dim start As DateTime = DateTime.Parse("14 Nov 2007 " + interval)
-        Dim temp As DateTime = start.AddMinutes(window) ' Ok to add negative amount
+        Dim stopTime As DateTime = start.AddMinutes(window) ' Ok to add negative amount
         ' The result wraps at midnight and can come before the start: "23:30" plus 60 gives
         ' "00:30", and "10:00" with a window of -30 gives "09:30".
-        Dim [stop] As String = temp.ToString("HH:mm")
+        Dim [stop] As String = stopTime.ToString("HH:mm")
         ' A zero window extends the adjustment to the end of the day.
         If window = 0 Then [stop] = MaxInterval
 
