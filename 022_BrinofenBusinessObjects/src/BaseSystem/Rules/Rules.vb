@@ -39,10 +39,10 @@ Namespace BaseSystem.Rules
         End Sub
 
         Public Function [Validate](Of T As Brinofen.Common.Domain.IValidatable)(subject As T) As Boolean Implements ILabourRuleset.Validate
-            For Each _rulegroup As RuleGroupBase In Me.RuleGroups
-                Dim _validatingRuleGroup As IValidator(Of T) = TryCast(_rulegroup, IValidator(Of T))
-                If _validatingRuleGroup IsNot Nothing Then
-                    _validatingRuleGroup.Validate(subject)
+            For Each ruleGroup As RuleGroupBase In Me.RuleGroups
+                Dim validatingRuleGroup As IValidator(Of T) = TryCast(ruleGroup, IValidator(Of T))
+                If validatingRuleGroup IsNot Nothing Then
+                    validatingRuleGroup.Validate(subject)
                 End If
             Next
             ' Returns True when the subject holds any validation results, including results that
@@ -53,12 +53,12 @@ Namespace BaseSystem.Rules
 
 
         Public Sub ProcessRules(Of T)(subject As T)
-            For Each _rulegroup As RuleGroupBase In Me.RuleGroups
+            For Each ruleGroup As RuleGroupBase In Me.RuleGroups
                 ' Groups that do not process T are skipped silently. Groups run in collection
                 ' order.
-                Dim _ruleProcessor As IRuleProcessor(Of T) = TryCast(_rulegroup, IRuleProcessor(Of T))
-                If _ruleProcessor IsNot Nothing Then
-                    _ruleProcessor.Process(subject)
+                Dim ruleProcessor As IRuleProcessor(Of T) = TryCast(ruleGroup, IRuleProcessor(Of T))
+                If ruleProcessor IsNot Nothing Then
+                    ruleProcessor.Process(subject)
                 End If
             Next
         End Sub
