@@ -79,7 +79,7 @@ Public Class MxLoggerExceptionConfigProvider
             If Not _isLiveLinkProcess.HasValue Then
                 ' Matches "LiveLink" anywhere in the AppDomain name, ignoring case. The result is
                 ' worked out once per process and cached.
-                _isLiveLinkProcess = CBool(AppDomain.CurrentDomain.FriendlyName.IndexOf("LiveLink", StringComparison.OrdinalIgnoreCase) >= 0)
+                _isLiveLinkProcess = AppDomain.CurrentDomain.FriendlyName.IndexOf("LiveLink", StringComparison.OrdinalIgnoreCase) >= 0
             End If
             Return _isLiveLinkProcess.Value
         End Get

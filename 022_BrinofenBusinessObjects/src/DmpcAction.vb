@@ -220,7 +220,7 @@ Public Class DmpcAction
         If (currentTime < Me.ActionTime) Then
             ' Rounded to one decimal place. For example, 90 seconds early gives 1.5. Due or late
             ' actions return 0.
-            earlyMinutes = CType(Math.Round(CType(Me.ActionTime.Subtract(currentTime).TotalSeconds / 60.0, Double), 1), Single)
+            earlyMinutes = CType(Math.Round(Me.ActionTime.Subtract(currentTime).TotalSeconds / 60.0, 1), Single)
         End If
         Return earlyMinutes
     End Function

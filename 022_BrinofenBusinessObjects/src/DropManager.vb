@@ -104,7 +104,7 @@ Public Class DropManager
 
     Private ReadOnly Property Manager() As IDmpcManager
         Get
-            Return CType(_manager, IDmpcManager)
+            Return _manager
         End Get
     End Property
 
