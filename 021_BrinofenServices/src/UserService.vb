@@ -1815,14 +1815,11 @@ Public Class UserService
         'The crypto classes
         Dim md5Hash As MD5
 
-        Dim sBase64 As String
-
         Original = (New ASCIIEncoding).GetBytes(stringToConvert)
         md5Hash = CType(CryptoConfig.CreateFromName("MD5"), MD5)
         Encrypted = md5Hash.ComputeHash(Original)
-        sBase64 = BitConverter.ToString(Encrypted)
 
-        Return sBase64
+        Return BitConverter.ToString(Encrypted)
 
     End Function
 
