@@ -165,7 +165,6 @@ Partial Public Class DayShiftMarkerService
           ' instant are rebuilt.
           RebuildDaysAndDayShifts(dayShiftMarker.EntityID, dayShiftMarker.MarkerDateTime, dayShiftMarker.MarkerDateTime, transaction)
         ElseIf dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayShift OrElse dayShiftMarker.MarkerType = MxDayShiftMarker.MxMarkerType.DayShiftEnd Then
-          'APD-566
           Dim dList As MxDayList = ListDaysByTime(dayShiftMarker.EntityID, dayShiftMarker.MarkerDateTime, transaction)
           ' For audit start and end markers the days themselves are kept. Only the day shifts of
           ' each day found at the marker time are rebuilt, using the rule read above. Other marker
@@ -350,11 +349,9 @@ Partial Public Class DayShiftMarkerService
     End Try
     Return openShifts
   End Function
-  'FO-4492
   Public Shared Function CountOpenShiftByUserId(ByVal entityID As Long, ByVal openDate As DateTime, ByVal closeDate As DateTime, userID As Long, Optional transaction As SqlClient.SqlTransaction = Nothing) As Integer
     Dim count As Integer = 0
     Try
-      'FO-4492
       count = MXShiftData.qryMMSMXShift_CountOpenShiftByUserId_Scalar(entityID, openDate, closeDate, MxShift.MxShiftType.CashierShift, userID, transaction)
     Catch ex As Exception
       If ExceptionPolicy.HandleException(ex, "Service Policy") Then
