@@ -2088,7 +2088,7 @@ Public Class Intouch
                                 Or paymentRecord.TypeCode = PaymentType.PaidIn) _
                             And Not TransactionSkipList.Contains(paymentRecord.UniquePaymentId)) Then
 
-                        ' [MxBug:41043] Paid Outs survive even jobs that happen overlap, which save these payments for an outer bracket to be added soon as the Paid Glues for them comes in at a later time
+                        ' Paid Outs survive even jobs that happen overlap, which save these payments for an outer bracket to be added soon as the Paid Glues for them comes in at a later time
                         Payments.Add(paymentRecord)
 
                     End If
@@ -2272,7 +2272,7 @@ Public Class Intouch
         Try
 
             ' Add all the transactions in the Export
-            ' MxBug:41035 use the item after SQL success rather than before
+            ' Use the item after SQL success rather than before
             For Each TransactionRecord As Transaction In TransactionList.Values
 
                 ' An order with neither items nor payments is only logged. It does not fail the
@@ -3172,7 +3172,7 @@ Public Class Intouch
 
                 Next
             Case RefundMethod.RefundItem
-                ' CR613 - (MxBug:39663), we handle refunds by "Refund item by adding back the items in the original order to remove the value from the OrderTotal"
+                ' We handle refunds by "Refund item by adding back the items in the original order to remove the value from the OrderTotal"
                 ' Reproduce sales exactly to reverse, as per day of the transaction.
                 ' Addback the discount
                 discountRecordSubType = FinancialRecordType.Discount
@@ -3823,7 +3823,7 @@ Public Class Intouch
                 ' Check if the transaction record already exists in MX, then add it - 
                 ' sometimes a record is resent with an older timestamp, 
                 ' so make sure we check the timestamps of previous transactions
-                ' MxBug:41036 Use Payment.StoreUniquePaymentID instead of PaymentRecordNumber as PaymentRecordNumber is unique per BusinessDate not Transaction
+                ' Use Payment.StoreUniquePaymentID instead of PaymentRecordNumber as PaymentRecordNumber is unique per BusinessDate not Transaction
                 If (CheckNewTransaction(paymentRecord.UniquePaymentId, paymentRecord.BusinessDate, paymentRecord.Time, transactionChanged)) Then
 
                     If transactionChanged Then

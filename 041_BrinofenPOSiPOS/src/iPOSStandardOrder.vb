@@ -406,7 +406,7 @@ Public Class iPOSStandardOrder
                      _staffKey, _staffName, 0, _totalTax, 1, String.Empty, 0, _customerKey,
                      0, 0, 0, transactionVersion, String.Empty, Nothing, Nothing)
 
-            '---- Bug 54770, handle a transaction with only discount, no line item. 
+            '---- Handle a transaction with only discount, no line item. 
             '---- Created because a lot of items were added to the cart to satisfy the 
             '---- threshold but then all we were left with was the discount.
             If (Not hasDiscount Or hasItems) Then

@@ -424,7 +424,7 @@ Namespace EasyClock
                         IsValidationTriggered = True
 
 
-                        'Employee early clock-in feature (RENVATEC-3678)
+                        'Employee early clock-in feature
 
                         If LiveLinkConfiguration.TimeClockEmployeeCanClockInEarly Then
 

@@ -232,7 +232,7 @@ Namespace MxCompris
                 ' Returning False leaves the void unposted, so it can be sent again once the
                 ' original transaction exists.
                 If (TransactionId = 0) Then
-                    ' LL-765 - error on retrieval of transaction to void
+                    ' Error on retrieval of transaction to void
                     AlertAndLogEvent(EventLogEntryType.Error, "Error: [AddVoidTransaction] - Failed to retrieve previous transaction to void. " +
                                      "Order-Unique-Id:[{0}]", voidDetail.OrderUniqueId)
                     Return False
@@ -249,7 +249,7 @@ Namespace MxCompris
                 ' An original with no rows is treated like a missing original, and nothing is
                 ' reversed.
                 If SalesDetails.Tables("tbSalesMain").Rows.Count = 0 Then
-                    ' LL-765 - error on retrieval of transaction to void
+                    ' Error on retrieval of transaction to void
                     AlertAndLogEvent(EventLogEntryType.Error, "Error: [AddVoidTransaction] - Failed to retrieve previous transaction to void. " +
                                      "Order-Unique-Id:[{0}]", voidDetail.OrderUniqueId)
                     Return False
