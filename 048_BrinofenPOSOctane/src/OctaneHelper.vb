@@ -198,7 +198,7 @@ Public MustInherit Class OctaneExport
     ' NB: TransactionId needs to be set outside this method (for Headers vs details)
     Private Function AddRowDB(recordType As String, recordSubType As String, transactionId As Long, entityId As Long, posTransactionId As Long, registerId As Integer, customerId As Integer, pollDate As Date, pollAmount As Decimal, pollCount As Decimal, pluCode As String, pluCodeId As Long,
                               clerkId As Integer, clerkName As String, applyTax As Integer, itemTax As Decimal, sequenceNo As Integer, transactionVersion As Integer, flag As Integer, connection As SqlClient.SqlConnection, transaction As SqlClient.SqlTransaction) As Boolean
-        Dim afirst As Boolean = True
+        Dim success As Boolean = True
 
         Try
             Using sqlCommand As New SqlClient.SqlCommand("INSERT INTO [tbSalesMain] (RecordType, TransactionID, POSTransactionID, RecordSubType, EntityID, RegisterID, PollDate, PollCount, PollAmount, ClerkID, ClerkName, CustomerID, Synced, PluCodeID, PluCode, SequenceNo, Flag, ApplyTax, ItemTax, DateAdded, SubTypeDescription, TransactionVersion) VALUES (@RecordType, @TransactionID, @POSTransactionID, @RecordSubType, @EntityID, @RegisterID, @PollDate, @PollCount, @PollAmount, @ClerkID, @ClerkName, @CustomerID, 0, @PluCodeID, @PluCode, @SequenceNo, @Flag, @ApplyTax, @ItemTax, getdate(), @SubTypeDescription, @TransactionVersion)", connection, transaction)
@@ -232,12 +232,12 @@ Public MustInherit Class OctaneExport
         Catch ex As Exception
             ' Any failure is logged and reported as False. Nothing is undone here; rolling back is
             ' left to the owner of the transaction.
-            afirst = False
+            success = False
 
             LogEvent(EventLogEntryType.Error, "Exception: [OctaneExport->AddRowDB] - Failed for export transactionId={0} - {1}{1}{2}{1}", transactionId, vbCrLf, ex.ToString())
         End Try
 
-        Return afirst
+        Return success
     End Function
 
 #End Region
