@@ -3012,8 +3012,8 @@ Public Class Intouch
     Private Function AddRefund(transactionRecord As Transaction, transactionVersion As Integer, ByRef sequenceNo As Integer, ByRef salesMainId As Long, ByRef parentId As Long, ByRef ItemDiscounts As Boolean, multiplier As Int16) As Boolean
         ' // Monthly sales categories
         Dim giftCertificateSoldPLU As String = LiveLinkConfiguration.IntouchGiftCertificateSoldPLU
-        Dim trannosalsiCode As String
-        Dim trannosalsiDescription As String
+        Dim giftCertificateRecordType As String
+        Dim giftCertificateRecordSubType As String
         ' Gift certificates sold are taken out of the Refunds row. Example: a calculated total of
         ' -20.00 with one 5.00 gift certificate gives a Refunds amount of 20.00 - 5.00 = 15.00.
         Dim giftCertificateSoldAmount As Decimal = 0D
@@ -3132,15 +3132,15 @@ Public Class Intouch
                     End If
                     ' // Track GCs
                     If (Not String.IsNullOrEmpty(giftCertificateSoldPLU) AndAlso ((itemRecord.Description.Trim.ToLower() = giftCertificateSoldPLU.Trim.ToLower()))) Then
-                        trannosalsiCode = "F"
-                        trannosalsiDescription = FinancialRecordType.GiftCertificateSold
+                        giftCertificateRecordType = "F"
+                        giftCertificateRecordSubType = FinancialRecordType.GiftCertificateSold
 
                         '-----------------------------------------------
                         ' Gift Certificate Sold Start
                         '-----------------------------------------------
-                        If Not (AddRowDB(RecordType:=trannosalsiCode,
-                                         RecordSubType:=trannosalsiDescription,
-                                         SubTypeDescription:=trannosalsiDescription,
+                        If Not (AddRowDB(RecordType:=giftCertificateRecordType,
+                                         RecordSubType:=giftCertificateRecordSubType,
+                                         SubTypeDescription:=giftCertificateRecordSubType,
                                          TransactionId:=transactionRecord.TransactionRecordNumber,
                                          RegisterId:=transactionRecord.TerminalId,
                                          CustomerId:=transactionRecord.LoyaltyCode,
