@@ -201,15 +201,15 @@ Public Class Enrollment
         If Not LiveLinkConfiguration.AccessCodeCaseSensitive Then
             ' UCase on both sides makes the match ignore case.
             If UCase(TextBoxAccessCode.Text) <> UCase(accessCode) Then
-                GrantAcccess(False)
+                GrantAccess(False)
             Else
-                GrantAcccess(True)
+                GrantAccess(True)
             End If
         Else
             If TextBoxAccessCode.Text <> accessCode Then
-                GrantAcccess(False)
+                GrantAccess(False)
             Else
-                GrantAcccess(True)
+                GrantAccess(True)
             End If
         End If
 
@@ -220,7 +220,7 @@ Public Class Enrollment
         SaveDetails()
     End Sub
 
-    Private Sub GrantAcccess(ByVal access As Boolean)
+    Private Sub GrantAccess(ByVal access As Boolean)
 
         If access Then
             TextBoxAccessCode.Text = ""

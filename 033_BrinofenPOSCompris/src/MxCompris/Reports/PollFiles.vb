@@ -71,7 +71,7 @@ Public Class PollFiles
             Return False
         End If
 
-        Dim allSucessful As Boolean = True
+        Dim allSuccessful As Boolean = True
         For Each file As String In files
             Dim storeNumber As String = String.Empty
             ' Nothing here is Date.MinValue, which AddDetailsToPollFile reads as "date not found
@@ -87,7 +87,7 @@ Public Class PollFiles
                 ' add headers and update file
                 If Not AddDetailsToPollFile(file, entityId, storeNumber, businessDate, temporaryFileName) Then
                     fileStatus = ArchiveStatus.Errors
-                    allSucessful = False
+                    allSuccessful = False
                     ' Continue For inside Try still runs Finally, so the file is archived under
                     ' Errors.
                     Continue For
@@ -98,13 +98,13 @@ Public Class PollFiles
                     ' After an upload failure both the poll file and the temporary file stay in
                     ' place. The next run rebuilds the temporary file with FileMode.Create.
                     fileStatus = ArchiveStatus.NoAction
-                    allSucessful = False
+                    allSuccessful = False
                     Continue For
                 End If
             Catch ex As Exception
                 modLiveLink.LogEvent(EventLogEntryType.Error, "(Compris Poll Files) Exception occurred processing poll file ({0}). Exception: {1}", file, ex.ToString())
                 fileStatus = ArchiveStatus.Errors
-                allSucessful = False
+                allSuccessful = False
             Finally
                 ' perform file management processes
                 If fileStatus <> ArchiveStatus.NoAction Then
@@ -119,7 +119,7 @@ Public Class PollFiles
             End Try
         Next
 
-        Return allSucessful
+        Return allSuccessful
     End Function
 
 #Region "Private Business Methods"
