@@ -149,33 +149,33 @@ Public Class iPOSRegisterRec
     End Function
 
     Public Shared Sub GetRegisterRecs(ByVal queryDate As DateTime, ByVal reconciliations As List(Of IiPOSRec), ByVal cachedRecs As List(Of IiPOSRec))
-        Dim cql As New StringBuilder(1024)
+        Dim sql As New StringBuilder(1024)
         Dim data As DataSet = Nothing
         Dim errorMessage As String = String.Empty
 
-        ' CQL query text.
-        cql.AppendLine("SELECT ")
-        cql.AppendLine("	FloatRec.FloatRecKey ")
-        cql.AppendLine(",	FloatRec.FloatRecDte ")
-        cql.AppendLine(",	FloatRec.FloatRecTotal ")
-        cql.AppendLine(",	FloatRec.TillNumber ")
-        cql.AppendLine("FROM ")
-        cql.AppendLine("	FloatRec ")
-        cql.AppendLine("WHERE ")
+        ' SQL query text.
+        sql.AppendLine("SELECT ")
+        sql.AppendLine("	FloatRec.FloatRecKey ")
+        sql.AppendLine(",	FloatRec.FloatRecDte ")
+        sql.AppendLine(",	FloatRec.FloatRecTotal ")
+        sql.AppendLine(",	FloatRec.TillNumber ")
+        sql.AppendLine("FROM ")
+        sql.AppendLine("	FloatRec ")
+        sql.AppendLine("WHERE ")
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             ' Only rows whose FloatRecDte equals queryDate to the second are read. SQL Server
             ' takes the date as a quoted string and Access takes it between # signs. MMM
             ' uses the invariant culture's month names.
-            cql.AppendFormat("	FloatRec.FloatRecDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("	FloatRec.FloatRecDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
-            cql.AppendFormat("	FloatRec.FloatRecDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("	FloatRec.FloatRecDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
-        cql.AppendLine("ORDER BY ")
-        cql.AppendLine("	FloatRec.FloatRecDte ")
-        cql.AppendLine(",	FloatRec.FloatRecKey ")
+        sql.AppendLine("ORDER BY ")
+        sql.AppendLine("	FloatRec.FloatRecDte ")
+        sql.AppendLine(",	FloatRec.FloatRecKey ")
 
         ' Query the Vitals database.
-        If Not iPOS.ListAll(cql.ToString, "FloatRec", data, errorMessage) Then
+        If Not iPOS.ListAll(sql.ToString, "FloatRec", data, errorMessage) Then
             ' There was an error getting the close out.
             Throw New MxException(String.Format("Error getting day reconciliations (FloatRec). SQL error: {0}", _
                 errorMessage))

@@ -129,33 +129,33 @@ Public Class iPOSSafeDrop
     End Function
 
     Public Shared Sub GetSafeDrops(ByVal queryDate As DateTime, ByVal reconciliations As List(Of IiPOSRec), ByVal cachedRecs As List(Of IiPOSRec))
-        Dim cql As New StringBuilder(1024)
+        Dim sql As New StringBuilder(1024)
         Dim data As DataSet = Nothing
         Dim errorMessage As String = String.Empty
 
-        ' CQL query text.
-        cql.AppendLine("SELECT ")
-        cql.AppendLine("	SafeDrops.SafeDropKey ")
-        cql.AppendLine(",	SafeDrops.SafeDropDte ")
-        cql.AppendLine(",	SafeDrops.SafeDropTotal ")
-        cql.AppendLine(",	SafeDrops.TillNumber ")
-        cql.AppendLine("FROM ")
-        cql.AppendLine("	SafeDrops ")
-        cql.AppendLine("WHERE ")
+        ' SQL query text.
+        sql.AppendLine("SELECT ")
+        sql.AppendLine("	SafeDrops.SafeDropKey ")
+        sql.AppendLine(",	SafeDrops.SafeDropDte ")
+        sql.AppendLine(",	SafeDrops.SafeDropTotal ")
+        sql.AppendLine(",	SafeDrops.TillNumber ")
+        sql.AppendLine("FROM ")
+        sql.AppendLine("	SafeDrops ")
+        sql.AppendLine("WHERE ")
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
             ' Only rows whose SafeDropDte equals queryDate to the second are read. SQL Server
             ' takes the date as a quoted string and Access takes it between # signs. MMM
             ' uses the invariant culture's month names.
-            cql.AppendFormat("	SafeDrops.SafeDropDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("	SafeDrops.SafeDropDte = '{0}' {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         Else
-            cql.AppendFormat("	SafeDrops.SafeDropDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
+            sql.AppendFormat("	SafeDrops.SafeDropDte = #{0}# {1}", queryDate.ToString("dd-MMM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), vbCrLf)
         End If
-        cql.AppendLine("ORDER BY ")
-        cql.AppendLine("	SafeDrops.SafeDropDte ")
-        cql.AppendLine(",	SafeDrops.SafeDropKey ")
+        sql.AppendLine("ORDER BY ")
+        sql.AppendLine("	SafeDrops.SafeDropDte ")
+        sql.AppendLine(",	SafeDrops.SafeDropKey ")
 
         ' Query the Vitals database.
-        If Not iPOS.ListAll(cql.ToString, "SafeDrop", data, errorMessage) Then
+        If Not iPOS.ListAll(sql.ToString, "SafeDrop", data, errorMessage) Then
             ' There was an error getting the open record.
             Throw New MxException(String.Format("Error getting safe drops. SQL error: {0}", _
                 errorMessage))
