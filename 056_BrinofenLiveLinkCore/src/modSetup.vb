@@ -467,16 +467,10 @@ Module modSetup
     Private Sub AddNewColumns(ByVal sqlArray As ArrayList)
         Dim result As New StringBuilder(256)
 
-        ' BEGIN MPNC-34
-
         result.Append("if not exists (select 1 from syscolumns where name='ParentId' and id = object_id(N'tbSalesMain'))")
         result.Append(" ALTER TABLE tbSalesMain ADD ParentId BIGINT NULL")
 
         sqlArray.Add(result.ToString())
-
-        ' END MPNC-34
-
-        ' BEGIN MPNC-10
 
         result = New StringBuilder(256)
 
@@ -499,9 +493,6 @@ Module modSetup
 
         sqlArray.Add(result.ToString())
 
-        ' END MPNC-10
-        ' BEGIN MPNC-14
-
         result = New StringBuilder(256)
 
         result.Append("if not exists (select 1 from syscolumns where name='Status' and id = object_id(N'tbStoreInfo'))")
@@ -509,19 +500,12 @@ Module modSetup
 
         sqlArray.Add(result.ToString())
 
-        ' END MPNC-14
-
-        ' BEGIN MPNC-147
         result = New StringBuilder(256)
 
         result.Append("if not exists (select 1 from syscolumns where name='AdditionalInfo' and id = object_id(N'tbSalesMain'))")
         result.Append(" ALTER TABLE tbSalesMain ADD [AdditionalInfo] [xml] NULL")
 
         sqlArray.Add(result.ToString())
-
-        ' End MPNC-147
-
-        ' BEGIN MPNC-211
 
         result = New StringBuilder(256)
         result.Append("if not exists (select 1 from syscolumns where name='SyncUsersRequested' and id = object_id(N'tbStoreInfo'))")
@@ -531,9 +515,7 @@ Module modSetup
 
         sqlArray.Add(result.ToString())
 
-        ' End MPNC-211
-
-        'MPNC-533-If the DB column is already migrated ignore
+        'If the DB column is already migrated ignore
         result = New StringBuilder(256)
         ' PriceLevel is widened only when it is exactly 20 characters long. The second statement
         ' covers VARCHAR, so the column keeps its original type. Once it is 255 both checks fail
@@ -624,13 +606,9 @@ Module modSetup
                     sql += "   [ApplyTax] [int] NULL , "
                     sql += "   [DateAdded] [datetime] NULL , "
                     sql += "   [SubTypeDescription] [varchar] (255) COLLATE SQL_Latin1_General_CP1_CI_AS NULL , "
-                    ' BEGIN MPNC-6
                     sql += "   [POSTransactionID] [float] NULL, "
                     sql += "   [SyncToken] [varchar] (36) NULL, "
-                    ' END MPNC-6
-                    ' BEGIN MPNC-34
                     sql += "   [ParentId] [bigint] NULL "
-                    ' End MPNC-34
                     sql += ") ON [PRIMARY] "
                     coll.Add(sql)
 
@@ -639,11 +617,8 @@ Module modSetup
                     sql += "    [StoreID] [smallint] NULL , "
                     sql += "    [RegisterID] [smallint] NULL , "
                     sql += "    [UniqueIDCount] [bigint] NOT NULL, "
-                    ' BEGIN MPNC-4
                     sql += "    [LastAwake] [datetime] NULL, "
-                    ' BEGIN MPNC-14
                     sql += "    [Status] [tinyint] NULL "
-                    ' END MPNC-14
                     sql += ") ON [PRIMARY] "
                     coll.Add(sql)
 
@@ -673,9 +648,7 @@ Module modSetup
                     sql = "CREATE  INDEX [PollDate] ON [dbo].[tbSalesMain]([PollDate]) ON [PRIMARY]"
                     coll.Add(sql)
 
-                    ''' BEGIN MPNC-10
                     AddNewColumns(coll)
-                    ''' END MPNC-10
 
                     sql = "ALTER TABLE [dbo].[tbStoreInfo] ADD "
                     ' UniqueIDCount is NOT NULL, so this default lets inserts that leave it out
@@ -705,15 +678,11 @@ Module modSetup
                     sql += "COMMIT TRANSACTION "
                     coll.Add(sql)
 
-                    ''' BEGIN MPNC-1
                     coll.Add(GenerateLocalUsersTableSQL())
                     AlterLocalUsersTableSQL(coll)
-                    ''' END MPNC-1
                     'Ensure LiveLinkServices is configured before processing
                     If LiveLinkConfiguration.TimeClockAvailable Then
-                        'BEGIN MPNC-94
                         coll.Add(GenerateCommandsTableSQL())
-                        'END MPNC-94
                     End If
 
                     'Execute all instructions in Microsoft SQL
@@ -768,11 +737,8 @@ Module modSetup
                     sql += "    [UniqueIDCount] [bigint] NOT NULL , "
                     sql += "    [LastDate] [varchar] (20) COLLATE SQL_Latin1_General_CP1_CI_AS NOT NULL , "
                     sql += "    [LastTransaction] [bigint] NOT NULL, "
-                    ' BEGIN MPNC-4
                     sql += "    [LastAwake] [datetime] NULL, "
-                    ' BEGIN MPNC-14
                     sql += "    [Status] [tinyint] NULL "
-                    ' END MPNC-14
                     sql += ") ON [PRIMARY] "
                     coll.Add(sql)
 
@@ -899,20 +865,14 @@ Module modSetup
                     sql += "    Select UniqueIDCount from tbStoreInfo"
                     coll.Add(sql)
 
-                    ''' BEGIN MPNC-10
                     AddNewColumns(coll)
-                    ''' END MPNC-10
 
-                    ''' BEGIN MPNC-1
                     coll.Add(GenerateLocalUsersTableSQL())
                     AlterLocalUsersTableSQL(coll)
-                    ''' END MPNC-1
 
                     'Ensure LiveLinkServices is configured before processing
                     If LiveLinkConfiguration.TimeClockAvailable Then
-                        'BEGIN MPNC-94
                         coll.Add(GenerateCommandsTableSQL())
-                        'END MPNC-94
                     End If
 
                     'Execute all instructions in Microsoft SQL
@@ -945,9 +905,7 @@ Module modSetup
                             sql += "      StoreID integer NULL , "
                             sql += "      RegisterID integer NULL , "
                             sql += "      UniqueIDCount integer NOT NULL DEFAULT(0), "
-                            ' BEGIN MPNC-4
                             sql += "      LastAwake DATETIME NULL "
-                            ' END MPNC-4
                             sql += "      );"
                             ' The grant to public lets other database users read and write the
                             ' table.
@@ -1489,7 +1447,6 @@ Module modSetup
 
                     '''''''''''''''''''''''''''''''
                     ' Create a duplicate of fields in the Micros System that we can manipulate
-                    ' BEGIN MPNC-1
                     '''''''''''''''''''''''''''''''
                     sql = "SELECT object_id('tbLocalUsers') As ObjectId;"
                     If RENVATECGeneric_ListAll(Use_ODBC, sql, "Objects", oData, sError, True) Then
@@ -1524,7 +1481,6 @@ Module modSetup
 
                         End If
                     End If
-                    ' END MPNC-1
 
                     ' ''''''''''''''''''''''''''''
                     ' ' ** Implement Micros Stored Value Transactions
@@ -1598,7 +1554,6 @@ Module modSetup
                 ' and set the result to False, while the guarded statements below still run.
                 Case Else
                     'Create new
-                    ' BEGIN MPNC-5
                     sql = "CREATE TABLE [dbo].[tbSalesMain] ( "
                     sql += "   [SalesMainID] [bigint] IDENTITY (1, 1) NOT NULL , "
                     sql += "   [RecordType] [nvarchar] (255) COLLATE SQL_Latin1_General_CP1_CI_AS NULL , "
@@ -1623,38 +1578,25 @@ Module modSetup
                     sql += "   [PriceLevel] [nvarchar] (255) COLLATE SQL_Latin1_General_CP1_CI_AS NULL , "
                     sql += "   [DateAdded] [datetime] NULL , "
                     sql += "   [SubTypeDescription] [nvarchar] (255) COLLATE SQL_Latin1_General_CP1_CI_AS NULL , "
-                    ' BEGIN MPNC-6
                     sql += "   [POSTransactionID] [bigint] NULL, "
                     sql += "   [TransactionVersion] [int] null DEFAULT 0,"
                     sql += "   [SyncToken] [nvarchar] (36) NULL, "
-                    ' END MPNC-6
-                    ' BEGIN MPNC-34
                     sql += "   [ParentId] [bigint] NULL, "
-                    ' End MPNC-34
-                    ' BEGIN MPNC-10
                     sql += "   [BusinessDay] [smalldatetime] NULL "
-                    ' END MPNC-10
                     sql += ") ON [PRIMARY] "
-                    ' END MPNC-5
                     coll.Add(sql)
 
-                    ' BEGIN MPNC-9
                     sql = "CREATE TABLE [dbo].[tbStoreInfo] ( "
                     sql += "    [StoreID] [smallint] NULL , "
                     sql += "    [RegisterID] [smallint] NULL , "
                     sql += "    [UniqueIDCount] [bigint] NOT NULL , "
                     sql += "    [LastDate] [nvarchar] (20) COLLATE SQL_Latin1_General_CP1_CI_AS NOT NULL , "
                     sql += "    [LastTransaction] [bigint] NOT NULL, "
-                    ' BEGIN MPNC-4
                     sql += "    [LastAwake] [datetime] NULL, "
-                    ' BEGIN MPNC-14
                     sql += "    [Status] [tinyint] NULL "
-                    ' END MPNC-14
                     sql += ") ON [PRIMARY] "
                     coll.Add(sql)
-                    ' END MPNC-9
 
-                    ' BEGIN MPNC-11
                     sql = "CREATE TABLE [dbo].[tbLiveLinkMapping] ( "
                     sql += "    [LiveLinkMappingId] [bigint] IDENTITY(1,1) NOT NULL, "
                     sql += "    [MappingType] [nvarchar](50) NOT NULL, "
@@ -1663,7 +1605,6 @@ Module modSetup
                     sql += "    [Category] [nvarchar](50) NOT NULL "
                     sql += ") ON [PRIMARY] "
                     coll.Add(sql)
-                    ' END MPNC-11
 
 
                     sql = "CREATE TABLE [dbo].[tbExtendedPOSData]( "
@@ -1688,20 +1629,16 @@ Module modSetup
                     sql += "([SalesMainID]) ON [PRIMARY] "
                     coll.Add(sql)
 
-                    ' BEGIN MPNC-6
                     sql = "IF NOT EXISTS (select 1 from sysobjects where name='DF_tbSalesMain_Synced' and parent_obj = object_id(N'tbSalesMain'))"
                     sql += "ALTER TABLE [dbo].[tbSalesMain] ADD "
                     sql += "CONSTRAINT	[DF_tbSalesMain_Synced] DEFAULT 100 FOR Synced "
 
                     coll.Add(sql)
-                    ' END MPNC-6
 
-                    ' BEGIN MPNC-4
                     sql = "if not exists (select 1 from syscolumns where name='LastAwake' and id = object_id(N'tbStoreInfo'))"
                     sql += "ALTER TABLE [dbo].[tbStoreInfo] ADD "
                     sql += "[LastAwake] [datetime] NULL"
                     coll.Add(sql)
-                    ' END MPNC-4
 
                     sql = "if not exists (select 1 from sysindexes where name='Synced' and id = object_id(N'tbSalesMain'))"
                     sql += " CREATE  INDEX [Synced] ON [dbo].[tbSalesMain]([Synced]) ON [PRIMARY]"
@@ -1804,19 +1741,14 @@ Module modSetup
                     sql += " CREATE INDEX IX_tbLiveLinkMapping_MappingTypeCode ON dbo.tbLiveLinkMapping(MappingType,Code) "
                     coll.Add(sql)
 
-                    ' BEGIN MPNC-1
                     coll.Add(GenerateLocalUsersTableSQL())
                     AlterLocalUsersTableSQL(coll)
 
-                    ' BEGIN MPNC-10
                     AddNewColumns(coll)
-                    ' END MPNC-10
 
                     'Ensure LiveLinkServices is configured before processing
                     If LiveLinkConfiguration.TimeClockAvailable Then
-                        'BEGIN MPNC-94
                         coll.Add(GenerateCommandsTableSQL())
-                        'END MPNC-94
                     End If
 
                     'Execute all instructions in Microsoft SQL
@@ -1920,8 +1852,6 @@ Module modSetup
     ''' </summary>
     Public Sub SetupTablesForMRD()
 
-        'MPNC-335: Modify:
-
         ' Added for MRD Module
         ' Create a table to store information transmitted from a MRD device
 
@@ -1940,11 +1870,7 @@ Module modSetup
     ''' This sub handles the setup of micros.tbSalesMain schema
     ''' </summary>
     ''' <param name="Use_ODBC"></param>
-    ''' <remarks>This is a miscellaneous function to split out some of the micros related processes for 
-    ''' -Feature: MPNC-1
-    ''' -Feature: MPNC-4
-    ''' -Feature: MPNC-9
-    ''' -Feature: MPNC-169
+    ''' <remarks>This is a miscellaneous function to split out some of the micros related processes
     ''' </remarks>
     Private Sub SetupTableSalesMainForMicros(ByVal Use_ODBC As Boolean)
 
@@ -1957,10 +1883,6 @@ Module modSetup
         ' Tables that already exist are converted later by
         ' ChangeDataTypeToMoneyWithFourDecimalDigits.
         Dim money As String = If(UseCombineItemWithPizzaSections(), "money", "MONEY18")
-
-        ''''''''''''''''''''''''''''
-        ' BEGIN MPNC-1
-        ''''''''''''''''''''''''''''
 
         sql = "SELECT object_id('tbSalesMain') As ObjectId;"
         ' If the existence probe fails, everything below is skipped, including the indexes and
@@ -2028,13 +1950,11 @@ Module modSetup
 
             coll.Add(sql)
 
-            ' BEGIN MPNC-297
             sql = "IF NOT EXISTS(SELECT I.* from systable T KEY JOIN sysindex I WHERE table_name = 'tbSalesMain' "
             sql &= "AND index_name = 'ixTransactionVersion') THEN "
             sql &= "  create index ixTransactionVersion on custom.tbSalesMain (TransactionVersion ASC) "
             sql &= "END IF; "
             coll.Add(sql)
-            ' END MPNC-297
 
             ' Re-add index if it doesn't exist
             sql = "IF NOT EXISTS(SELECT I.* from systable T KEY JOIN sysindex I WHERE table_name = 'tbSalesMain' "
@@ -2063,7 +1983,7 @@ Module modSetup
             sql &= "END IF ; commit work; "
             coll.Add(sql)
 
-            ' BEGIN MPNC-9 - Add ParentId field to MSA
+            ' Add ParentId field to MSA
             Dim result As New StringBuilder(256)
 
             ' Each column add is guarded by a syscolumn lookup, so repeat runs add only the
@@ -2074,9 +1994,8 @@ Module modSetup
             result.AppendLine("ADD ParentID INTEGER NULL ")
             result.AppendFormat("END IF {0}", SybaseCommitWork)
             coll.Add(result.ToString())
-            ' END MPNC-9 - Add ParentId field to MSA
 
-            ' BEGIN MPNC-41 - Add BusinessDay field to MSA
+            ' Add BusinessDay field to MSA
             result = New StringBuilder(256)
 
             result.Append("IF NOT EXISTS (SELECT column_name FROM systable T KEY JOIN syscolumn C ")
@@ -2085,10 +2004,9 @@ Module modSetup
             result.AppendLine("ADD BusinessDay DATETIME NULL ")
             result.AppendFormat("END IF {0}", SybaseCommitWork)
             coll.Add(result.ToString())
-            ' END MPNC-41 - Add BusinessDay field to MSA
 
 
-            ' BEGIN MPNC-261 - Add ItemDiscount field to MSA
+            ' Add ItemDiscount field to MSA
             result = New StringBuilder(256)
 
             result.Append("IF NOT EXISTS (SELECT column_name FROM systable T KEY JOIN syscolumn C ")
@@ -2099,9 +2017,8 @@ Module modSetup
             result.AppendLine("ADD ItemDiscount MONEY18 NULL ")
             result.AppendFormat("END IF {0}", SybaseCommitWork)
             coll.Add(result.ToString())
-            ' END MPNC-261 - Add ItemDiscount field to MSA
 
-            ' BEGIN MPNC-262 - Add ItemTax field to MSA
+            ' Add ItemTax field to MSA
             result = New StringBuilder(256)
 
             result.Append("IF NOT EXISTS (SELECT column_name FROM systable T KEY JOIN syscolumn C ")
@@ -2110,9 +2027,8 @@ Module modSetup
             result.AppendLine("ADD ItemTax MONEY18 NULL ")
             result.AppendFormat("END IF {0}", SybaseCommitWork)
             coll.Add(result.ToString())
-            ' END MPNC-262 - Add ItemTax field to MSA
 
-            ' BEGIN MPNC-319 - Add SubTypeDescription field to MSA
+            ' Add SubTypeDescription field to MSA
             result = New StringBuilder(256)
 
             result.Append("IF NOT EXISTS (SELECT column_name FROM systable T KEY JOIN syscolumn C ")
@@ -2121,7 +2037,6 @@ Module modSetup
             result.AppendLine("ADD SubTypeDescription varchar(255) null ")
             result.AppendFormat("END IF {0}", SybaseCommitWork)
             coll.Add(result.ToString())
-            ' END MPNC-319 - Add SubTypeDescription field to MSA
 
             For Each entry As String In coll
                 ' A failure is logged and the loop goes on with the next statement.
@@ -2202,7 +2117,6 @@ Module modSetup
 
 #End Region
 
-    'MPNC-335: Modify:
     Private Function GenerateMPNC_TXNTable() As String
         ' The guard makes repeat runs a no-op. RECID is not an identity column, so inserts must
         ' supply it.
