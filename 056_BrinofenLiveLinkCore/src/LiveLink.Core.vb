@@ -412,7 +412,7 @@ Partial Public Class LiveLinkCore
         CheckSyncLocalUsers()
         CheckAction()
 
-        'M14-487RC CLOCKONIMPORT REQUIREMENT
+        'CLOCKONIMPORT REQUIREMENT
         If LiveLinkConfiguration.TimeClockAvailable Then RunCommands()
 
         If LiveLinkConfiguration.MRDConnectionString_KeyExists Then PurgeOldMRDData(LiveLinkConfiguration.DaysBeforeObsolete)
@@ -546,7 +546,7 @@ Partial Public Class LiveLinkCore
     ' Disable and increase backoff interval, then start backoff timer
     _timerCommsBackoff.Stop()
 
-    'C1-335 - Use AlertMessage delay when received it, otherwise use the current backoffMinutes
+    'Use AlertMessage delay when received it, otherwise use the current backoffMinutes
     If ForcedBackoffInterval <> -1 Then
       'block force more than max commsbackoffMinutes require in config
       CommsBackoffCount = Math.Max(Math.Min(ForcedBackoffInterval, LiveLinkConfiguration.MaxCommsBackoffMinutes), 1)
@@ -561,7 +561,7 @@ Partial Public Class LiveLinkCore
     LogStatus.Invoke("Pause ...", "Sending is paused for " & CommsBackoffCount & " minute(s)")
 
 
-    'M14-608 AC#18: Alter the values to follow specified intervals for backoff time
+    'Alter the values to follow specified intervals for backoff time
     Select Case CommsBackoffMinutes
       Case 0 To 4
         CommsBackoffMinutes += 1
