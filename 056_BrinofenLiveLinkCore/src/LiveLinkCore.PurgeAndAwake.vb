@@ -385,7 +385,7 @@ Partial Public Class LiveLinkCore
                 LogStatus("", "Retrieving user list")
                 Dim result As POS.Common.eRetailer.LiveLinkResponse = WebService.GetUsers(_liveLinkID, _sessionKey, EntityID)
                 If result.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Success Then
-                    isSuccess = ReplaceLocalUsers(CType(result.ResponseData, DataSet))
+                    isSuccess = ReplaceLocalUsers(result.ResponseData)
                 Else
 
                     LogStatus("", "Failed to retrieve user list")

@@ -252,7 +252,7 @@ Partial Public Class LiveLinkCore
                             Application.DoEvents()
                             ' The dataset is compressed with Deflate in the Custom format before
                             ' sending, with the operation "SalesDataWithToken".
-                            response = CType(so, Brinofen.POS.Common.eRetailer.eRetailer).Send_POSData2(_liveLinkID, _sessionKey, operation, CompressDataSet(SourceListData, CompressionFormat.Custom, Xceed.Compression.CompressionMethod.Deflated), EntityID, posType)
+                            response = so.Send_POSData2(_liveLinkID, _sessionKey, operation, CompressDataSet(SourceListData, CompressionFormat.Custom, Xceed.Compression.CompressionMethod.Deflated), EntityID, posType)
                             Application.DoEvents()
 
 
@@ -443,7 +443,7 @@ Partial Public Class LiveLinkCore
                             GetLease(True)
                             Application.DoEvents()
 
-                            response = CType(so, Brinofen.POS.Common.eRetailer.eRetailer).Send_POSData2(_liveLinkID, _sessionKey, operation, CompressDataSet(AttendanceData, CompressionFormat.Custom, Xceed.Compression.CompressionMethod.Deflated), EntityID, posType)
+                            response = so.Send_POSData2(_liveLinkID, _sessionKey, operation, CompressDataSet(AttendanceData, CompressionFormat.Custom, Xceed.Compression.CompressionMethod.Deflated), EntityID, posType)
                             Application.DoEvents()
 
 
@@ -618,7 +618,7 @@ Partial Public Class LiveLinkCore
         ' A thrown call becomes a Fail response, so the record is marked UnknownError and the loop
         ' continues with the next item.
         Try
-            extendedPosResponse = CType(MyPosData, eRetailer).SaveFutureOrdersData(liveLinkId, sessionKey, FutureOrder.EntityId, FutureOrder.POSData, posType)
+            extendedPosResponse = MyPosData.SaveFutureOrdersData(liveLinkId, sessionKey, FutureOrder.EntityId, FutureOrder.POSData, posType)
         Catch sex As Exception
             extendedPosResponse = New LiveLinkResponse()
             extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
@@ -654,7 +654,7 @@ Partial Public Class LiveLinkCore
         Try
             ' The entity id comes from the deserialized payload, not from the ExtendedPOSData
             ' item.
-            extendedPosResponse = CType(myPosData, eRetailer).UpdateUserFingerprint(liveLinkId, sessionKey, fingerPrint.EntityId, posType, fingerPrint.UserId, fingerPrint.Fingerprint)
+            extendedPosResponse = myPosData.UpdateUserFingerprint(liveLinkId, sessionKey, fingerPrint.EntityId, posType, fingerPrint.UserId, fingerPrint.Fingerprint)
         Catch sex As Exception
             extendedPosResponse = New LiveLinkResponse()
             extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
