@@ -92,13 +92,12 @@ Module modSetup
 
                 Try
                     Dim oServer As New MXServer.MXServer
-                    ' This holds the database name, not a connection string. dbName takes
-                    ' precedence over the configured name, but the query still goes through the
-                    ' master connection built from the configuration.
-                    Dim connectionString As String = IIf(dbName Is Nothing, DatabaseName, dbName)
+                    ' dbName takes precedence over the configured name, but the query still goes
+                    ' through the master connection built from the configuration.
+                    Dim targetDatabaseName As String = IIf(dbName Is Nothing, DatabaseName, dbName)
 
                     ' The name is quoted as a literal with single quotes doubled.
-                    sSQL = String.Format("SELECT name FROM master.dbo.sysdatabases WHERE name = N'{0}'", connectionString.Replace("'", "''"))
+                    sSQL = String.Format("SELECT name FROM master.dbo.sysdatabases WHERE name = N'{0}'", targetDatabaseName.Replace("'", "''"))
                     ExecuteReturn = oServer.svrMX_ListAll(MasterConnectionString, sSQL, "Databases", oResults, sError)
                     If Not ExecuteReturn Then
                         modLiveLink.LogEvent("LiveLink - CheckDatabase() - Query=" & sSQL & vbCrLf &
@@ -198,11 +197,11 @@ Module modSetup
             End Try
 
             'Create new
-            Dim connectionString As String = IIf(dbName Is Nothing, DatabaseName, dbName)
+            Dim targetDatabaseName As String = IIf(dbName Is Nothing, DatabaseName, dbName)
             ' "]" is doubled for the bracketed identifier, so "a]b" becomes [a]]b]. "'" is doubled
             ' for the N'' literal, so "o'k" becomes N'o''k'.
-            Dim databaseIdentifier As String = connectionString.Replace("]", "]]")
-            Dim databaseLiteral As String = connectionString.Replace("'", "''")
+            Dim databaseIdentifier As String = targetDatabaseName.Replace("]", "]]")
+            Dim databaseLiteral As String = targetDatabaseName.Replace("'", "''")
             sql = String.Format("CREATE DATABASE [{0}] COLLATE Latin1_General_CI_AS ", databaseIdentifier)
             coll.Add(sql)
 
