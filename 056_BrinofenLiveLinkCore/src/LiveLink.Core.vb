@@ -340,7 +340,7 @@ Partial Public Class LiveLinkCore
 
 
   Private Sub DoPollData(pollReason As PollReasonType)
-    Dim processCount As Integer
+    Dim awakeThreshold As Integer
     If _processing.TryLock Then
       Try
         If pollReason = PollReasonType.OneMinuteTimer Then
@@ -349,11 +349,11 @@ Partial Public Class LiveLinkCore
           If HasConditionalLease() Then
             ' With a conditional lease the awake call happens half as often. For example,
             ' _awakeInterval 5 gives an awake every 10 timer polls.
-            processCount = _awakeInterval * 2
+            awakeThreshold = _awakeInterval * 2
           Else
-            processCount = _awakeInterval
+            awakeThreshold = _awakeInterval
           End If
-          If AwakeCount >= processCount Then
+          If AwakeCount >= awakeThreshold Then
             If ProcessAwake(False) Then
               ' The counter is reset only on success, so a failed awake is retried on every poll
               ' once the threshold is reached.
@@ -596,11 +596,11 @@ Partial Public Class LiveLinkCore
         Case Else
           'Always update LastAwake
           Dim sql As String = String.Format("UPDATE tbStoreInfo SET LastAwake='{0:yyyyMMdd HH:mm:ss}'", DateTime.Now)
-          Dim bError As String = String.Empty
-          If Not RENVATECGeneric_Execute(sql, bError) Then
+          Dim sError As String = String.Empty
+          If Not RENVATECGeneric_Execute(sql, sError) Then
             ' Argument {0} is the line break and {1} the error text, so the message spans several
             ' lines.
-            LogEvent(EventLogEntryType.Error, "Error occurred updating last communication time. SQL: {0}{0}{1}{0}", vbCrLf, bError)
+            LogEvent(EventLogEntryType.Error, "Error occurred updating last communication time. SQL: {0}{0}{1}{0}", vbCrLf, sError)
           End If
 
       End Select
