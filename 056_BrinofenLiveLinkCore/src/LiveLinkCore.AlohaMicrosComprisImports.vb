@@ -179,7 +179,7 @@ Partial Public Class LiveLinkCore
             End If
 
             Dim ConnectionString As String = LiveLinkConfiguration.OleDB_DB_Connect
-            Dim CommandText As String = ConnectionString
+            Dim DayConnectionString As String = ConnectionString
 
             Dim LatestClosedCheck As String = String.Empty
             Dim DoneToClosedCheck As String = String.Empty
@@ -234,7 +234,7 @@ Partial Public Class LiveLinkCore
 
                         ' "[DataDir]" is replaced in both the connection string and the file path,
                         ' so the OLE DB source and the folder always point at the same day.
-                        CommandText = ConnectionString.Replace("[DataDir]", iDateToProcess)
+                        DayConnectionString = ConnectionString.Replace("[DataDir]", iDateToProcess)
                         importConfiguration.ImportFilePath = importConfiguration.ImportFilePathTemplate.Replace("[DataDir]", iDateToProcess)
 
                         ' A day with no folder is skipped without a log entry.
@@ -254,7 +254,7 @@ Partial Public Class LiveLinkCore
                                     importConfiguration.Import = Nothing
                                 End If
 
-                                importConfiguration.Import = New AlohaV2(CommandText, CInt(EntityID), SalesMainFields, importConfiguration.ServiceType, importConfiguration.QuickServiceSOS, importConfiguration.TimeAttendanceEnabled, importConfiguration.ServiceTypeMapping, importConfiguration.ImportFilePath, iDateToProcess, importConfiguration.UseEmployeeThatClosedCheck)
+                                importConfiguration.Import = New AlohaV2(DayConnectionString, CInt(EntityID), SalesMainFields, importConfiguration.ServiceType, importConfiguration.QuickServiceSOS, importConfiguration.TimeAttendanceEnabled, importConfiguration.ServiceTypeMapping, importConfiguration.ImportFilePath, iDateToProcess, importConfiguration.UseEmployeeThatClosedCheck)
                                 importConfiguration.Import.Process()
                                 importConfiguration.Import.Dispose()
                                 importConfiguration.Import = Nothing
@@ -268,7 +268,7 @@ Partial Public Class LiveLinkCore
                                 End If
                             Else
                                 ' THIS IS THE MAIN BIT THAT DOES ALL THE WORK.
-                                If Not (New AlohaV1).AlohaImportFile(CommandText, EntityID, SalesMainFields, importConfiguration.ServiceType, importConfiguration.QuickServiceSOS) Then
+                                If Not (New AlohaV1).AlohaImportFile(DayConnectionString, EntityID, SalesMainFields, importConfiguration.ServiceType, importConfiguration.QuickServiceSOS) Then
                                     ' AlohaImportFile returns False both on error and on cancel;
                                     ' CancelFlag tells them apart. Either way the remaining days
                                     ' are not attempted.
@@ -348,7 +348,7 @@ Partial Public Class LiveLinkCore
             Dim NoOfTimeRecordsProcessed As Integer = 0
             Dim TotalNoOfChecksProcessed As Integer = 0
             Dim TotalTimeRecordsProcessed As Integer = 0
-            Dim TotalNoSaleRecordsProcessed As Integer = 0
+            Dim NoOfNoSaleRecordsProcessed As Integer = 0
             Dim TotalNoSales As Integer = 0
             Dim controlInfoRecordsProcessed As Integer = 0
             Dim TotalControlInfoRecordsProcessed As Integer = 0
@@ -378,7 +378,7 @@ Partial Public Class LiveLinkCore
             ' checks still count in the total, and later days are not tried.
             Do While i <= LatestClosedCheck
                 LogStatus("", "Importing Micros data [" & Format(i, "yyyy-MM-dd") & "]")
-                If Not MicrosImportData(i, CInt(EntityID), Brinofen.POS.Common.LiveLinkConfiguration.MicrosGatewayVersion, NoOfChecksProcessed, NoOfTimeRecordsProcessed, TotalNoSaleRecordsProcessed, Brinofen.POS.Common.LiveLinkConfiguration.MicrosUseCheckDetailTax, controlInfoRecordsProcessed) Then
+                If Not MicrosImportData(i, CInt(EntityID), Brinofen.POS.Common.LiveLinkConfiguration.MicrosGatewayVersion, NoOfChecksProcessed, NoOfTimeRecordsProcessed, NoOfNoSaleRecordsProcessed, Brinofen.POS.Common.LiveLinkConfiguration.MicrosUseCheckDetailTax, controlInfoRecordsProcessed) Then
 
                     If Not CancelFlag Then
                         LogStatus("Error", "An error occurred while importing")
@@ -406,10 +406,10 @@ Partial Public Class LiveLinkCore
                     ElseIf NoOfTimeRecordsProcessed < 0 Then
                         LogStatus("Error", "Error processing time/attendance data")
                     End If
-                    If TotalNoSaleRecordsProcessed > 0 Then
-                        LogStatus("", "NoSales processed: " & TotalNoSaleRecordsProcessed)
-                        TotalNoSales += TotalNoSaleRecordsProcessed
-                    ElseIf TotalNoSaleRecordsProcessed < 0 Then
+                    If NoOfNoSaleRecordsProcessed > 0 Then
+                        LogStatus("", "NoSales processed: " & NoOfNoSaleRecordsProcessed)
+                        TotalNoSales += NoOfNoSaleRecordsProcessed
+                    ElseIf NoOfNoSaleRecordsProcessed < 0 Then
                         LogStatus("Error", "Error processing NoSale data")
                     End If
                     If controlInfoRecordsProcessed > 0 Then
