@@ -64,10 +64,10 @@ Partial Public Class LiveLinkCore
     ''' </summary>
     Private Sub PLUMap(ByRef ds As DataSet)
         Dim xTable, xRow As Integer
-        Dim XmlNode As XmlNode
+        Dim PluNode As XmlNode
         Dim ItemMapNode As XmlNode
-        Dim ItemPreviousType As Integer
-        Dim ItemType As Integer
+        Dim ItemModifier As Integer
+        Dim ItemServiceType As Integer
         Dim ItemReplacement As Integer
 
         Try
@@ -92,11 +92,11 @@ Partial Public Class LiveLinkCore
                             ' next row.
                             Try
                                 'search the PLU Map for the current PLU.
-                                XmlNode = _pluMapXmlDoc.SelectSingleNode("plumap/plu[@value=""" & EvalNull(.Rows(xRow).Item("PLUCodeId")) & """]")
-                                If Not XmlNode Is Nothing Then
-                                    For Each ItemMapNode In XmlNode.ChildNodes
-                                        ItemPreviousType = GetNodeAttribute(ItemMapNode, "modifier")
-                                        ItemType = GetNodeAttribute(ItemMapNode, "servicetype")
+                                PluNode = _pluMapXmlDoc.SelectSingleNode("plumap/plu[@value=""" & EvalNull(.Rows(xRow).Item("PLUCodeId")) & """]")
+                                If Not PluNode Is Nothing Then
+                                    For Each ItemMapNode In PluNode.ChildNodes
+                                        ItemModifier = GetNodeAttribute(ItemMapNode, "modifier")
+                                        ItemServiceType = GetNodeAttribute(ItemMapNode, "servicetype")
                                         ItemReplacement = GetNodeAttribute(ItemMapNode, "replacement")
 
                                         ' An unset replacement ends the search for this PLU,
@@ -110,13 +110,13 @@ Partial Public Class LiveLinkCore
                                                 ' when the very next row is an item row whose
                                                 ' PLUCodeId equals that modifier. The last row of a
                                                 ' table can never satisfy a modifier mapping.
-                                                If ItemPreviousType >= 0 And
+                                                If ItemModifier >= 0 And
                                                     (EvalNull(.Rows(xRow + 1).Item("RecordType")) <> "I" OrElse
-                                                     CDbl(EvalNull(.Rows(xRow + 1).Item("PLUCodeId"))) <> ItemPreviousType) Then
+                                                     CDbl(EvalNull(.Rows(xRow + 1).Item("PLUCodeId"))) <> ItemModifier) Then
                                                     Continue For
                                                 End If
                                             Else
-                                                If ItemPreviousType >= 0 Then
+                                                If ItemModifier >= 0 Then
                                                     Continue For
                                                 End If
                                             End If
@@ -124,10 +124,10 @@ Partial Public Class LiveLinkCore
                                             ' A mapping with a service type (not -1) applies
                                             ' only when the table's first row is a header ("H")
                                             ' with a non-null Flag equal to that service type.
-                                            If ItemType >= 0 And
+                                            If ItemServiceType >= 0 And
                                                 (ds.Tables(xTable).Rows(0).Item("Flag") Is DBNull.Value OrElse
                                                     EvalNull(ds.Tables(xTable).Rows(0).Item("RecordType")) <> "H" OrElse
-                                                    ds.Tables(xTable).Rows(0).Item("Flag") <> ItemType) Then
+                                                    ds.Tables(xTable).Rows(0).Item("Flag") <> ItemServiceType) Then
                                                 Continue For
                                             End If
 
