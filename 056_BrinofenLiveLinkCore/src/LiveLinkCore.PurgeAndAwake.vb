@@ -24,49 +24,49 @@ Partial Public Class LiveLinkCore
         ' NULL Field Values for Default when nothing is in the Pos Summary
         '  3/3/2011 - Must Specific List the Fields to INSERT AS MANY IMPORTS use "*" for Fields but Now we go by POS_TYPE!!!
         '   Need to find a better way of doing this (perhaps Interface and POS Classes can contain the Field list for INSERT as well as the VALUES list).
-        Dim _myfieldList As String = "*"
+        Dim fieldList As String = "*"
 
         ' The POS type is trimmed and compared without regard to case.
         Select Case myPOSType.Trim.ToUpper
             Case "ALOHA"
-                _myfieldList = "" 'We Take out the Primary Key from the LL_DB for Multi-Tenant Aloha
-                _myfieldList &= "RecordType, "
-                _myfieldList &= "TransactionID, "
-                _myfieldList &= "RecordSubType, "
-                _myfieldList &= "SubTypeDescription, "
-                _myfieldList &= "EntityID, "
-                _myfieldList &= "RegisterID, "
-                _myfieldList &= "PollDate, "
-                _myfieldList &= "PollCount, "
-                _myfieldList &= "PollAmount, "
-                _myfieldList &= "ClerkID, "
-                _myfieldList &= "ClerkName, "
-                _myfieldList &= "CustomerID, "
-                _myfieldList &= "Synced, "
-                _myfieldList &= "PLUCodeID, "
-                _myfieldList &= "PLUCode, "
-                _myfieldList &= "SequenceNo, "
-                _myfieldList &= "Flag, "
-                _myfieldList &= "ApplyTax, "
-                _myfieldList &= "PriceLevel, "
-                _myfieldList &= "POSTransactionID, "
-                _myfieldList &= "DateAdded, "
+                fieldList = "" 'We Take out the Primary Key from the LL_DB for Multi-Tenant Aloha
+                fieldList &= "RecordType, "
+                fieldList &= "TransactionID, "
+                fieldList &= "RecordSubType, "
+                fieldList &= "SubTypeDescription, "
+                fieldList &= "EntityID, "
+                fieldList &= "RegisterID, "
+                fieldList &= "PollDate, "
+                fieldList &= "PollCount, "
+                fieldList &= "PollAmount, "
+                fieldList &= "ClerkID, "
+                fieldList &= "ClerkName, "
+                fieldList &= "CustomerID, "
+                fieldList &= "Synced, "
+                fieldList &= "PLUCodeID, "
+                fieldList &= "PLUCode, "
+                fieldList &= "SequenceNo, "
+                fieldList &= "Flag, "
+                fieldList &= "ApplyTax, "
+                fieldList &= "PriceLevel, "
+                fieldList &= "POSTransactionID, "
+                fieldList &= "DateAdded, "
                 ' VER2 adds BusinessDay after ParentID, so the values list must change with
                 ' it.
                 If LiveLinkConfiguration.AlohaVersion = "VER2" Then
-                    _myfieldList &= "ParentID, "
-                    _myfieldList &= "BusinessDay, "
+                    fieldList &= "ParentID, "
+                    fieldList &= "BusinessDay, "
                 Else
-                    _myfieldList &= "ParentID, "
+                    fieldList &= "ParentID, "
                 End If
-                _myfieldList &= "ItemTax, "
-                _myfieldList &= "ItemDiscount, "
-                _myfieldList &= "TransactionVersion, "
-                _myfieldList &= "AdditionalInfo"
+                fieldList &= "ItemTax, "
+                fieldList &= "ItemDiscount, "
+                fieldList &= "TransactionVersion, "
+                fieldList &= "AdditionalInfo"
             Case Else
-                _myfieldList = "*"
+                fieldList = "*"
         End Select
-        Return _myfieldList
+        Return fieldList
     End Function
 
     Public Sub PurgeAllOldData(ByVal UseODBC As Boolean, ByVal daysBeforeObsolete As Integer, ByVal posType As String, Optional ByVal alwaysUseDefaultMethod As Boolean = False)
@@ -108,7 +108,7 @@ Partial Public Class LiveLinkCore
         Dim strError As String = String.Empty
         Dim whereSQL As String
         Dim deleteSetDateFormatSQL As String = String.Empty
-        Dim ofSetRowString As String = String.Empty
+        Dim setRowCountSQL As String = String.Empty
 
         ' this is the query for setting the date format to US_ENGLISH, other wise the date comparison will
 
@@ -127,12 +127,12 @@ Partial Public Class LiveLinkCore
             Case "QUICKEN"
                 whereSQL = "(Date_Time < #" & Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now).Date, "dd-MMM-yyyy")) & "#) "
             Case Else
-                ofSetRowString = String.Format("SET ROWCOUNT {0}{1} ", LiveLinkConfiguration.MaximumDeleteRowCount, vbCrLf)
+                setRowCountSQL = String.Format("SET ROWCOUNT {0}{1} ", LiveLinkConfiguration.MaximumDeleteRowCount, vbCrLf)
                 deleteSetDateFormatSQL = "SET LANGUAGE us_english "
                 whereSQL = String.Format("(convert(DateTime,PollDate) < '{0}') {1}SET ROWCOUNT 0 ", Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now), "yyyyMMdd HH:mm")), vbCrLf)
         End Select
         ' Only synced rows are deleted; unsynced rows stay however old they are.
-        whereSQL = String.Format("{0}{1}Delete From tbSalesMain Where (Synced <> 0) and {2}", ofSetRowString, deleteSetDateFormatSQL, whereSQL)
+        whereSQL = String.Format("{0}{1}Delete From tbSalesMain Where (Synced <> 0) and {2}", setRowCountSQL, deleteSetDateFormatSQL, whereSQL)
         If RENVATECGeneric_Execute(UseODBC, whereSQL, strError) Then
             LogStatus.Invoke("Waiting...", "Obsolete data cleared.")
         Else
@@ -143,10 +143,10 @@ Partial Public Class LiveLinkCore
         ' MICROS and PIXELPOINT skip the extended POS data purge.
         If UCase(Trim(posType)) <> "MICROS" AndAlso UCase(Trim(posType)) <> "PIXELPOINT" Then
             ' delete extended pos data
-            Dim yesterdayBD As Date = Date.Now
+            Dim businessDate As Date = Date.Now
             ' This cutoff is midnight, while the sales cutoff above may include a time of day.
-            yesterdayBD = yesterdayBD.Date
-            Brinofen.Services.LiveLink.ExtendedPOSDataService.DeleteSyncedByBusinessDay(yesterdayBD.AddDays(-1 * daysBeforeObsolete), LiveLinkConfiguration.MaximumDeleteRowCount)
+            businessDate = businessDate.Date
+            Brinofen.Services.LiveLink.ExtendedPOSDataService.DeleteSyncedByBusinessDay(businessDate.AddDays(-1 * daysBeforeObsolete), LiveLinkConfiguration.MaximumDeleteRowCount)
         End If
 
 
@@ -159,14 +159,14 @@ Partial Public Class LiveLinkCore
         Dim strError As String = String.Empty
         Dim whereSQL As String
         Dim deleteSetDateFormatSQL As String
-        Dim ofSetRowString As String
+        Dim setRowCountSQL As String
 
-        ofSetRowString = String.Format("SET ROWCOUNT {0}{1} ", LiveLinkConfiguration.MaximumDeleteRowCount, vbCrLf)
+        setRowCountSQL = String.Format("SET ROWCOUNT {0}{1} ", LiveLinkConfiguration.MaximumDeleteRowCount, vbCrLf)
         deleteSetDateFormatSQL = "SET LANGUAGE us_english "
         ' A date-only format, so the cutoff is midnight of the day found by subtracting the
         ' days.
         whereSQL = String.Format("(convert(DateTime,CREATED_ON) < '{0}') ", Trim(Format(DateAdd(DateInterval.Day, daysBeforeObsolete * -1, Now), "yyyyMMdd")))
-        whereSQL = String.Format("{0}{1}Delete From MPNC_TXN Where {2}{3}SET ROWCOUNT 0 ", ofSetRowString, deleteSetDateFormatSQL, whereSQL, vbCrLf)
+        whereSQL = String.Format("{0}{1}Delete From MPNC_TXN Where {2}{3}SET ROWCOUNT 0 ", setRowCountSQL, deleteSetDateFormatSQL, whereSQL, vbCrLf)
         If Not RENVATECGeneric_Execute(LiveLinkConfiguration.MRDConnectionString, whereSQL, strError) Then
             LogEvent(EventLogEntryType.Error, "Error clearing obsolete MRD (MPNC_TXN) data - " & strError)
         End If
