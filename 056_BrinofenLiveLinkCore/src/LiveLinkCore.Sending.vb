@@ -43,12 +43,12 @@ Partial Public Class LiveLinkCore
 
         Dim slt As String  'sql for list load
         Dim sut As String  'sql for updating token on server
-        Dim hostName As String
+        Dim syncedFlagSql As String
 
         Dim i As Integer
         Dim batchCount As Integer
         Dim subList As String
-        Dim SyncToken As String
+        Dim errorMessage As String
 
         Dim dueTransactions As Boolean
         Dim dueAttendance As Boolean
@@ -130,8 +130,8 @@ Partial Public Class LiveLinkCore
 
         'Process sales data
         sut = ""
-        hostName = ""
-        SyncToken = ""
+        syncedFlagSql = ""
+        errorMessage = ""
         SuccessfulTransactionCount = 0
         SuccessfulAttendanceCount = 0
         Try
@@ -151,9 +151,9 @@ Partial Public Class LiveLinkCore
                     slt = sqlSelectTopNonSyncedHeaders(posType, _flowTxInBatch, LiveLinkCore.DataType.SalesData)
 
 
-                    ' When a load or execute call fails, SyncToken holds the error text; that is
+                    ' When a load or execute call fails, errorMessage holds the error text; that is
                     ' why it is logged as "Error:" after each failure.
-                    If RENVATECGeneric_ListAll(useODBC_DBConnect, slt, "SalesData", NewData, SyncToken, _noMSA_Flag) Then
+                    If RENVATECGeneric_ListAll(useODBC_DBConnect, slt, "SalesData", NewData, errorMessage, _noMSA_Flag) Then
 
                         'For each row that we just loaded into "NewData"
                         ' 1) Get the sql to mark it as sent and send to local database 
@@ -169,12 +169,12 @@ Partial Public Class LiveLinkCore
                             ' If setting it fails, Exit For leaves only the row loop, and the
                             ' tables gathered so far for this batch are still sent below.
                             If sut <> "" Then
-                                If RENVATECGeneric_Execute(useODBC_DBConnect, sut, SyncToken) Then
+                                If RENVATECGeneric_Execute(useODBC_DBConnect, sut, errorMessage) Then
                                     Application.DoEvents()
                                 Else
                                     LogStatus.Invoke("Error...", "Unable to set local token.")
-                                    LogStatus.Invoke("", SyncToken)
-                                    LogEvent("Unable to set local token" & vbCrLf & "Error: " & SyncToken & vbCrLf & "SQL: " & sut, EventLogEntryType.Error, 0)
+                                    LogStatus.Invoke("", errorMessage)
+                                    LogEvent("Unable to set local token" & vbCrLf & "Error: " & errorMessage & vbCrLf & "SQL: " & sut, EventLogEntryType.Error, 0)
                                     BackOffCommunications(True, -1)
                                     Exit For
                                 End If
@@ -192,7 +192,7 @@ Partial Public Class LiveLinkCore
                             If sut <> "" Then
                                 tableName = CreateTableName(posType, Trecord)
 
-                                If RENVATECGeneric_ListAll(useODBC_DBConnect, sut, tableName, DetailData, SyncToken, _noMSA_Flag) Then
+                                If RENVATECGeneric_ListAll(useODBC_DBConnect, sut, tableName, DetailData, errorMessage, _noMSA_Flag) Then
                                     Application.DoEvents()
 
                                     'transfer tranasction table to SourceListData
@@ -219,7 +219,7 @@ Partial Public Class LiveLinkCore
                                         LogStatus.Invoke("Sending data to server...", "Unable to retrieve detail for transaction " & Trecord("TransactionID").ToString & ")")
                                     Catch ex As Exception
                                     End Try
-                                    LogStatus.Invoke("", SyncToken)
+                                    LogStatus.Invoke("", errorMessage)
                                     BackOffCommunications(True, -1)
                                 End If
                             Else
@@ -277,9 +277,9 @@ Partial Public Class LiveLinkCore
                                                 ' The returned statement applies the server's result
                                                 ' to the local record. An empty string means no
                                                 ' statement could be built.
-                                                hostName = sqlUpdateSyncedFlag(posType, responseRow, LiveLinkCore.DataType.SalesData)
-                                                If hostName <> "" Then
-                                                    If RENVATECGeneric_Execute(useODBC_DBConnect, hostName, SyncToken) Then
+                                                syncedFlagSql = sqlUpdateSyncedFlag(posType, responseRow, LiveLinkCore.DataType.SalesData)
+                                                If syncedFlagSql <> "" Then
+                                                    If RENVATECGeneric_Execute(useODBC_DBConnect, syncedFlagSql, errorMessage) Then
                                                         ' With Option Strict Off, Result is compared
                                                         ' late-bound. A value outside these four is ignored,
                                                         ' and SuccessfulCommunications still runs for any
@@ -302,8 +302,8 @@ Partial Public Class LiveLinkCore
                                                             LogStatus.Invoke("Error ...", "Unable to save results for transaction " & responseRow("TransactionID").ToString)
                                                         Catch ex As Exception
                                                         End Try
-                                                        LogStatus.Invoke("", SyncToken)
-                                                        LogEvent("Unable to save results for transaction " & responseRow("TransactionID").ToString & vbCrLf & "Error: " & SyncToken & vbCrLf & "SQL: " & hostName, EventLogEntryType.Error, 0)
+                                                        LogStatus.Invoke("", errorMessage)
+                                                        LogEvent("Unable to save results for transaction " & responseRow("TransactionID").ToString & vbCrLf & "Error: " & errorMessage & vbCrLf & "SQL: " & syncedFlagSql, EventLogEntryType.Error, 0)
                                                         BackOffCommunications(True, -1)
                                                     End If
                                                 Else
@@ -335,7 +335,7 @@ Partial Public Class LiveLinkCore
 
                     Else
                         LogStatus.Invoke("Error", "Unable to retrieve unsynced headers")
-                        LogStatus.Invoke("", SyncToken)
+                        LogStatus.Invoke("", errorMessage)
                         BackOffCommunications(True, -1)
                         Exit For
                     End If
@@ -372,7 +372,7 @@ Partial Public Class LiveLinkCore
                     slt = sqlSelectTopNonSyncedHeaders(posType, _flowMaxRecords, LiveLinkCore.DataType.AttendanceData)
 
 
-                    If RENVATECGeneric_ListAll(useODBC_DBConnect, slt, "AttendanceData", AttendanceData, SyncToken, _noMSA_Flag) Then
+                    If RENVATECGeneric_ListAll(useODBC_DBConnect, slt, "AttendanceData", AttendanceData, errorMessage, _noMSA_Flag) Then
 
                         RecordCount = 0
 
@@ -382,7 +382,7 @@ Partial Public Class LiveLinkCore
                             sut = sqlUpdateSyncToken(posType, Arecord, LiveLinkCore.DataType.AttendanceData)
                             If sut <> "" Then
                                 ' After the token is set, it is read back before the row is sent.
-                                If RENVATECGeneric_Execute(useODBC_DBConnect, sut, SyncToken) Then
+                                If RENVATECGeneric_Execute(useODBC_DBConnect, sut, errorMessage) Then
 
                                     'get check back token
                                     sut = sqlGetSyncToken(posType, Arecord, LiveLinkCore.DataType.AttendanceData)
@@ -392,12 +392,12 @@ Partial Public Class LiveLinkCore
                                         ' Zero or several rows is treated as a failure. The value
                                         ' read back is copied into the outgoing row, so the server
                                         ' receives the token stored locally.
-                                        If RENVATECGeneric_ListAll(useODBC_DBConnect, sut, "SyncToken", DetailData, SyncToken, _noMSA_Flag) AndAlso _
+                                        If RENVATECGeneric_ListAll(useODBC_DBConnect, sut, "SyncToken", DetailData, errorMessage, _noMSA_Flag) AndAlso _
                                                 (DetailData.Tables("SyncToken").Rows.Count = 1) Then
                                             Arecord("SyncToken") = DetailData.Tables("SyncToken").Rows(0)("SyncToken")
                                         Else
                                             LogStatus.Invoke("Error...", "Unable to set retrieve local token (attendance).")
-                                            LogStatus.Invoke("", SyncToken)
+                                            LogStatus.Invoke("", errorMessage)
                                             BackOffCommunications(True, -1)
                                             Exit For
                                         End If
@@ -410,8 +410,8 @@ Partial Public Class LiveLinkCore
 
                                 Else
                                     LogStatus.Invoke("Error...", "Unable to set local token (attendance).")
-                                    LogStatus.Invoke("", SyncToken)
-                                    LogEvent("Unable to set local token (attendance)" & vbCrLf & "Error: " & SyncToken & vbCrLf & "SQL: " & sut, EventLogEntryType.Error, 0)
+                                    LogStatus.Invoke("", errorMessage)
+                                    LogEvent("Unable to set local token (attendance)" & vbCrLf & "Error: " & errorMessage & vbCrLf & "SQL: " & sut, EventLogEntryType.Error, 0)
                                     BackOffCommunications(True, -1)
                                     Exit For
                                 End If
@@ -459,9 +459,9 @@ Partial Public Class LiveLinkCore
                                                 BackOffCommunications(False, -1)
                                             End If
                                             For Each responseRow As DataRow In .ResponseData.Tables("AttendanceDataResults").Rows
-                                                hostName = sqlUpdateSyncedFlag(posType, responseRow, LiveLinkCore.DataType.AttendanceData)
-                                                If hostName <> "" Then
-                                                    If RENVATECGeneric_Execute(useODBC_DBConnect, hostName, SyncToken) Then
+                                                syncedFlagSql = sqlUpdateSyncedFlag(posType, responseRow, LiveLinkCore.DataType.AttendanceData)
+                                                If syncedFlagSql <> "" Then
+                                                    If RENVATECGeneric_Execute(useODBC_DBConnect, syncedFlagSql, errorMessage) Then
                                                         If responseRow("Result") = LiveLinkTransactionResponseCode.Unsynced Then
                                                             ' Attendance results are keyed by SalesMainID, not
                                                             ' TransactionID.
@@ -479,8 +479,8 @@ Partial Public Class LiveLinkCore
                                                             LogStatus.Invoke("Error ...", "Unable to save results for record " & responseRow("SalesMainID").ToString)
                                                         Catch ex As Exception
                                                         End Try
-                                                        LogStatus.Invoke("", SyncToken)
-                                                        LogEvent("Unable to save results for record " & responseRow("SalesMainID").ToString & vbCrLf & "Error: " & SyncToken & vbCrLf & "SQL: " & hostName, EventLogEntryType.Error, 0)
+                                                        LogStatus.Invoke("", errorMessage)
+                                                        LogEvent("Unable to save results for record " & responseRow("SalesMainID").ToString & vbCrLf & "Error: " & errorMessage & vbCrLf & "SQL: " & syncedFlagSql, EventLogEntryType.Error, 0)
                                                         BackOffCommunications(True, -1)
                                                     End If
                                                 Else
@@ -507,7 +507,7 @@ Partial Public Class LiveLinkCore
 
                     Else
                         LogStatus.Invoke("Error", "Unable to retrieve attendance data")
-                        LogStatus.Invoke("", SyncToken)
+                        LogStatus.Invoke("", errorMessage)
                         BackOffCommunications(True, -1)
                         Exit For
                     End If
@@ -619,10 +619,10 @@ Partial Public Class LiveLinkCore
         ' continues with the next item.
         Try
             extendedPosResponse = MyPosData.SaveFutureOrdersData(liveLinkId, sessionKey, FutureOrder.EntityId, FutureOrder.POSData, posType)
-        Catch sex As Exception
+        Catch ex As Exception
             extendedPosResponse = New LiveLinkResponse()
             extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
-            LogStatus.Invoke("Error ...", sex.Message)
+            LogStatus.Invoke("Error ...", ex.Message)
         End Try
 
         ProcessExtendedPOSDataResponse(extendedPosResponse, FutureOrder)
@@ -638,9 +638,9 @@ Partial Public Class LiveLinkCore
         Dim fingerPrint As UserFingerprint
         Try
             fingerPrint = JsonConvert.DeserializeObject(Of UserFingerprint)(fingerprintItem.POSData)
-        Catch sex As Exception
+        Catch ex As Exception
             fingerPrint = Nothing
-            LogStatus.Invoke("Error ...", sex.Message)
+            LogStatus.Invoke("Error ...", ex.Message)
         End Try
         If fingerPrint Is Nothing Then
             extendedPosResponse = New LiveLinkResponse()
@@ -655,10 +655,10 @@ Partial Public Class LiveLinkCore
             ' The entity id comes from the deserialized payload, not from the ExtendedPOSData
             ' item.
             extendedPosResponse = myPosData.UpdateUserFingerprint(liveLinkId, sessionKey, fingerPrint.EntityId, posType, fingerPrint.UserId, fingerPrint.Fingerprint)
-        Catch sex As Exception
+        Catch ex As Exception
             extendedPosResponse = New LiveLinkResponse()
             extendedPosResponse.ResponseCode = POS.Common.eRetailer.LiveLinkResponseCode.Fail
-            LogStatus.Invoke("Error ...", sex.Message)
+            LogStatus.Invoke("Error ...", ex.Message)
         End Try
 
         ProcessExtendedPOSDataResponse(extendedPosResponse, fingerprintItem)
