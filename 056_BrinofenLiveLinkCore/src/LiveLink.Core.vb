@@ -585,8 +585,7 @@ Partial Public Class LiveLinkCore
 
   Private Sub UpdateLastSuccessfulCommunication()
     Try
-      Dim posType As String = LiveLinkConfiguration.POSType.ToUpper
-      Select Case posType
+      Select Case LiveLinkConfiguration.POSType.ToUpper
         Case "MICROS"
           'do not use the tbStoreInfo as it's deprecated
 

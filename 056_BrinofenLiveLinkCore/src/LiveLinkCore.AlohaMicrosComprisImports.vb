@@ -543,11 +543,8 @@ Partial Public Class LiveLinkCore
             SetStatus("IXVEVIK Updates...")
             ' GetLease runs before _liveLinkID and _sessionKey are read and passed on.
             GetLease(True)
-            Dim LiveLinkID As String = _liveLinkID
-            Dim SessionKey As String = _sessionKey
-            Dim EntityID As Integer = CInt(Me.EntityID)
             Dim updateStatus As New Brinofen.POS.Compris.MxCompris.Updates.StatusUpdate(AddressOf LogStatusUpdate)
-            Brinofen.POS.Compris.MxCompris.Updates.Helper.Update(LiveLinkID, SessionKey, EntityID, updateStatus)
+            Brinofen.POS.Compris.MxCompris.Updates.Helper.Update(_liveLinkID, _sessionKey, CInt(EntityID), updateStatus)
 
 
         Catch ex As Exception
