@@ -567,7 +567,7 @@ Partial Public Class LiveLinkCore
     Public Sub SendExtendedPOSData(livelinkId As String, sessionKey As String)
         ' Future orders are sent only for the RADIANT POS type, while fingerprints are sent for
         ' every type.
-        If (LiveLinkConfiguration.POSType.Trim.Trim.ToUpper = "RADIANT") Then
+        If (LiveLinkConfiguration.POSType.Trim.ToUpper = "RADIANT") Then
             SendExtendedData(livelinkId, sessionKey, ExtendedPOSData.ActionTypeEnum.FutureOrder)
         End If
 
