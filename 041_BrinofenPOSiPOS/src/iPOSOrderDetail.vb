@@ -266,62 +266,62 @@ Public Class iPOSOrderDetail
         ' Reads every Transactions row of one order and builds a detail for each. If any row
         ' is a prepaid delivery, order.PrepaidDelivery is set True. It is never set back to
         ' False here.
-        Dim cql As New StringBuilder(1024)
+        Dim sql As New StringBuilder(1024)
         Dim data As DataSet = Nothing
         Dim errorMessage As String = String.Empty
 
-        ' CQL query text.
-        cql.AppendLine("SELECT ")
-        cql.AppendLine("	Transactions.TransactionKey ")
-        cql.AppendLine(",	Transactions.OrderKey ")
-        cql.AppendLine(",	Transactions.Sequence ")
-        cql.AppendLine(",	Transactions.TranType ")
-        cql.AppendLine(",	Transactions.TranModifier ")
-        cql.AppendLine(",	Transactions.TranQty ")
-        cql.AppendLine(",	Transactions.TranTotalPrice ")
-        cql.AppendLine(",	Transactions.TranOrigPrice ")
-        cql.AppendLine(",	Transactions.ParentKey ")
-        cql.AppendLine(",	Transactions.PromoKey ")
-        cql.AppendLine(",	Transactions.ProductKey ")
-        cql.AppendLine(",	Products.ProductName ")
+        ' SQL query text.
+        sql.AppendLine("SELECT ")
+        sql.AppendLine("	Transactions.TransactionKey ")
+        sql.AppendLine(",	Transactions.OrderKey ")
+        sql.AppendLine(",	Transactions.Sequence ")
+        sql.AppendLine(",	Transactions.TranType ")
+        sql.AppendLine(",	Transactions.TranModifier ")
+        sql.AppendLine(",	Transactions.TranQty ")
+        sql.AppendLine(",	Transactions.TranTotalPrice ")
+        sql.AppendLine(",	Transactions.TranOrigPrice ")
+        sql.AppendLine(",	Transactions.ParentKey ")
+        sql.AppendLine(",	Transactions.PromoKey ")
+        sql.AppendLine(",	Transactions.ProductKey ")
+        sql.AppendLine(",	Products.ProductName ")
         ' The SQL Server path uses COALESCE and ISNULL, and the other path uses the Access
         ' IIF(ISNULL()) form. Both turn a missing department or staff key into 0, and Add then
         ' posts such a row as an item.
         If LiveLinkConfiguration.iPOSSQLDataAccessEnabled Then
-            cql.AppendLine(",	COALESCE(Products.DepartmentKey,0) AS DepartmentKey ")
-            cql.AppendLine(",	ISNULL(Transactions.StaffKey,0) AS StaffKey ")
+            sql.AppendLine(",	COALESCE(Products.DepartmentKey,0) AS DepartmentKey ")
+            sql.AppendLine(",	ISNULL(Transactions.StaffKey,0) AS StaffKey ")
         Else
-            cql.AppendLine(",	IIF(ISNULL(Products.DepartmentKey),0,Products.DepartmentKey) AS DepartmentKey ")
-            cql.AppendLine(",	IIF(ISNULL(Transactions.StaffKey),0,Transactions.StaffKey) AS StaffKey ")
+            sql.AppendLine(",	IIF(ISNULL(Products.DepartmentKey),0,Products.DepartmentKey) AS DepartmentKey ")
+            sql.AppendLine(",	IIF(ISNULL(Transactions.StaffKey),0,Transactions.StaffKey) AS StaffKey ")
         End If
-        cql.AppendLine(",	Departments.DepartmentName ")
-        cql.AppendLine(",	Staff.StaffName ")
+        sql.AppendLine(",	Departments.DepartmentName ")
+        sql.AppendLine(",	Staff.StaffName ")
         If LiveLinkConfiguration.iPOSPromoGroupKeyEnabled Then
-            cql.AppendLine(",	Transactions.PromoGroupKey ")
+            sql.AppendLine(",	Transactions.PromoGroupKey ")
         End If
 
         If LiveLinkConfiguration.iPOSDispatchToppingEnabled Then
-            cql.AppendLine(",	Transactions.IsDispTop ")
-            cql.AppendLine(",	Transactions.ExtDispTopQty ")
+            sql.AppendLine(",	Transactions.IsDispTop ")
+            sql.AppendLine(",	Transactions.ExtDispTopQty ")
         End If
-        cql.AppendLine("FROM ")
+        sql.AppendLine("FROM ")
         ' LEFT JOINs keep transaction rows whose product, department or staff record is
         ' missing. The nested parentheses are the form Access needs for more than one join.
-        cql.AppendLine("	((Transactions LEFT JOIN Products ON Transactions.ProductKey = Products.ProductKey) ")
-        cql.AppendLine("	LEFT JOIN Departments ON Products.DepartmentKey = Departments.DepartmentKey) ")
-        cql.AppendLine("	LEFT JOIN Staff ON Transactions.StaffKey = Staff.StaffKey ")
-        cql.AppendLine("WHERE ")
+        sql.AppendLine("	((Transactions LEFT JOIN Products ON Transactions.ProductKey = Products.ProductKey) ")
+        sql.AppendLine("	LEFT JOIN Departments ON Products.DepartmentKey = Departments.DepartmentKey) ")
+        sql.AppendLine("	LEFT JOIN Staff ON Transactions.StaffKey = Staff.StaffKey ")
+        sql.AppendLine("WHERE ")
         ' orderKey is a Long, so it is written into the text unquoted.
-        cql.AppendFormat("	Transactions.OrderKey={0} {1}", orderKey, vbCrLf)
+        sql.AppendFormat("	Transactions.OrderKey={0} {1}", orderKey, vbCrLf)
         ' Add looks parents up in ParentKeyMappings, which holds only rows already posted.
         ' This order therefore decides whether a child finds its parent.
-        cql.AppendLine("ORDER BY ")
-        cql.AppendLine("	Transactions.OrderKey ")
-        cql.AppendLine(",	Transactions.TransactionKey ")
-        cql.AppendLine(",	Transactions.Sequence ")
+        sql.AppendLine("ORDER BY ")
+        sql.AppendLine("	Transactions.OrderKey ")
+        sql.AppendLine(",	Transactions.TransactionKey ")
+        sql.AppendLine(",	Transactions.Sequence ")
 
         ' Query the Vitals database.
-        If Not iPOS.ListAll(cql.ToString, "Transactions", data, errorMessage) Then
+        If Not iPOS.ListAll(sql.ToString, "Transactions", data, errorMessage) Then
             ' There was an error getting the Order Detail.
             Throw New MxException(String.Format("Error getting order detail (OrderKey={0}). SQL error: {1}", _
                 orderKey, errorMessage))
