@@ -255,11 +255,11 @@ Partial Public Class AlohaV2
         ' POS transaction id, and the literals null, 100 and null fill fixed columns. The values
         ' must line up with InsertFieldList column by column. The trailing SCOPE_IDENTITY select
         ' makes the batch return the new row's identity.
-        sb.AppendFormat("({0}) Values ('{1}',{2},'{3}','{4}',{5},{6},'{7}',{8},{9},{10},'{11}',null,100,{12},'{13}',null,{14},{15},{23},{16},'{17:dd-MMM-yyyy HH:mm:ss}',{18},'{19:yyyy-MM-dd HH:mm:ss}',{20},{21},{22},'{24}') select SCOPE_IDENTITY()",
+        sb.AppendFormat("({0}) Values ('{1}',{2},'{3}','{4}',{5},{6},'{7}',{8},{9},{10},'{11}',null,100,{12},'{13}',null,{14},{15},{23},{16},'{17:dd-MMM-yyyy HH:mm:ss}',{18},'{19:yyyy-MM-dd HH:mm:ss}',{20},{21},{22},{24}) select SCOPE_IDENTITY()",
                         InsertFieldList, EscapeSqlString(If(RecordType, String.Empty), False, False, False), TransactionId, EscapeSqlString(If(RecordSubType, String.Empty), False, False, False),
                         EscapeSqlString(If(SubTypeDescription, String.Empty), False, False, False), EntityID, RegisterID, EscapeSqlString(If(PollDate, String.Empty), False, False, False), PollCount, PollAmount, ClerkId, _
                         IIf(String.IsNullOrEmpty(ClerkName), String.Empty, EscapeSqlString(ClerkName, True, True, False)), PLUCodeID, SQLEncode(PLUCode), _
-                        Flag, ApplyTax, If(LiveLinkConfiguration.AlohaUseOrderNumberForPOSTransactionID AndAlso ReplacedPOSTransactionID > 0, ReplacedPOSTransactionID, TransactionId), DateTime.Now, IIf(Parent <> 0, Parent, "NULL"), BusinessDay, ItemTax, ItemDiscount, TransactionVersion, EscapeSqlString(PriceLevel, True, True, True), EscapeSqlString(AdditionalInfo, True, True, False))
+                        Flag, ApplyTax, If(LiveLinkConfiguration.AlohaUseOrderNumberForPOSTransactionID AndAlso ReplacedPOSTransactionID > 0, ReplacedPOSTransactionID, TransactionId), DateTime.Now, IIf(Parent <> 0, Parent, "NULL"), BusinessDay, ItemTax, ItemDiscount, TransactionVersion, EscapeSqlString(PriceLevel, True, True, True), EscapeSqlString(AdditionalInfo, True, True, True))
 
         If RENVATECGeneric_Insert(sb.ToString, SalesMainId, strMsg) = False Then
             ' A failed insert is logged with the full query and reported as False; nothing is

@@ -94,6 +94,8 @@ Public Class AlohaV2RowTests
         Assert.EndsWith("/8.00/Eat In/3/3/EMP 8", Rows(102)(1))
         Assert.Equal("F/P/8.80/VISA/0/0/EMP 8", Rows(102)(3))
         Assert.Equal("7", _db.Query("SELECT PriceLevel FROM tbSalesMain WHERE TransactionID = 101 AND RecordType = 'H'").Rows(0)(0))
+        ' Rows without extra info store a database null, not the text NULL.
+        Assert.Equal(0, _db.Query("SELECT SalesMainID FROM tbSalesMain WHERE AdditionalInfo IS NOT NULL").Rows.Count)
 
         ' A closed check with no GNDITEM rows takes the void path, not the sale rows.
         Dim noItems As DataRow() = CType(GetType(AlohaV2).GetField("GNDITEM", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_import), DataSet).Tables(0).Select("CHECK = 103")
