@@ -223,7 +223,7 @@ namespace Brinofen.NewPOS.ReportClasses
 			#region Labor - hours and total gross pay
 			if (_crewHoursWorked != 0 || _crewGrossPay != 0)
 			{
-				NewPOS.AddRowDB(RecordType.TimeAttendance, TimeAttendanceSubType.Total, registerId, 0, pollDate, 0, _crewHoursWorked, _crewGrossPay, 0, String.Empty, 0L);
+				NewPOS.AddRowDB(RecordType.TimeAttendance, TimeAttendanceSubType.Total, registerId, 0, pollDate, 0, _crewHoursWorked, _crewGrossPay, 0, businessDay.ToString("yyyyMMdd"), 0L);
 			}
 			#endregion
 

@@ -2,8 +2,13 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.IO.Pipes;
+using System.Reflection;
 using System.Text;
 using System.Threading;
+using System.Xml;
+using System.Data.SqlClient;
+using Brinofen.Configuration;
+using LiveLink.Tests.ServicesLiveLink;
 using Xunit;
 
 namespace LiveLink.Tests.NewPOS
@@ -135,6 +140,38 @@ namespace LiveLink.Tests.NewPOS
             Assert.Contains(Cmu(32, 1), _cmu.Requests);
             Assert.DoesNotContain(Cmu(32, 3), _cmu.Requests);
             Assert.Contains(Cmu(39, 3), _cmu.Requests);
+        }
+
+        static object Call(Type type, object target, string method, params object[] args)
+        {
+            return type.GetMethod(method, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static | BindingFlags.Instance).Invoke(target, args);
+        }
+
+        [Fact]
+        public void HourlySalesCloseSummary_KeepsTheBusinessDayOnTheLaborRow()
+        {
+            using (new LiveLinkDatabase())
+            {
+                new Brinofen.NewPOS.NewPOS(9, MxAppSettings.ConnectionString, _registers, "127.0.0.1", 7);
+                var assembly = typeof(Brinofen.NewPOS.NewPOS).Assembly;
+                var doc = new XmlDocument();
+                doc.LoadXml("<hsa_Record><hsa_PeriodStartTime>1130</hsa_PeriodStartTime><hsa_CrewHoursWorked>12</hsa_CrewHoursWorked><hsa_CrewGrossPay>9000</hsa_CrewGrossPay></hsa_Record>");
+                var itemType = assembly.GetType("Brinofen.NewPOS.ReportClasses.HourlySalesItem");
+                var item = Activator.CreateInstance(itemType, doc.DocumentElement);
+
+                Call(typeof(Brinofen.NewPOS.NewPOS), null, "OpenConnection");
+                Call(typeof(Brinofen.NewPOS.NewPOS), null, "BeginTransaction");
+                Call(itemType, item, "AddSummaryItem", Enum.Parse(assembly.GetType("Brinofen.NewPOS.SummaryType"), "Close"), new DateTime(2024, 5, 6, 23, 0, 0), 1,
+                    new DateTime(2024, 5, 6, 11, 30, 0), Enum.ToObject(assembly.GetType("Brinofen.NewPOS.ReportClasses.NewPOSReport"), 32), new DateTime(2024, 5, 6), 0, "N");
+                Call(typeof(Brinofen.NewPOS.NewPOS), null, "EndTransaction", true);
+                Call(typeof(Brinofen.NewPOS.NewPOS), null, "CloseConnection");
+
+                using (var connection = new SqlConnection(MxAppSettings.ConnectionString))
+                {
+                    connection.Open();
+                    Assert.Equal("20240506", new SqlCommand("SELECT PLUCode FROM tbSalesMain WHERE RecordType = 'T'", connection).ExecuteScalar());
+                }
+            }
         }
     }
 }
