@@ -60,7 +60,7 @@ namespace Brinofen.NewPOS
             string payloadXML = String.Format(_payloadXMLformat, businessDay.ToString("yyyyMMdd"), tableVersion, compressed);
             // IDs are sent as uppercase hex with a 0x prefix, so report ID 255 becomes "0xFF" and
             // register 10 becomes "0xA".
-            return String.Format(_xmlFormat, request.ToString(), "0x" + reportID.ToString("X"), "0x" + registerID.ToString("X"), payloadXML);
+            return String.Format(_xmlFormat, request.ToString(), "0x" + reportID.ToString("X"), "0x" + registerID.ToString("X"), Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes(payloadXML)));
         }
 
 		internal enum ErrorResponseCode

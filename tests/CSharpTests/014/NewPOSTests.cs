@@ -173,5 +173,17 @@ namespace LiveLink.Tests.NewPOS
                 }
             }
         }
+
+        [Fact]
+        public void XmlRpcCall_CarriesTheBusinessDayPayloadAsBase64()
+        {
+            var type = typeof(Brinofen.NewPOS.NewPOS).Assembly.GetType("Brinofen.NewPOS.XmlRPC");
+            var request = Enum.ToObject(type.GetNestedType("XMLRequestType", BindingFlags.NonPublic), 2);
+            var doc = new XmlDocument();
+            doc.LoadXml((string)Call(type, Activator.CreateInstance(type, true), "CreateXML", request, 32, 1, new DateTime(2024, 5, 6), 7, 1));
+
+            string payload = Encoding.ASCII.GetString(Convert.FromBase64String(doc.SelectSingleNode("//base64").InnerText));
+            Assert.Contains("<businessday>20240506</businessday>", payload);
+        }
     }
 }
