@@ -142,7 +142,7 @@ Public Module mod_RENVATEC_Compression
     End Function
 
     Public Function CompressMemoryStream(ByVal SourceStream As IO.MemoryStream, Optional ByVal Format As CompressionFormat = CompressionFormat.Standard, Optional ByVal Method As CompressionMethod = CompressionMethod.Deflated) As Byte()
-        Return CompressByteArray(SourceStream.GetBuffer(), Format, Method)
+        Return CompressByteArray(SourceStream.ToArray(), Format, Method)
     End Function
 
     Public Function CompressByteArray(ByVal BytesToCompress() As Byte, Optional ByVal Format As CompressionFormat = CompressionFormat.Standard, Optional ByVal Method As CompressionMethod = CompressionMethod.Deflated) As Byte()
