@@ -77,10 +77,13 @@ namespace Brinofen.Common.POSixml
                                         {
                                             foreach (SalesStoreDataDateTransactCheck check in transaction.Check)
                                             {
-                                                // Status is overwritten by every check, so a Failure
-                                                // from an earlier check is lost if a later one
-                                                // succeeds.
-                                                status = ProcessCheck(check, bDay, (int)transaction.TRANS_NO);
+                                                // A Failure from an earlier check or store is kept
+                                                // when a later check succeeds.
+                                                var checkStatus = ProcessCheck(check, bDay, (int)transaction.TRANS_NO);
+                                                if (checkStatus != StatusType.Success)
+                                                {
+                                                    status = checkStatus;
+                                                }
 
                                                 if (status == StatusType.QueueError)
                                                 {

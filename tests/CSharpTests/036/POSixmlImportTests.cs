@@ -70,6 +70,7 @@ namespace LiveLink.CSharpTests.POSixml
         {
             public readonly List<SalesMainList> Submitted = new List<SalesMainList>();
             public bool Accept = true;
+            public string StoreWithoutEntity;
 
             public CapturingImport(string fileName) : base(fileName, 30, 31) { }
 
@@ -82,7 +83,7 @@ namespace LiveLink.CSharpTests.POSixml
             protected override bool GetEntityID()
             {
                 EntityID = 7;
-                return true;
+                return StoreNumber != StoreWithoutEntity;
             }
 
             protected override void LogError(string logMmessage)
@@ -147,6 +148,18 @@ namespace LiveLink.CSharpTests.POSixml
 
             Assert.Equal(POSixmlBase.StatusType.QueueError, status);
             Assert.Single(import.Submitted);
+        }
+
+        [Fact]
+        public void StoreWithoutEntityFailsTheExportThoughALaterStoreSucceeds()
+        {
+            POSixmlBase.StatusType status = POSixmlBase.StatusType.Success;
+            File.WriteAllText(_file, SampleExport.Replace("<Sales>", "<Sales><StoreData><STORE>100</STORE></StoreData>"));
+            var import = new CapturingImport(_file) { StoreWithoutEntity = "100" };
+
+            Assert.Throws<Exception>(() => import.ProcessExport(ref status));
+            Assert.Equal(POSixmlBase.StatusType.Failure, status);
+            Assert.Equal(2, import.Submitted.Count);
         }
 
         [Fact]
