@@ -138,6 +138,13 @@ namespace LiveLink.Tests.DorlezaPOSControl
             }
         }
 
+        [Fact]
+        public void KeepAlive_BeforeStart_DoesNothing()
+        {
+            using (var consumer = new POSControlResponse(DmcPort, _port + 1000, DorlezaConsumerMessageClass.RDSDisplayResponseMessage))
+                consumer.KeepAlive();
+        }
+
         private void Deliver(string text)
         {
             IPAddress address = Array.Find(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a => a.AddressFamily == AddressFamily.InterNetwork);

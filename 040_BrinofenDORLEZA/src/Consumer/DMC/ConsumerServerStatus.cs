@@ -1,8 +1,7 @@
 namespace Brinofen.DORLEZA.Consumer.DMC
 {
     /// <summary>
-    /// DorlezaConsumerServer's KeepAlive restarts only from Initialised or Stopped; other values
-    /// leave it idle.
+    /// DorlezaConsumerServer's KeepAlive restarts only from Stopped; other values leave it idle.
     /// </summary>
     public enum ConsumerServerStatus
     {

@@ -176,15 +176,16 @@ namespace Brinofen.DORLEZA.Consumer.DMC
 
         public void KeepAlive()
         {
-            // States in progress or running are left alone; NotInitialised and Unknown fall to the
-            // default and are ignored.
+            // Only Stopped restarts. Initialised has no consumer before Start, and states in
+            // progress or running are left alone; NotInitialised and Unknown fall to the default
+            // and are ignored.
             switch (_serverStatus)
             {
+                case ConsumerServerStatus.Initialised:
                 case ConsumerServerStatus.Starting:
                 case ConsumerServerStatus.Running:
                 case ConsumerServerStatus.Stopping:
                     break;
-                case ConsumerServerStatus.Initialised:
                 case ConsumerServerStatus.Stopped:
                     Restart();
                     break;
