@@ -60,11 +60,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_payRoundingInterval) IsNot Nothing) Then
 
                     _payRoundingInterval = value
-                    ' Handlers run before the cache is cleared. Reading Items inside a handler
-                    ' still returns the dictionary built before this change.
-                    Me.OnPropertyChanged("PayRoundingInterval")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("PayRoundingInterval")
                 End If
             End Set
             Get
@@ -81,9 +79,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_payRoundingLimit) IsNot Nothing) Then
 
                     _payRoundingLimit = value
-                    Me.OnPropertyChanged("PayRoundingLimit")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("PayRoundingLimit")
                 End If
             End Set
             Get
@@ -100,9 +98,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_tradingDayLinking) IsNot Nothing) Then
 
                     _tradingDayLinking = value
-                    Me.OnPropertyChanged("TradingDayLinking")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("TradingDayLinking")
                 End If
             End Set
             Get
@@ -123,9 +121,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_tradingDayShiftThreshold) IsNot Nothing) Then
 
                     _tradingDayShiftThreshold = value
-                    Me.OnPropertyChanged("TradingDayShiftThreshold")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("TradingDayShiftThreshold")
                 End If
             End Set
             Get
@@ -145,9 +143,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_maxLeaveHoursPerDay) IsNot Nothing) Then
 
                     _maxLeaveHoursPerDay = value
-                    Me.OnPropertyChanged("MaxLeaveHoursPerDay")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("MaxLeaveHoursPerDay")
                 End If
             End Set
             Get
@@ -166,9 +164,9 @@ Namespace Labour
                     (CObj(value) Is Nothing AndAlso CObj(_reportingShowScheduledShiftsInAttendanceReport) IsNot Nothing) Then
 
                     _reportingShowScheduledShiftsInAttendanceReport = value
-                    Me.OnPropertyChanged("ReportingShowScheduledShiftsInAttendanceReport")
                     'Reset the internal dictionary
                     _items = Nothing
+                    Me.OnPropertyChanged("ReportingShowScheduledShiftsInAttendanceReport")
                 End If
             End Set
             Get

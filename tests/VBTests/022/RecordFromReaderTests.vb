@@ -24,4 +24,16 @@ Public Class RecordFromReaderTests
         Assert.Equal(-1L, deposit.FloatCountRefID)
     End Sub
 
+    <Fact>
+    Public Sub AChangeHandler_ReadsTheNewValueFromItems()
+        Dim rules As New Labour.CommonRuleGroup()
+        Dim seen As New List(Of Object)
+        Assert.Equal(0, rules.Items("PayRoundingInterval"))
+        AddHandler rules.PropertyChanged, Sub(sender, e) seen.Add(rules.Items(e.PropertyName))
+        rules.PayRoundingInterval = 15
+        rules.MaxLeaveHoursPerDay = 6.5D
+
+        Assert.Equal({CObj(15), CObj(6.5D)}, seen)
+    End Sub
+
 End Class
