@@ -139,10 +139,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionBigInt1.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionBigInt1) Is Nothing) Then
                 _functionBigInt1 = value
-                OnPropertyChanged("FunctionBigInt1")
-                ' The cache is dropped after notification. A handler that reads Items during
-                ' OnPropertyChanged still gets the dictionary built before this change.
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionBigInt1")
             End If
         End Set
     End Property
@@ -155,8 +153,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionBigInt2.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionBigInt2) Is Nothing) Then
                 _functionBigInt2 = value
-                OnPropertyChanged("FunctionBigInt2")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionBigInt2")
             End If
         End Set
     End Property
@@ -171,8 +169,8 @@ Public Class MxCustomisationElement
                 (Not value Is Nothing AndAlso Not _functionVarChar1.Equals(value)) OrElse _
                 (value Is Nothing AndAlso Not _functionVarChar1 Is Nothing) Then
                 _functionVarChar1 = value
-                OnPropertyChanged("FunctionVarChar1")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionVarChar1")
             End If
         End Set
     End Property
@@ -185,8 +183,8 @@ Public Class MxCustomisationElement
                 (Not value Is Nothing AndAlso Not _functionVarChar2.Equals(value)) OrElse _
                 (value Is Nothing AndAlso Not _functionVarChar2 Is Nothing) Then
                 _functionVarChar2 = value
-                OnPropertyChanged("FunctionVarChar2")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionVarChar2")
             End If
         End Set
     End Property
@@ -199,8 +197,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionFloat1.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionFloat1) Is Nothing) Then
                 _functionFloat1 = value
-                OnPropertyChanged("FunctionFloat1")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionFloat1")
             End If
         End Set
     End Property
@@ -213,8 +211,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionFloat2.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionFloat2) Is Nothing) Then
                 _functionFloat2 = value
-                OnPropertyChanged("FunctionFloat2")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionFloat2")
             End If
         End Set
     End Property
@@ -229,8 +227,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionDate1.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionDate1) Is Nothing) Then
                 _functionDate1 = value
-                OnPropertyChanged("FunctionDate1")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionDate1")
             End If
         End Set
     End Property
@@ -243,8 +241,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionDate2.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionDate2) Is Nothing) Then
                 _functionDate2 = value
-                OnPropertyChanged("FunctionDate2")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionDate2")
             End If
         End Set
     End Property
@@ -257,8 +255,8 @@ Public Class MxCustomisationElement
                 (Not CObj(value) Is Nothing AndAlso Not _functionID.Equals(value)) OrElse _
                 (CObj(value) Is Nothing AndAlso Not CObj(_functionID) Is Nothing) Then
                 _functionID = value
-                OnPropertyChanged("FunctionID")
                 _items = Nothing ' invalidate the Items collection
+                OnPropertyChanged("FunctionID")
             End If
         End Set
     End Property

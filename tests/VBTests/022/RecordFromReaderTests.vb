@@ -33,7 +33,12 @@ Public Class RecordFromReaderTests
         rules.PayRoundingInterval = 15
         rules.MaxLeaveHoursPerDay = 6.5D
 
-        Assert.Equal({CObj(15), CObj(6.5D)}, seen)
+        Dim element As New MxCustomisationElement()
+        Assert.Null(element.Items("FunctionVarChar1"))
+        AddHandler element.PropertyChanged, Sub(sender, e) seen.Add(element.Items(e.PropertyName))
+        element.FunctionVarChar1 = "Till 2"
+
+        Assert.Equal({CObj(15), CObj(6.5D), "Till 2"}, seen)
     End Sub
 
 End Class
