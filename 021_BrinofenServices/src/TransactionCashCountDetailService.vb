@@ -14,8 +14,9 @@ Public NotInheritable Class TransactionCashCountDetailService
         Return TransactionCashCountData.qryRENVATECTransactionCashCountDetail_Insert(transactionCashCountID, denominationCode, loose, rolls, total, transaction)
     End Function
 
-    Public Shared Function Update(ByVal transactionCashCountID As Long, ByVal denominationCode As String, ByVal loose As Integer, ByVal rolls As Integer, ByVal total As Double) As Integer
-        Return TransactionCashCountData.qryRENVATECTransactionCashCountDetail_Update(transactionCashCountID, denominationCode, loose, rolls, total)
+    Public Shared Function Update(ByVal transactionCashCountID As Long, ByVal denominationCode As String, ByVal loose As Integer, ByVal rolls As Integer, ByVal total As Double,
+                                  Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Return TransactionCashCountData.qryRENVATECTransactionCashCountDetail_Update(transactionCashCountID, denominationCode, loose, rolls, total, transaction)
     End Function
 
 End Class
