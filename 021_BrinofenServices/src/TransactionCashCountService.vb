@@ -260,9 +260,6 @@ Public Class TransactionCashCountService
         Return returnValue
     End Function
 
-    ''' <summary>
-    ''' Takes no transaction, and Nothing is always passed as the transaction argument.
-    ''' </summary>
     Private Shared Function Update( _
         ByVal entityID As Long, _
         ByVal total As Double, _
@@ -279,7 +276,8 @@ Public Class TransactionCashCountService
         ByVal custom8 As Decimal, _
         ByVal excludeTotalCustom1 As Decimal, _
         ByVal timeStamp As Date, _
-        ByVal transactionCashCountID As Long) As Integer
+        ByVal transactionCashCountID As Long, _
+        ByVal transaction As SqlTransaction) As Integer
         Dim returnValue As Integer = -1
 
         Try
@@ -300,7 +298,7 @@ Public Class TransactionCashCountService
                 excludeTotalCustom1, _
                 timeStamp, _
                 transactionCashCountID, _
-                Nothing, _
+                transaction, _
                 0, _
                 False)
         Catch ex As Exception
@@ -422,13 +420,13 @@ Public Class TransactionCashCountService
         Try
             'update the header and the denomination details
             With countHeader
-                Update(.EntityID, .Total, .AmountToCompare, .Variance, .Registers, .Custom1, .Custom2, .Custom3, .Custom4, .Custom5, .Custom6, .Custom7, .Custom8, .ExcludeTotalCustom1, .TimeStamp, .TransactionCashCountID)
+                Update(.EntityID, .Total, .AmountToCompare, .Variance, .Registers, .Custom1, .Custom2, .Custom3, .Custom4, .Custom5, .Custom6, .Custom7, .Custom8, .ExcludeTotalCustom1, .TimeStamp, .TransactionCashCountID, trans)
                 ' countID is set only after Update returns. If an error escapes Update and
                 ' this method's policy swallows it, -1 is returned.
                 countID = .TransactionCashCountID
             End With
             For Each detail As Brinofen.BusinessObjects.CashCountDetail In countDetails
-                TransactionCashCountDetailService.Update(countID, detail.DenominationCode, detail.Loose, detail.Rolls, detail.Total)
+                TransactionCashCountDetailService.Update(countID, detail.DenominationCode, detail.Loose, detail.Rolls, detail.Total, trans)
             Next
             Brinofen.Data.DataUtility.CommitTransaction(trans)
         Catch ex As Exception

@@ -117,4 +117,21 @@ Public Class ServiceFamilyTests
         Assert.Equal("Store Close", Convert.ToString(_db.Scalar("SELECT Type FROM tbTestStoreClose WHERE TransactionCashDepositID = 2")))
     End Sub
 
+    <Fact>
+    Public Sub CashCount_AnUpdateThatFailsOnADetailLeavesTheWholeCountAsItWas()
+        _db.Execute("CREATE TABLE tbTestCount (TransactionCashCountID bigint, Total int)")
+        _db.Execute("INSERT INTO tbTestCount VALUES (31, 100)")
+        _db.Execute("CREATE TABLE tbTestCountDetail (TransactionCashCountID bigint, DenominationCode nvarchar(10), Loose int CHECK (Loose >= 0))")
+        _db.Execute("INSERT INTO tbTestCountDetail VALUES (31, 'N10', 5), (31, 'N20', 2)")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashCount_Update (@Total float, @TransactionCashCountID bigint) AS " &
+                    "UPDATE tbTestCount SET Total = @Total WHERE TransactionCashCountID = @TransactionCashCountID")
+        _db.Execute("CREATE PROCEDURE qryRENVATECTransactionCashCountDetail_Update (@TransactionCashCountID bigint, @DenominationCode nvarchar(10), @Loose int) AS " &
+                    "UPDATE tbTestCountDetail SET Loose = @Loose WHERE TransactionCashCountID = @TransactionCashCountID AND DenominationCode = @DenominationCode")
+
+        Dim count As New CashCount With {.TransactionCashCountID = 31, .Total = 140, .TimeStamp = #3/4/2024#, .Details = New CashCountDetailList From {
+            New CashCountDetail With {.DenominationCode = "N10", .Loose = 6}, New CashCountDetail With {.DenominationCode = "N20", .Loose = -1}}}
+        Assert.Throws(Of SqlClient.SqlException)(Sub() TransactionCashCountService.Save(count))
+        Assert.Equal("100|5", Convert.ToString(_db.Scalar("SELECT c.Total || '|' || d.Loose FROM tbTestCount c JOIN tbTestCountDetail d ON d.DenominationCode = 'N10'")))
+    End Sub
+
 End Class
