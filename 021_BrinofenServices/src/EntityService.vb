@@ -623,12 +623,17 @@ Public Class EntityService
 
       ' Ids with no row are never added, so each lookup for them queries the database again. New
       ' entries are written into the dictionary already handed to the cache, with no second
-      ' insert.
-      If Not dict.TryGetValue(entityID, returnValue) Then
+      ' insert, so it is read and written only under its lock.
+      SyncLock dict
+        dict.TryGetValue(entityID, returnValue)
+      End SyncLock
+      If returnValue Is Nothing Then
         Using iDataReader As IDataReader = EntityData.qryRENVATECEntity_GetEntityAndStatus_Reader(entityID)
           If iDataReader.Read Then
             returnValue = New EntityAndStatus(iDataReader, True)
-            dict(entityID) = returnValue
+            SyncLock dict
+              dict(entityID) = returnValue
+            End SyncLock
           End If
         End Using
       End If
