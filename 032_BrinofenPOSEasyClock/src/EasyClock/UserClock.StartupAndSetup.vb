@@ -243,6 +243,12 @@ Partial Public Class UserClock
     End Sub
 
     Public Sub TimeBanditValidationCallback(response As LiveLinkResponse, timeBanditShiftValidation As TimeBanditShiftValidation)
+        ' The hub raises this on its own thread; the punch, its dialogs and its display run on the UI thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of LiveLinkResponse, TimeBanditShiftValidation)(AddressOf TimeBanditValidationCallback), response, timeBanditShiftValidation)
+            Return
+        End If
+
         EnableDisableGroupClockButtons()
 
         ResetDetails()
