@@ -1086,6 +1086,7 @@ Public Class ParExalt4
         messageHandlers.Add(MessageType.ORDER_TAX_TOTAL, AddressOf HandleTaxAmount)
         messageHandlers.Add(MessageType.LCU_ROUNDING_TLD, AddressOf HandleLCURounding)
         messageHandlers.Add(MessageType.GROSS_ORDER_TOTAL, AddressOf HandleGrossOrderTotal)
+        messageHandlers.Add(MessageType.VOUCHER_EXCESS, AddressOf HandleVoucherExcess)
         messageHandlers.Add(MessageType.FIXED_PERCENT_DISCOUNT, AddressOf HandleDiscountPercentage)
         messageHandlers.Add(MessageType.PERCENT_DISCOUNT_TOTAL, AddressOf HandlePercentDiscountTotal)
         messageHandlers.Add(MessageType.FIXED_DOLLAR_DISCOUNT, AddressOf HandleDollarDiscount)

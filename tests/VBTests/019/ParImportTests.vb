@@ -141,6 +141,13 @@ Namespace Par
         End Sub
 
         <Fact>
+        Public Sub Exalt4_WritesTheVoucherExcessOfAnOrder()
+            Assert.True(New ParExalt4(12, _db.ConnectionString).ProcessDataPacket(String.Concat(Packets.Take(10)).Replace("|11,1", "|38,1,2.00|11,1")))
+
+            Assert.Contains("C|VoucherExcess|501|7||0|2|0", Rows())
+        End Sub
+
+        <Fact>
         Public Sub Exalt4_ReturnsFalseForAPacketItCouldNotWrite_SoThatItIsGivenAgain()
             Dim packet As String = String.Concat(Packets.Take(10))
             Dim parser As New ParExalt4(12, _db.ConnectionString)
