@@ -92,17 +92,18 @@ Namespace MxCompris
                     Else
                         Select Case timeZone(0)
                             Case "+"c
-                                ' The offset is added in the direction of its sign, so
-                                ' "...T10:15:00.000+02:00" becomes 12:15 and "-02:00" becomes
-                                ' 08:15. Both parse with the current culture.
+                                ' The offset is taken off to give UTC, which is then turned into
+                                ' local time as the fallback Parse below does, so on a UTC
+                                ' machine "...T10:15:00.000+02:00" becomes 08:15 and "-02:00"
+                                ' becomes 12:15. Both parse with the current culture.
                                 parsedDate = DateTime.Parse(dateTimePart)
-                                parsedDate = parsedDate.AddHours(CInt(timeComponents(1)))
-                                parsedDate = parsedDate.AddMinutes(CInt(timeComponents(2)))
+                                parsedDate = parsedDate.AddHours(-CInt(timeComponents(1)))
+                                parsedDate = parsedDate.AddMinutes(-CInt(timeComponents(2))).ToLocalTime()
 
                             Case "-"c
                                 parsedDate = DateTime.Parse(dateTimePart)
-                                parsedDate = parsedDate.AddHours(-CInt(timeComponents(1)))
-                                parsedDate = parsedDate.AddMinutes(-CInt(timeComponents(2)))
+                                parsedDate = parsedDate.AddHours(CInt(timeComponents(1)))
+                                parsedDate = parsedDate.AddMinutes(CInt(timeComponents(2))).ToLocalTime()
                             Case Else
                                 returnValue = False
                         End Select

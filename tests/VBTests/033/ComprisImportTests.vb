@@ -107,6 +107,19 @@ Namespace ComprisImport
         End Sub
 
         <Fact>
+        Public Sub SaleTimesWithAnOffsetAreStoredAsTheSameLocalTime_WithOrWithoutMilliseconds()
+            Using database As New SalesDatabase()
+                Import(database,
+                    Sale(101, "2020-03-01T12:05:00.000+01:00", 11, "Burger", "6.00", "0.48", "6.48", "cash"),
+                    Sale(102, "2020-03-01T06:05:00-05:00", 11, "Burger", "6.00", "0.48", "6.48", "cash"),
+                    Sale(103, "2020-03-01T06:05:00.000-05:00", 11, "Burger", "6.00", "0.48", "6.48", "cash"))
+
+                Dim expected As String = DateTime.Parse("2020-03-01T11:05:00Z").ToString("s")
+                Assert.Equal({expected, expected, expected}, database.Rows("SELECT PollDate FROM tbSalesMain WHERE RecordType = 'H' ORDER BY SalesMainID").Rows.Cast(Of DataRow)().Select(Function(row) CDate(row(0)).ToString("s")))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ItemWithTheSameAdjectivesInEitherOrderGetsOneCode()
             Dim large As String = "<adjective><description>Large</description><system-id>5</system-id></adjective>"
             Dim spicy As String = "<adjective><description>Spicy</description><system-id>3</system-id></adjective>"
