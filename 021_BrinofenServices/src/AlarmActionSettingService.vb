@@ -47,8 +47,9 @@ Public Module AlarmActionSettingService
     End Sub
 
     ''' <summary>
-    ''' The caller owns tran, so this method never commits or rolls it back. Returns 0 when the
-    ''' policy handles a failure without rethrowing.
+    ''' The caller owns tran, so this method never commits or rolls it back, and a failure is
+    ''' rethrown for the caller to roll back. Without tran, returns 0 when the policy handles a
+    ''' failure without rethrowing.
     ''' </summary>
     Public Function Save(aa As AlarmActionSetting, tran As System.Data.SqlClient.SqlTransaction) As Integer
         aa.UnParseAlarms()
@@ -58,7 +59,7 @@ Public Module AlarmActionSettingService
                 ret = qryRENVATECProjectionAlarmAction_InsertUpdate(.Action, .AlarmsDelimited, tran, 0, False)
                 RENVATEC.Utilities.MxClientLogger.LogInfo("Saved alarm action settings to database.")
             Catch ex As Exception
-                If ExceptionPolicy.HandleException(ex, "Service Policy") Then
+                If tran IsNot Nothing OrElse ExceptionPolicy.HandleException(ex, "Service Policy") Then
                     Throw
                 End If
             End Try
