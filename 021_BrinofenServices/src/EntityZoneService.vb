@@ -328,8 +328,12 @@ Public Class EntityZoneService
                 ' The entry expires one hour after creation, with no sliding renewal.
                 ServiceCache.InsertEntityRecipeZones(recipeZones, Nothing, Date.UtcNow.AddHours(1), Cache.NoSlidingExpiration, "")
             End If
-            ' TryGetValue sets zoneIDs to Nothing on a miss, so it is replaced before reading.
-            If Not recipeZones.TryGetValue(entityID, zoneIDs) Then
+            ' TryGetValue sets zoneIDs to Nothing on a miss, so it is replaced before reading. The
+            ' dictionary is shared by all requests, so it is read and written only under its lock.
+            SyncLock recipeZones
+                recipeZones.TryGetValue(entityID, zoneIDs)
+            End SyncLock
+            If zoneIDs Is Nothing Then
                 zoneIDs = New List(Of Int32)
                 ' Only this read uses the caller's transaction. A cache hit skips the database
                 ' entirely.
@@ -343,7 +347,9 @@ Public Class EntityZoneService
                 ' An empty list is stored too, so a store with no recipe zones is not queried
                 ' again until the cache is cleared or expires. If the read throws, the partial
                 ' list is returned but not stored.
-                recipeZones(entityID) = zoneIDs
+                SyncLock recipeZones
+                    recipeZones(entityID) = zoneIDs
+                End SyncLock
             End If
 
         Catch ex As Exception
