@@ -852,15 +852,18 @@ Public Class LocalisationService
         End If
         ' Entries are keyed by culture alone or by "culture|subsection". An entry is stored before
         ' it is filled, so once it exists it is returned as is. That holds even if it came back
-        ' empty because the query failed or returned no rows.
-        resourceTypeDictionary = CType(resourceDictionary(dictionaryKey), Hashtable)
+        ' empty because the query failed or returned no rows. The dictionary is shared by all
+        ' requests, so it is read and written only under its lock.
+        SyncLock resourceDictionary
+            resourceTypeDictionary = CType(resourceDictionary(dictionaryKey), Hashtable)
 
-        If resourceTypeDictionary Is Nothing Then
-            resourceTypeDictionary = New Hashtable
-            resourceDictionary(dictionaryKey) = resourceTypeDictionary
-        Else
-            Return resourceTypeDictionary
-        End If
+            If resourceTypeDictionary Is Nothing Then
+                resourceTypeDictionary = New Hashtable
+                resourceDictionary(dictionaryKey) = resourceTypeDictionary
+            Else
+                Return resourceTypeDictionary
+            End If
+        End SyncLock
 
         Dim DS As DataSet = Nothing
         Try
@@ -971,7 +974,8 @@ Public Class LocalisationService
         Dim translation As String = ""
 
         ' The cache table is shared by all requests and has no expiry. Entries stay until
-        ' ClearResourceTranslationCache empties it or the cache drops it.
+        ' ClearResourceTranslationCache empties it or the cache drops it. Requests may write to it
+        ' at the same time, so it is read and written only under its lock.
         Dim LocalisationCacheTable As Hashtable = ServiceCache.GetLocalisation("")
         If LocalisationCacheTable Is Nothing Then
             LocalisationCacheTable = New Hashtable
@@ -981,9 +985,11 @@ Public Class LocalisationService
         'If we have already run this query against the db since the last update to the web site, 
         'get the value that it returned from the cache
         Dim keystringtocache As String = cultureCode & "|" & resourceType & "|" & resourceKey & "|" & specialtype
-        If LocalisationCacheTable.ContainsKey(keystringtocache) Then
-            Return CStr(LocalisationCacheTable(keystringtocache))
-        End If
+        SyncLock LocalisationCacheTable
+            If LocalisationCacheTable.ContainsKey(keystringtocache) Then
+                Return CStr(LocalisationCacheTable(keystringtocache))
+            End If
+        End SyncLock
 
         Try
             qryRENVATECLocalisation_GetTranslationSpecial(cultureCode, resourceType, resourceKey, specialtype, translation, Nothing, 0, False)
@@ -1005,7 +1011,9 @@ Public Class LocalisationService
             End If
 		End If
 		'Place the value received in the cache, and then return it.
-		LocalisationCacheTable(keystringtocache) = translation
+		SyncLock LocalisationCacheTable
+			LocalisationCacheTable(keystringtocache) = translation
+		End SyncLock
         Return translation
 
     End Function
@@ -1060,10 +1068,16 @@ Public Class LocalisationService
 
         Dim DictionaryCacheTable As Hashtable = ServiceCache.GetLocalisation("")
         If DictionaryCacheTable IsNot Nothing Then
-            DictionaryCacheTable.Clear()
+            SyncLock DictionaryCacheTable
+                DictionaryCacheTable.Clear()
+            End SyncLock
 
             Dim resourceDictionary As Hashtable = ServiceCache.GetResourceDictionary("")
-            If resourceDictionary IsNot Nothing Then resourceDictionary.Clear()
+            If resourceDictionary IsNot Nothing Then
+                SyncLock resourceDictionary
+                    resourceDictionary.Clear()
+                End SyncLock
+            End If
         End If
 
     End Sub
