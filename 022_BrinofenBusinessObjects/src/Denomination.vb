@@ -5,7 +5,7 @@
 Public Class Denomination
 
     Private _code As String
-    Private _value As Integer
+    Private _value As Double
     Private _multiplier As Double
     Private _numInRole As Integer
     Private _symbol As String
@@ -14,7 +14,7 @@ Public Class Denomination
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal code As String, ByVal value As Integer, ByVal multiplier As Double, ByVal numInRole As Integer, ByVal symbol As String)
+    Public Sub New(ByVal code As String, ByVal value As Double, ByVal multiplier As Double, ByVal numInRole As Integer, ByVal symbol As String)
         _code = code
         _value = value
         _multiplier = multiplier
@@ -31,11 +31,11 @@ Public Class Denomination
         End Set
     End Property
 
-    Public Property Value() As Integer
+    Public Property Value() As Double
         Get
             Return _value
         End Get
-        Set(value As Integer)
+        Set(value As Double)
             _value = value
         End Set
     End Property
