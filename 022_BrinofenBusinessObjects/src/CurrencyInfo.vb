@@ -132,7 +132,7 @@ Public Class CurrencyInfo
           displayFactor = 100
           denominationSymbol = Me.MinorSymbol
         End If
-        Dim resultDenomination As New Denomination(name, CInt(value), displayFactor, replacement, denominationSymbol)
+        Dim resultDenomination As New Denomination(name, value, displayFactor, replacement, denominationSymbol)
         resultDenominationSet.Denominations.Add(resultDenomination)
         ' Values not listed below are still added to Denominations and simply set no flag.
         ' Duplicate tokens add two entries but set the same flag.

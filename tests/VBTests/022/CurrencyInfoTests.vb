@@ -24,4 +24,19 @@ Public Class CurrencyInfoTests
         Assert.Equal({"Maj1000", "Min50"}, denominations.Denominations.Cast(Of Denomination)().Select(Function(d) d.Code))
     End Sub
 
+    <Fact>
+    Public Sub DenominationSet_CountsHalfAndQuarterNotesAtTheirFaceValue()
+        Dim reader As IDataReader = Query("SELECT 4 AS CurrencyID, 'USD' AS CurrencyCode, '$' AS Symbol, 'c' AS MinorSymbol, 'D1,D0.5,D0.25' AS DenominationSet")
+        reader.Read()
+        Dim totals As New List(Of Double)
+        For Each denomination As Denomination In New CurrencyInfo(reader).GetDenominationSet().Denominations
+            Dim detail As CashCountDetail = denomination.CreateCashCountDetail()
+            detail.Loose = 2
+            detail.UpdateTotal()
+            totals.Add(detail.Total)
+        Next
+
+        Assert.Equal({2.0, 1.0, 0.5}, totals)
+    End Sub
+
 End Class
