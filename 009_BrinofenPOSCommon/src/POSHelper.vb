@@ -309,11 +309,7 @@ End Class
 ''' </summary>
 Public MustInherit Class [SalesRecord]
     Public TransactionID As Long = 0
-    ''' <summary>
-    ''' Single holds whole numbers exactly only up to 16,777,216. Larger ids are rounded before
-    ''' they are written, and the same applies to the other Single fields.
-    ''' </summary>
-    Public POSTransactionID As Single = 0
+    Public POSTransactionID As Long = 0
     Public RecordSubType As String = ""
     Public EntityId As Single = 0.0
     Public RegisterId As Single = 0.0

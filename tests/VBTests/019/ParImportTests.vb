@@ -102,6 +102,16 @@ Namespace Par
         End Sub
 
         <Fact>
+        Public Sub ParFile_StoresAnOrderNumberAboveSixteenMillionAsItIs()
+            Dim file As String = Path.Combine(_db.Folder, "export.txt")
+            IO.File.WriteAllLines(file, Packets.Take(11).Select(Function(packet) packet.Replace("|111,1,501,", "|111,1,20000001,")))
+
+            Assert.True(New ParFile(_db.ConnectionString).Import(file))
+
+            Assert.Equal(20000001L, CLng(_db.Rows("SELECT POSTransactionID FROM tbSalesMain WHERE RecordType = 'H'").Rows(0)(0)))
+        End Sub
+
+        <Fact>
         Public Sub TldServerListener_RecoversTheServersDays_OnStart_ThroughTheExalt4Parser()
             ' The server's day: one packet an order, and the undefined message as a packet of its own.
             TLDServ.PARTld.DayFolder = Path.Combine(_db.Folder, "TLD")
