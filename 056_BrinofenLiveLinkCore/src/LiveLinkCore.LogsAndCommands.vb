@@ -43,7 +43,7 @@ Partial Public Class LiveLinkCore
     End Sub
 
     Public Function SendErrorLogInfo(ByVal messageName As String, ByVal MessageDescription As String) As Boolean Implements ILiveLinkCore.SendErrorLogInfo
-        SendLogInfo(SessionMessage.msg_Error, messageName, MessageDescription)
+        Return SendLogInfo(SessionMessage.msg_Error, messageName, MessageDescription)
     End Function
 
     Private Function SendLogInfo(ByVal MessageType As SessionMessage, ByVal MessageName As String, ByVal MessageDescription As String) As Boolean
@@ -163,6 +163,7 @@ Partial Public Class LiveLinkCore
             ' _startupSent is set only when the server accepts the startup log.
             If SendLogInfo(LogDS) Then
                 _startupSent = True
+                Return True
             End If
         Catch e As Net.WebException
             LogStatus("Error", e.Message)
