@@ -333,7 +333,7 @@ Partial Public Class LiveLinkCore
                             End If
                         End If
                     End If
-                    SendLogInfo(dsData)
+                    If Not SendLogInfo(dsData) Then Return False
 
                     ' _awakeCounter cycles from 0 to _awakeCounterVerbose - 1, and full info
                     ' goes out only when it is 0. With a value of 4, sends 1, 5, 9 and so on

@@ -136,6 +136,24 @@ Namespace Core
         End Sub
 
         <Fact>
+        Public Sub AForcedAwakeThatIsNotSentIsNotReportedAsSent()
+            Dim statuses As New Concurrent.ConcurrentQueue(Of String)
+            Dim core As New LiveLinkCore({"LiveLink.exe"}, "LiveLink.exe", "LiveLink.exe.config", Sub(status) Return, Sub(type, detail) statuses.Enqueue(detail))
+            Threading.Tasks.Task.Run(Sub() core.Initialise()).Wait()
+            ' The server does not answer one lease request, so sending is paused.
+            Using _fixture.Config("WebService_URL", "http://127.0.0.1:1/")
+                core.ExpireLease()
+                core.GetLease()
+            End Using
+
+            core.SendSystemInfo()
+            core.Stop()
+
+            Assert.Contains(statuses, Function(status) status.StartsWith("Communications are still paused"))
+            Assert.DoesNotContain("Heartbeat sent", statuses)
+        End Sub
+
+        <Fact>
         Public Sub APrintLabelCommandWritesTheMrdTransaction()
             Dim handler As New PrintLabelHandler(PrintLabelProviderFactory.CreateProvider())
             Dim request As New LiveLinkCommandRequest With {.Command = LiveLinkCommand.PrintLabel, .CommandId = 7,
