@@ -269,8 +269,8 @@ namespace Brinofen.POS.Retalix.BusinessObjects
             // The ID concatenates the record type number with shift, pump and grade, each padded
             // to two digits. Record type 12, shift 3, pump 7 and grade 2 give "12030702", parsed
             // as 12030702. A part above 99 takes more than two digits, so the positions no longer
-            // line up. Int32.Parse throws if the joined text exceeds Int32.MaxValue.
-            _transactionID = Int32.Parse(String.Format("{0}{1:00}{2:00}{3:00}", _recordInfo.RecordTypeNumber, _shiftControlID, _pumpID, _grade).Trim());
+            // line up.
+            _transactionID = Int64.Parse(String.Format("{0}{1:00}{2:00}{3:00}", _recordInfo.RecordTypeNumber, _shiftControlID, _pumpID, _grade).Trim());
         }
 
         #endregion

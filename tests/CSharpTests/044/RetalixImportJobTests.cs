@@ -93,6 +93,15 @@ namespace LiveLink.Tests.RetalixImportJob
         }
 
         [Fact]
+        public void PumpReadingOfAFiveDigitShift_IsWritten_AndTheFileArchived()
+        {
+            var rows = Run(Record(12, 4, 12345, 5, 7, 6, 2, 7, "1500.5", 15, "2000.75"));
+
+            Assert.Equal(new[] { "H|||0|0.00|12123450702", "FUEL|MeterReading||1500.5|2000.75|12123450702" }, rows);
+            Assert.True(Archived("Archive"));
+        }
+
+        [Fact]
         public void RefundTicket_ReversesItemAndTenderQuantities()
         {
             var rows = Run(Header(201, 4, "4.20", "0.20"), Item(201, "5099999", 1, "4.00", "0.20"), Tender(201, "4.20"));
