@@ -166,11 +166,9 @@ namespace Brinofen.POS.Retalix.BusinessObjects
             // The transaction ID is the record type number followed by the shift and tank IDs,
             // each padded to at least two digits. For example, record type 7, shift 3 and tank 12
             // give "70312", which parses to 70312. A shift or tank ID of 100 or more takes three
-            // digits, so two different readings can produce the same ID. A record type number that
-            // is long enough pushes the text past the Int32 range, and int.Parse then throws
-            // OverflowException. A negative shift or tank ID places a minus sign inside the text,
-            // and the parse then throws FormatException.
-            _transactionID = int.Parse(
+            // digits, so two different readings can produce the same ID. A negative shift or tank
+            // ID places a minus sign inside the text, and the parse then throws FormatException.
+            _transactionID = long.Parse(
                 string.Format("{0}{1:00}{2:00}",
                 _recordInfo.RecordTypeNumber,
                 _shiftControlID,

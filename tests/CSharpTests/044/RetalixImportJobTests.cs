@@ -102,6 +102,14 @@ namespace LiveLink.Tests.RetalixImportJob
         }
 
         [Fact]
+        public void TankDipOfASevenDigitShift_IsWritten()
+        {
+            var rows = Run(Record(13, 4, 1234567, 5, 5, 27, "800.5"));
+
+            Assert.Equal(new[] { "H|||0|0.00|13123456705", "FUEL|TankDip||800.5|800.50|13123456705" }, rows);
+        }
+
+        [Fact]
         public void RefundTicket_ReversesItemAndTenderQuantities()
         {
             var rows = Run(Header(201, 4, "4.20", "0.20"), Item(201, "5099999", 1, "4.00", "0.20"), Tender(201, "4.20"));
