@@ -226,13 +226,11 @@ namespace Brinofen.POS.RPOS
 
             // Create records to submit.
             var transactionRecords = new LiveBusiness.SalesList();
-            // The header subtype is StartOfDay here as well; only SubTypeDescription and the
-            // control row's subtype mark this as EOD.
             var sales = new LiveBusiness.Sales()
             {
                 RecordType = EnumUtils<LiveBusiness.SalesRecordType>.GetClassName(LiveBusiness.SalesRecordType.Header),
                 TransactionID = eodTransactionId,
-                RecordSubType = EnumUtils<LiveBusiness.HeaderRecordSubType>.GetClassName(LiveBusiness.HeaderRecordSubType.StartOfDay),
+                RecordSubType = EnumUtils<LiveBusiness.HeaderRecordSubType>.GetClassName(LiveBusiness.HeaderRecordSubType.DayEnd),
                 EntityID = StoreInfoService.GetEntityId(),
                 PollDate = pollDate,
                 DateAdded = DateTime.Now,

@@ -163,6 +163,7 @@ namespace LiveLink.Tests.RPOS
 
             Assert.Equal(new[] { "H SpeedOfService New Cashier 53 AllNotUsed 0.00", "I FirstItem New Cashier 53 2024-03-05 12:00:00 0.00", "I AmountTender New Cashier 53 2024-03-05 12:01:30 0.00" }, Rows("TransactionID = 8501"));
             Assert.Equal(new[] { "C SOD   0.00", "C EOD   0.00" }, Rows("RecordType = 'C' AND RecordSubType IN ('SOD', 'EOD')"));
+            Assert.Equal(new[] { "H StartOfDay   0.00", "H DayEnd   0.00" }, Rows("RecordType = 'H' AND SubTypeDescription IN ('SOD', 'EOD')"));
         }
 
         [Fact]
