@@ -174,5 +174,22 @@ namespace LiveLink.Tests.RPOS
             Assert.Equal(new[] { "I PaidOut New Cashier 51 1>><<Cash 20.00" }, Rows("TransactionID = 8601 AND RecordType = 'I'"));
             Assert.Equal(new[] { "I PaidIn New Cashier 51 1>><<Cash 50.00" }, Rows("TransactionID = 8602 AND RecordType = 'I'"));
         }
+
+        [Fact]
+        public void FinalPickup_WithTheCashierCloseNotTakenFromTheSummary_ClosesTheCashier()
+        {
+            bool fromSummary = RPOSConfiguration.RPOSCashierCloseFromSumToThirdParty;
+            RPOSConfiguration.RPOSCashierCloseFromSumToThirdParty = false;
+            try
+            {
+                Poll("TranToEI_8.xml", Batch(Sale(8801, "10337", Detail(1, Tender(-20.00m)))));
+            }
+            finally
+            {
+                RPOSConfiguration.RPOSCashierCloseFromSumToThirdParty = fromSummary;
+            }
+
+            Assert.Equal(new[] { "C CashierShiftNumber New Cashier 51  2.00", "C CashierClose New Cashier 51  0.00" }, Rows("TransactionID = 8801 AND RecordType = 'C'"));
+        }
     }
 }

@@ -548,8 +548,8 @@ namespace Brinofen.POS.RPOS.TranToEI {
                     if (!RPOSConfiguration.RPOSCashierCloseFromSumToThirdParty) {
                         requestPayload.Add(new Sales(salesHeader) {
                             RecordType = EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.ControlBreakdown),
-                            RecordSubType = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.ProductMastersRetrievedCount),
-                            SubTypeDescription = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.ProductMastersRetrievedCount),
+                            RecordSubType = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.CashierClose),
+                            SubTypeDescription = EnumUtils<ControlRecordSubType>.GetClassName(ControlRecordSubType.CashierClose),
                             PLUCode = string.Empty,
                             PLUCodeID = 0,
                             PollCount = 0,
