@@ -201,9 +201,11 @@ namespace Brinofen.Services.LiveLink
                         compressFileName = ConvertFileNameToZip(String.IsNullOrEmpty(compressFileName) ? filePath : compressFileName);
                         var fileList = new Dictionary<string, string> { { xmlFile.FullName, null } };
                         retValue = mod_RENVATEC_Compression.CompressFiles(fileList, newDir, compressFileName, true, true, true, true);
-                        // The source is deleted whatever CompressFiles returned, so a false result
-                        // still loses the original.
-                        File.Delete(xmlFile.FullName);
+                        // Only a written archive replaces the source; otherwise it is archived as it is.
+                        if (retValue)
+                            File.Delete(xmlFile.FullName);
+                        else
+                            ArchiveXmlFile(xmlFile, archivePath);
                     }
                     else
                     {
@@ -244,11 +246,14 @@ namespace Brinofen.Services.LiveLink
                     dictionary.Add(xmlFile.FullName, null);
                 }
                 retValue = mod_RENVATEC_Compression.CompressFiles(dictionary, newDir, compressFileName, true, true, true, true);
-                // Deletion runs regardless of the compression result.
-                foreach (FileInfo xmlFile in fileList)
-                {
-                    File.Delete(xmlFile.FullName);
-                }
+                // Only a written archive replaces the sources; otherwise they are archived as they are.
+                if (retValue)
+                    foreach (FileInfo xmlFile in fileList)
+                    {
+                        File.Delete(xmlFile.FullName);
+                    }
+                else
+                    ArchiveXmlFile(fileList, archivePath);
             }
             else
             {

@@ -40,6 +40,21 @@ namespace LiveLink.Tests.ServicesLiveLink
         }
 
         [Fact]
+        public void CompressedArchive_RefusedByTheCompressionLicence_StillKeepsEachFileUnderTodaysFolder()
+        {
+            foreach (string name in new[] { "sale1.xml", "part1.xml", "part2.xml" })
+                File.WriteAllText(Path.Combine(_folder, name), "<" + name + "/>");
+
+            XMLFilesService.ArchiveXmlFile(new FileInfo(Path.Combine(_folder, "sale1.xml")), _archive, true);
+            XMLFilesService.ArchiveXmlFile(new[] { new FileInfo(Path.Combine(_folder, "part1.xml")), new FileInfo(Path.Combine(_folder, "part2.xml")) }, _archive, true, "parts.zip");
+
+            string today = Path.Combine(_archive, DateTime.Now.ToString("yyyyMMdd"));
+            Assert.Equal(new[] { "<sale1.xml/>", "<part1.xml/>", "<part2.xml/>" },
+                Array.ConvertAll(new[] { "sale1.xml", "part1.xml", "part2.xml" }, name => File.Exists(Path.Combine(today, name)) ? File.ReadAllText(Path.Combine(today, name)) : null));
+            Assert.Empty(Directory.GetFiles(_folder));
+        }
+
+        [Fact]
         public void DeleteArchivedXmlFiles_PurgesOnlyDatedFoldersOlderThanTheLimit_InsideTheArchive()
         {
             string old = Directory.CreateDirectory(Path.Combine(_archive, DateTime.Now.AddDays(-10).ToString("yyyyMMdd"))).FullName;
