@@ -35,8 +35,8 @@ namespace Brinofen.POS.SUS
         }
 
         /// <summary>
-        /// Both properties persist across files; itemRecord is the last item line read, which the
-        /// discount lines after it refer to.
+        /// Both properties persist across files; itemRecord is the last item line read. Discount
+        /// lines are built from headerRecord, so they take the transaction they are read in.
         /// </summary>
         BusinessObjects.SalesMain itemRecord { get; set; }
         BusinessObjects.SalesMain headerRecord { get; set; }
@@ -178,11 +178,11 @@ namespace Brinofen.POS.SUS
                         {
                             if (int.Parse(transItems[27]) > 0)
                             {
-                                sales.Add(ItemDiscountTransaction.AddItemDiscountTransaction(itemRecord, transItems, entityId, "Discount"));
+                                sales.Add(ItemDiscountTransaction.AddItemDiscountTransaction(headerRecord, transItems, entityId, "Discount"));
                             }
                             if (int.Parse(transItems[28]) > 0)
                             {
-                                sales.Add(ItemDiscountTransaction.AddItemDiscountTransaction(itemRecord, transItems, entityId, "Surprise Promo"));
+                                sales.Add(ItemDiscountTransaction.AddItemDiscountTransaction(headerRecord, transItems, entityId, "Surprise Promo"));
                             }
                         }
                         else

@@ -88,6 +88,14 @@ namespace LiveLink.Tests.SUSImportJob
         }
 
         [Fact]
+        public void DiscountLineBeforeTheFirstItemOfATransaction_BelongsToThatTransaction()
+        {
+            var rows = Run(string.Join("\r\n", Header(6001, 1, 900), Item("BURGER", 900), Header(6002, 1, 400), Line(0, "I", 27, 50), Item("COLA", 350)), "");
+
+            Assert.Contains("IV||Discount|0.50|6002|child", rows);
+        }
+
+        [Fact]
         public void TransactionWithFewerItemsThanItsHeaderCounts_IsLeftOut()
         {
             var rows = Run(string.Join("\r\n", Header(2001, 3, 700), Item("BURGER", 700), Header(2002, 1, 200), Item("COLA", 200)), "");

@@ -5,8 +5,8 @@ namespace Brinofen.POS.SUS.BusinessObjects.Custom
     internal class ItemDiscountTransaction
     {
         /// <summary>
-        /// Builds an "IV" discount line from an item line. PosTransactionId takes the item's
-        /// TransactionId, not its PosTransactionId.
+        /// Builds an "IV" discount line from its transaction's header. PosTransactionId takes the
+        /// header's TransactionId, not its PosTransactionId.
         /// </summary>
         public static BusinessObjects.SalesMain AddItemDiscountTransaction(BusinessObjects.SalesMain LineItem, string[] transItems, int entityId, string discountType)
         {
