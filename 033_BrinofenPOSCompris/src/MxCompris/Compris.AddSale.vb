@@ -166,11 +166,14 @@ Partial Public Class Compris
 
             For Each Coupon As SaleCoupon In Sale.Coupons
                 ' Comparing a String with Nothing in Visual Basic also treats "" as Nothing, so an
-                ' empty security operator name does not replace the operator. The shift id always
+                ' empty security operator name keeps the sale operator. The shift id always
                 ' stays the sale operator's.
                 If Coupon.SecurityOperator.OperatorName <> Nothing Then
                     operatorId = Coupon.SecurityOperator.OperatorId
                     operatorName = Coupon.SecurityOperator.OperatorName
+                Else
+                    operatorId = Sale.Operator.OperatorId
+                    operatorName = Sale.Operator.OperatorName
                 End If
                 ' The configured PLU field decides which column carries the coupon PLU. The other
                 ' column keeps "F" or "Free". The amount is the line total, so 2.50 × 2 gives

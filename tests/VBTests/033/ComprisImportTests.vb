@@ -139,6 +139,18 @@ Namespace ComprisImport
         End Sub
 
         <Fact>
+        Public Sub CouponAfterOneWithASecurityOperatorIsStoredUnderTheSaleOperator()
+            Dim coupons As String = "<coupon><amount>1.00</amount><quantity>1</quantity><description>Manager</description>" &
+                "<security-operator><operator-id>9</operator-id><operator-name>Bob</operator-name></security-operator></coupon>" &
+                "<coupon><amount>0.50</amount><quantity>1</quantity><description>Loyalty</description></coupon>"
+            Using database As New SalesDatabase()
+                Import(database, Sale(101, "2020-03-01T12:05:00", 11, "Burger", "6.00", "0.48", "4.98", "cash").Replace("<tax>", coupons & "<tax>"))
+
+                Assert.Equal({"F|Manager|Bob", "F|Loyalty|Ann"}, Rows(database, "RecordSubType, PLUCode, ClerkName").Where(Function(row) row.StartsWith("F|")))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub SaleWithAChargedTipIsStored()
             Using database As New SalesDatabase()
                 Dim folder As String = Import(database, Sale(101, "2020-03-01T12:05:00", 11, "Burger", "6.00", "0.48", "6.48", "cash", itemExtra:="<charged-tip type=""percent""><amount>1.00</amount></charged-tip>"))
