@@ -163,10 +163,10 @@ namespace Brinofen.Common.POSixml
 
                 // The transaction ID packs the transaction number and check number into one value:
                 // transaction 12 with check 345 gives 1200345. Check numbers of 100000 or more
-                // would overlap the next transaction, and large transaction numbers overflow int.
+                // would overlap the next transaction.
                 var salesHeader = new SalesMain(0, 
                     EnumUtils<SalesRecordType>.GetClassName(SalesRecordType.Header), 
-                    transactionNumber * 100000 + (int)check.CHECK_NO, 
+                    (long)transactionNumber * 100000 + (int)check.CHECK_NO, 
                     EnumUtils<HeaderRecordSubType>.GetClassName(HeaderRecordSubType.Sales), 
                     EntityID, 
                     (int)check.SERVER_NO, 
@@ -185,7 +185,7 @@ namespace Brinofen.Common.POSixml
                     (decimal)check.TAX_TOTAL, 
                     decimal.Zero, string.Empty, DateTime.Now, 
                     costCenter.CODE,
-                    transactionNumber * 100000 + (int)check.CHECK_NO, 
+                    (long)transactionNumber * 100000 + (int)check.CHECK_NO, 
                     0, null, 0, businessDay, 0, 0);
                 sales.AddSalesRecord(salesHeader);
 

@@ -141,6 +141,15 @@ namespace LiveLink.CSharpTests.POSixml
         }
 
         [Fact]
+        public void LargeTransactionNumberKeepsItsCheckNumberInTheTransactionId()
+        {
+            POSixmlBase.StatusType status;
+            var import = Run(SampleExport.Replace("<TRANS_NO>12</TRANS_NO>", "<TRANS_NO>30000</TRANS_NO>"), true, out status);
+
+            Assert.All(import.Submitted[0], s => Assert.Equal(3000000345L, s.TransactionID));
+        }
+
+        [Fact]
         public void RefusedSubmitStopsTheExportBeforeTheEndOfDay()
         {
             POSixmlBase.StatusType status;
