@@ -128,9 +128,9 @@ Public Class iPOSProduct
   ControlChars.CrLf _
   )
 
-                ' Decimals are formatted with the thread's current culture, so the statement
-                ' relies on '.' being the decimal separator.
-                sql.AppendFormat("{0}, {1}, {2}, {3}, {4}, {5}, {6}", _
+                ' Decimals are formatted with the invariant culture, so the statement always
+                ' has '.' as the decimal separator.
+                sql.AppendFormat(System.Globalization.CultureInfo.InvariantCulture, "{0}, {1}, {2}, {3}, {4}, {5}, {6}", _
   Product.Qty, _
   Product.Price, _
   Product.Cost, _
@@ -149,7 +149,7 @@ Public Class iPOSProduct
   ControlChars.CrLf _
   )
 
-                sql.AppendFormat("{0}, {1}, {2}, {3}, {4}, {5} {6}", _
+                sql.AppendFormat(System.Globalization.CultureInfo.InvariantCulture, "{0}, {1}, {2}, {3}, {4}, {5} {6}", _
   Product.Amount, _
   Product.CountFactor, _
   iPOSUpdateHelper.AccessEncode(Product.CountUnits), _
@@ -336,7 +336,7 @@ Public Class iPOSStaff
   ControlChars.CrLf _
   )
 
-                sql.AppendFormat("{0}, {1}, {2}, {3}, {4}, {5}", _
+                sql.AppendFormat(System.Globalization.CultureInfo.InvariantCulture, "{0}, {1}, {2}, {3}, {4}, {5}", _
   CInt(Staff.ClockOperator), _
   iPOSUpdateHelper.AccessEncode(Staff.ClockPassword), _
   CInt(Staff.ClockState), _
@@ -363,7 +363,7 @@ Public Class iPOSStaff
   ControlChars.CrLf _
   )
 
-                sql.AppendFormat("{0}, {1}, {2}, {3}", _
+                sql.AppendFormat(System.Globalization.CultureInfo.InvariantCulture, "{0}, {1}, {2}, {3}", _
   iPOSUpdateHelper.AccessEncode(Staff.Notes), _
   Staff.CommissionRate, _
   iPOSUpdateHelper.AccessEncode(Staff.AvailabilityBreakfast), _

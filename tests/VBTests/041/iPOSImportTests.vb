@@ -135,6 +135,27 @@ Namespace iPOSImport
         End Sub
 
         <Fact>
+        Public Sub ProductUpdateUnderAGermanCultureKeepsTheFractionalPrice()
+            _database.Execute("DROP TABLE Products")
+            _database.Execute("CREATE TABLE Products (ProductKey INT, ProductName VARCHAR(50), ProductCode VARCHAR(20), Abbreviation VARCHAR(20), DepartmentKey INT, ProductGroupKey INT, Active INT, Child INT, Target VARCHAR(20), " &
+                              "Qty INT, Price MONEY, Cost MONEY, TaxRate FLOAT, Variable INT, Percentage INT, DisplayOrder INT, Barcode VARCHAR(20), script VARCHAR(50), tooltip VARCHAR(50), BaseUnits VARCHAR(20), " &
+                              "Amount FLOAT, CountFactor FLOAT, CountUnits VARCHAR(20), Yield FLOAT, BuildTo FLOAT, AutoOrder INT)")
+            Dim import As New iPOS(42, _database.ConnectionString)
+            Dim update As New iPOSProduct()
+            GetType(iPOSProduct).GetField("_productList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(update, New ProductList From {
+                New Product With {.ProductKey = 11, .ProductName = "Garlic Bread", .DepartmentKey = 1, .Price = 3.5D}})
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                Assert.True(update.ApplyUpdate())
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+
+            Assert.Equal({"11|Garlic Bread|3.5"}, Rows("SELECT ProductKey, ProductName, Price FROM Products"))
+        End Sub
+
+        <Fact>
         Public Sub StandardModeOrderWithItemsAndADiscountKeepsItsPayment()
             LiveLinkConfiguration.iPOSStandardMode = True
             _database.Execute("INSERT INTO Departments VALUES (36, 'Discounts')")
