@@ -786,9 +786,7 @@ Public Class Octane
         Catch exception As Exception
             ' Unable to check so play it safe and say we have not retrieved it
             LogEvent(EventLogEntryType.Error, "Exception: [Octane->CheckNewTransaction] - Error with POSTransactionId:[{0}] PollDate:[{1}]. Exception={2}", posTransactionId, PollDate, exception.ToString)
-            ' A failed lookup also returns False, which callers read as "already recorded", so
-            ' that transaction is skipped rather than inserted.
-            result = False
+            result = True
         End Try
 
         Return result
