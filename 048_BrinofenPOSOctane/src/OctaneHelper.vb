@@ -168,9 +168,9 @@ Public MustInherit Class OctaneExport
             End Using
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception: [OctaneExport->CheckUnique] - Error with TransactionId:[{0}] PollDate:[{1}] RecordType:[{2}] BusinessDay:[{3}].{4}{4}Exception:{4}{4}{5}", TransactionID, StartTime, RecordType, BusinessDay, vbCrLf, ex.ToString())
-            ' A failed lookup reports the record as not unique, so it is treated like a duplicate
-            ' rather than risking a second import.
-            retVal = False
+            ' A failed lookup reports the record as unique, as Octane.CheckNewTransaction does, so
+            ' it is still added rather than skipped as a duplicate.
+            retVal = True
         End Try
 
         Return retVal
