@@ -233,9 +233,7 @@ namespace Brinofen.POS.SUS
                             }
                         }
 
-                        // SingleOrDefault throws if more than one F payment record is loaded,
-                        // which fails the whole file.
-                        var PaymentRecord = PaymentRecords.SingleOrDefault(a => a.type == "F");
+                        var PaymentRecord = PaymentRecords.FirstOrDefault(a => a.type == "F");
                         // Customer payments are matched on the transaction id in field 2, so that
                         // field must parse as an Int32 or the file fails.
                         var CustomerPayments = PaymentRecords.Where(a => a.transactionId == Int32.Parse(transItems[2].Trim()) && a.type == "C").ToList();

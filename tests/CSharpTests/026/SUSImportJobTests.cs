@@ -120,6 +120,14 @@ namespace LiveLink.Tests.SUSImportJob
         }
 
         [Fact]
+        public void PaymentFileWithTwoFLines_StillWritesTheTransactions()
+        {
+            var rows = Run(string.Join("\r\n", Header(7001, 1, 400), Item("COLA", 400)), "5|ann|Ann|F|0|5000|||||0|080000\r\n6|bob|Bob|F|0|5000|||||0|080100");
+
+            Assert.Contains("H|||4.00|7001", rows);
+        }
+
+        [Fact]
         public void UnreadableLine_SendsTheFileToErrors_AndWritesNothing()
         {
             var rows = Run(Header(3001, 1, 200) + "\r\nI|x|BAD", "");
