@@ -306,7 +306,8 @@ Public Module mod_RENVATEC_Compression
             If Not zipEmpty Then
                 For Each myKey As String In fileNames.Keys
                     Dim relFilename As String = fileNames(myKey)
-                    If Not String.IsNullOrEmpty(relFilename) Then
+                    ' Only files copied into the archive above are renamed.
+                    If Not String.IsNullOrEmpty(relFilename) AndAlso (includeEmptyFiles OrElse New DiskFile(myKey).Size > 0) Then
                         ' The extension always comes from the source path. For example, key
                         ' "a.csv" with value "report.txt" becomes "report.csv".
                         Dim baseFilename As String = Path.GetFileNameWithoutExtension(General.EliminateInvalidCharForFileName(relFilename, "_"))
