@@ -416,7 +416,9 @@ Partial Public Module Micros
             Dim voidSales = salesList.FirstOrDefault(Function(x) x.OriginalSalesMainId = originalFlag)
             sales.Flag = If(voidSales Is Nothing, Nothing, voidSales.SalesMainId)
 
-            UpdateSalesMainFlagToDatabase(sales.SalesMainId.Value, sales.Flag.Value)
+            If sales.Flag.HasValue Then
+                UpdateSalesMainFlagToDatabase(sales.SalesMainId.Value, sales.Flag.Value)
+            End If
         Next
     End Sub
 
