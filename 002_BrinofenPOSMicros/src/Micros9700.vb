@@ -437,14 +437,13 @@ Public Module Micros9700
                 Dim checks As Integer = rsClose.Tables("ClosedChecks").Rows.Count
                 For Each rowClose As DataRow In rsClose.Tables("ClosedChecks").Rows
                     ' A check whose detail read fails gets no rows, so it stays out of tbSalesMain
-                    ' and a later run selects it again. Once ProcessCheck inserts any row for a
-                    ' check, later runs no longer select that check, even if that call stops part
-                    ' way.
+                    ' and a later run selects it again. A check that ProcessCheck stops part way has
+                    ' its rows deleted, so a later run selects it again too.
                     If Micros9700_GetCheckDetails(rowClose, rsCheck) = True Then
                         ' Counts checks whose details were read. The error log reports it to show
                         ' how far the loop got.
                         count += 1
-                        ProcessCheck(rsCheck, EntityId, MicrosGatewayVersion, MicrosUseCheckDetailTax)
+                        If Not ProcessCheck(rsCheck, EntityId, MicrosGatewayVersion, MicrosUseCheckDetailTax) AndAlso Not RENVATECGeneric_Execute("Delete From tbSalesMain Where Synced=100", ErrorDescription) Then LogEvent("Delete partial check error: " & ErrorDescription, EventLogEntryType.Warning)
                         If Not RENVATECGeneric_Execute("Update tbSalesMain Set Synced=0 Where Synced=100", ErrorDescription) Then LogEvent("MarkReadyToSend error: " & ErrorDescription, EventLogEntryType.Warning)
                     End If
                 Next
@@ -515,7 +514,7 @@ Public Module Micros9700
 
     ''' <summary>
     ''' Writes one tbSalesMain row for each row the detail procedure returns. ImportRow logs any
-    ''' failed insert, and the loop carries on with the next row.
+    ''' failed insert, and the loop carries on with the next row; the result is then False.
     ''' </summary>
     Public Function ProcessCheck(ByVal dsCheck As DataSet, ByVal EntityId As Integer, ByVal MicrosGatewayVersion As String, ByVal MicrosUseCheckDetailTax As Boolean) As Boolean
 
@@ -546,7 +545,7 @@ Public Module Micros9700
                 ' PLUCodeId -1, ApplyTax 0, SequenceNo 0. PollDate falls back to Date.MinValue,
                 ' turned into a string and parsed back. TransactionID must fit in an Integer.
                 ' PriceLevel is always "1" and TransactionVersion always 0.
-                ImportRow(CStr(Item("RecordType")), EvalNull(Item("RecordSubType")), CInt(Item("TransactionID")), EntityId, CInt(EvalNull(Item("RegisterID"), "0")), CDate(EvalNull(Item("PollDate"), CStr(Date.MinValue))), CDbl(EvalNull(Item("PollCount"), "0")), CDbl(EvalNull(Item("PollAmount"), "0")), CInt(EvalNull(Item("ClerkId"), ClerkId)), EvalNull(Item("ClerkName"), ClerkName), EvalNull(Item("PLUCode")), CInt(EvalNull(Item("PLUCodeId"), "-1")), CInt(EvalNull(Item("ApplyTax"), "0")), "1", CInt(EvalNull(Item("SequenceNo"), "0")), CInt("0"))
+                If Not ImportRow(CStr(Item("RecordType")), EvalNull(Item("RecordSubType")), CInt(Item("TransactionID")), EntityId, CInt(EvalNull(Item("RegisterID"), "0")), CDate(EvalNull(Item("PollDate"), CStr(Date.MinValue))), CDbl(EvalNull(Item("PollCount"), "0")), CDbl(EvalNull(Item("PollAmount"), "0")), CInt(EvalNull(Item("ClerkId"), ClerkId)), EvalNull(Item("ClerkName"), ClerkName), EvalNull(Item("PLUCode")), CInt(EvalNull(Item("PLUCodeId"), "-1")), CInt(EvalNull(Item("ApplyTax"), "0")), "1", CInt(EvalNull(Item("SequenceNo"), "0")), CInt("0")) Then ProcessCheck = False
 
             Next
 

@@ -92,6 +92,22 @@ Public Class Micros9700Tests
     End Sub
 
     <Fact>
+    Public Sub ImportData_ReadsACheckAgain_WhoseRowFailedToInsert()
+        ' The database refuses check 1001's Cash row, after its earlier rows went in, until the trigger goes.
+        _db.Execute("CREATE TABLE tbRefused (PLUCode nvarchar(30) NOT NULL)",
+                    "CREATE TRIGGER RefuseCash ON tbSalesMain FOR INSERT AS INSERT INTO tbRefused SELECT NULL FROM inserted WHERE PLUCode = 'Cash' AND TransactionID = 1001")
+        Assert.True(Micros9700.Micros9700_CreateStoredProcedures())
+        Dim checks, timeRecords As Integer
+        Assert.True(Micros9700.Micros9700_ImportData(#3/4/2024#, 12, "VER2", checks, timeRecords, False))
+        _db.Execute("DROP TRIGGER RefuseCash")
+
+        Assert.True(Micros9700.Micros9700_ImportData(#3/4/2024#, 12, "VER2", checks, timeRecords, False))
+
+        Assert.Equal(6, Rows(1001).Length)
+        Assert.Equal(11, _db.Query("SELECT * FROM tbSalesMain").Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub ImportData_WritesAmountsWithAPoint_UnderACultureOfDecimalCommas()
         Assert.True(Micros9700.Micros9700_CreateStoredProcedures())
         Dim checks, timeRecords As Integer
