@@ -405,8 +405,9 @@ Public Class EntityService
   Public Shared Function ListStoresAvailableToUser(ByVal user As BusinessUser, Optional ByVal currentEntityID As Long = 0) As SimpleEntityList
     Dim result As DataSet = LoadStoresByEntityType(user, currentEntityID)
 
-    ' Relies on LoadStoresByEntityType returning a DataSet, which it does not for unmatched
-    ' entity types or swallowed errors.
+    ' LoadStoresByEntityType gives no DataSet for unmatched entity types or swallowed errors:
+    ' no stores are then available.
+    If Not ServicesUtility.DataSetValid(result) Then Return New SimpleEntityList()
     Return New SimpleEntityList(result.Tables(0))
   End Function
 

@@ -134,4 +134,10 @@ Public Class ServiceFamilyTests
         Assert.Equal("100|5", Convert.ToString(_db.Scalar("SELECT c.Total || '|' || d.Loose FROM tbTestCount c JOIN tbTestCountDetail d ON d.DenominationCode = 'N10'")))
     End Sub
 
+    <Fact>
+    Public Sub Entity_ListStoresAvailableToUserIsEmptyForAUserOfNoStoreType()
+        Dim user As New BusinessUser With {.EntityTypeID = EntityType.None, .Permission = New Permission()}
+        Assert.Empty(EntityService.ListStoresAvailableToUser(user))
+    End Sub
+
 End Class
