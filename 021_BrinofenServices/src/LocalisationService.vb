@@ -971,7 +971,7 @@ Public Class LocalisationService
     End Function
 
     Private Shared Function GetTranslationEx(ByVal cultureCode As String, ByVal resourceType As String, ByVal resourceKey As String, ByVal defaultDataDrivenValue As String, ByVal specialtype As Long) As String
-        Dim translation As String = ""
+        Dim translation As String = Nothing
 
         ' The cache table is shared by all requests and has no expiry. Entries stay until
         ' ClearResourceTranslationCache empties it or the cache drops it. Requests may write to it

@@ -140,4 +140,15 @@ Public Class ServiceFamilyTests
         Assert.Empty(EntityService.ListStoresAvailableToUser(user))
     End Sub
 
+    <Fact>
+    Public Sub Localisation_AKeyWithNoTranslationGetsTheCallersDefault()
+        _db.Execute("CREATE TABLE tbTestTranslation (ResourceKey nvarchar(50), Localised nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestTranslation VALUES ('Yes', 'Oui')")
+        _db.Execute("CREATE PROCEDURE qryRENVATECLocalisation_GetTranslationSpecial (@ResourceKey nvarchar(50), @Translation nvarchar(4000) OUTPUT) AS " &
+                    "SELECT @Translation = Localised FROM tbTestTranslation WHERE ResourceKey = @ResourceKey")
+
+        Assert.Equal("Oui", LocalisationService.DataDrivenTranslationForceCulture("Button", "Yes", "Yes", "fr-FR"))
+        Assert.Equal("No", LocalisationService.DataDrivenTranslationForceCulture("Button", "No", "No", "fr-FR"))
+    End Sub
+
 End Class
