@@ -34,7 +34,7 @@ Public Module OfflineSettingsService
                 qryRENVATECBankingDepositSetting_DeleteAll(tx, 0, False)
                 returnValue = qryRENVATECBankingDepositSetting_Insert(.BankingDepositSettingsID, .ShowCollectionAmount, .ShowVariance, .ShowReceiptNo, .ShowDisclaimers, .ShowWitness, .AllowLostOption, .AllowSave, .ShowEFTPOS, .ShowReport, .ShowImport, .ShowAllUnconfirmed, .AuthorisationCheck, tx, 0, False)
             End With
-            CommitTransaction(tx)
+            If returnValue > 0 Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
 
@@ -67,7 +67,7 @@ Public Module OfflineSettingsService
                 ' OverflowException, which rolls the whole replace back.
                 returnValue = qryRENVATECBankingSetting_Insert(.SettingID, .NumberOfDeposits, .DropAmountMax, .DropAmountMin, .DropThresholdAmount, .AllowDropVariance, .ShowDepositDetail, .ShowDepositNo, .ShowReceiptNo, .ShowTopSafe, .ShowBottomSafe, .ShowDropAmount, .ShowDisclaimers, .SelectTransactionsOnLoad, .ShowEnvelopeNo, .DefaultEnvelopeNo, .ShowPreparedBy, .ShowVerifiedBy, .ShowBankedBy, .ShowWitness, .ShowCards, .ShowCatering, .ShowVouchers, .ShowCheques, .ShowVouchercheques, .ShowPaidIn, .ShowPaidOut, .ShowCashout, .ShowGiftCertificatesSold, .ShowGiftCertificatesRedeemed, .ShowWithhold, .ShowRebank, .VarianceToleranceForReason, .VarianceToleranceForNotification, .VarianceToleranceForComment, .CheckForCashupsNotVerified, .CheckForRegistersNotClosed, .PrintOnAuthoriseFilePath, .ShowReport, .ShowSummary, .ShowKPIs, .AuthoriseOnSummaryOnly, .ShowBankingTransactions, .OneDropPerBanking, .UpdateSummaryOnBanking, .DepositSlipFilePath, .SyncOffline, .AllowBagNumberEdit, .ValidateEnvelopeNo, .ValidateDepositNo, .ShowExpectedAmount, .SubtractRebankFromCashOverShort, .UseCashCountControl, .BankingDenominationCutoff, .DepositNoMask, .EnvelopeNoMask, CInt(.MaxBankingsPerDay), .ShowDropInfo, .EnforceSeparateAuthorisingUsers, .ShowNonSales, .PaidInType, .ShowLoyaltyCard, .ShowCashupDeposit, tx, 0, False)
             End With
-            CommitTransaction(tx)
+            If returnValue > 0 Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
 
@@ -181,7 +181,7 @@ Public Module OfflineSettingsService
                 ' CashupSettingsID goes after every setting value and before the transaction.
                 returnValue = qryRENVATECCashUpSetting_Insert(description, useBlindCount, useStartingFloatCount, allowStartingFloatSelection, showStartingFloatVariance, useFixedFloat, cashCountDisplay, allowRelease, allowSave, allowManagerOverride, recountAllowance, registerCountVisible, floatCountVisible, allowFloatTopUp, floatMinimum, floatDenominationCutoff, floatAutoCalculate, registerCountIncludesSubTotal, registerCountIncludesFloat, countDisplayOrder, varianceToleranceForReason, varianceToleranceForNotification, showTeamMember, showDisclaimers, showKPIs, showVerificationAuthorisation, showCountByMachine, showCashCounted, showClosingFloat, showFloat, showSkims, showCards, showCatering, showVouchers, showCheques, showVoucherCheques, showPaidIn, showPaidOut, showCashOut, showGiftCertificatesSold, showGiftCertificatesRedeemed, showTotalTendered, showSales, showCashOverShort, showCashOverShortDetail, showBankingEnvelope, showVarianceExplanation, allowSalesRefresh, printOnVarianceFilePath, showFinalMessage, showFinalMessageOnDepositThreshold, useBlindCountForStartingFloat, showReport, allowDepositListRefresh, allowManualTeamMember, syncOffline, enforceContinueVarianceCheck, printCashierReportOnAuthorise, singleAuthorisationButton, startingFloatVarianceToleranceForReason, startingFloatVarianceToleranceForNotification, floatMaximum, showCountByMachineForRegisterCount, printOnAuthoriseFilePath, allowStartingFloatVariance, allowSameWitness, clearCountIfVariance, showNonSales, showVouchersSales, showVouchersOver, showLoyaltyCard, showCardIndividual, showTeamMemberAuthorisation, showDeposit, useStartingFloatFromPOS, showCashierClose, showCashierForCloseWithoutSales, .CashupSettingsID, tx, 0, False)
             End With
-            CommitTransaction(tx)
+            If returnValue > 0 Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
 
@@ -208,7 +208,7 @@ Public Module OfflineSettingsService
                 qryRENVATECFloatCountSetting_DeleteAll(tx, 0, False)
                 returnValue = qryRENVATECFloatCountSetting_Insert(.FloatCountSettingsID, .UseBlindCount, .CashCountDisplay, .AllowRelease, .AllowVariance, .ShowRegisters, .ShowLooseCoins, .ShowWitnessForMorning, .ShowWitnessForChangeOver, .ShowWitnessForNight, .ShowChangeRebank, .ShowChangeReceive, .ShowChangeSwap, .ShowChangeBagNo, .ChangeBagNoDefaultValue, .VarianceToleranceForReason, .VarianceToleranceForNotification, .ShowDisclaimers, .ShowComment, .AutoPopulateRegisters, .RecountAllowance, .ShowFinalMessage, .PrintOnVarianceFilePath, .ShowBankingInfo, .BankingDenominationCutoff, .UseChangeFund, .ChangeReceiveCashCountDisplay, .ChangeRebankCashCountDisplay, .ShowWitnessForChangeReceive, .ShowWitnessForChangeRebank, .SyncOffline, .SingleAuthorisationButton, .AllowBagNumberEdit, .ShowTargetStoreFloat, .RegisterConfirmationEnabled, .EnforceSeparateAuthorisingUsers, tx, 0, False)
             End With
-            CommitTransaction(tx)
+            If returnValue > 0 Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
 
@@ -235,13 +235,13 @@ Public Module OfflineSettingsService
             For Each offlineCustomisation As Brinofen.BusinessObjects.OfflineCustomisation In offlineCustomisationList
                 With offlineCustomisation
                     ' AndAlso short-circuits. Once one insert returns zero or less, every later
-                    ' insert in the loop is skipped, yet the loop keeps going and the transaction
-                    ' still commits. The table is then left holding the rows inserted before that
-                    ' point, and the method returns False.
+                    ' insert in the loop is skipped, yet the loop keeps going. The transaction is
+                    ' then rolled back, so the table keeps its old rows, and the method returns
+                    ' False.
                     returnValue = returnValue AndAlso qryRENVATECCustomisation_Insert(.CustomisationID, .FunctionID, String.Empty, .FunctionBigint1, .FunctionBigint2, .FunctionVarchar1, .FunctionVarchar2, .FunctionFloat1, .FunctionFloat2, .FunctionDate1, .FunctionDate2, .EntityID, String.Empty, tx, 0, False) > 0
                 End With
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -271,7 +271,7 @@ Public Module OfflineSettingsService
                     returnValue = returnValue AndAlso qryRENVATECCustomisationEntity_Insert(.CustomisationEntityID, .CustomisationID, .FunctionBigint1, .FunctionBigint2, .FunctionVarchar1, .FunctionVarchar2, .FunctionFloat1, .FunctionFloat2, .FunctionDate1, .FunctionDate2, .EntityID, tx, 0, False) > 0
                 End With
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -303,7 +303,7 @@ Public Module OfflineSettingsService
                     returnValue = returnValue AndAlso qryRENVATECPolledDataTranslation_Insert(.PolledDataTranslationID, .EntityID, .POSConfigID, .UseDefault, .TypeCode.ToString(), .PollCode, .PollCodeID, .SystemCode, .SystemCodeID, tx, 0, False) > 0
                 End With
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -331,7 +331,7 @@ Public Module OfflineSettingsService
                 qryRENVATECPollPOS_DeleteAll(tx, 0, False)
                 returnValue = qryRENVATECPollPOS_Insert(.PollPOSID, .TranslateUsing1, .TranslateUsing2, .TranslateUsing3, .TranslateUsing4, .TranslateUsing5, .Frequency, .RegisterType, .DivCountBy1000, .Cashup, .ProcessLoyalty, .ProcessTransactionSummary, .PollAmountIncludesDiscount, .PollAmountIncludesCompliment, .PollAmountIncludesFree, .PollAmountIncludesWaste, .PollAmountIncludesRounding, .StoreDiscount, .StoreCompliment, .StoreFree, .StoreWaste, .ClerkIDNameSetup, .ItemApplyTaxSetup, .ItemTaxRateSetup, .DayShiftProcessing, .CustomerCountProcessing, .TranslateUsingControlInfoItem, .TranslateUsingControlInfoItemID, .FinancialPollAmount, .FinancialPollCount, .FinancialCategory, .PollAmountIncludesTax, .LogLevel, .CheckForDupes, .DupeType, .EatInOut, .DiscountPositive, .ItemVoidPositive, .ServiceCategory, .ServiceTime1, .ServiceTime2, .ServiceTime3, .PollAmountIncludesRefund, .StoreRefund, .PollAmountIncludesCount, .TranslateUsingItem, .UsePriceLevel, .UseTransactionID, .TransferControlInfoOtherInfo1, .TransferControlInfoOtherInfo2, .TransferControlInfoOtherInfo3, .TranslateUsingClerk, .LoyaltyType, .TranslateItemCovers, .ItemTaxExemptCode, .TimeAttendanceUsePayRate, .TimeAttendanceUseJobCode, .ServiceMethod, .TaxPositive, .SplitSalesQueue, .AttendanceClerkSetup, .MinVersion, tx, 0, False)
             End With
-            CommitTransaction(tx)
+            If returnValue > 0 Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
 
@@ -385,7 +385,7 @@ Public Module OfflineSettingsService
                     returnValue = returnValue AndAlso qryRENVATECControlInfo_Insert(.ControlInfoID, .ControlInfo, .ControlInfoSystemCode, .SortOrder, .InCashup, .InKPISnapshot, .GLAccountNo, .IncludeUnpaidItem, .ReportGroup, .ManualControl, tx, 0, False) > 0
                 End With
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -414,7 +414,7 @@ Public Module OfflineSettingsService
                     returnValue = returnValue AndAlso qryRENVATECControlInfoSystemCode_Insert(.ControlInfoSystemCodeID, .ControlInfoSystemCode, tx, 0, False) > 0
                 End With
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -429,7 +429,7 @@ Public Module OfflineSettingsService
 
     ''' <summary>
     ''' Replaces users, groups, group membership and entity-user links as one unit. Either all four
-    ''' sets change together, or none do if an exception reaches the Catch.
+    ''' sets change together, or none do if an insert adds no row or an exception reaches the Catch.
     ''' </summary>
     Public Function ReplaceAllUserInfo(userList As Brinofen.BusinessObjects.FullUserList, groupList As Brinofen.BusinessObjects.GroupList, groupUserList As Brinofen.BusinessObjects.GroupUserList, entityUsers As Brinofen.BusinessObjects.EntityUserList) As Boolean
         Dim returnValue As Boolean = True
@@ -469,7 +469,7 @@ Public Module OfflineSettingsService
                 ' but they share the same transaction.
                 returnValue = returnValue AndAlso EntityUserData.qryRENVATECEntityUser_Insert(entityUser.EntityID, entityUser.UserID, entityUser.IsDefault, False, tx, 0, False) > 0
             Next
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -499,7 +499,7 @@ Public Module OfflineSettingsService
                 ' in this module.
                 returnValue = qryRENVATECCurrency_Insert(.CurrencyID, .CurrencyCode, .Title, .ConversionRate, .ReportingRate, .Symbol, .DenominatonCode, .Format, .DecimalSep, .ThousandsSep, .DenominationSet, .MinorSymbol, tx, 0, False) > -1
             End With
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False
@@ -527,7 +527,7 @@ Public Module OfflineSettingsService
             ' The result is True only when the insert returns a positive count. returnValue is set
             ' to False when the exception policy swallows an error.
             returnValue = SystemService.Insert(mxSystem, tx) > 0
-            CommitTransaction(tx)
+            If returnValue Then CommitTransaction(tx) Else RollbackTransaction(tx)
         Catch ex As Exception
             RollbackTransaction(tx)
             returnValue = False

@@ -151,4 +151,21 @@ Public Class ServiceFamilyTests
         Assert.Equal("No", LocalisationService.DataDrivenTranslationForceCulture("Button", "No", "No", "fr-FR"))
     End Sub
 
+    <Fact>
+    Public Sub OfflineSettings_AUserInsertOfNoRowLeavesTheUserTableAsItWas()
+        _db.Execute("CREATE TABLE tbTestOfflineUser (UserID bigint, UserName nvarchar(50))")
+        _db.Execute("INSERT INTO tbTestOfflineUser VALUES (9, 'old')")
+        _db.Execute("CREATE PROCEDURE qryRENVATECUser_DeleteAll AS DELETE FROM tbTestOfflineUser")
+        _db.Execute("CREATE PROCEDURE qryRENVATECUser_Insert (@UserID bigint, @UserName nvarchar(50)) AS " &
+                    "INSERT INTO tbTestOfflineUser SELECT @UserID, @UserName WHERE NOT EXISTS (SELECT 1 FROM tbTestOfflineUser WHERE UserID = @UserID)")
+
+        ' The second user repeats the first one's ID, so its insert adds no row.
+        Dim users As New FullUserList
+        For Each name As String In {"1 ann", "1 bob", "2 cy"}
+            users.Add(New FullUser With {.UserID = CLng(name.Split(" "c)(0)), .UserName = name.Split(" "c)(1), .DateOfBirth = #1/1/1990#, .Since = #1/1/2020#})
+        Next
+        Assert.False(OfflineSettingsService.ReplaceAllUserInfo(users, New GroupList(), New GroupUserList(), New EntityUserList()))
+        Assert.Equal("9 old", Convert.ToString(_db.Scalar("SELECT GROUP_CONCAT(UserID || ' ' || UserName) FROM tbTestOfflineUser")))
+    End Sub
+
 End Class
