@@ -22,8 +22,9 @@ Public Class IntouchMenuPackage
     Public Function ProcessOutputFile() As Boolean
         Dim success As Boolean = True
         Try
-            SetMenuPackageResponse(outFileType)
+            success = SetMenuPackageResponse(outFileType)
         Catch ex As Exception
+            LogEvent(EventLogEntryType.Error, "Exception: [ProcessOutputFile] - (Intouch) - {0}", ex.ToString())
             success = False
         End Try
         Return success
@@ -32,7 +33,8 @@ Public Class IntouchMenuPackage
     ''' <summary>
     ''' Parse Out file to set response in Database and archive file.
     ''' </summary>
-    Private Sub SetMenuPackageResponse(Optional ByVal fileExtension As String = Nothing)
+    Private Function SetMenuPackageResponse(Optional ByVal fileExtension As String = Nothing) As Boolean
+        Dim success As Boolean = True
 
         Dim strOutputDirectory As New DirectoryInfo(targetPath)
         ' A missing folder is not an error: nothing is processed and ProcessOutputFile still
@@ -42,16 +44,22 @@ Public Class IntouchMenuPackage
 
             If fileInfo.Length > 0 Then
 
-                ' An exception on any file stops the rest of the batch, and ProcessOutputFile
-                ' returns False.
+                ' An exception on one file is logged and sends that file to Errors; the rest of
+                ' the batch goes on, and ProcessOutputFile returns False.
                 For Each fi In fileInfo
-                    UpdateSessionCommandResponse(fi.FullName)
+                    Try
+                        UpdateSessionCommandResponse(fi.FullName)
+                    Catch ex As Exception
+                        LogEvent(EventLogEntryType.Error, "Exception: [SetMenuPackageResponse] - (Intouch) - {0}", ex.ToString())
+                        ArchiveFile(fi.FullName, False)
+                        success = False
+                    End Try
                 Next
             End If
         End If
 
-
-    End Sub
+        Return success
+    End Function
     Private Sub UpdateSessionCommandResponse(ByVal fileName As String)
 
 
@@ -62,8 +70,8 @@ Public Class IntouchMenuPackage
             Do While Not reader.EndOfStream
                 Dim Temp As String()
                 ' Keys are upper-cased but not trimmed, so apart from case they must match the
-                ' constants exactly. A line without "=" throws on Temp(1), and any text after a
-                ' second "=" is dropped.
+                ' constants exactly. A key line without "=" throws on Temp(1), which sends the
+                ' file to Errors, and any text after a second "=" is dropped.
                 Temp = reader.ReadLine.Split("="c)
                 Select Case Temp(0).ToUpper
                     Case PackageId
@@ -97,8 +105,7 @@ Public Class IntouchMenuPackage
 
                     status = True
                 End If
-                ' The file is moved only after the insert returns, so if the insert throws, the
-                ' file stays in place for the next poll.
+                ' If the insert throws, the caller sends the file to Errors.
                 ArchiveFile(fileName, status)
             End If
 

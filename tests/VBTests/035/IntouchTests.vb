@@ -69,6 +69,14 @@ Namespace InTouchImport
             End Using
         End Sub
 
+        ''' <summary>The .OUT folder, with a command sent for package PKG1 (options 77).</summary>
+        Private Shared Function MenuPackageOutFolder(database As SalesDatabase) As String
+            Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
+            database.Execute("INSERT INTO tbPOSCommandData (Type, Options, CommandData, ApplyDate) VALUES ('MenuPackage', '77', 'PKG1;menu.zip', '2020-03-01')")
+            LiveLinkConfiguration.IntouchMenuPackageOutputFilePath = Path.Combine(database.Folder, "out")
+            Return Directory.CreateDirectory(LiveLinkConfiguration.IntouchMenuPackageOutputFilePath).FullName
+        End Function
+
         ''' <summary>
         ''' The menu package job as 056 runs it: IntouchMenuPackage.ProcessOutputFile records each
         ''' .OUT response against the command sent for its package, then archives the file.
@@ -76,14 +84,10 @@ Namespace InTouchImport
         <Fact>
         Public Sub MenuPackageResponsesAreRecordedForTheirCommand()
             Using database As New SalesDatabase()
-                Brinofen.Data.LiveLink.LiveLinkFactory.RegisterRepositories()
-                database.Execute("INSERT INTO tbPOSCommandData (Type, Options, CommandData, ApplyDate) VALUES ('MenuPackage', '77', 'PKG1;menu.zip', '2020-03-01')")
-                Dim out As String = Path.Combine(database.Folder, "out")
-                Directory.CreateDirectory(out)
+                Dim out As String = MenuPackageOutFolder(database)
                 File.WriteAllText(Path.Combine(out, "PKG1.OUT"), "PACKAGE ID=PKG1" & vbCrLf & "RESPONSE=Loaded" & vbCrLf & "RESPONSE DATETIME=2020-03-01 10:00:00" & vbCrLf & "RESPONSE STORE NUMBER=42" & vbCrLf)
                 ' No command was sent for this package: the file stays for a later poll.
                 File.WriteAllText(Path.Combine(out, "PKG2.OUT"), "PACKAGE ID=PKG2" & vbCrLf & "RESPONSE=Loaded" & vbCrLf)
-                LiveLinkConfiguration.IntouchMenuPackageOutputFilePath = out
 
                 Assert.True(New IntouchMenuPackage().ProcessOutputFile())
 
@@ -92,6 +96,22 @@ Namespace InTouchImport
                 Assert.Equal("<IntouchMenuPackageResponse><PackageID>PKG1</PackageID><Response>Loaded</Response><ResponseDateTime>2020-03-01T10:00:00</ResponseDateTime><ResponseStoreNumber>42</ResponseStoreNumber></IntouchMenuPackageResponse>", CStr(response("Response")))
                 Assert.Equal({"PKG2.OUT"}, Directory.GetFiles(out).Select(AddressOf Path.GetFileName).ToArray())
                 Assert.Single(Directory.GetFiles(Path.Combine(out, "Archive")))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub MenuPackage_ABadFileGoesToErrors_AndTheRestOfTheBatchIsRecorded()
+            Using database As New SalesDatabase()
+                Dim out As String = MenuPackageOutFolder(database)
+                ' A key line with no value.
+                File.WriteAllText(Path.Combine(out, "BAD.OUT"), "PACKAGE ID" & vbCrLf)
+                File.WriteAllText(Path.Combine(out, "PKG1.OUT"), "PACKAGE ID=PKG1" & vbCrLf & "RESPONSE=Loaded" & vbCrLf)
+
+                Assert.False(New IntouchMenuPackage().ProcessOutputFile())
+
+                Assert.Equal(1, database.Rows("SELECT * FROM tbSessionCommandResponse").Rows.Count)
+                Assert.Empty(Directory.GetFiles(out))
+                Assert.Single(Directory.GetFiles(Path.Combine(out, "Errors")))
             End Using
         End Sub
 
