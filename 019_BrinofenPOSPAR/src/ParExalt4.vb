@@ -33,10 +33,14 @@ Public Class ParExalt4
     Private connectionString As String
     Private entityId As Integer
     ''' <summary>
-    ''' Id of the transaction being written. It is reset to 0 for each packet and read by
-    ''' CloseDB.
+    ''' Id of the transaction being written. It is reset to 0 for each packet and set to each
+    ''' id in turn by CloseDB.
     ''' </summary>
     Private transactionID As Long = 0
+    ''' <summary>
+    ''' Every transaction id taken for the current packet, promoted or removed by CloseDB.
+    ''' </summary>
+    Private transactionIDs As New List(Of Long)
     ''' <summary>
     ''' Row number within the current transaction, restarted by rows that ask for it and raised
     ''' after every insert.
@@ -1480,7 +1484,7 @@ Public Class ParExalt4
 
 #Region "RecordProcessing"
     ''' <summary>
-    ''' Resetting transactionID first lets CloseDB tell that nothing was written for this
+    ''' Clearing transactionIDs first lets CloseDB tell that nothing was written for this
     ''' packet. Sections run in a fixed order, each with its own transaction id when written:
     ''' start of day, sale, end of day, drawer pull, paid out, misc income, shift close, cashier
     ''' closes.
@@ -1493,6 +1497,7 @@ Public Class ParExalt4
 
         ' New transaction.
         transactionID = 0
+        transactionIDs.Clear()
 
         ' Start of day.
         If data.startOfDay IsNot Nothing Then
@@ -2140,8 +2145,8 @@ Public Class ParExalt4
                 transactionID = GetTransactionId()
                 AddRowDB(RecordType.Header, String.Empty, entityId, transactionID, 0, data.closeTime, 0, data.employeeNumber, data.employeeName, 0, 0, String.Empty, 0, String.Empty, 0, 0, Nothing, True, Nothing, Synced.TemporarySynced)
                 AddRowDB(RecordType.Financial, RecordSubType.CashierClose, entityId, transactionID, 0, data.closeTime, 0, data.employeeNumber, data.employeeName, data.totalSales, 0, String.Empty, 0, String.Empty, 0, 0, Nothing, False, Nothing, Synced.TemporarySynced)
-                ' Promotes this close at once, because the next close replaces transactionID
-                ' and CloseDB acts only on the id set last.
+                ' Promotes this close at once, so a rollback of the packet keeps it; the retry
+                ' then finds it promoted and skips it.
                 UpdateSynced(ParExalt4.Synced.ReadyToSend)
             End If
 
@@ -2279,7 +2284,7 @@ Public Class ParExalt4
             ProcessParsedData(dataTransaction)
         Catch ex As Exception
             LogEvent(EventLogEntryType.Error, "Exception occurred processing parsed data:[{0}].{1}{1}Exception:{1}{1}{2}", data, vbCrLf, ex.ToString)
-            ' The staged rows of the current transaction are removed in CloseDB, and False is
+            ' The staged rows of the packet's transactions are removed in CloseDB, and False is
             ' returned below, so the packet is re-queued.
             commit = False
         Finally
@@ -2306,20 +2311,21 @@ Public Class ParExalt4
     ''' <param name="commit">True: Changes will be committed to the data store, False: Changes will be rolled back.</param>
     Public Sub CloseDB(ByVal commit As Boolean)
 
-        ' After ProcessParsedData, 0 means no section of this packet took a transaction id,
-        ' for instance when every section was a duplicate, so there is nothing to promote or
-        ' remove. Only the id set last is promoted or deleted here; rows of an earlier
-        ' transaction written from the same packet keep TemporarySynced.
-        If transactionID <= 0 Then
+        ' After ProcessParsedData, an empty list means no section of this packet took a
+        ' transaction id, for instance when every section was a duplicate, so there is nothing
+        ' to promote or remove. Every id the packet took is promoted or deleted here.
+        If transactionIDs.Count = 0 Then
             connection.Close()
             Return
         End If
 
-        If commit Then
-            UpdateSynced(Synced.ReadyToSend)
-        Else
-            DeleteTransactionRecords()
-        End If
+        For Each transactionID In transactionIDs
+            If commit Then
+                UpdateSynced(Synced.ReadyToSend)
+            Else
+                DeleteTransactionRecords()
+            End If
+        Next
         connection.Close()
 
     End Sub
@@ -2357,6 +2363,7 @@ Public Class ParExalt4
         ' Each call returns a new id from the stored procedure, so one packet can take
         ' several.
         tranID = CType(New SqlCommand("Execute qryRENVATECStoreInfo_GetUniqueID ", connection).ExecuteScalar, Long)
+        transactionIDs.Add(tranID)
         Return tranID
     End Function
     ''' <summary>

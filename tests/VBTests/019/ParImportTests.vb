@@ -171,6 +171,15 @@ Namespace Par
             Assert.Equal(1, _db.Rows("SELECT * FROM tbSalesMain WHERE RecordType = 'H' AND Synced = 0").Rows.Count)
         End Sub
 
+        <Fact>
+        Public Sub Exalt4_PromotesEveryTransactionOfAPacket()
+            ' A start of business at 06:00 and an order in one packet.
+            Assert.True(New ParExalt4(12, _db.ConnectionString).ProcessDataPacket("|53,1,1,024,3,15,6,0,0" & String.Concat(Packets.Take(10))))
+
+            Assert.Equal(0, _db.Rows("SELECT * FROM tbSalesMain WHERE Synced = 100").Rows.Count)
+            Assert.Equal(1, _db.Rows("SELECT * FROM tbSalesMain WHERE RecordSubType = 'StartOfBusiness' AND Synced = 0").Rows.Count)
+        End Sub
+
     End Class
 
 End Namespace
