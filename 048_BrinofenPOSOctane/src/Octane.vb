@@ -463,13 +463,13 @@ Public Class Octane
                     ' Set the business day based on the source (i.e. export) filename
                     BusinessDay = ParseBusinessDay(file)
                     ProcessRetail(exportData(file))
-                    AddAllRetailTransactions()
+                    status = AddAllRetailTransactions()
                 Catch ex As Exception
                     LogEvent(EventLogEntryType.Error, "Exception: [Octane->Process] - Exception occurred processing retail data from file :[{0}].{1}{1}{2}{1}", file, vbCrLf, ex.ToString)
                     status = False
                 Finally
-                    ' Only an exception sends the file to Errors. A False result from
-                    ' AddAllRetailTransactions still archives it under Archive.
+                    ' An exception or a False result from AddAllRetailTransactions sends the file
+                    ' to Errors.
                     If status Then
                         ArchiveDataFile(file, "Archive")
                     Else
@@ -503,7 +503,7 @@ Public Class Octane
 
                 Try
                     ProcessExports(exportData(file))
-                    AddExports()
+                    status = AddExports()
                 Catch ex As Exception
                     LogEvent(EventLogEntryType.Error, "Exception: [Octane->Process] - Exception occurred processing export data from file :[{0}].{1}{1}{2}{1}", file, vbCrLf, ex.ToString)
                     status = False
@@ -547,8 +547,9 @@ Public Class Octane
             ' Each till transaction has its own database transaction. A failure rolls back only
             ' that one, and the loop goes on.
             Try
-                DBOpen()
+                If Not DBOpen() Then Throw New MxException("Octane: Unable to open the database")
                 If Not AddRetailTransaction(transaction) Then
+                    result = False
                     status = False
                 End If
 
@@ -568,17 +569,17 @@ Public Class Octane
         Try
             ' Open a transaction ready to add the shift opens and closes
             status = True
-            DBOpen()
+            If Not DBOpen() Then Throw New MxException("Octane: Unable to open the database")
             ' Day markers are written only if at least one transaction had a usable date. All
             ' markers share one database transaction and commit or roll back together.
             If dayCloseTime <> DateTime.MaxValue Then
-                AddShiftMarker(dayCloseTime, ControlRecordType.DayOpen)
+                If Not AddShiftMarker(dayCloseTime, ControlRecordType.DayOpen) Then status = False
             End If
             For Each posNumber As Integer In posOpens.Keys
-                AddShiftMarker(posOpens(posNumber), ControlRecordType.RegisterOpen, posNumber)
+                If Not AddShiftMarker(posOpens(posNumber), ControlRecordType.RegisterOpen, posNumber) Then status = False
             Next
             If dayOpenTime <> DateTime.MinValue Then
-                AddShiftMarker(dayOpenTime, ControlRecordType.DayClose)
+                If Not AddShiftMarker(dayOpenTime, ControlRecordType.DayClose) Then status = False
             End If
 
         Catch ex As Exception
@@ -613,12 +614,12 @@ Public Class Octane
             Return True
         End If
 
-        Me.AddRowDB(RecordType.Header, String.Empty, transactionId, transactionData.transactionNumber, transactionData.terminalNumber, 0, transactionData.transactionDate, transactionData.total, 1, String.Empty, 0, transactionData.operatorId, String.Empty, 0, 0, 0, 0, 0)
+        If Not Me.AddRowDB(RecordType.Header, String.Empty, transactionId, transactionData.transactionNumber, transactionData.terminalNumber, 0, transactionData.transactionDate, transactionData.total, 1, String.Empty, 0, transactionData.operatorId, String.Empty, 0, 0, 0, 0, 0) Then Return False
 
         If transactionData.total < 0 Then
             ' A negative total adds a Refunds row with the amount made positive. The header keeps
             ' the negative total.
-            Me.AddRowDB(RecordType.Financial, FinancialRecordType.Refunds, transactionId, transactionData.transactionNumber, transactionData.terminalNumber, 0, transactionData.transactionDate, transactionData.total * -1, 1, String.Empty, 0, transactionData.operatorId, String.Empty, 0, 0, 0, 0, 0)
+            If Not Me.AddRowDB(RecordType.Financial, FinancialRecordType.Refunds, transactionId, transactionData.transactionNumber, transactionData.terminalNumber, 0, transactionData.transactionDate, transactionData.total * -1, 1, String.Empty, 0, transactionData.operatorId, String.Empty, 0, 0, 0, 0, 0) Then Return False
         End If
 
         transactionData = Nothing
@@ -632,17 +633,17 @@ Public Class Octane
 
             Dim item As Retail = transactionItems
 
-            Me.AddRowDB(RecordType.Item, String.Empty, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.amount, item.soldQuantity, item.itemText, If(item.itemNumber = 0, item.departmentNumber, item.itemNumber), retailTransaction.operatorId, String.Empty, 0, item.vatAmount, SequenceNo, 0, IIf(transactionItems.itemNumber = 0, 0, 1))
+            If Not Me.AddRowDB(RecordType.Item, String.Empty, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.amount, item.soldQuantity, item.itemText, If(item.itemNumber = 0, item.departmentNumber, item.itemNumber), retailTransaction.operatorId, String.Empty, 0, item.vatAmount, SequenceNo, 0, IIf(transactionItems.itemNumber = 0, 0, 1)) Then Return False
             vatItemTotal += item.vatAmount
 
             ' Item number 0 marks a fuel line. It also gets a FuelPump control row carrying the
             ' pump number, and its item row uses the department number and flag 0.
             If transactionItems.itemNumber = 0 Then
-                Me.AddRowDB(RecordType.Control, ControlRecordType.FuelPump, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.amount, item.soldQuantity, item.itemText, transactionItems.pumpNumber, retailTransaction.operatorId, String.Empty, 0, item.vatAmount, SequenceNo, 0, 0)
+                If Not Me.AddRowDB(RecordType.Control, ControlRecordType.FuelPump, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.amount, item.soldQuantity, item.itemText, transactionItems.pumpNumber, retailTransaction.operatorId, String.Empty, 0, item.vatAmount, SequenceNo, 0, 0) Then Return False
             End If
 
             If item.totalDiscount <> 0 Then
-                Me.AddRowDB(RecordType.Financial, FinancialRecordType.Discount, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.totalDiscount, 1, item.itemText, item.productCode, retailTransaction.operatorId, String.Empty, 0, 0, SequenceNo, 0, 0)
+                If Not Me.AddRowDB(RecordType.Financial, FinancialRecordType.Discount, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, item.totalDiscount, 1, item.itemText, item.productCode, retailTransaction.operatorId, String.Empty, 0, 0, SequenceNo, 0, 0) Then Return False
             End If
 
             ' The enum converts to Boolean as nonzero, so NotSet lines add no payment. Totals are
@@ -661,13 +662,13 @@ Public Class Octane
         For Each key As PaymentType In paymentTotals.Keys
             ' ToString gives the member name, such as Cash. PaymentType has no Flags attribute, so
             ' a combined mask is written as its number.
-            Me.AddRowDB(RecordType.Financial, FinancialRecordType.Payment, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, paymentTotals(key), 1, key.ToString, 0, retailTransaction.operatorId, String.Empty, 0, 0, 0, 0, 0)
+            If Not Me.AddRowDB(RecordType.Financial, FinancialRecordType.Payment, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, paymentTotals(key), 1, key.ToString, 0, retailTransaction.operatorId, String.Empty, 0, 0, 0, 0, 0) Then Return False
         Next
 
         If vatItemTotal <> 0 Then
             ' The Tax row carries the sum of the item VAT amounts and is written only when that
             ' sum is nonzero.
-            Me.AddRowDB(RecordType.Financial, FinancialRecordType.Tax, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, vatItemTotal, 1, String.Empty, 0, retailTransaction.operatorId, String.Empty, 0, 0, 0, 0, 0)
+            If Not Me.AddRowDB(RecordType.Financial, FinancialRecordType.Tax, transactionId, retailTransaction.transactionNumber, retailTransaction.terminalNumber, 0, retailTransaction.transactionDate, vatItemTotal, 1, String.Empty, 0, retailTransaction.operatorId, String.Empty, 0, 0, 0, 0, 0) Then Return False
         End If
 
         Return True
@@ -695,8 +696,8 @@ Public Class Octane
         Dim transactionId As Int64 = CType(String.Format("{0}{1}{2:HHmmss}", targetDate.DayOfYear, terminalNo, markerTime), Int64)
 
         If Me.CheckNewTransaction(transactionId, targetDate) Then
-            Me.AddRowDB(RecordType.Header, String.Empty, transactionId, transactionId, terminalNo, 0, targetDate, 0, 1, BusinessDay, 0, 0, String.Empty, 0, 0, 0, 0, 0)
-            Me.AddRowDB(RecordType.Control, recordSubType, transactionId, transactionId, terminalNo, 0, targetDate, 0, 1, BusinessDay, 0, 0, String.Empty, 0, 0, 0, 0, 0)
+            If Not Me.AddRowDB(RecordType.Header, String.Empty, transactionId, transactionId, terminalNo, 0, targetDate, 0, 1, BusinessDay, 0, 0, String.Empty, 0, 0, 0, 0, 0) Then Return False
+            If Not Me.AddRowDB(RecordType.Control, recordSubType, transactionId, transactionId, terminalNo, 0, targetDate, 0, 1, BusinessDay, 0, 0, String.Empty, 0, 0, 0, 0, 0) Then Return False
         End If
         Return True
 
@@ -960,7 +961,7 @@ Public Class Octane
 
             Dim status = True
             Try
-                DBOpen()
+                If Not DBOpen() Then Throw New MxException("Octane: Unable to open the database")
                 ' A record already in the database is not added, and the empty database
                 ' transaction still commits.
                 If transaction.CheckUnique(EntityId, DBConnection, DBTransaction) Then
@@ -1051,8 +1052,10 @@ Public Class Octane
             Select Case Line.Chars(0)
                 Case Chr(34)
                     'With a quoted field, we must see ", to find the next comma.  A single "
-                    ' could be in the middle of the field.
-                    sep = (Line.IndexOf("""" & ",")) + 1
+                    ' could be in the middle of the field. A quoted last field has no ", and is
+                    ' taken whole.
+                    sep = Line.IndexOf("""" & ",")
+                    If sep > -1 Then sep += 1
                 Case Else
                     sep = Line.IndexOf(",")
             End Select
